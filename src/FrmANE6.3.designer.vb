@@ -1,0 +1,51 @@
+Partial Class FrmANE6
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Maker As System.Windows.Forms.ComboBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Place As System.Windows.Forms.ComboBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Source As System.Windows.Forms.ComboBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Mensure As System.Windows.Forms.ComboBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents SGroup As System.Windows.Forms.ComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents VAT As System.Windows.Forms.TextBox
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents NH As System.Windows.Forms.TextBox
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents NumHigh As System.Windows.Forms.TextBox
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents NumLow As System.Windows.Forms.TextBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents SMoney As System.Windows.Forms.ComboBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Picx1 As System.Windows.Forms.PictureBox
+    Friend WithEvents SP As System.Windows.Forms.CheckBox
+    Friend WithEvents Type2 As System.Windows.Forms.ComboBox
+    Friend WithEvents DefType2 As System.Windows.Forms.RadioButton
+    Friend WithEvents DefType1 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents NameG As TextBox
+    Friend WithEvents Gift As System.Windows.Forms.TextBox
+    Friend WithEvents CodeG As TextBox
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Label22 As Label
+    Friend WithEvents Label23 As Label
+    Friend WithEvents NumT As TextBox
+    Friend WithEvents Label25 As Label
+    Friend WithEvents TypeG2 As ComboBox
+    Friend WithEvents Label27 As Label
+    Friend WithEvents TypeG1 As ComboBox
+    Friend WithEvents Label26 As Label
+    Friend WithEvents Gather As CheckBox
+    Friend WithEvents DG2 As DataGridView
+    Friend WithEvents Text2 As TextBox
+    Friend WithEvents ACombo2 As ComboBox
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents Sale06 As TextBox
+    Friend WithEvents Label33 As Label
+    Friend WithEvents Sale05 As TextBox
+    Friend WithEvents Label32 As Label
+End Class

@@ -1,0 +1,488 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmBAA7
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmBAA7))
+        Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle4 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle5 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.P01 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P02 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P03 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P04 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator4 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P05 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator5 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P06 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator9 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P10 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P09 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P08 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P07 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator12 = New System.Windows.Forms.ToolStripSeparator()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.Note = New System.Windows.Forms.TextBox()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.E_NameE = New System.Windows.Forms.ComboBox()
+        Me.E_NameA = New System.Windows.Forms.ComboBox()
+        Me.E_JobType = New System.Windows.Forms.ComboBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.NoInv = New System.Windows.Forms.ComboBox()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.NumDoc = New System.Windows.Forms.TextBox()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.SalesMan = New System.Windows.Forms.ComboBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Name1 = New System.Windows.Forms.TextBox()
+        Me.FDate = New System.Windows.Forms.DateTimePicker()
+        Me.TDate = New System.Windows.Forms.DateTimePicker()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.DG = New System.Windows.Forms.DataGridView()
+        Me.SubTotal = New System.Windows.Forms.StatusStrip()
+        Me.SQty = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.STotal = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ToolStrip1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SubTotal.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.P01, Me.ToolStripSeparator1, Me.P02, Me.ToolStripSeparator3, Me.P03, Me.ToolStripSeparator2, Me.P04, Me.ToolStripSeparator4, Me.P05, Me.ToolStripSeparator5, Me.P06, Me.ToolStripSeparator9, Me.P10, Me.ToolStripSeparator6, Me.P09, Me.ToolStripSeparator8, Me.P08, Me.ToolStripSeparator7, Me.P07, Me.ToolStripSeparator12})
+        resources.ApplyResources(Me.ToolStrip1, "ToolStrip1")
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.Professional
+        '
+        'P01
+        '
+        resources.ApplyResources(Me.P01, "P01")
+        Me.P01.ForeColor = System.Drawing.Color.Purple
+        Me.P01.Name = "P01"
+        '
+        'ToolStripSeparator1
+        '
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        resources.ApplyResources(Me.ToolStripSeparator1, "ToolStripSeparator1")
+        '
+        'P02
+        '
+        resources.ApplyResources(Me.P02, "P02")
+        Me.P02.ForeColor = System.Drawing.Color.Purple
+        Me.P02.Name = "P02"
+        '
+        'ToolStripSeparator3
+        '
+        Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
+        resources.ApplyResources(Me.ToolStripSeparator3, "ToolStripSeparator3")
+        '
+        'P03
+        '
+        resources.ApplyResources(Me.P03, "P03")
+        Me.P03.ForeColor = System.Drawing.Color.Purple
+        Me.P03.Name = "P03"
+        '
+        'ToolStripSeparator2
+        '
+        Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
+        resources.ApplyResources(Me.ToolStripSeparator2, "ToolStripSeparator2")
+        '
+        'P04
+        '
+        resources.ApplyResources(Me.P04, "P04")
+        Me.P04.ForeColor = System.Drawing.Color.Purple
+        Me.P04.Name = "P04"
+        '
+        'ToolStripSeparator4
+        '
+        Me.ToolStripSeparator4.Name = "ToolStripSeparator4"
+        resources.ApplyResources(Me.ToolStripSeparator4, "ToolStripSeparator4")
+        '
+        'P05
+        '
+        resources.ApplyResources(Me.P05, "P05")
+        Me.P05.ForeColor = System.Drawing.Color.Purple
+        Me.P05.Name = "P05"
+        '
+        'ToolStripSeparator5
+        '
+        Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
+        resources.ApplyResources(Me.ToolStripSeparator5, "ToolStripSeparator5")
+        '
+        'P06
+        '
+        resources.ApplyResources(Me.P06, "P06")
+        Me.P06.ForeColor = System.Drawing.Color.Purple
+        Me.P06.Name = "P06"
+        '
+        'ToolStripSeparator9
+        '
+        Me.ToolStripSeparator9.Name = "ToolStripSeparator9"
+        resources.ApplyResources(Me.ToolStripSeparator9, "ToolStripSeparator9")
+        '
+        'P10
+        '
+        resources.ApplyResources(Me.P10, "P10")
+        Me.P10.ForeColor = System.Drawing.Color.Purple
+        Me.P10.Name = "P10"
+        '
+        'ToolStripSeparator6
+        '
+        Me.ToolStripSeparator6.Name = "ToolStripSeparator6"
+        resources.ApplyResources(Me.ToolStripSeparator6, "ToolStripSeparator6")
+        '
+        'P09
+        '
+        resources.ApplyResources(Me.P09, "P09")
+        Me.P09.ForeColor = System.Drawing.Color.Purple
+        Me.P09.Name = "P09"
+        '
+        'ToolStripSeparator8
+        '
+        Me.ToolStripSeparator8.Name = "ToolStripSeparator8"
+        resources.ApplyResources(Me.ToolStripSeparator8, "ToolStripSeparator8")
+        '
+        'P08
+        '
+        resources.ApplyResources(Me.P08, "P08")
+        Me.P08.ForeColor = System.Drawing.Color.Purple
+        Me.P08.Name = "P08"
+        '
+        'ToolStripSeparator7
+        '
+        Me.ToolStripSeparator7.Name = "ToolStripSeparator7"
+        resources.ApplyResources(Me.ToolStripSeparator7, "ToolStripSeparator7")
+        '
+        'P07
+        '
+        resources.ApplyResources(Me.P07, "P07")
+        Me.P07.ForeColor = System.Drawing.Color.Purple
+        Me.P07.Name = "P07"
+        '
+        'ToolStripSeparator12
+        '
+        Me.ToolStripSeparator12.Name = "ToolStripSeparator12"
+        resources.ApplyResources(Me.ToolStripSeparator12, "ToolStripSeparator12")
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Controls.Add(Me.Label9)
+        Me.GroupBox1.Controls.Add(Me.Label7)
+        Me.GroupBox1.Controls.Add(Me.Note)
+        Me.GroupBox1.Controls.Add(Me.Label12)
+        Me.GroupBox1.Controls.Add(Me.E_NameE)
+        Me.GroupBox1.Controls.Add(Me.E_NameA)
+        Me.GroupBox1.Controls.Add(Me.E_JobType)
+        Me.GroupBox1.Controls.Add(Me.Label5)
+        Me.GroupBox1.Controls.Add(Me.NoInv)
+        Me.GroupBox1.Controls.Add(Me.Label8)
+        Me.GroupBox1.Controls.Add(Me.NumDoc)
+        Me.GroupBox1.Controls.Add(Me.Label6)
+        Me.GroupBox1.Controls.Add(Me.SalesMan)
+        Me.GroupBox1.Controls.Add(Me.Label2)
+        Me.GroupBox1.Controls.Add(Me.Name1)
+        Me.GroupBox1.Controls.Add(Me.FDate)
+        Me.GroupBox1.Controls.Add(Me.TDate)
+        Me.GroupBox1.Controls.Add(Me.Label4)
+        Me.GroupBox1.Controls.Add(Me.Label3)
+        Me.GroupBox1.ForeColor = System.Drawing.Color.Purple
+        resources.ApplyResources(Me.GroupBox1, "GroupBox1")
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.TabStop = False
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.ForeColor = System.Drawing.Color.Navy
+        Me.Label1.Name = "Label1"
+        '
+        'Label9
+        '
+        resources.ApplyResources(Me.Label9, "Label9")
+        Me.Label9.ForeColor = System.Drawing.Color.Navy
+        Me.Label9.Name = "Label9"
+        '
+        'Label7
+        '
+        resources.ApplyResources(Me.Label7, "Label7")
+        Me.Label7.ForeColor = System.Drawing.Color.Navy
+        Me.Label7.Name = "Label7"
+        '
+        'Note
+        '
+        Me.Note.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.Note, "Note")
+        Me.Note.Name = "Note"
+        '
+        'Label12
+        '
+        resources.ApplyResources(Me.Label12, "Label12")
+        Me.Label12.ForeColor = System.Drawing.Color.Navy
+        Me.Label12.Name = "Label12"
+        '
+        'E_NameE
+        '
+        Me.E_NameE.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.E_NameE.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        resources.ApplyResources(Me.E_NameE, "E_NameE")
+        Me.E_NameE.FormattingEnabled = True
+        Me.E_NameE.Name = "E_NameE"
+        Me.E_NameE.Sorted = True
+        '
+        'E_NameA
+        '
+        Me.E_NameA.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.E_NameA.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        resources.ApplyResources(Me.E_NameA, "E_NameA")
+        Me.E_NameA.FormattingEnabled = True
+        Me.E_NameA.Name = "E_NameA"
+        Me.E_NameA.Sorted = True
+        '
+        'E_JobType
+        '
+        Me.E_JobType.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.E_JobType.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        Me.E_JobType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.E_JobType, "E_JobType")
+        Me.E_JobType.FormattingEnabled = True
+        Me.E_JobType.Items.AddRange(New Object() {resources.GetString("E_JobType.Items"), resources.GetString("E_JobType.Items1"), resources.GetString("E_JobType.Items2"), resources.GetString("E_JobType.Items3"), resources.GetString("E_JobType.Items4")})
+        Me.E_JobType.Name = "E_JobType"
+        '
+        'Label5
+        '
+        resources.ApplyResources(Me.Label5, "Label5")
+        Me.Label5.ForeColor = System.Drawing.Color.Navy
+        Me.Label5.Name = "Label5"
+        '
+        'NoInv
+        '
+        Me.NoInv.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.NoInv.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        Me.NoInv.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.NoInv, "NoInv")
+        Me.NoInv.FormattingEnabled = True
+        Me.NoInv.Items.AddRange(New Object() {resources.GetString("NoInv.Items"), resources.GetString("NoInv.Items1"), resources.GetString("NoInv.Items2"), resources.GetString("NoInv.Items3"), resources.GetString("NoInv.Items4"), resources.GetString("NoInv.Items5"), resources.GetString("NoInv.Items6")})
+        Me.NoInv.Name = "NoInv"
+        '
+        'Label8
+        '
+        resources.ApplyResources(Me.Label8, "Label8")
+        Me.Label8.ForeColor = System.Drawing.Color.Navy
+        Me.Label8.Name = "Label8"
+        '
+        'NumDoc
+        '
+        resources.ApplyResources(Me.NumDoc, "NumDoc")
+        Me.NumDoc.Name = "NumDoc"
+        '
+        'Label6
+        '
+        resources.ApplyResources(Me.Label6, "Label6")
+        Me.Label6.ForeColor = System.Drawing.Color.Navy
+        Me.Label6.Name = "Label6"
+        '
+        'SalesMan
+        '
+        resources.ApplyResources(Me.SalesMan, "SalesMan")
+        Me.SalesMan.FormattingEnabled = True
+        Me.SalesMan.Name = "SalesMan"
+        Me.SalesMan.Sorted = True
+        '
+        'Label2
+        '
+        resources.ApplyResources(Me.Label2, "Label2")
+        Me.Label2.ForeColor = System.Drawing.Color.Navy
+        Me.Label2.Name = "Label2"
+        '
+        'Name1
+        '
+        Me.Name1.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.Name1, "Name1")
+        Me.Name1.Name = "Name1"
+        '
+        'FDate
+        '
+        resources.ApplyResources(Me.FDate, "FDate")
+        Me.FDate.CalendarForeColor = System.Drawing.Color.Navy
+        Me.FDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.FDate.Name = "FDate"
+        '
+        'TDate
+        '
+        resources.ApplyResources(Me.TDate, "TDate")
+        Me.TDate.CalendarForeColor = System.Drawing.Color.Navy
+        Me.TDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.TDate.Name = "TDate"
+        '
+        'Label4
+        '
+        resources.ApplyResources(Me.Label4, "Label4")
+        Me.Label4.ForeColor = System.Drawing.Color.Navy
+        Me.Label4.Name = "Label4"
+        '
+        'Label3
+        '
+        resources.ApplyResources(Me.Label3, "Label3")
+        Me.Label3.ForeColor = System.Drawing.Color.Navy
+        Me.Label3.Name = "Label3"
+        '
+        'DG
+        '
+        Me.DG.AllowUserToAddRows = False
+        Me.DG.AllowUserToDeleteRows = False
+        DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle3
+        Me.DG.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        DataGridViewCellStyle4.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
+        DataGridViewCellStyle4.BackColor = System.Drawing.Color.Lavender
+        DataGridViewCellStyle4.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle4.ForeColor = System.Drawing.Color.Navy
+        DataGridViewCellStyle4.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle4
+        Me.DG.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        DataGridViewCellStyle5.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle5.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle5.Font = New System.Drawing.Font("Tahoma", 9.0!)
+        DataGridViewCellStyle5.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle5.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle5.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle5.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.DefaultCellStyle = DataGridViewCellStyle5
+        Me.DG.EnableHeadersVisualStyles = False
+        resources.ApplyResources(Me.DG, "DG")
+        Me.DG.Name = "DG"
+        Me.DG.ReadOnly = True
+        Me.DG.RowHeadersVisible = False
+        Me.DG.RowTemplate.DefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.RowTemplate.ReadOnly = True
+        Me.DG.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DG.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DG.StandardTab = True
+        '
+        'SubTotal
+        '
+        Me.SubTotal.BackColor = System.Drawing.Color.Black
+        Me.SubTotal.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SQty, Me.STotal})
+        resources.ApplyResources(Me.SubTotal, "SubTotal")
+        Me.SubTotal.Name = "SubTotal"
+        Me.SubTotal.ShowItemToolTips = True
+        Me.SubTotal.SizingGrip = False
+        '
+        'SQty
+        '
+        resources.ApplyResources(Me.SQty, "SQty")
+        Me.SQty.AutoToolTip = True
+        Me.SQty.ForeColor = System.Drawing.Color.Yellow
+        Me.SQty.Name = "SQty"
+        '
+        'STotal
+        '
+        resources.ApplyResources(Me.STotal, "STotal")
+        Me.STotal.AutoToolTip = True
+        Me.STotal.ForeColor = System.Drawing.Color.Yellow
+        Me.STotal.Name = "STotal"
+        '
+        'FrmBAA7
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.Lavender
+        Me.Controls.Add(Me.SubTotal)
+        Me.Controls.Add(Me.DG)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.KeyPreview = True
+        Me.Name = "FrmBAA7"
+        Me.ShowInTaskbar = False
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SubTotal.ResumeLayout(False)
+        Me.SubTotal.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents P01 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents DG As System.Windows.Forms.DataGridView
+    Friend WithEvents SubTotal As System.Windows.Forms.StatusStrip
+    Friend WithEvents SQty As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents P06 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P07 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P09 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P10 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents TDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Name1 As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents NumDoc As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents NoInv As System.Windows.Forms.ComboBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents E_JobType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents E_NameE As System.Windows.Forms.ComboBox
+    Friend WithEvents E_NameA As System.Windows.Forms.ComboBox
+    Friend WithEvents P03 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P02 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P04 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P05 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P08 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Note As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents STotal As System.Windows.Forms.ToolStripStatusLabel
+End Class

@@ -1,0 +1,570 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmBAE32
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmBAE32))
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.P01 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P11 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P04 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator5 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P08 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P06 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator9 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P10 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P09 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P07 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator12 = New System.Windows.Forms.ToolStripSeparator()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Label2 = New System.Windows.Forms.CheckBox()
+        Me.Label10 = New System.Windows.Forms.CheckBox()
+        Me.Label1 = New System.Windows.Forms.CheckBox()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.E_NameE = New System.Windows.Forms.ComboBox()
+        Me.E_NameA = New System.Windows.Forms.ComboBox()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.E_UserName = New System.Windows.Forms.ComboBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.Option2 = New System.Windows.Forms.RadioButton()
+        Me.Option1 = New System.Windows.Forms.RadioButton()
+        Me.SGroup = New System.Windows.Forms.ComboBox()
+        Me.SStock = New System.Windows.Forms.ComboBox()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.NumInv = New System.Windows.Forms.TextBox()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.SalesMan = New System.Windows.Forms.ComboBox()
+        Me.List2 = New System.Windows.Forms.CheckedListBox()
+        Me.List1 = New System.Windows.Forms.CheckedListBox()
+        Me.CCode = New System.Windows.Forms.TextBox()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.SCode = New System.Windows.Forms.TextBox()
+        Me.FDate = New System.Windows.Forms.DateTimePicker()
+        Me.TDate = New System.Windows.Forms.DateTimePicker()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.DG = New System.Windows.Forms.DataGridView()
+        Me.SubTotal = New System.Windows.Forms.StatusStrip()
+        Me.SQtyOut1 = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SQtyOut2 = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SQtyOut3 = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SSumOut = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SSumPaid = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SSolRet = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ToolStrip1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SubTotal.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.P01, Me.ToolStripSeparator1, Me.P11, Me.ToolStripSeparator3, Me.P04, Me.ToolStripSeparator5, Me.P08, Me.ToolStripSeparator7, Me.P06, Me.ToolStripSeparator9, Me.P10, Me.ToolStripSeparator6, Me.P09, Me.ToolStripSeparator8, Me.P07, Me.ToolStripSeparator12})
+        resources.ApplyResources(Me.ToolStrip1, "ToolStrip1")
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.Professional
+        '
+        'P01
+        '
+        resources.ApplyResources(Me.P01, "P01")
+        Me.P01.ForeColor = System.Drawing.Color.Purple
+        Me.P01.Name = "P01"
+        '
+        'ToolStripSeparator1
+        '
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        resources.ApplyResources(Me.ToolStripSeparator1, "ToolStripSeparator1")
+        '
+        'P11
+        '
+        resources.ApplyResources(Me.P11, "P11")
+        Me.P11.ForeColor = System.Drawing.Color.Purple
+        Me.P11.Name = "P11"
+        '
+        'ToolStripSeparator3
+        '
+        Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
+        resources.ApplyResources(Me.ToolStripSeparator3, "ToolStripSeparator3")
+        '
+        'P04
+        '
+        resources.ApplyResources(Me.P04, "P04")
+        Me.P04.ForeColor = System.Drawing.Color.Purple
+        Me.P04.Name = "P04"
+        '
+        'ToolStripSeparator5
+        '
+        Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
+        resources.ApplyResources(Me.ToolStripSeparator5, "ToolStripSeparator5")
+        '
+        'P08
+        '
+        resources.ApplyResources(Me.P08, "P08")
+        Me.P08.ForeColor = System.Drawing.Color.Purple
+        Me.P08.Name = "P08"
+        '
+        'ToolStripSeparator7
+        '
+        Me.ToolStripSeparator7.Name = "ToolStripSeparator7"
+        resources.ApplyResources(Me.ToolStripSeparator7, "ToolStripSeparator7")
+        '
+        'P06
+        '
+        resources.ApplyResources(Me.P06, "P06")
+        Me.P06.ForeColor = System.Drawing.Color.Purple
+        Me.P06.Name = "P06"
+        '
+        'ToolStripSeparator9
+        '
+        Me.ToolStripSeparator9.Name = "ToolStripSeparator9"
+        resources.ApplyResources(Me.ToolStripSeparator9, "ToolStripSeparator9")
+        '
+        'P10
+        '
+        resources.ApplyResources(Me.P10, "P10")
+        Me.P10.ForeColor = System.Drawing.Color.Purple
+        Me.P10.Name = "P10"
+        '
+        'ToolStripSeparator6
+        '
+        Me.ToolStripSeparator6.Name = "ToolStripSeparator6"
+        resources.ApplyResources(Me.ToolStripSeparator6, "ToolStripSeparator6")
+        '
+        'P09
+        '
+        resources.ApplyResources(Me.P09, "P09")
+        Me.P09.ForeColor = System.Drawing.Color.Purple
+        Me.P09.Name = "P09"
+        '
+        'ToolStripSeparator8
+        '
+        Me.ToolStripSeparator8.Name = "ToolStripSeparator8"
+        resources.ApplyResources(Me.ToolStripSeparator8, "ToolStripSeparator8")
+        '
+        'P07
+        '
+        resources.ApplyResources(Me.P07, "P07")
+        Me.P07.ForeColor = System.Drawing.Color.Purple
+        Me.P07.Name = "P07"
+        '
+        'ToolStripSeparator12
+        '
+        Me.ToolStripSeparator12.Name = "ToolStripSeparator12"
+        resources.ApplyResources(Me.ToolStripSeparator12, "ToolStripSeparator12")
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.Label2)
+        Me.GroupBox1.Controls.Add(Me.Label10)
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Controls.Add(Me.Label12)
+        Me.GroupBox1.Controls.Add(Me.E_NameE)
+        Me.GroupBox1.Controls.Add(Me.E_NameA)
+        Me.GroupBox1.Controls.Add(Me.Label7)
+        Me.GroupBox1.Controls.Add(Me.E_UserName)
+        Me.GroupBox1.Controls.Add(Me.Label5)
+        Me.GroupBox1.Controls.Add(Me.Option2)
+        Me.GroupBox1.Controls.Add(Me.Option1)
+        Me.GroupBox1.Controls.Add(Me.SGroup)
+        Me.GroupBox1.Controls.Add(Me.SStock)
+        Me.GroupBox1.Controls.Add(Me.Label8)
+        Me.GroupBox1.Controls.Add(Me.Label9)
+        Me.GroupBox1.Controls.Add(Me.NumInv)
+        Me.GroupBox1.Controls.Add(Me.Label6)
+        Me.GroupBox1.Controls.Add(Me.SalesMan)
+        Me.GroupBox1.Controls.Add(Me.List2)
+        Me.GroupBox1.Controls.Add(Me.List1)
+        Me.GroupBox1.Controls.Add(Me.CCode)
+        Me.GroupBox1.Controls.Add(Me.Label11)
+        Me.GroupBox1.Controls.Add(Me.SCode)
+        Me.GroupBox1.Controls.Add(Me.FDate)
+        Me.GroupBox1.Controls.Add(Me.TDate)
+        Me.GroupBox1.Controls.Add(Me.Label4)
+        Me.GroupBox1.Controls.Add(Me.Label3)
+        Me.GroupBox1.ForeColor = System.Drawing.Color.Purple
+        resources.ApplyResources(Me.GroupBox1, "GroupBox1")
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.TabStop = False
+        '
+        'Label2
+        '
+        resources.ApplyResources(Me.Label2, "Label2")
+        Me.Label2.ForeColor = System.Drawing.Color.Green
+        Me.Label2.Name = "Label2"
+        Me.Label2.TabStop = False
+        Me.Label2.UseVisualStyleBackColor = True
+        '
+        'Label10
+        '
+        resources.ApplyResources(Me.Label10, "Label10")
+        Me.Label10.ForeColor = System.Drawing.Color.Green
+        Me.Label10.Name = "Label10"
+        Me.Label10.TabStop = False
+        Me.Label10.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.ForeColor = System.Drawing.Color.Green
+        Me.Label1.Name = "Label1"
+        Me.Label1.TabStop = False
+        Me.Label1.UseVisualStyleBackColor = True
+        '
+        'Label12
+        '
+        Me.Label12.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        resources.ApplyResources(Me.Label12, "Label12")
+        Me.Label12.ForeColor = System.Drawing.Color.Green
+        Me.Label12.Name = "Label12"
+        '
+        'E_NameE
+        '
+        Me.E_NameE.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.E_NameE.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        resources.ApplyResources(Me.E_NameE, "E_NameE")
+        Me.E_NameE.FormattingEnabled = True
+        Me.E_NameE.Name = "E_NameE"
+        Me.E_NameE.Sorted = True
+        '
+        'E_NameA
+        '
+        Me.E_NameA.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.E_NameA.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        resources.ApplyResources(Me.E_NameA, "E_NameA")
+        Me.E_NameA.FormattingEnabled = True
+        Me.E_NameA.Name = "E_NameA"
+        Me.E_NameA.Sorted = True
+        '
+        'Label7
+        '
+        resources.ApplyResources(Me.Label7, "Label7")
+        Me.Label7.ForeColor = System.Drawing.Color.Navy
+        Me.Label7.Name = "Label7"
+        '
+        'E_UserName
+        '
+        Me.E_UserName.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.E_UserName.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        Me.E_UserName.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.E_UserName, "E_UserName")
+        Me.E_UserName.FormattingEnabled = True
+        Me.E_UserName.Items.AddRange(New Object() {resources.GetString("E_UserName.Items"), resources.GetString("E_UserName.Items1"), resources.GetString("E_UserName.Items2"), resources.GetString("E_UserName.Items3"), resources.GetString("E_UserName.Items4")})
+        Me.E_UserName.Name = "E_UserName"
+        '
+        'Label5
+        '
+        resources.ApplyResources(Me.Label5, "Label5")
+        Me.Label5.ForeColor = System.Drawing.Color.Navy
+        Me.Label5.Name = "Label5"
+        '
+        'Option2
+        '
+        resources.ApplyResources(Me.Option2, "Option2")
+        Me.Option2.Checked = True
+        Me.Option2.Name = "Option2"
+        Me.Option2.TabStop = True
+        Me.Option2.UseVisualStyleBackColor = True
+        '
+        'Option1
+        '
+        resources.ApplyResources(Me.Option1, "Option1")
+        Me.Option1.Name = "Option1"
+        Me.Option1.UseVisualStyleBackColor = True
+        '
+        'SGroup
+        '
+        Me.SGroup.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.SGroup.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        resources.ApplyResources(Me.SGroup, "SGroup")
+        Me.SGroup.FormattingEnabled = True
+        Me.SGroup.Name = "SGroup"
+        Me.SGroup.Sorted = True
+        '
+        'SStock
+        '
+        Me.SStock.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.SStock.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        resources.ApplyResources(Me.SStock, "SStock")
+        Me.SStock.FormattingEnabled = True
+        Me.SStock.Name = "SStock"
+        Me.SStock.Sorted = True
+        '
+        'Label8
+        '
+        resources.ApplyResources(Me.Label8, "Label8")
+        Me.Label8.ForeColor = System.Drawing.Color.Navy
+        Me.Label8.Name = "Label8"
+        '
+        'Label9
+        '
+        resources.ApplyResources(Me.Label9, "Label9")
+        Me.Label9.ForeColor = System.Drawing.Color.Navy
+        Me.Label9.Name = "Label9"
+        '
+        'NumInv
+        '
+        resources.ApplyResources(Me.NumInv, "NumInv")
+        Me.NumInv.Name = "NumInv"
+        '
+        'Label6
+        '
+        resources.ApplyResources(Me.Label6, "Label6")
+        Me.Label6.ForeColor = System.Drawing.Color.Navy
+        Me.Label6.Name = "Label6"
+        '
+        'SalesMan
+        '
+        resources.ApplyResources(Me.SalesMan, "SalesMan")
+        Me.SalesMan.FormattingEnabled = True
+        Me.SalesMan.Name = "SalesMan"
+        Me.SalesMan.Sorted = True
+        '
+        'List2
+        '
+        resources.ApplyResources(Me.List2, "List2")
+        Me.List2.ForeColor = System.Drawing.Color.Navy
+        Me.List2.FormattingEnabled = True
+        Me.List2.Name = "List2"
+        '
+        'List1
+        '
+        resources.ApplyResources(Me.List1, "List1")
+        Me.List1.ForeColor = System.Drawing.Color.Navy
+        Me.List1.FormattingEnabled = True
+        Me.List1.Name = "List1"
+        '
+        'CCode
+        '
+        Me.CCode.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.CCode, "CCode")
+        Me.CCode.Name = "CCode"
+        '
+        'Label11
+        '
+        resources.ApplyResources(Me.Label11, "Label11")
+        Me.Label11.ForeColor = System.Drawing.Color.Navy
+        Me.Label11.Name = "Label11"
+        '
+        'SCode
+        '
+        Me.SCode.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.SCode, "SCode")
+        Me.SCode.Name = "SCode"
+        '
+        'FDate
+        '
+        resources.ApplyResources(Me.FDate, "FDate")
+        Me.FDate.CalendarForeColor = System.Drawing.Color.Navy
+        Me.FDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.FDate.Name = "FDate"
+        '
+        'TDate
+        '
+        resources.ApplyResources(Me.TDate, "TDate")
+        Me.TDate.CalendarForeColor = System.Drawing.Color.Navy
+        Me.TDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.TDate.Name = "TDate"
+        '
+        'Label4
+        '
+        resources.ApplyResources(Me.Label4, "Label4")
+        Me.Label4.ForeColor = System.Drawing.Color.Navy
+        Me.Label4.Name = "Label4"
+        '
+        'Label3
+        '
+        resources.ApplyResources(Me.Label3, "Label3")
+        Me.Label3.ForeColor = System.Drawing.Color.Navy
+        Me.Label3.Name = "Label3"
+        '
+        'DG
+        '
+        Me.DG.AllowUserToAddRows = False
+        Me.DG.AllowUserToDeleteRows = False
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
+        Me.DG.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
+        DataGridViewCellStyle2.BackColor = System.Drawing.Color.Lavender
+        DataGridViewCellStyle2.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle2.ForeColor = System.Drawing.Color.Navy
+        DataGridViewCellStyle2.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
+        Me.DG.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle3.Font = New System.Drawing.Font("Tahoma", 9.0!)
+        DataGridViewCellStyle3.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle3.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.DefaultCellStyle = DataGridViewCellStyle3
+        Me.DG.EnableHeadersVisualStyles = False
+        resources.ApplyResources(Me.DG, "DG")
+        Me.DG.Name = "DG"
+        Me.DG.ReadOnly = True
+        Me.DG.RowHeadersVisible = False
+        Me.DG.RowTemplate.DefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.RowTemplate.ReadOnly = True
+        Me.DG.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DG.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DG.StandardTab = True
+        '
+        'SubTotal
+        '
+        Me.SubTotal.BackColor = System.Drawing.Color.Black
+        Me.SubTotal.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SQtyOut1, Me.SQtyOut2, Me.SQtyOut3, Me.SSumOut, Me.SSumPaid, Me.SSolRet})
+        resources.ApplyResources(Me.SubTotal, "SubTotal")
+        Me.SubTotal.Name = "SubTotal"
+        Me.SubTotal.ShowItemToolTips = True
+        Me.SubTotal.SizingGrip = False
+        '
+        'SQtyOut1
+        '
+        resources.ApplyResources(Me.SQtyOut1, "SQtyOut1")
+        Me.SQtyOut1.AutoToolTip = True
+        Me.SQtyOut1.ForeColor = System.Drawing.Color.Yellow
+        Me.SQtyOut1.Name = "SQtyOut1"
+        '
+        'SQtyOut2
+        '
+        resources.ApplyResources(Me.SQtyOut2, "SQtyOut2")
+        Me.SQtyOut2.AutoToolTip = True
+        Me.SQtyOut2.ForeColor = System.Drawing.Color.Yellow
+        Me.SQtyOut2.Name = "SQtyOut2"
+        '
+        'SQtyOut3
+        '
+        resources.ApplyResources(Me.SQtyOut3, "SQtyOut3")
+        Me.SQtyOut3.AutoToolTip = True
+        Me.SQtyOut3.ForeColor = System.Drawing.Color.Yellow
+        Me.SQtyOut3.Name = "SQtyOut3"
+        '
+        'SSumOut
+        '
+        resources.ApplyResources(Me.SSumOut, "SSumOut")
+        Me.SSumOut.AutoToolTip = True
+        Me.SSumOut.ForeColor = System.Drawing.Color.Yellow
+        Me.SSumOut.Name = "SSumOut"
+        '
+        'SSumPaid
+        '
+        resources.ApplyResources(Me.SSumPaid, "SSumPaid")
+        Me.SSumPaid.AutoToolTip = True
+        Me.SSumPaid.ForeColor = System.Drawing.Color.Yellow
+        Me.SSumPaid.Name = "SSumPaid"
+        '
+        'SSolRet
+        '
+        resources.ApplyResources(Me.SSolRet, "SSolRet")
+        Me.SSolRet.AutoToolTip = True
+        Me.SSolRet.ForeColor = System.Drawing.Color.Yellow
+        Me.SSolRet.Name = "SSolRet"
+        '
+        'FrmBAE32
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.Lavender
+        Me.Controls.Add(Me.SubTotal)
+        Me.Controls.Add(Me.DG)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.KeyPreview = True
+        Me.Name = "FrmBAE32"
+        Me.ShowInTaskbar = False
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SubTotal.ResumeLayout(False)
+        Me.SubTotal.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents P01 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents DG As System.Windows.Forms.DataGridView
+    Friend WithEvents SubTotal As System.Windows.Forms.StatusStrip
+    Friend WithEvents SQtyOut1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P04 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P06 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P07 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P08 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P09 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P10 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P11 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents TDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents SCode As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CCode As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents List1 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents List2 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
+    Friend WithEvents NumInv As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents SGroup As System.Windows.Forms.ComboBox
+    Friend WithEvents SStock As System.Windows.Forms.ComboBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents SSumOut As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SSumPaid As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SSolRet As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Option2 As System.Windows.Forms.RadioButton
+    Friend WithEvents Option1 As System.Windows.Forms.RadioButton
+    Friend WithEvents SQtyOut2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SQtyOut3 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents E_UserName As System.Windows.Forms.ComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents E_NameE As System.Windows.Forms.ComboBox
+    Friend WithEvents E_NameA As System.Windows.Forms.ComboBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label10 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label2 As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,582 @@
+Imports System.Data.OleDb
+Imports System.Data.SqlClient
+Imports MySql.Data.MySqlClient
+
+Public Class FrmBAE47
+    Dim Xi As Integer
+    Dim DT As New DataTable
+    Dim Ok As Boolean = False
+    Dim Is_SP As Boolean = False
+    Dim Width_List As New ListBox
+    Dim Field_List As New ListBox
+    Dim Caption1_List As New ListBox
+    Dim Caption2_List As New ListBox
+    Dim TSFilter, SWhere, STable As String
+    Dim S1, S2 As String
+
+    Private Function SqlText(ByVal S As String) As String
+        SqlText = Replace(S, "'", "''")
+        If DatabaseType = 2 Then SqlText = Replace(SqlText, "\", "\\")
+    End Function
+
+    Private Sub Reading_Record(ByRef SS As String)
+        On Error Resume Next
+        Dim I As Integer
+        If DatabaseType = 0 Then
+            SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) _
+                    & "' And '" & Format(TDate.Value, R_Date) & "'"
+        ElseIf DatabaseType = 1 Then
+            SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) _
+                    & "# And #" & Format(TDate.Value, R_Date) & "#"
+        ElseIf DatabaseType = 2 Then
+            SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) _
+                    & "' And '" & Format(TDate.Value, R_Date) & "'"
+        End If
+
+        For I = 0 To List1.Items.Count - 1
+            If Not List1.GetItemChecked(I) Then
+                SS = SS & " And [NoInvE] <> '" & List1.Items(I) & "'"
+            End If
+        Next
+
+        For I = 0 To List2.Items.Count - 1
+            If Not List2.GetItemChecked(I) Then
+                SS = SS & " And [NoInvE] <> '" & List2.Items(I) & "'"
+            End If
+        Next
+
+        SS = SS & " And ([Code] Like '%" & SqlText(SCode.Text) & "%' OR [Name] Like '%" & SqlText(SCode.Text) _
+                & "%') And (CCode Like '%" & SqlText(CCode.Text) & "%' OR Customer Like '%" & SqlText(CCode.Text) _
+                & "%') And SalesMan Like '%" & SqlText(SalesMan.Text) _
+                & "%' And ([NumInv] Like '%" & SqlText(NumInv.Text) & "%' Or [NumOrder] Like '%" _
+                & SqlText(NumInv.Text) & "%') And G_Name Like '%" & SqlText(BName.Text) & "%' And CodeInv <> 4 And NoInv <> 'نموذج صنع' And [NoInv] <> 'تصحيح'"
+        SS = SS & " And [SGroup] <> '*'"
+
+        If Trim(F_Code.Text) <> "" And Trim(T_Code.Text) = "" Then
+            SS = SS & " And G_Code >= '" & SqlText(F_Code.Text) & "'"
+        ElseIf Trim(F_Code.Text) = "" And Trim(T_Code.Text) <> "" Then
+            SS = SS & " And G_Code <= '" & SqlText(T_Code.Text) & "'"
+        ElseIf Trim(F_Code.Text) <> "" And Trim(T_Code.Text) <> "" Then
+            SS = SS & " And G_Code >= '" & SqlText(F_Code.Text) & "' And G_Code <= '" & SqlText(T_Code.Text) & "'"
+        End If
+
+        If Pay.Text = "Valid" Then
+            SS = SS & " And ([Pay] = 'صالحة' Or [Pay] = 'Valid')"
+        ElseIf Pay.Text = "InValid" Then
+            SS = SS & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
+        End If
+        If Not Users_Check(34) And DatabaseType = 0 Then SS = SS & " And [SP] = 'False'" _
+        Else If Not Users_Check(34) And DatabaseType <> 0 Then SS = SS & " And [SP] = False"
+
+        If SGroup.Text <> "" Then SS = SS & " And [SGroup] = '" & SqlText(SGroup.Text) & "'"
+        If SColor.Text <> "" Then SS = SS & " And [Color] = '" & SqlText(SColor.Text) & "'"
+        If Mensure.Text <> "" Then SS = SS & " And [Mensure] = '" & SqlText(Mensure.Text) & "'"
+        If SStock.Text <> "" Then SS = SS & " And [Stock] = '" & SqlText(SStock.Text) & "'"
+        If Not Is_SP Then SS = SS & " And [G_NumCode] = 0"
+
+        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+    End Sub
+
+    Private Sub Get_Fields()
+        On Error Resume Next
+        Field_List.Items.Clear()
+        Width_List.Items.Clear()
+        Caption1_List.Items.Clear()
+        Caption2_List.Items.Clear()
+        Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 132)
+
+        Field_List.Items.Add("G_NumCode")
+        Width_List.Items.Add("0")
+        Caption1_List.Items.Add("")
+        Caption2_List.Items.Add("")
+
+        Dim I As Integer
+        For I = 0 To Field_List.Items.Count - 1
+
+            If (Not Users_CheckL(17) And Field_List.Items(I) = "SumIn1") Then Width_List.Items(I) = 0
+            If (Not Users_CheckL(17) And Field_List.Items(I) = "SumIn2") Then Width_List.Items(I) = 0
+            If (Not Users_CheckL(17) And Field_List.Items(I) = "SumIn3") Then Width_List.Items(I) = 0
+            If (Not Users_CheckL(18) And Field_List.Items(I) = "SumOut") Then Width_List.Items(I) = 0
+            If (Not Users_CheckL(0) And Field_List.Items(I) = "SG_SolRet") Then Width_List.Items(I) = 0
+
+            If (Not Users_Check(11) And Field_List.Items(I) = "Type") Then Width_List.Items(I) = 0
+            If (Not Label8.Checked And Field_List.Items(I) = "Stock") Then Width_List.Items(I) = 0
+            If (Not Label7.Checked And Field_List.Items(I) = "Mensure") Then Width_List.Items(I) = 0
+            If (Not Label15.Checked And Field_List.Items(I) = "Color") Then Width_List.Items(I) = 0
+            If (Not Label5.Checked And Field_List.Items(I) = "Pay") Then Width_List.Items(I) = 0
+        Next
+    End Sub
+
+    Private Sub Auto_Size()
+        On Error Resume Next
+        Get_Fields()
+        Me.Top = 20
+        Me.Left = 20
+        Me.Width = FrmMain.ToolStrip1.Width - 40
+        Me.Height = FrmMain.Height - 40
+    End Sub
+
+    Private Sub FrmBAE47_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+        On Error Resume Next
+        Xi = GroupBox1.Width
+        GroupBox1.Width = Me.Width - 40
+        Xi = GroupBox1.Width - Xi
+        DG.Width = DG.Width + Xi
+
+        List1.Left = List1.Left + Xi
+        List2.Left = List2.Left + Xi
+        Label10.Left = Label10.Left + Xi
+        F_Code.Left = F_Code.Left + Xi
+        Label13.Left = Label13.Left + Xi
+        T_Code.Left = T_Code.Left + Xi
+        Label7.Left = Label7.Left + Xi
+        Mensure.Left = Mensure.Left + Xi
+        Label15.Left = Label15.Left + Xi
+        SColor.Left = SColor.Left + Xi
+        SCode.Width = SCode.Width + Xi
+        CCode.Width = CCode.Width + Xi
+
+        SGroup.Width = F_Code.Width
+        Pay.Width = F_Code.Width
+        Pay.Left = CCode.Right - Pay.Width
+        Label5.Left = Pay.Left - 89 - 6
+        SStock.Width = F_Code.Width
+        BName.Width = F_Code.Width
+        BName.Left = CCode.Right - Pay.Width
+        Label12.Left = Pay.Left - 89 - 3
+
+        SubTotal.Width = SubTotal.Width + Xi
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
+
+        SumIn1.Width = SubTotal.Width / 5
+        SumIn2.Width = SubTotal.Width / 5
+        SumIn3.Width = SubTotal.Width / 5
+        SumOut.Width = SubTotal.Width / 5
+        SG_SolRet.Width = SubTotal.Width / 5
+    End Sub
+
+    Private Sub S_Enabled()
+        On Error Resume Next
+        If DG.RowCount > 0 Then
+            P04.Enabled = Users_CheckL(12)
+            P06.Enabled = Users_CheckL(162)
+            P09.Enabled = Users_CheckL(162)
+            P10.Enabled = Users_CheckL(162)
+            P11.Enabled = Users_CheckL(161)
+        Else
+            P04.Enabled = False
+            P06.Enabled = False
+            P08.Enabled = False
+            P09.Enabled = False
+            P10.Enabled = False
+            P11.Enabled = False
+        End If
+
+        P08.Enabled = Users_CheckL(0)
+
+        SumIn1.Visible = Users_CheckL(17)
+        SumIn2.Visible = Users_CheckL(17)
+        SumIn3.Visible = Users_CheckL(17)
+        SumOut.Visible = Users_CheckL(18)
+        SG_SolRet.Visible = Users_CheckL(0)
+
+    End Sub
+
+    Private Sub Flex_Ref()
+        On Error Resume Next
+        Me.Cursor = Cursors.WaitCursor
+        Reading_Record(SWhere)
+        DG.DataBindings.Clear()
+        DG.DataMember = ""
+        DG.ClearSelection()
+        DG.DataSource = Nothing
+        DT.Clear()
+
+        If Not Users_Check(11) Then
+            STable = Replace(STable, "Type, ", "Max(Type) AS Type , ")
+            STable = Replace(STable, "[Type], ", "Max([Type]) AS [Type] , ")
+        End If
+        If Not Label8.Checked Then
+            STable = Replace(STable, "Stock, ", "Max(Stock) AS Stock , ")
+            STable = Replace(STable, "[Stock], ", "Max([Stock]) AS [Stock] , ")
+        End If
+        If Not Label7.Checked Then
+            STable = Replace(STable, "Mensure, ", "Max(Mensure) AS Mensure , ")
+            STable = Replace(STable, "[Mensure], ", "Max([Mensure]) AS [Mensure] , ")
+        End If
+        If Not Label15.Checked Then
+            STable = Replace(STable, "Color, ", "Max(Color) AS Color , ")
+            STable = Replace(STable, "[Color], ", "Max([Color]) AS [Color] , ")
+        End If
+        If Not Label5.Checked Then
+            STable = Replace(STable, "Pay, ", "Max(Pay) AS Pay , ")
+            STable = Replace(STable, "[Pay], ", "Max([Pay]) AS [Pay] , ")
+        End If
+
+        S1 = "SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], [SGroup], [G_Code], [G_Name], [Color], [Mensure], [Type], [Pay], [G_NumCode]" & TSFilter
+        S2 = " Order By [SGroup], [G_Code], [Stock], [Type]"
+        If Not Users_Check(11) Then
+            S1 = Replace(S1, "Type, ", "")
+            S1 = Replace(S1, "[Type], ", "")
+            S2 = Replace(S2, ", Type", "")
+            S2 = Replace(S2, ", [Type]", "")
+        End If
+        If Not Label8.Checked Then
+            S1 = Replace(S1, "Stock, ", "")
+            S1 = Replace(S1, "[Stock], ", "")
+            S2 = Replace(S2, ", Stock", "")
+            S2 = Replace(S2, ", [Stock]", "")
+
+        End If
+        If Not Label7.Checked Then
+            S1 = Replace(S1, "Mensure, ", "")
+            S1 = Replace(S1, "[Mensure], ", "")
+        End If
+        If Not Label15.Checked Then
+            S1 = Replace(S1, "Color, ", "")
+            S1 = Replace(S1, "[Color], ", "")
+        End If
+        If Not Label5.Checked Then
+            S1 = Replace(S1, "Pay, ", "")
+            S1 = Replace(S1, "[Pay], ", "")
+        End If
+
+        If DatabaseType = 0 Then
+            GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
+            GDR = GSQLCmd.ExecuteReader
+            DT.Load(GDR)
+            DG.DataSource = DT
+            GDR.Close()
+            S_Enabled()
+        ElseIf DatabaseType = 1 Then
+            AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
+            AccessDR = AccessCmd.ExecuteReader
+            DT.Load(AccessDR)
+            DG.DataSource = DT
+            AccessDR.Close()
+            S_Enabled()
+        ElseIf DatabaseType = 2 Then
+            S1 = Replace_MySql(S1)
+            S2 = Replace_MySql(S2)
+
+            MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
+            MyDR = MySQLCmd.ExecuteReader
+            DT.Load(MyDR)
+            DG.DataSource = DT
+            MyDR.Close()
+            S_Enabled()
+
+        End If
+
+        SumIn1.Text = "Purchases Value : 0"
+        SumIn2.Text = "Sales Cost : 0"
+        SumOut.Text = "Sales Value : 0"
+        SumIn3.Text = "Balance Value : 0"
+        SG_SolRet.Text = "Profit Value : 0"
+        Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+
+        If DG.RowCount > 0 Then
+            If DatabaseType = 0 Then
+                GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
+                GDR = GSQLCmd.ExecuteReader
+                GDR.Read()
+
+                SumIn1.Text = "Purchases Value : " & Math.Round(GDR("SSumIn1"), Users_Digits)
+                SumIn2.Text = "Sales Cost : " & Math.Round(GDR("SSumIn2"), Users_Digits)
+                SumOut.Text = "Sales Value : " & Math.Round(GDR("SSumOut"), Users_Digits)
+                SumIn3.Text = "Balance Value : " & Math.Round(GDR("SSumIn3"), Users_Digits)
+                SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
+
+                GDR.Close()
+            ElseIf DatabaseType = 1 Then
+                AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
+                AccessDR = AccessCmd.ExecuteReader
+                AccessDR.Read()
+
+                SumIn1.Text = "Purchases Value : " & Math.Round(AccessDR("SSumIn1"), Users_Digits)
+                SumIn2.Text = "Sales Cost : " & Math.Round(AccessDR("SSumIn2"), Users_Digits)
+                SumOut.Text = "Sales Value : " & Math.Round(AccessDR("SSumOut"), Users_Digits)
+                SumIn3.Text = "Balance Value : " & Math.Round(AccessDR("SSumIn3"), Users_Digits)
+                SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
+
+                AccessDR.Close()
+            ElseIf DatabaseType = 2 Then
+                MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
+                MyDR = MySQLCmd.ExecuteReader
+                MyDR.Read()
+
+                SumIn1.Text = "Purchases Value : " & Math.Round(MyDR("SSumIn1"), Users_Digits)
+                SumIn2.Text = "Sales Cost : " & Math.Round(MyDR("SSumIn2"), Users_Digits)
+                SumOut.Text = "Sales Value : " & Math.Round(MyDR("SSumOut"), Users_Digits)
+                SumIn3.Text = "Balance Value : " & Math.Round(MyDR("SSumIn3"), Users_Digits)
+                SG_SolRet.Text = "Profit Value : " & Math.Round(MyDR("SSG_SolRet"), Users_Digits)
+
+                MyDR.Close()
+            End If
+        End If
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
+        DG.DefaultCellStyle.BackColor = Color.Violet
+        DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
+    End Sub
+
+    Private Sub Add_List1()
+        On Error Resume Next
+        List1.Items.Clear()
+        List2.Items.Clear()
+        If Users_CheckL(61) Then
+            List1.Items.Add("Sales", True)
+            List1.Items.Add("Returned Sales", True)
+            List2.Items.Add("Sales", True)
+            List2.Items.Add("Returned Sales", True)
+        Else
+            List2.Items.Add("Sales", False)
+            List2.Items.Add("Returned Sales", False)
+        End If
+        If Users_CheckL(71) Then
+            List1.Items.Add("Products Out", True)
+            List2.Items.Add("Products Out", True)
+        Else
+            List2.Items.Add("Products Out", False)
+        End If
+        If Users_EmpChk(31) Then
+            List1.Items.Add("Returned Out", True)
+            List2.Items.Add("Returned Out", True)
+        Else
+            List2.Items.Add("Returned Out", False)
+        End If
+        If Users_CheckL(51) Then
+            List1.Items.Add("Products In", True)
+            List2.Items.Add("Products In", True)
+        Else
+            List2.Items.Add("Products In", False)
+        End If
+        If Users_CheckL(101) Then
+            List1.Items.Add("POS Cash", True)
+            List2.Items.Add("POS Cash", True)
+        Else
+            List2.Items.Add("POS Cash", False)
+        End If
+        If Users_CheckL(81) Then
+            List1.Items.Add("Collection Of Items", True)
+            List1.Items.Add("Dismantling Items", True)
+            List2.Items.Add("Collection Of Items", True)
+            List2.Items.Add("Dismantling Items", True)
+        Else
+            List2.Items.Add("Collection Of Items", False)
+            List2.Items.Add("Dismantling Items", False)
+        End If
+        If Users_CheckL(91) Then
+            List1.Items.Add("Transfers Of Items", True)
+            List2.Items.Add("Transfers Of Items", True)
+        Else
+            List2.Items.Add("Transfers Of Items", False)
+        End If
+        If Users_CheckL(121) Then
+            List1.Items.Add("Loading", True)
+            List1.Items.Add("Unloading", True)
+            List2.Items.Add("Loading", True)
+            List2.Items.Add("Unloading", True)
+        Else
+            List2.Items.Add("Loading", False)
+            List2.Items.Add("Unloading", False)
+        End If
+
+        List1.SelectedIndex = 0
+        List2.SelectedIndex = 0
+
+    End Sub
+
+    Private Sub FrmBAE47_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Close()
+        ElseIf e.KeyCode = Keys.F5 Then
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub FrmBAE47_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Is_SP = False
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Add_List1()
+
+        Read_Text(SalesMan, "Stock_F", "SalesMan")
+        Read_Text(SColor, "Stock_B", "Color")
+        Read_Text(Mensure, "Stock_B", "Mensure")
+        Read_SGroup(SGroup)
+        Read_Stock(SStock)
+        TSFilter = ""
+        Auto_Size()
+        Is_SP = True
+        Flex_Ref()
+    End Sub
+
+    Private Sub FrmBAE47_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        DT.Clear()
+    End Sub
+
+    Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
+        Me.Close()
+    End Sub
+
+    Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
+        T_NumRec = 132
+        FrmFilterE.ShowDialog(Me)
+        If PassGo Then
+            If SFilter <> "" Then SFilter = " HAVING " & Mid(SFilter, 6, Len(SFilter))
+            TSFilter = SFilter
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click
+        On Error Resume Next
+
+        If DG.RowCount = 0 Then Exit Sub
+        Dim Frm = New FrmANE6()
+        New_Edit(3) = P04.Enabled
+        GSearch(1) = ""
+        DG.Focus()
+        Is_Save(3) = False
+        T_NumRec = Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
+        If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
+    End Sub
+
+    Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
+        Header = "Total Products Movement - From " & FDate.Value & " To " & TDate.Value
+        Footer = SumIn1.Text & "    " & SumIn2.Text & "    " & SumOut.Text & "    " & SumIn3.Text & "    " & SG_SolRet.Text
+        ClassPrinterE.Print_DataGridView(DG)
+    End Sub
+
+    Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Flex_Ref()
+    End Sub
+
+    Private Sub P08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P08.Click
+        T_NumRec = 132
+        FrmFixedE.ShowDialog(Me)
+        If PassGo Then
+            Get_Fields()
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub P09_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P09.Click
+        ExpExcelE.DG = DG
+        ExpExcelE.ShowDialog(Me)
+    End Sub
+
+    Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
+        On Error Resume Next
+
+        If DG.RowCount = 0 Then Exit Sub
+        Dim Frm = New FrmBAE44()
+        DG.Focus()
+        tColor = "" : tMensure = ""
+        tCode = DG(2, DG.CurrentRow.Index).Value
+        tGroup = DG(1, DG.CurrentRow.Index).Value
+        If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
+    End Sub
+    Private Sub Label8_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label8.CheckedChanged, Label15.CheckedChanged, Label7.CheckedChanged, Label5.CheckedChanged
+        If Not Is_SP Then Exit Sub
+        Get_Fields()
+        Flex_Ref()
+    End Sub
+
+    Private Sub List1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
+        If Not Is_SP Then Exit Sub
+        Flex_Ref()
+    End Sub
+
+    Private Sub SalesMan_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged, SStock.SelectedIndexChanged, SGroup.SelectedIndexChanged, SColor.SelectedIndexChanged, Mensure.SelectedIndexChanged
+        If Not Is_SP Then Exit Sub
+        Flex_Ref()
+    End Sub
+
+    Private Sub SName_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BName.KeyDown, NumInv.KeyDown, FDate.KeyDown, TDate.KeyDown, SalesMan.KeyDown, SColor.KeyDown, SStock.KeyDown, SGroup.KeyDown, Mensure.KeyDown, Pay.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub SCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SCode.KeyDown
+        On Error Resume Next
+        If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
+            Dim Frm = New FrmALE2()
+            tName = SCode.Text
+            tCode = ""
+            Select Case Frm.ShowDialog(Me)
+                Case Windows.Forms.DialogResult.OK, Windows.Forms.DialogResult.Yes
+                    SCode.Text = Frm.DG(2, Frm.DG.CurrentRow.Index).Value
+            End Select
+        ElseIf e.KeyCode = Keys.Enter Then
+            Flex_Ref()
+        End If
+    End Sub
+    Private Sub F_Code_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles F_Code.KeyDown
+        On Error Resume Next
+        If e.KeyCode = Keys.F4 And Users_CheckL(11) Then
+            Dim Frm = New FrmALE6()
+            tCode = F_Code.Text
+            tName = ""
+            tGroup = SGroup.Text
+            Select Case Frm.ShowDialog(Me)
+                Case Windows.Forms.DialogResult.OK, Windows.Forms.DialogResult.Yes
+                    F_Code.Text = Frm.DG(1, Frm.DG.CurrentRow.Index).Value
+            End Select
+        ElseIf e.KeyCode = Keys.Enter Then
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub T_Code_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles T_Code.KeyDown
+        On Error Resume Next
+        If e.KeyCode = Keys.F4 And Users_CheckL(11) Then
+            Dim Frm = New FrmALE6()
+            tCode = T_Code.Text
+            tName = ""
+            tGroup = SGroup.Text
+            Select Case Frm.ShowDialog(Me)
+                Case Windows.Forms.DialogResult.OK, Windows.Forms.DialogResult.Yes
+                    T_Code.Text = Frm.DG(1, Frm.DG.CurrentRow.Index).Value
+            End Select
+        ElseIf e.KeyCode = Keys.Enter Then
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
+            Dim Frm = New FrmANE6()
+            e.SuppressKeyPress = True
+            GSearch(1) = ""
+            T_NumRec = Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
+            New_Edit(3) = P04.Enabled
+            Is_Save(3) = False
+            If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
+        End If
+    End Sub
+
+    Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.RowCount > 0 Then
+            Dim Frm = New FrmANE6()
+            T_NumRec = Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
+            New_Edit(3) = P04.Enabled
+            Is_Save(3) = False
+            If Users_Check(10) Then GSearch(1) = "" : Frm.Show(Me) Else GSearch(1) = "" : Frm.ShowDialog(Me)
+        End If
+    End Sub
+
+    Private Sub List1_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles List1.MouseDown
+        MyBase.OnMouseDown(e)
+        If e.Button = Windows.Forms.MouseButtons.Left Then
+            If (ModifierKeys And Keys.Shift) <> 0 Then
+                List1 = Change_CheckedListBox(List1)
+            End If
+        End If
+    End Sub
+End Class

@@ -1,0 +1,60 @@
+Partial Class FrmCNE1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Text02 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Text04 As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents CmdEdit1 As System.Windows.Forms.Button
+    Friend WithEvents Kind As System.Windows.Forms.ComboBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Text05 As System.Windows.Forms.TextBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents ACC_T_Users_Footer4 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Footer3 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Footer2 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Footer1 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Footer0 As System.Windows.Forms.TextBox
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents ACC_T_Users_Header4 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Header3 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Header2 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Header1 As System.Windows.Forms.TextBox
+    Friend WithEvents ACC_T_Users_Header0 As System.Windows.Forms.TextBox
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents Text03 As System.Windows.Forms.TextBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents List1 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents List2 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents List3 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents txtUsers_ACC_T_InvDigit As System.Windows.Forms.TextBox
+    Friend WithEvents txtUsers_ACC_T_Year As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents Option2 As System.Windows.Forms.RadioButton
+    Friend WithEvents Option1 As System.Windows.Forms.RadioButton
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents txtUsers_ACC_T_ToEmail As System.Windows.Forms.TextBox
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents txtUsers_ACC_T_FromPassword As System.Windows.Forms.TextBox
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents txtUsers_ACC_T_FromEmail As System.Windows.Forms.TextBox
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents txtUsers_ACC_T_Pole As System.Windows.Forms.CheckBox
+    Friend WithEvents txtUsers_ACC_T_Currency As System.Windows.Forms.TextBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents txtUsers_ACC_T_ChangeText As System.Windows.Forms.TextBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents txtUsers_ACC_T_TotalText As System.Windows.Forms.TextBox
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents txtUsers_ACC_T_AmountDueText As System.Windows.Forms.TextBox
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+
+End Class

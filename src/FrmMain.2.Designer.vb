@@ -1,0 +1,66 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents SP1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SP2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SP3 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SP4 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SP5 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SP6 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FilesMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuF1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuF2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuF3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuF4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuF5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuF6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConstantsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuC1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuC2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AccountsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents JournalMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TransportMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem28 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuB2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem29 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuB3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ServicesMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuZ1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuZ2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem31 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuZ3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolF2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolI12 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolExit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuC4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem33 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuC5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuA1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuA3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuA4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuA5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuQ1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuQ2 As System.Windows.Forms.ToolStripMenuItem
+
+End Class

@@ -1,0 +1,61 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuQ3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuQ4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuB6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatementsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuI2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolB1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolI15 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolE2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolA6 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolB2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolQ2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolQ1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuF7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents SP7 As System.Windows.Forms.ToolStripStatusLabel
+    Public WithEvents Bar1 As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ToolStripMenuItem13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuA2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI41 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuZ4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem22 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuB41 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB42 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB43 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem23 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuB44 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB45 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB46 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem24 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuB47 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB48 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB49 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB51 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB52 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB53 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB54 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem25 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuB61 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuB62 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuI5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem35 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolA2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AnalogClock1 As Analog.AnalogClock
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+
+End Class

@@ -1,0 +1,527 @@
+Imports System.Data.OleDb
+Imports System.Data.SqlClient
+Imports MySql.Data.MySqlClient
+Public Class FrmSAA12
+    Dim Xi As Integer
+    Dim DS As New DataSet
+    Dim DT As New DataTable
+    Dim Is_SP As Boolean = False
+    Dim Width_List As New ListBox
+    Dim Field_List As New ListBox
+    Dim Caption1_List As New ListBox
+    Dim Caption2_List As New ListBox
+    Dim TSFilter As String
+    Dim SWhere As String
+    Dim STable As String
+
+    Private Sub Reading_Record(ByRef S1 As String)
+        On Error Resume Next
+        If DatabaseType = 0 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        ElseIf DatabaseType = 1 Then
+            S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
+        ElseIf DatabaseType = 2 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        End If
+        S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%' And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [CCode] Like '%" & Replace(CCode.Text, "'", "''") & "%' And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%' And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%' And ([NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%' Or [NumOrder] Like '%" & Replace(NumInv.Text, "'", "''") & "%') And [NoInv] = '" & SSP(6) & "'"
+
+        If Pay.Text = "صالحة" Then
+            S1 = S1 & " And ([Pay] = 'صالحة' Or [Pay] = 'Valid')"
+        ElseIf Pay.Text = "تالفة" Then
+            S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
+        End If
+        If Users_CheckL(67) = False And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'False'"
+        End If
+        If Users_CheckL(67) = False And DatabaseType <> 0 Then
+            S1 = S1 & " And [Send] = False"
+        End If
+        If Users_CheckL(68) = False And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'True'"
+        End If
+        If Users_CheckL(68) = False And DatabaseType <> 0 Then
+            S1 = S1 & " And [Send] = True"
+        End If
+
+        If CheckBox1.Checked = True And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'True'"
+        End If
+        If CheckBox1.Checked = True And DatabaseType <> 0 Then
+            S1 = S1 & " And [Send] = True"
+        End If
+        If CheckBox2.Checked = True And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'False'"
+        End If
+        If CheckBox2.Checked = True And DatabaseType <> 0 Then
+            S1 = S1 & " And [Send] = False"
+        End If
+        If CheckBox3.Checked = True And DatabaseType = 0 Then
+            S1 = S1 & " And [Audit] = 'True'"
+        End If
+        If CheckBox3.Checked = True And DatabaseType <> 0 Then
+            S1 = S1 & " And [Audit] = True"
+        End If
+        If CheckBox4.Checked = True And DatabaseType = 0 Then
+            S1 = S1 & " And [Audit] = 'False'"
+        End If
+        If CheckBox4.Checked = True And DatabaseType <> 0 Then
+            S1 = S1 & " And [Audit] = False"
+        End If
+        If CheckBox5.Checked = True And DatabaseType = 0 Then
+            S1 = S1 & " And [SP] = 'True'"
+        End If
+        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+            S1 = S1 & " And [SP] = True"
+        End If
+        If CheckBox6.Checked = True Then
+            S1 = S1 & " And [SolNet] <> [SolPay]"
+        End If
+
+        If Is_SP = False Then
+            S1 = S1 & " And [Number] = 0"
+        End If
+        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+    End Sub
+
+    Private Sub Get_Fields()
+        On Error Resume Next
+        Field_List.Items.Clear()
+        Width_List.Items.Clear()
+        Caption1_List.Items.Clear()
+        Caption2_List.Items.Clear()
+        Field_List.Items.Add("Number")
+        Width_List.Items.Add("0")
+        Caption1_List.Items.Add("")
+        Caption2_List.Items.Add("")
+
+        Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 10)
+    End Sub
+
+    Private Sub Auto_Size()
+        On Error Resume Next
+        Get_Fields()
+
+        Me.Top = 20
+        Me.Left = 20
+        Me.Width = FrmMain.ToolStrip1.Width - 40
+        Me.Height = FrmMain.Height - 40
+
+        CheckBox5.Visible = Users_CheckL(66)
+    End Sub
+
+    Private Sub FrmSAA12_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+        On Error Resume Next
+        Xi = GroupBox1.Width
+        GroupBox1.Width = Me.Width - 40
+        Xi = GroupBox1.Width - Xi
+
+        DG.Width = DG.Width + Xi
+        Label8.Left = Label8.Left + Xi
+        FDate.Left = FDate.Left + Xi
+        Label7.Left = Label7.Left + Xi
+        TDate.Left = TDate.Left + Xi
+        Label6.Left = Label6.Left + Xi
+        Pay.Left = Pay.Left + Xi
+        Label2.Left = Label2.Left + Xi
+        NumInv.Left = NumInv.Left + Xi
+        Label4.Left = Label4.Left + Xi
+        SCode.Left = SCode.Left + Xi
+        SName.Width = SName.Width + Xi
+        Label5.Left = Label5.Left + Xi
+        CCode.Left = CCode.Left + Xi
+        Customer.Width = Customer.Width + Xi
+        Label1.Left = Label1.Left + Xi
+        SalesMan.Width = SalesMan.Width + Xi
+        Label3.Left = Label3.Left + Xi
+        Note.Width = Note.Width + Xi
+
+        SubTotal.Width = SubTotal.Width + Xi
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
+        TQty.Width = SubTotal.Width / 4
+        STotal.Width = SubTotal.Width / 4
+        SPaid.Width = SubTotal.Width / 4
+        SBalance.Width = SubTotal.Width / 4
+    End Sub
+
+    Private Sub S_Enabled()
+        On Error Resume Next
+        P05.Enabled = Users_CheckL(63)
+        If DG.RowCount > 0 Then
+            P11.Enabled = Users_CheckL(0)
+            P03.Enabled = Users_CheckL(64)
+            P04.Enabled = Users_CheckL(62)
+            P06.Enabled = Users_CheckL(65)
+            P09.Enabled = Users_CheckL(65)
+            P10.Enabled = Users_CheckL(65)
+        Else
+            P03.Enabled = False
+            P04.Enabled = False
+            P06.Enabled = False
+            P08.Enabled = False
+            P09.Enabled = False
+            P10.Enabled = False
+            P11.Enabled = False
+        End If
+        P08.Enabled = Users_CheckL(0)
+    End Sub
+
+    Private Sub Flex_Ref()
+        On Error Resume Next
+        If Is_SP = False Then Exit Sub
+        Me.Cursor = Cursors.WaitCursor
+
+        Reading_Record(SWhere)
+        DG.DataBindings.Clear()
+        DG.DataMember = ""
+        DG.ClearSelection()
+        DG.DataSource = Nothing
+        DT.Clear()
+
+        If DatabaseType = 0 Then
+            GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
+            GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
+            GDR = GSQLCmd.ExecuteReader()
+            DT.Load(GDR)
+
+            DG.DataSource = DT
+            GDR.Close()
+            S_Enabled()
+
+        ElseIf DatabaseType = 1 Then
+            AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
+            GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
+            AccessDR = AccessCmd.ExecuteReader()
+            DT.Load(AccessDR)
+
+            DG.DataSource = DT
+            AccessDR.Close()
+            S_Enabled()
+
+        ElseIf DatabaseType = 2 Then
+            MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
+            GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
+            MyDR = MySQLCmd.ExecuteReader()
+            DT.Load(MyDR)
+
+            DG.DataSource = DT
+            MyDR.Close()
+            S_Enabled()
+        End If
+
+        Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+
+        If DG.RowCount > 0 Then
+            TQty.Text = "عدد الفواتير : " & DG.Rows.Count
+            If DatabaseType = 0 Then
+                GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
+                GDR = GSQLCmd.ExecuteReader()
+                GDR.Read()
+                STotal.Text = "إجمالي الفواتير : " & Math.Round(GDR("STotal"), Users_Digits)
+                SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SSolPay"), Users_Digits)
+                SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
+                GDR.Close()
+
+            ElseIf DatabaseType = 1 Then
+                AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
+                AccessDR = AccessCmd.ExecuteReader()
+                AccessDR.Read()
+                STotal.Text = "إجمالي الفواتير : " & Math.Round(AccessDR("STotal"), Users_Digits)
+                SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
+                SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
+                AccessDR.Close()
+
+            ElseIf DatabaseType = 2 Then
+                MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
+                MyDR = MySQLCmd.ExecuteReader()
+                MyDR.Read()
+                STotal.Text = "إجمالي الفواتير : " & Math.Round(MyDR("STotal"), Users_Digits)
+                SPaid.Text = "إجمالي المسدد : " & Math.Round(MyDR("SSolPay"), Users_Digits)
+                SBalance.Text = "إجمالي المتبقي : " & Math.Round(MyDR("STotal") - MyDR("SSolPay"), Users_Digits)
+                MyDR.Close()
+            End If
+        Else
+            TQty.Text = "عدد الفواتير : 0"
+            STotal.Text = "إجمالي الفواتير : 0"
+            SPaid.Text = "إجمالي المسدد : 0"
+            SBalance.Text = "إجمالي المتبقي : 0"
+        End If
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
+        Me.DG.DefaultCellStyle.BackColor = Color.LightGreen
+        Me.DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
+    End Sub
+
+    Private Sub FrmSAA12_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Close()
+        ElseIf e.KeyCode = Keys.F5 Then
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub FrmSAA12_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Is_SP = False
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Read_Text(SalesMan, "Stock_F", "SalesMan")
+        Auto_Size()
+        TSFilter = ""
+        Is_SP = True
+        Flex_Ref()
+    End Sub
+
+    Private Sub FrmSAA12_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        DT.Clear()
+    End Sub
+
+    Private Sub P01_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P01.Click
+        Me.Close()
+    End Sub
+
+    Private Sub P02_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P02.Click
+        T_NumRec = 10
+        FrmFilterA.ShowDialog(Me)
+        If PassGo = True Then
+            TSFilter = SFilter
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub P03_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P03.Click
+        On Error Resume Next
+        If Users_Check(1) = True Then
+            T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, STitle)
+        Else
+            T_NumRec = 6
+        End If
+        If T_NumRec = 6 Then
+            Me.Cursor = Cursors.WaitCursor
+            Open_Net()
+            For Each ROW As DataGridViewRow In DG.SelectedRows
+                T_NumRec = DG.Item(0, ROW.Index).Value
+                Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS)
+                tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString()
+
+                If Val(DS.Tables("Stock_F").Rows(0).Item("CPay").ToString()) = -1 And Users_CheckL(70) = False Then
+                    MsgBox("لا تستطيع حذف الفاتورة لأنها مصدّرة", MsgBoxStyle.Exclamation, STitle)
+                    DS.Clear()
+                    Exit For
+                End If
+                RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
+
+                Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
+                Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
+                Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
+                Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec)
+                Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+
+                RemoveVouchersBalance(T_NumRec)
+
+                DS.Clear()
+                Application.DoEvents()
+                DG.Rows.RemoveAt(ROW.Index)
+            Next
+            Me.Cursor = Cursors.Default
+            S_Enabled()
+            Close_Net()
+
+            If DG.RowCount > 0 Then
+                TQty.Text = "عدد الفواتير : " & DG.Rows.Count
+                If DatabaseType = 0 Then
+                    GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
+                    GDR = GSQLCmd.ExecuteReader()
+                    GDR.Read()
+                    STotal.Text = "إجمالي الفواتير : " & Math.Round(GDR("STotal"), Users_Digits)
+                    SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SSolPay"), Users_Digits)
+                    SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
+                    GDR.Close()
+
+                ElseIf DatabaseType = 1 Then
+                    AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
+                    AccessDR = AccessCmd.ExecuteReader()
+                    AccessDR.Read()
+                    STotal.Text = "إجمالي الفواتير : " & Math.Round(AccessDR("STotal"), Users_Digits)
+                    SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
+                    SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
+                    AccessDR.Close()
+
+                ElseIf DatabaseType = 2 Then
+                    MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
+                    MyDR = MySQLCmd.ExecuteReader()
+                    MyDR.Read()
+                    STotal.Text = "إجمالي الفواتير : " & Math.Round(MyDR("STotal"), Users_Digits)
+                    SPaid.Text = "إجمالي المسدد : " & Math.Round(MyDR("SSolPay"), Users_Digits)
+                    SBalance.Text = "إجمالي المتبقي : " & Math.Round(MyDR("STotal") - MyDR("SSolPay"), Users_Digits)
+                    MyDR.Close()
+                End If
+            Else
+                TQty.Text = "عدد الفواتير : 0"
+                STotal.Text = "إجمالي الفواتير : 0"
+                SPaid.Text = "إجمالي المسدد : 0"
+                SBalance.Text = "إجمالي المتبقي : 0"
+            End If
+        End If
+    End Sub
+
+    Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
+        On Error Resume Next
+        If DG.RowCount = 0 Then Exit Sub
+        Dim FrmQUABELIX As New FrmQUABELIX12
+        DG.Focus()
+        New_Edit(10) = P04.Enabled
+        Is_Save(10) = False
+        T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
+        If Users_Check(10) = True Then
+            FrmQUABELIX.Show(Me)
+        Else
+            FrmQUABELIX.ShowDialog(Me)
+        End If
+        If Is_Save(10) = True Then Flex_Ref()
+    End Sub
+
+    Private Sub P05_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P05.Click
+        On Error Resume Next
+        Dim FrmQUABELIX As New FrmQUABELIX12
+        Is_Save(10) = False
+        New_Edit(10) = True
+        T_NumRec = 0
+        If Users_Check(10) = True Then
+            FrmQUABELIX.Show(Me)
+        Else
+            FrmQUABELIX.ShowDialog(Me)
+        End If
+        If Is_Save(10) = True Then Flex_Ref()
+    End Sub
+
+    Private Sub P06_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P06.Click
+        Header = "* قائمة فواتير مرتجعات المبيعات *"
+        Footer = TQty.Text & "    " & STotal.Text & "    " & _
+       SPaid.Text & "    " & SBalance.Text
+        Print_DataGridView(DG)
+    End Sub
+
+    Private Sub P07_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P07.Click
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Flex_Ref()
+    End Sub
+
+    Private Sub P08_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P08.Click
+        T_NumRec = 10
+        FrmFixedA.ShowDialog(Me)
+        If PassGo = True Then
+            Get_Fields()
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub P09_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P09.Click
+        ExpExcelA.DG = DG
+        ExpExcelA.ShowDialog(Me)
+    End Sub
+
+    Private Sub P10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P10.Click
+        Read_To_DataSet("SELECT * FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [NumB]", "Stock_F_G", DS)
+        Print_Crystal(DS, 56, True)
+        DS.Clear()
+    End Sub
+
+    Private Sub P11_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P11.Click
+        On Error Resume Next
+        Dim tNumInv_ As String = ""
+        If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
+            Me.Cursor = Cursors.WaitCursor
+            Open_Net()
+            Dim TNo As Integer = 1
+            Read_To_DataSet("SELECT * FROM [Stock_F] Where [CodeInv] = 0 Or [CodeInv] = 8 Order By [Date], [NumB]", "Stock_F", DS)
+            For I As Integer = 0 To DS.Tables("Stock_F").Rows.Count - 1
+
+                If Users_Check(4) = True Then
+                    If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
+                        tNumInv_ = Users_ACC_T_Year & Users_ACC_T_Part & TNo.ToString(tUsers_ACC_T_InvDigit)
+                    ElseIf Users_ACC_T_Year = 0 And tUsers_ACC_T_InvDigit <> "" Then
+                        tNumInv_ = Users_ACC_T_Part & TNo.ToString(tUsers_ACC_T_InvDigit)
+                    ElseIf Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit = "" Then
+                        tNumInv_ = Users_ACC_T_Year & Users_ACC_T_Part & TNo
+                    Else
+                        tNumInv_ = Users_ACC_T_Part & TNo
+                    End If
+                Else
+                    tNumInv_ = DS.Tables("Stock_F").Rows(I).Item("NumInv").ToString
+                End If
+
+
+                Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(I).Item("NumRec").ToString, "ACC_D", DS)
+                If DS.Tables("ACC_D").Rows.Count = 0 Then
+                    Dim tNumB As Integer
+                    Read_NumB_ACC_D(DS.Tables("Stock_F").Rows(I).Item("NoInv").ToString, tNumB, TTi)
+                    tNumInv = Add_Rec_Empty(12, "ACC_D")
+                    Data_UpDate("ACC_D", "[NumB] = " & tNumB & ", [NumRec] = '" & Replace(tNumInv_, "'", "''") & "', [Date] = '" & _
+                                Format(CDate(DS.Tables("Stock_F").Rows(I).Item("Date").ToString), S_Date) & _
+                                "', [NumInv] = " & DS.Tables("Stock_F").Rows(I).Item("Number").ToString & _
+                                ", [Code] = " & Val(DS.Tables("Stock_F").Rows(I).Item("CodeInv").ToString) + 5 & _
+                                ", [NoInv] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("NoInv").ToString, "'", "''") & _
+                                "', [NoInvE] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("NoInvE").ToString, "'", "''") & _
+                                "', [Money] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("Money").ToString, "'", "''") & _
+                                "', [RMoney] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("RMoney").ToString, "'", "''") & _
+                                "', [SolM] = " & DS.Tables("Stock_F").Rows(I).Item("SolM").ToString & _
+                                ", [Note] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("Note").ToString, "'", "''") & _
+                                "', [SSend] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("SSend").ToString, "'", "''") & _
+                                "', [SSendE] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("SSendE").ToString, "'", "''") & _
+                                "', [SP] = " & Change_To_String(CBool(DS.Tables("Stock_F").Rows(I).Item("SP").ToString)) & _
+                                ", [Send] = " & Change_To_String(CBool(DS.Tables("Stock_F").Rows(I).Item("Send").ToString)), " Where [Number] = " & tNumInv)
+
+                Else
+                    tNumInv = DS.Tables("Stock_F").Rows(I).Item("NumRec").ToString()
+                    Data_UpDate("ACC_D", "[NumRec] = '" & Replace(tNumInv_, "'", "''") & "', [Note] = '" & Replace(DS.Tables("Stock_F").Rows(I).Item("Note").ToString, "'", "''") & "'", " Where [Number] = " & tNumInv)
+                    Data_UpDate("ACC_E", "[SNumDoc] = '" & Replace(tNumInv_, "'", "''") & "'", " Where [NumDoc] = " & DS.Tables("Stock_F").Rows(I).Item("Number").ToString)
+                End If
+
+                T_NumRec = DS.Tables("Stock_F").Rows(I).Item("Number").ToString
+                Data_UpDate("Stock_F", "[NumB] = " & TNo & ", [NumInv] = '" & Replace(tNumInv_, "'", "''") & "', [NumRec] = " & tNumInv, " Where [Number] = " & T_NumRec)
+
+                DS.Tables("ACC_D").Clear()
+                Application.DoEvents()
+                TNo = TNo + 1
+            Next
+            DS.Clear()
+            Flex_Ref()
+            Close_Net()
+            Me.Cursor = Cursors.Default
+        End If
+    End Sub
+
+    Private Sub SalesMan_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
+        If Is_SP = False Then Exit Sub
+        Flex_Ref()
+    End Sub
+
+    Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown, SCode.KeyDown, NumInv.KeyDown, Note.KeyDown, Customer.KeyDown, CCode.KeyDown, SalesMan.KeyDown, FDate.KeyDown, TDate.KeyDown, Pay.KeyDown
+        If e.KeyCode = Keys.Enter Then Flex_Ref()
+    End Sub
+
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged, CheckBox2.CheckedChanged, CheckBox3.CheckedChanged, CheckBox4.CheckedChanged, CheckBox5.CheckedChanged, CheckBox6.CheckedChanged
+        Flex_Ref()
+    End Sub
+
+    Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
+        On Error Resume Next
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
+            e.SuppressKeyPress = True
+
+            Dim FrmQUABELIX As New FrmQUABELIX12
+            New_Edit(10) = P04.Enabled
+            Is_Save(10) = False
+            T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
+
+            If Users_Check(10) = True Then
+                FrmQUABELIX.Show(Me)
+            Else
+                FrmQUABELIX.ShowDialog(Me)
+            End If
+            If Is_Save(10) = True Then Flex_Ref()
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,276 @@
+Public Class FrmSAE12
+    Private Xi As Integer, DS As New DataSet, DT As New DataTable, Is_SP As Boolean = False
+    Dim Width_List As New ListBox, Field_List As New ListBox, Caption1_List As New ListBox, Caption2_List As New ListBox
+    Dim TSFilter As String, SWhere As String, STable As String
+    'Reading Records
+    Private Sub Reading_Record(ByRef S1 As String)
+        On Error Resume Next
+        If DatabaseType = 0 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        ElseIf DatabaseType = 1 Then
+            S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
+        ElseIf DatabaseType = 2 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        End If
+        S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%'" & " And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%'" & " And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%'" & " And [CCode] Like '%" & Replace(CCode.Text, "'", "''") & "%'" & " And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%'" & " And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%'" & " And ([NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%' Or [NumOrder] Like '%" & Replace(NumInv.Text, "'", "''") & "%') And [NoInv] = 'مر.مبيعات'" & SSP(6)
+        If Pay.Text = "Valid" Then
+            S1 = S1 & " And ([Pay] = 'صالحة' Or [Pay] = 'Valid')"
+        ElseIf Pay.Text = "InValid" Then
+            S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
+        End If
+        If Users_CheckL(67) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(67) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(68) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(68) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox6.Checked = True Then S1 = S1 & " And [SolNet] <> [SolPay]"
+        If Is_SP = False Then S1 = S1 & " And [Number] = 0"
+        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+    End Sub
+    'Get Fields
+    Private Sub Get_Fields()
+        On Error Resume Next
+        Field_List.Items.Clear() : Width_List.Items.Clear() : Caption1_List.Items.Clear() : Caption2_List.Items.Clear()
+        Field_List.Items.Add("Number") : Width_List.Items.Add("0") : Caption1_List.Items.Add("") : Caption2_List.Items.Add("")
+        Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 110)
+    End Sub
+    'Auto_Size
+    Private Sub Auto_Size()
+        On Error Resume Next
+        Get_Fields()
+        Me.Top = 20 : Me.Left = 20 : Me.Width = FrmMain.ToolStrip1.Width - 40 : Me.Height = FrmMain.Height - 40
+        CheckBox5.Visible = Users_CheckL(66)
+    End Sub
+    Private Sub FrmSAE12_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+        On Error Resume Next
+        Xi = GroupBox1.Width : GroupBox1.Width = Me.Width - 40 : Xi = GroupBox1.Width - Xi
+        'DG
+        DG.Width = DG.Width + Xi
+        'Special position
+        CheckBox1.Left = CheckBox1.Left + Xi
+        CheckBox2.Left = CheckBox2.Left + Xi
+        CheckBox3.Left = CheckBox3.Left + Xi
+        CheckBox4.Left = CheckBox4.Left + Xi
+        CheckBox5.Left = CheckBox5.Left + Xi
+        CheckBox6.Left = CheckBox6.Left + Xi
+        SName.Width = SName.Width + Xi
+        Customer.Width = Customer.Width + Xi
+        SalesMan.Width = SalesMan.Width + Xi
+        Note.Width = Note.Width + Xi
+        'SubTotal
+        SubTotal.Width = SubTotal.Width + Xi
+        'DG
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
+        'SubTotal
+        TQty.Width = SubTotal.Width / 4
+        STotal.Width = SubTotal.Width / 4
+        SPaid.Width = SubTotal.Width / 4
+        SBalance.Width = SubTotal.Width / 4
+    End Sub
+    'S_Enabled
+    Private Sub S_Enabled()
+        On Error Resume Next
+        P05.Enabled = Users_CheckL(63)
+        If DG.RowCount > 0 Then
+            P11.Enabled = Users_CheckL(0)
+            P03.Enabled = Users_CheckL(64)
+            P04.Enabled = Users_CheckL(62)
+            P06.Enabled = Users_CheckL(65)
+            P09.Enabled = Users_CheckL(65)
+            P10.Enabled = Users_CheckL(65)
+        Else
+            P03.Enabled = False : P04.Enabled = False : P06.Enabled = False : P08.Enabled = False : P09.Enabled = False : P10.Enabled = False : P11.Enabled = False
+        End If
+        P08.Enabled = Users_CheckL(0)
+    End Sub
+    'Flex_Ref
+    Private Sub Flex_Ref()
+        On Error Resume Next
+        If Is_SP = False Then Exit Sub
+        Me.Cursor = Cursors.WaitCursor : Reading_Record(SWhere)
+        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        If DatabaseType = 0 Then
+            GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection) : GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]" : GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
+        ElseIf DatabaseType = 1 Then
+            AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection) : GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]" : AccessDR = AccessCmd.ExecuteReader() : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
+        ElseIf DatabaseType = 2 Then
+            MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection) : GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB" : MyDR = MySQLCmd.ExecuteReader() : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
+        End If
+        Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+        If DG.RowCount > 0 Then
+            TQty.Text = "Invoices Total : " & DG.Rows.Count
+            If DatabaseType = 0 Then
+                GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader() : GDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
+                SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
+                SBalance.Text = "Total Balance : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits) : GDR.Close()
+            ElseIf DatabaseType = 1 Then
+                AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
+                SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
+                SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits) : AccessDR.Close()
+            ElseIf DatabaseType = 2 Then
+                MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(MyDR("STotal"), Users_Digits)
+                SPaid.Text = "Total Paid : " & Math.Round(MyDR("SSolPay"), Users_Digits)
+                SBalance.Text = "Total Balance : " & Math.Round(MyDR("STotal") - MyDR("SSolPay"), Users_Digits) : MyDR.Close()
+            End If
+        Else : TQty.Text = "Invoices Total : 0" : STotal.Text = "Total Amount : 0" : SPaid.Text = "Total Paid : 0" : SBalance.Text = "Total Balance : 0"
+        End If
+        Me.Cursor = Cursors.Default
+    End Sub
+    Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
+        DG.DefaultCellStyle.BackColor = Color.LightGreen : DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
+    End Sub
+    Private Sub FrmSAE12_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then Me.Close()
+        If e.KeyCode = Keys.F5 Then Flex_Ref()
+    End Sub
+    Private Sub FrmSAE12_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Is_SP = False
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Read_Text(SalesMan, "Stock_F", "SalesMan")
+        Auto_Size() : TSFilter = "" : Is_SP = True : Flex_Ref()
+    End Sub
+    Private Sub FrmSAE12_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        DT.Clear()
+    End Sub
+    'Close
+    Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
+        Me.Close()
+    End Sub
+    'Filter
+    Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
+        T_NumRec = 110 : FrmFilterE.ShowDialog(Me)
+        If PassGo Then TSFilter = SFilter : Flex_Ref()
+    End Sub
+    'Delete
+    Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
+        On Error Resume Next
+        If Users_Check(1) = True Then T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.Critical + MsgBoxStyle.YesNo, STitle) Else T_NumRec = 6
+        If T_NumRec = 6 Then
+            Me.Cursor = Cursors.WaitCursor : Open_Net()
+            For Each R As DataGridViewRow In DG.SelectedRows
+                T_NumRec = DG(0, R.Index).Value : Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS) : tNumInv = DS.Tables("Stock_F").Rows(0)("NumRec").ToString
+                If Val(DS.Tables("Stock_F").Rows(0)("CPay").ToString) = True And Users_CheckL(70) = False Then
+                    MsgBox("You can't delete, because it was exported", MsgBoxStyle.Exclamation, STitle) : DS.Clear() : Continue For
+                End If
+                RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
+                Data_Delete("ACC_D", " Where [Number] = " & tNumInv) : Data_Delete("Stock_F", " Where [Number] = " & T_NumRec) : Data_Delete("Stock_I", " Where [Number] = " & T_NumRec) : Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec) : Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                RemoveVouchersBalance(T_NumRec) : DS.Clear() : Application.DoEvents() : DG.Rows.RemoveAt(R.Index)
+            Next
+            Me.Cursor = Cursors.Default : S_Enabled() : Close_Net()
+            If DG.RowCount > 0 Then
+                TQty.Text = "Invoices Total : " & DG.Rows.Count
+                If DatabaseType = 0 Then
+                    GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader() : GDR.Read()
+                    STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
+                    SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
+                    SBalance.Text = "Total Balance : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits) : GDR.Close()
+                ElseIf DatabaseType = 1 Then
+                    AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
+                    STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
+                    SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
+                    SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits) : AccessDR.Close()
+                ElseIf DatabaseType = 2 Then
+                    MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
+                    STotal.Text = "Total Amount : " & Math.Round(MyDR("STotal"), Users_Digits)
+                    SPaid.Text = "Total Paid : " & Math.Round(MyDR("SSolPay"), Users_Digits)
+                    SBalance.Text = "Total Balance : " & Math.Round(MyDR("STotal") - MyDR("SSolPay"), Users_Digits) : MyDR.Close()
+                End If
+            Else : TQty.Text = "Invoices Total : 0" : STotal.Text = "Total Amount : 0" : SPaid.Text = "Total Paid : 0" : SBalance.Text = "Total Balance : 0"
+            End If
+        End If
+    End Sub
+    'Edit
+    Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
+        On Error Resume Next
+        If DG.RowCount = 0 Then Exit Sub
+        Dim NewFrmVELLANO12 As New FrmVELLANO12()
+        DG.Focus() : New_Edit(10) = P04.Enabled : Is_Save(10) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
+        If Users_Check(10) Then NewFrmVELLANO12.Show(Me) Else NewFrmVELLANO12.ShowDialog(Me)
+        If Is_Save(10) Then Flex_Ref()
+    End Sub
+    'New
+    Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
+        On Error Resume Next
+        Dim NewFrmVELLANO12 As New FrmVELLANO12()
+        Is_Save(10) = False : New_Edit(10) = True : T_NumRec = 0 : If Users_Check(10) Then NewFrmVELLANO12.Show(Me) Else NewFrmVELLANO12.ShowDialog(Me)
+        If Is_Save(10) Then Flex_Ref()
+    End Sub
+    'Print
+    Private Sub P06_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P06.Click
+        Header = "* Returned Sales Invoices *" : Footer = TQty.Text & "    " & STotal.Text & "    " & SPaid.Text & "    " & SBalance.Text : ClassPrinterE.Print_DataGridView(DG)
+    End Sub
+    'Refrash
+    Private Sub P07_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P07.Click
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F") : Flex_Ref()
+    End Sub
+    'Fixed Fields
+    Private Sub P08_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P08.Click
+        T_NumRec = 110 : FrmFixedE.ShowDialog(Me)
+        If PassGo Then Get_Fields() : Flex_Ref()
+    End Sub
+    'ExpExcelE
+    Private Sub P09_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P09.Click
+        ExpExcelE.DG = DG : ExpExcelE.ShowDialog(Me)
+    End Sub
+    'Crystal Report
+    Private Sub P10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P10.Click
+        Read_To_DataSet("SELECT * FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [NumB]", "Stock_F_G", DS) : ClassReportE.Print_Crystal(DS, 156, True) : DS.Clear()
+    End Sub
+    'Create Inv. No
+    Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
+        On Error Resume Next
+        Dim T1 As String = "", T As Integer, I As Integer : Dim NumB As Integer
+        If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
+            Me.Cursor = Cursors.WaitCursor : Open_Net() : T = 1 : Read_To_DataSet("SELECT * FROM [Stock_F] Where [CodeInv] = 0 Or [CodeInv] = 8 Order By [Date], [NumB]", "Stock_F", DS)
+            For I = 0 To DS.Tables("Stock_F").Rows.Count - 1
+                If Users_Check(4) Then
+                    If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
+                        T1 = Users_ACC_T_Year & Users_ACC_T_Part & T.ToString(tUsers_ACC_T_InvDigit)
+                    ElseIf Users_ACC_T_Year = 0 And tUsers_ACC_T_InvDigit <> "" Then
+                        T1 = Users_ACC_T_Part & T.ToString(tUsers_ACC_T_InvDigit)
+                    ElseIf Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit = "" Then
+                        T1 = Users_ACC_T_Year & Users_ACC_T_Part & T
+                    Else : T1 = Users_ACC_T_Part & T
+                    End If
+                Else : T1 = DS.Tables("Stock_F").Rows(I)("NumInv").ToString
+                End If
+                Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(I)("NumRec").ToString, "ACC_D", DS)
+                If DS.Tables("ACC_D").Rows.Count = 0 Then
+                    Read_NumB_ACC_D(DS.Tables("Stock_F").Rows(I)("NoInv").ToString, NumB, TTi) : tNumInv = Add_Rec_Empty(12, "ACC_D") : Data_UpDate("ACC_D", "[NumB] = " & NumB & ", [NumRec] = '" & Replace(T1, "'", "''") & "', [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(I)("Date").ToString), S_Date) & "', [NumInv] = " & Val(DS.Tables("Stock_F").Rows(I)("Number").ToString) & ", [Code] = " & Val(DS.Tables("Stock_F").Rows(I)("CodeInv").ToString) + 5 & ", [NoInv] = '" & Replace(DS.Tables("Stock_F").Rows(I)("NoInv").ToString, "'", "''") & "', [NoInvE] = '" & Replace(DS.Tables("Stock_F").Rows(I)("NoInvE").ToString, "'", "''") & "', [Money] = '" & Replace(DS.Tables("Stock_F").Rows(I)("Money").ToString, "'", "''") & "', [RMoney] = '" & Replace(DS.Tables("Stock_F").Rows(I)("RMoney").ToString, "'", "''") & "', [SolM] = " & DS.Tables("Stock_F").Rows(I)("SolM").ToString & ", [Note] = '" & Replace(DS.Tables("Stock_F").Rows(I)("Note").ToString, "'", "''") & "', [SSend] = '" & Replace(DS.Tables("Stock_F").Rows(I)("SSend").ToString, "'", "''") & "', [SSendE] = '" & Replace(DS.Tables("Stock_F").Rows(I)("SSendE").ToString, "'", "''") & "', [SP] = " & Change_To_String(DS.Tables("Stock_F").Rows(I)("SP").ToString) & ", [Send] = " & Change_To_String(DS.Tables("Stock_F").Rows(I)("Send").ToString), " Where [Number] = " & tNumInv)
+                Else : tNumInv = DS.Tables("Stock_F").Rows(I)("NumRec").ToString : Data_UpDate("ACC_D", "[NumRec] = '" & Replace(T1, "'", "''") & "', [Note] = '" & Replace(DS.Tables("Stock_F").Rows(I)("Note").ToString, "'", "''") & "'", " Where [Number] = " & tNumInv) : Data_UpDate("ACC_E", "[SNumDoc] = '" & Replace(T1, "'", "''") & "'", " Where [NumDoc] = " & DS.Tables("Stock_F").Rows(I)("Number").ToString)
+                End If
+                T_NumRec = DS.Tables("Stock_F").Rows(I)("Number").ToString : Data_UpDate("Stock_F", "[NumB] = " & T & ", [NumInv] = '" & Replace(T1, "'", "''") & "', [NumRec] = " & tNumInv, " Where [Number] = " & T_NumRec) : DS.Tables("ACC_D").Clear() : Application.DoEvents() : T = T + 1
+            Next : DS.Clear() : Flex_Ref() : Close_Net() : Me.Cursor = Cursors.Default
+        End If
+    End Sub
+    Private Sub SalesMan_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Pay.SelectedIndexChanged, SalesMan.SelectedIndexChanged
+        If Is_SP = False Then Exit Sub Else Flex_Ref()
+    End Sub
+    Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown, SCode.KeyDown, SalesMan.KeyDown, FDate.KeyDown, TDate.KeyDown, Note.KeyDown, NumInv.KeyDown, Customer.KeyDown, CCode.KeyDown
+        If e.KeyCode = Keys.Enter Then Flex_Ref()
+    End Sub
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged, CheckBox2.CheckedChanged, CheckBox3.CheckedChanged, CheckBox4.CheckedChanged, CheckBox5.CheckedChanged, CheckBox6.CheckedChanged
+        Flex_Ref()
+    End Sub
+    Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
+        On Error Resume Next
+        If e.KeyCode = 13 And DG.RowCount > 0 Then
+            e.SuppressKeyPress = True : Dim NewFrmVELLANO12 As New FrmVELLANO12()
+            New_Edit(10) = P04.Enabled : Is_Save(10) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
+            If Users_Check(10) Then NewFrmVELLANO12.Show(Me) Else NewFrmVELLANO12.ShowDialog(Me)
+            If Is_Save(10) Then Flex_Ref()
+        End If
+    End Sub
+End Class

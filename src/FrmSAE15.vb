@@ -1,0 +1,632 @@
+Public Class FrmSAE15
+
+    Dim Xi As Integer
+    Dim DS As New DataSet
+    Dim DT As New DataTable
+    Dim Is_SP As Boolean = False
+    Dim Width_List As New ListBox
+    Dim Field_List As New ListBox
+    Dim Caption1_List As New ListBox
+    Dim Caption2_List As New ListBox
+    Dim TSFilter As String
+    Dim SWhere As String
+    Dim STable As String
+
+    Private Sub Reading_Record(ByRef S1 As String)
+
+        On Error Resume Next
+
+        If DatabaseType = 0 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        ElseIf DatabaseType = 1 Then
+            S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
+        ElseIf DatabaseType = 2 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        End If
+
+        S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%'" & _
+               " And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [CCode] Like '%" & Replace(CCode.Text, "'", "''") & "%'" & _
+               " And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%' And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%'" & _
+               " And ([NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%' Or [NumOrder] Like '%" & Replace(NumInv.Text, "'", "''") & "%') And [NoInv] = 'مر.إخراج'" & SSP(15)
+
+        If Pay.Text = "Valid" Then
+            S1 = S1 & " And ([Pay] = 'صالحة' Or [Pay] = 'Valid')"
+        ElseIf Pay.Text = "InValid" Then
+            S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
+        End If
+
+        If Not Users_EmpChk(37) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
+
+        If Not Users_EmpChk(37) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+
+        If Not Users_EmpChk(38) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
+
+        If Not Users_EmpChk(38) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+
+        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
+
+        If CheckBox1.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+
+        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
+
+        If CheckBox2.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+
+        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
+
+        If CheckBox3.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Audit] = True"
+
+        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
+
+        If CheckBox4.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Audit] = False"
+
+        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
+
+        If CheckBox5.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [SP] = True"
+
+        If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
+
+        If Not Is_SP Then S1 = S1 & " And [Number] = 0"
+
+        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+
+    End Sub
+
+    Private Sub Get_Fields()
+
+        On Error Resume Next
+
+        Field_List.Items.Clear()
+        Width_List.Items.Clear()
+        Caption1_List.Items.Clear()
+        Caption2_List.Items.Clear()
+
+        Field_List.Items.Add("Number")
+        Width_List.Items.Add("0")
+        Caption1_List.Items.Add("")
+        Caption2_List.Items.Add("")
+
+        Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 111)
+
+    End Sub
+
+    Private Sub Auto_Size()
+
+        On Error Resume Next
+
+        Get_Fields()
+
+        Me.Top = 20
+        Me.Left = 20
+        Me.Width = FrmMain.ToolStrip1.Width - 40
+        Me.Height = FrmMain.Height - 40
+        CheckBox5.Visible = Users_EmpChk(36)
+
+    End Sub
+
+    Private Sub FrmSAE15_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+
+        On Error Resume Next
+
+        Xi = GroupBox1.Width
+        GroupBox1.Width = Me.Width - 40
+        Xi = GroupBox1.Width - Xi
+
+        DG.Width = DG.Width + Xi
+
+        CheckBox1.Left = CheckBox1.Left + Xi
+        CheckBox2.Left = CheckBox2.Left + Xi
+        CheckBox3.Left = CheckBox3.Left + Xi
+        CheckBox4.Left = CheckBox4.Left + Xi
+        CheckBox5.Left = CheckBox5.Left + Xi
+        CheckBox6.Left = CheckBox6.Left + Xi
+
+        SName.Width = SName.Width + Xi
+        Customer.Width = Customer.Width + Xi
+        SalesMan.Width = SalesMan.Width + Xi
+        Note.Width = Note.Width + Xi
+        SubTotal.Width = SubTotal.Width + Xi
+
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
+
+        TQty.Width = SubTotal.Width / 4
+        STotal.Width = SubTotal.Width / 4
+        SPaid.Width = SubTotal.Width / 4
+        SBalance.Width = SubTotal.Width / 4
+
+    End Sub
+
+    Private Sub S_Enabled()
+
+        On Error Resume Next
+
+        P05.Enabled = Users_EmpChk(33)
+
+        If DG.RowCount > 0 Then
+
+            P11.Enabled = Users_CheckL(0)
+            P03.Enabled = Users_EmpChk(34)
+            P04.Enabled = Users_EmpChk(32)
+            P06.Enabled = Users_EmpChk(35)
+            P09.Enabled = Users_EmpChk(35)
+            P10.Enabled = Users_EmpChk(35)
+
+        Else
+
+            P03.Enabled = False
+            P04.Enabled = False
+            P06.Enabled = False
+            P08.Enabled = False
+            P09.Enabled = False
+            P10.Enabled = False
+            P11.Enabled = False
+
+        End If
+
+        P08.Enabled = Users_CheckL(0)
+
+    End Sub
+
+    Private Sub Flex_Ref()
+
+        On Error Resume Next
+
+        If Not Is_SP Then Exit Sub
+
+        Me.Cursor = Cursors.WaitCursor
+
+        Reading_Record(SWhere)
+
+        DG.DataBindings.Clear()
+        DG.DataMember = ""
+        DG.ClearSelection()
+        DG.DataSource = Nothing
+        DT.Clear()
+
+        If DatabaseType = 0 Then
+
+            GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
+
+            GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
+            GDR = GSQLCmd.ExecuteReader
+            DT.Load(GDR)
+            DG.DataSource = DT : GDR.Close()
+            S_Enabled()
+
+        ElseIf DatabaseType = 1 Then
+
+            AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
+
+            GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
+            AccessDR = AccessCmd.ExecuteReader
+            DT.Load(AccessDR)
+            DG.DataSource = DT : AccessDR.Close()
+            S_Enabled()
+
+        ElseIf DatabaseType = 2 Then
+
+            MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
+
+            GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
+            MyDR = MySQLCmd.ExecuteReader
+            DT.Load(MyDR)
+            DG.DataSource = DT : MyDR.Close()
+            S_Enabled()
+
+        End If
+
+        Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+
+        If DG.RowCount > 0 Then
+
+            TQty.Text = "Return Lists Total : " & DG.Rows.Count
+
+            If DatabaseType = 0 Then
+
+                GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader : GDR.Read()
+
+                STotal.Text = "Total Amount : " & Math.Round(GDR.Item("STotal"), Users_Digits)
+                SPaid.Text = "Total Paid : " & Math.Round(GDR.Item("SSolPay"), Users_Digits)
+                SBalance.Text = "Total Balance : " & Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits)
+
+                GDR.Close()
+
+            ElseIf DatabaseType = 1 Then
+
+                AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+
+                STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
+                SPaid.Text = "Total Paid : " & Math.Round(AccessDR.Item("SSolPay"), Users_Digits)
+                SBalance.Text = "Total Balance : " & Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits)
+
+                AccessDR.Close()
+
+            ElseIf DatabaseType = 2 Then
+
+                MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+
+                STotal.Text = "Total Amount : " & Math.Round(MyDR.Item("STotal"), Users_Digits)
+                SPaid.Text = "Total Paid : " & Math.Round(MyDR.Item("SSolPay"), Users_Digits)
+                SBalance.Text = "Total Balance : " & Math.Round(MyDR.Item("STotal") - MyDR.Item("SSolPay"), Users_Digits)
+
+                MyDR.Close()
+
+            End If
+
+        Else
+
+            TQty.Text = "Return Lists Total : 0"
+            STotal.Text = "Total Amount : 0"
+            SPaid.Text = "Total Paid : 0"
+            SBalance.Text = "Total Balance : 0"
+
+        End If
+
+        Me.Cursor = Cursors.Default
+
+    End Sub
+
+    Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
+
+        DG.DefaultCellStyle.BackColor = System.Drawing.Color.LightPink
+        DG.AlternatingRowsDefaultCellStyle.BackColor = System.Drawing.Color.White
+
+    End Sub
+
+    Private Sub FrmSAE15_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+
+        If e.KeyCode = Keys.Escape Then
+            Me.Close()
+        ElseIf e.KeyCode = Keys.F5 Then
+            Flex_Ref()
+        End If
+
+    End Sub
+
+    Private Sub FrmSAE15_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Is_SP = False
+
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Read_Text(SalesMan, "Stock_F", "SalesMan")
+
+        Auto_Size()
+
+        TSFilter = ""
+
+        Is_SP = True
+
+        Flex_Ref()
+
+    End Sub
+
+    Private Sub FrmSAE15_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+
+        DT.Clear()
+
+    End Sub
+
+    Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
+        Me.Close()
+    End Sub
+
+    Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
+
+        T_NumRec = 111
+        FrmFilterE.ShowDialog(Me)
+
+        If PassGo Then
+            TSFilter = SFilter
+            Flex_Ref()
+        End If
+
+    End Sub
+
+    Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
+
+        On Error Resume Next
+
+        If Users_Check(1) Then
+            T_NumRec = MsgBox(LMessage(6), vbYesNo + vbCritical, STitle)
+        Else
+            T_NumRec = vbYes
+        End If
+
+        If T_NumRec = vbYes Then
+
+            Me.Cursor = Cursors.WaitCursor
+
+            Call Open_Net()
+
+            For Each selectRW As DataGridViewRow In DG.SelectedRows
+
+                T_NumRec = DG(0, selectRW.Index).Value
+
+                Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS)
+
+                tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString()
+
+                If Val(DS.Tables("Stock_F").Rows(0).Item("CPay").ToString()) = True And Not Users_EmpChk(40) Then
+                    MsgBox("You can't delete, because it was exported", vbExclamation, STitle)
+                    DS.Clear()
+                Else
+
+                    RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
+                    Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
+                    Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
+                    Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
+                    Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec)
+                    Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                    RemoveVouchersBalance(T_NumRec)
+                    DS.Clear()
+                    Application.DoEvents()
+                    DG.Rows.RemoveAt(selectRW.Index)
+
+                End If
+
+            Next
+
+            Me.Cursor = Cursors.Default
+
+            S_Enabled()
+
+            Call Close_Net()
+
+            If DG.RowCount > 0 Then
+
+                TQty.Text = "Return Lists Total : " & DG.Rows.Count
+
+                If DatabaseType = 0 Then
+
+                    GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader : GDR.Read()
+
+                    STotal.Text = "Total Amount : " & Math.Round(GDR.Item("STotal"), Users_Digits)
+                    SPaid.Text = "Total Paid : " & Math.Round(GDR.Item("SSolPay"), Users_Digits)
+                    SBalance.Text = "Total Balance : " & Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits)
+
+                    GDR.Close()
+
+                ElseIf DatabaseType = 1 Then
+
+                    AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+
+                    STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
+                    SPaid.Text = "Total Paid : " & Math.Round(AccessDR.Item("SSolPay"), Users_Digits)
+                    SBalance.Text = "Total Balance : " & Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits)
+
+                    AccessDR.Close()
+
+                ElseIf DatabaseType = 2 Then
+
+                    MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+
+                    STotal.Text = "Total Amount : " & Math.Round(MyDR.Item("STotal"), Users_Digits)
+                    SPaid.Text = "Total Paid : " & Math.Round(MyDR.Item("SSolPay"), Users_Digits)
+                    SBalance.Text = "Total Balance : " & Math.Round(MyDR.Item("STotal") - MyDR.Item("SSolPay"), Users_Digits)
+
+                    MyDR.Close()
+
+                End If
+
+            Else
+
+                TQty.Text = "Return Lists Total : 0"
+                STotal.Text = "Total Amount : 0"
+                SPaid.Text = "Total Paid : 0"
+                SBalance.Text = "Total Balance : 0"
+
+            End If
+
+        End If
+
+    End Sub
+
+    Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
+
+        On Error Resume Next
+
+        If DG.RowCount = 0 Then Exit Sub
+
+        Dim NewFrmVELLANO15 = New FrmVELLANO15
+
+        DG.Focus()
+
+        New_Edit(19) = P04.Enabled
+        Is_Save(19) = False
+
+        T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
+
+        If Users_Check(10) Then
+            NewFrmVELLANO15.Show(Me)
+        Else
+            NewFrmVELLANO15.ShowDialog(Me)
+        End If
+
+        If Is_Save(19) Then Flex_Ref()
+
+    End Sub
+
+    Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
+
+        On Error Resume Next
+
+        Dim NewFrmVELLANO15 = New FrmVELLANO15
+
+        Is_Save(19) = False
+        New_Edit(19) = True
+
+        T_NumRec = 0
+
+        If Users_Check(10) Then
+            NewFrmVELLANO15.Show(Me)
+        Else
+            NewFrmVELLANO15.ShowDialog(Me)
+        End If
+
+        If Is_Save(19) Then Flex_Ref()
+
+    End Sub
+
+    Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
+
+        Header = "* Return Lists Table *"
+
+        Footer = TQty.Text & "    " & STotal.Text & "    " & SPaid.Text & "    " & SBalance.Text
+
+        Call ClassPrinterE.Print_DataGridView(DG)
+
+    End Sub
+
+    Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
+
+        Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Flex_Ref()
+
+    End Sub
+
+    Private Sub P08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P08.Click
+
+        T_NumRec = 111
+        FrmFixedE.ShowDialog(Me)
+
+        If PassGo Then
+            Call Get_Fields()
+            Flex_Ref()
+        End If
+
+    End Sub
+
+    Private Sub P09_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P09.Click
+        ExpExcelE.DG = DG
+        ExpExcelE.ShowDialog(Me)
+    End Sub
+
+    Private Sub P10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P10.Click
+
+        Read_To_DataSet("SELECT * FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [NumB]", "Stock_F_G", DS)
+        Call ClassReportE.Print_Crystal(DS, 162, True) : DS.Clear()
+
+    End Sub
+
+    Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
+
+        On Error Resume Next
+
+        Dim NewNumInv As String = ""
+        Dim NumB As Integer
+        Dim NumIS As Integer
+        Dim NumI As Integer
+
+        If MsgBox(LMessage(19), vbYesNo + vbQuestion, STitle) = vbYes Then
+
+            Me.Cursor = Cursors.WaitCursor
+            Open_Net()
+
+            NumB = 1
+
+            Read_To_DataSet("SELECT * FROM [Stock_F] Where [NoInv] = 'مر.إخراج' Order By [Date], [NumB]", "Stock_F", DS)
+
+            For i = 0 To DS.Tables("Stock_F").Rows.Count - 1
+
+                If Users_Check(4) Then
+
+                    NumI = DS.Tables("Stock_F").Rows(i).Item("Number").ToString()
+
+                    If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
+                        NewNumInv = Users_ACC_T_Year & "2" & Users_ACC_T_Part & NumI.ToString(tUsers_ACC_T_InvDigit)
+                    ElseIf Users_ACC_T_Year = 0 And tUsers_ACC_T_InvDigit <> "" Then
+                        NewNumInv = "2" & Users_ACC_T_Part & NumI.ToString(tUsers_ACC_T_InvDigit)
+                    ElseIf Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit = "" Then
+                        NewNumInv = Users_ACC_T_Year & "2" & Users_ACC_T_Part & NumI
+                    Else
+                        NewNumInv = Users_ACC_T_Part & NumI
+                    End If
+
+                Else
+                    NewNumInv = DS.Tables("Stock_F").Rows(i).Item("NumInv").ToString()
+                End If
+
+                Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("NumRec").ToString(), "ACC_D", DS)
+
+                If DS.Tables("ACC_D").Rows.Count = 0 Then
+
+                    Read_NumB_ACC_D(DS.Tables("Stock_F").Rows(i).Item("NoInv").ToString(), NumIS, TTi)
+                    tNumInv = Add_Rec_Empty(12, "ACC_D")
+
+                    Data_UpDate("ACC_D", "[NumB] = " & NumIS & ", [NumRec] = '" & Replace(NewNumInv, "'", "''") & "', [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i).Item("Date").ToString()), S_Date) & "', [NumInv] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString() & ", [Code] = " & Val(DS.Tables("Stock_F").Rows(i).Item("CodeInv").ToString()) + 5 & ", [NoInv] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("NoInv").ToString(), "'", "''") & "', [NoInvE] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("NoInvE").ToString(), "'", "''") & "', [Money] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("Money").ToString(), "'", "''") & "', [RMoney] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("RMoney").ToString(), "'", "''") & "', [SolM] = " & DS.Tables("Stock_F").Rows(i).Item("SolM").ToString() & ", [Note] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("Note").ToString(), "'", "''") & "', [SSend] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("SSend").ToString(), "'", "''") & "', [SSendE] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("SSendE").ToString(), "'", "''") & "', [SP] = " & Change_To_String(DS.Tables("Stock_F").Rows(i).Item("SP").ToString()) & ", [Send] = " & Change_To_String(DS.Tables("Stock_F").Rows(i).Item("Send").ToString()), " Where [Number] = " & tNumInv)
+
+                Else
+
+                    tNumInv = DS.Tables("Stock_F").Rows(i).Item("NumRec").ToString()
+                    Data_UpDate("ACC_D", "[NumRec] = '" & Replace(NewNumInv, "'", "''") & "', [Note] = '" & Replace(DS.Tables("Stock_F").Rows(i).Item("Note").ToString(), "'", "''") & "'", " Where [Number] = " & tNumInv)
+                    Data_UpDate("ACC_E", "[SNumDoc] = '" & Replace(NewNumInv, "'", "''") & "'", " Where [NumDoc] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString())
+
+                End If
+
+                T_NumRec = DS.Tables("Stock_F").Rows(i).Item("Number").ToString()
+                Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [NumInv] = '" & Replace(NewNumInv, "'", "''") & "', [NumRec] = " & tNumInv, " Where [Number] = " & T_NumRec)
+
+                DS.Tables("ACC_D").Clear()
+
+                Application.DoEvents()
+                NumB = NumB + 1
+
+            Next
+
+            DS.Clear()
+
+            Flex_Ref()
+            Call Close_Net()
+            Me.Cursor = Cursors.Default
+
+        End If
+
+    End Sub
+
+    Private Sub SalesMan_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
+
+        If Not Is_SP Then Exit Sub
+
+        Flex_Ref()
+
+    End Sub
+
+    Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FDate.KeyDown, TDate.KeyDown, SalesMan.KeyDown, SName.KeyDown, SCode.KeyDown, CCode.KeyDown, Customer.KeyDown, Note.KeyDown, NumInv.KeyDown
+
+        If e.KeyCode = System.Windows.Forms.Keys.Enter Then Call Flex_Ref()
+
+    End Sub
+
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged, CheckBox2.CheckedChanged, CheckBox3.CheckedChanged, CheckBox4.CheckedChanged, CheckBox5.CheckedChanged, CheckBox6.CheckedChanged
+
+        Flex_Ref()
+
+    End Sub
+
+    Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
+
+        On Error Resume Next
+
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
+
+            e.SuppressKeyPress = True
+
+            Dim NewFrmVELLANO15 = New FrmVELLANO15
+
+            New_Edit(19) = P04.Enabled
+            Is_Save(19) = False
+
+            T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
+
+            If Users_Check(10) Then
+                NewFrmVELLANO15.Show(Me)
+            Else
+                NewFrmVELLANO15.ShowDialog(Me)
+            End If
+
+            If Is_Save(19) Then Flex_Ref()
+
+        End If
+
+    End Sub
+
+End Class
