@@ -16,7 +16,7 @@ Public Class FrmAAA3
     Dim STable As String
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S & "", "'", "''")
-        If DatabaseType = Data_Type.MySQL Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
@@ -24,10 +24,10 @@ Public Class FrmAAA3
         S1 = " Where ACC_B.Code Like '%" & Sql_Text(SCode.Text) & "%' And ACC_B.Name Like '%" & Sql_Text(SName.Text) & "%' And (ACC_B.CodeR Like '%" & Sql_Text(NameR.Text) _
             & "%' Or ACC_B.NameR Like '%" & Sql_Text(NameR.Text) & "%') And ACC_B.Phone1 Like '%" & Sql_Text(Phone1.Text) & "%' And Employee.Nationality Like '%" & _
             Sql_Text(E_Nationality.Text) & "%' And Employee.NameA Like '%" & Sql_Text(E_NameA.Text) & "%' And Employee.NameE Like '%" & Sql_Text(E_NameE.Text) & "%' And Employee.JobType Like '%" & Sql_Text(E_JobType.Text) & "%' And ACC_B.Allow = 1 And Employee.Mos = 0"
-        If SP.Text = "ملتحق" And DatabaseType = Data_Type.Net Then S1 = S1 & " And ACC_B.SP = 'False'"
-        If SP.Text = "ملتحق" And Not DatabaseType = Data_Type.Net Then S1 = S1 & " And ACC_B.SP = False"
-        If SP.Text = "منقطع" And DatabaseType = Data_Type.Net Then S1 = S1 & " And ACC_B.SP = 'True'"
-        If SP.Text = "منقطع" And Not DatabaseType = Data_Type.Net Then S1 = S1 & " And ACC_B.SP = True"
+        If SP.Text = "ملتحق" And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_B.SP = 'False'"
+        If SP.Text = "ملتحق" And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_B.SP = False"
+        If SP.Text = "منقطع" And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_B.SP = 'True'"
+        If SP.Text = "منقطع" And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_B.SP = True"
         If CheckBox1.Checked Then S1 = S1 & " And ACC_B.SSelect = 'X'"
         If Not Is_SP Then S1 = S1 & " And ACC_B.Number = 0"
     End Sub
@@ -95,7 +95,7 @@ Public Class FrmAAA3
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = Data_Type.Net Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", GSQLConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code"
             GDR = GSQLCmd.ExecuteReader
@@ -103,7 +103,7 @@ Public Class FrmAAA3
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = Data_Type.Access Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", AccessConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code"
             AccessDR = AccessCmd.ExecuteReader
@@ -111,7 +111,7 @@ Public Class FrmAAA3
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = Data_Type.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", MySQLConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code"
             MyDR = MySQLCmd.ExecuteReader

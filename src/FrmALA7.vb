@@ -14,7 +14,7 @@ Public Class FrmALA7
 
         '____________Update DataGrid____________
         On Error Resume Next
-        If DatabaseType = MainDatabase.SQLServer Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Emp_A] Where [Number] = " & Ni
 
             GDR = GSQLCmd.ExecuteReader()
@@ -30,7 +30,7 @@ Public Class FrmALA7
 
             GDR.Close()
 
-        ElseIf DatabaseType = MainDatabase.Access Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Emp_A] Where [Number] = " & Ni
 
             AccessDR = AccessCmd.ExecuteReader()
@@ -45,7 +45,7 @@ Public Class FrmALA7
             DG(8, DG.CurrentRow.Index).Value = AccessDR("Note")
 
             AccessDR.Close()
-        ElseIf DatabaseType = MainDatabase.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Emp_A Where Number = " & Ni
 
             MyDR = MySQLCmd.ExecuteReader()
@@ -97,7 +97,7 @@ Public Class FrmALA7
         ' emptied.
         DT.Clear()
 
-        If DatabaseType = MainDatabase.SQLServer Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName] FROM Emp_A Where [CCode] Like @CCode And [Customer] Like @Customer And [UserName] Like @UserName And [Note] Like @Note And [Shift] Like @Shift Order By [CCode]", GSQLConnection)
             ' Each filter is wrapped in % so an empty box matches any value. A row with NULL in
             ' any filtered column never matches, because NULL LIKE is not true.
@@ -116,7 +116,7 @@ Public Class FrmALA7
 
             S_Enabled()
 
-        ElseIf DatabaseType = MainDatabase.Access Then
+        ElseIf DatabaseType = DBType.Access Then
             ' OleDb binds ? placeholders by position and ignores the names, so parameters must be
             ' added in the same order as the placeholders in the WHERE clause.
             AccessCmd = New OleDbCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName] FROM Emp_A Where [CCode] Like ? And [Customer] Like ? And [UserName] Like ? And [Note] Like ? And [Shift] Like ? Order By [CCode]", AccessConnection)
@@ -133,7 +133,7 @@ Public Class FrmALA7
 
             S_Enabled()
 
-        ElseIf DatabaseType = MainDatabase.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, Ccode, Customer, Shift, Date, LastDate, Times, UserName FROM Emp_A Where CCode Like @CCode And Customer Like @Customer And UserName Like @UserName And Note Like @Note And Shift Like @Shift Order By CCode", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", "%" & CCode.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@Customer", "%" & Customer.Text & "%")

@@ -1,8 +1,6 @@
 Partial Public Class FrmANE6
     Inherits System.Windows.Forms.Form
 
-    Dim NumRec As Integer
-
     ''' <summary>
     ''' Rebuilds one grid chosen by Index: 1 is the per-warehouse balances, 2 the product lines, 3
     ''' the size-by-colour breakdown for the chosen warehouse, and 4 the supplier prices. Only one

@@ -284,7 +284,7 @@ Partial Public Class FrmANE6
         End If
 
         ' DS is emptied so the next Read_To_DataSet starts with no rows left from this record.
-        DS.Clear() : Garsarex()
+        DS.Clear() : Majed()
         Ref(1) : Ref(2) : Ref(3) : Ref(4)
 
     End Sub

@@ -24,7 +24,7 @@ Partial Public Class FrmANE6
         ' An empty code is filled from the group before any check runs, so the group may still be
         ' blank at this point.
         If SCode.Text.Trim = "" Then
-            SCode.Text = Read_SCode(SGroup.Text)
+            SCode.Text = Read_SCode(SGroup.Text, "", "", "", True, "Stock_A")
         End If
 
         If NameA.Text.Trim = "" Then
@@ -244,10 +244,10 @@ Partial Public Class FrmANE6
             LRased1 = Rased1.Text
             LPurF12 = PurF12.Text
             LPurF22 = PurF22.Text
-            Call Garsarex()
+            Call Majed()
         ElseIf Ok = False Then
             MsgBox("Product code entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
-            SCode.Text = Read_SCode(SGroup.Text)
+            SCode.Text = Read_SCode(SGroup.Text, "", "", "", True, "Stock_A")
             SCode.Focus()
             Ok = False
         ElseIf Oky1 = False Then

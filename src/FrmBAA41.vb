@@ -23,7 +23,7 @@ Public Class FrmBAA41
         ' MySQL also treats a backslash as an escape inside string literals, so it is doubled
         ' there; single quotes are doubled for every database. Example: O'Neil\ becomes O''Neil\\
         ' on MySQL and O''Neil\ elsewhere.
-        If DatabaseType = ServerType.MySql Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -35,13 +35,13 @@ Public Class FrmBAA41
     Private Sub Reading_Record(ByRef SS As String)
         'On Error Resume Next
         Dim I As Integer
-        If DatabaseType = ServerType.SqlServer Then
+        If DatabaseType = DBType.SqlServer Then
             ' Between includes both ends of the range. Dates go through R_Date for all three
             ' databases, but Access needs # delimiters instead of quotes.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = ServerType.MsAccess Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = ServerType.MySql Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -81,9 +81,9 @@ Public Class FrmBAA41
         End If
         ' SP is compared with the string 'False' on SQL Server and with a boolean literal on the
         ' other databases. Users with right 34 see SP rows too.
-        If Users_Check(34) = False And DatabaseType = ServerType.SqlServer Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And Not DatabaseType = ServerType.SqlServer Then
+        ElseIf Users_Check(34) = False And Not DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = False"
         End If
         If Not SGroup.Text = "" Then SS = SS & " And [SGroup] = '" & Sql_Text(SGroup.Text) & "'"
@@ -96,7 +96,7 @@ Public Class FrmBAA41
         ' refresh.
         If Is_SP = False Then SS = SS & " And [Number] = 0"
         ' Runs last so every fragment appended above passes through it.
-        If DatabaseType = ServerType.MySql Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
 
     ''' <summary>
@@ -252,7 +252,7 @@ Public Class FrmBAA41
         DT.Clear()
 
         If IsSerial = True Then
-            If DatabaseType = ServerType.SqlServer Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The serial view lists net quantity per store, group, item, colour, unit and
                 ' serial. Rows with an empty serial are skipped, and TSFilter is placed before
                 ' that condition.
@@ -262,14 +262,14 @@ Public Class FrmBAA41
                 DG.DataSource = DT1
                 GDR.Close()
                 S_Enabled()
-            ElseIf DatabaseType = ServerType.MsAccess Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], Sum([QtyIn] - [QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , [G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT1.Load(AccessDR)
                 DG.DataSource = DT1
                 AccessDR.Close()
                 S_Enabled()
-            ElseIf DatabaseType = ServerType.MySql Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySqlCommand("SELECT Stock, SGroup, G_Code, G_Name, Type, Color, Mensure, Serial, Sum(QtyIn - QtyOut) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And Serial <> '' Group By Type, Stock, SGroup, G_Code, G_Name, Color, Mensure, Serial Having (Sum(QtyIn - QtyOut) / 2) > 0 Order By G_Code", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader()
                 DT1.Load(MyDR)
@@ -297,7 +297,7 @@ Public Class FrmBAA41
             DG.Columns(7).Width = 120
             DG.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         Else
-            If DatabaseType = ServerType.SqlServer Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Number comes first and Num last, matching Get_Fields. The Order By keeps lines
                 ' of one document together within a date.
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", GSQLConnection)
@@ -306,14 +306,14 @@ Public Class FrmBAA41
                 DG.DataSource = DT
                 GDR.Close()
                 S_Enabled()
-            ElseIf DatabaseType = ServerType.MsAccess Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT.Load(AccessDR)
                 DG.DataSource = DT
                 AccessDR.Close()
                 S_Enabled()
-            ElseIf DatabaseType = ServerType.MySql Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", Num FROM Stock_F_G" & SWhere & TSFilter & " Order By Date, Number, Num, TypeE", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader()
                 DT.Load(MyDR)
@@ -339,7 +339,7 @@ Public Class FrmBAA41
         NH.Text = "نسبة الربح : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = ServerType.SqlServer Then
+            If DatabaseType = DBType.SqlServer Then
                 If Users_Check(33) Then
                     ' Right 33 decides whether amounts are multiplied or divided by SolM. Rows
                     ' with CodeInv 7 count toward the quantities but not the values, and rows
@@ -368,7 +368,7 @@ Public Class FrmBAA41
                     NH.Text = "نسبة الربح : 0"
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = ServerType.MsAccess Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SumRet, Sum(IIf ([QtyOut] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalOut From Stock_F_G" & SWhere & TSFilter & " And [NoInv] <> 'تصحيح'"
                 Else
@@ -387,7 +387,7 @@ Public Class FrmBAA41
                     NH.Text = "نسبة الربح : 0"
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = ServerType.MySql Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SumRet, Sum(CASE WHEN QtyOut = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalOut From Stock_F_G" & SWhere & TSFilter & " And NoInv <> 'تصحيح'"
                 Else
@@ -574,7 +574,7 @@ Public Class FrmBAA41
         New_Edit(3) = P04.Enabled
         GSearch(1) = ""
 
-        If DatabaseType = ServerType.SqlServer Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
@@ -583,7 +583,7 @@ Public Class FrmBAA41
             End If
             GDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = ServerType.MsAccess Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
@@ -592,7 +592,7 @@ Public Class FrmBAA41
             End If
             AccessDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = ServerType.MySql Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()
@@ -664,7 +664,7 @@ Public Class FrmBAA41
         Dim Obj As New FrmBAA44
         DG.Focus()
 
-        If DatabaseType = ServerType.SqlServer Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
@@ -673,7 +673,7 @@ Public Class FrmBAA41
                 tGroup = GDR("SGroup")
             End If
             GDR.Close()
-        ElseIf DatabaseType = ServerType.MsAccess Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
@@ -682,7 +682,7 @@ Public Class FrmBAA41
                 tGroup = AccessDR("SGroup")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = ServerType.MySql Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()
@@ -791,7 +791,7 @@ Public Class FrmBAA41
     ''' </summary>
     Private Sub Open_Form()
         'On Error Resume Next
-        If DatabaseType = ServerType.SqlServer Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
@@ -801,7 +801,7 @@ Public Class FrmBAA41
                 T_NumRec = GDR("Number")
             End If
             GDR.Close()
-        ElseIf DatabaseType = ServerType.MsAccess Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
@@ -811,7 +811,7 @@ Public Class FrmBAA41
                 T_NumRec = AccessDR("Number")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = ServerType.MySql Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()

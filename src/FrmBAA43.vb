@@ -8,18 +8,18 @@ Public Class FrmBAA43
 
     Private Function Sql_Value(ByVal S As String) As String
         Sql_Value = Replace(S, "'", "''")
-        If DatabaseType = DatabaseN.MySQL Then Sql_Value = Replace(Sql_Value, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Value = Replace(Sql_Value, "\", "\\")
     End Function
     Private Sub Reading_Record(ByRef SS As String)
         ' //////////////////////////////////////////////////////////////////
         On Error Resume Next
         ' //////////////////////////////////////////////////////////////////
         Dim J, H As Integer
-        If DatabaseType = DatabaseN.SQLServer Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = DatabaseN.M_Access Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = DatabaseN.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' /////////////////////////////////////////////////
@@ -50,9 +50,9 @@ Public Class FrmBAA43
             SS = SS & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
         ' /////////////////////////////////////////////////
-        If Not Users_Check(34) And DatabaseType = DatabaseN.SQLServer Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And Not DatabaseType = DatabaseN.SQLServer Then
+        ElseIf Not Users_Check(34) And Not DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = False"
         End If
         If SGroup.Text <> "" Then
@@ -72,7 +72,7 @@ Public Class FrmBAA43
             SS = SS & " And [Number] = 0"
         End If
         ' /////////////////////////////////////////////////
-        If DatabaseType = DatabaseN.MySQL Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -191,13 +191,13 @@ Public Class FrmBAA43
         DG.DataBindings.Clear() : DG.DataMember = ""
         DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
         ' //////////////////////////////////////
-        If DatabaseType = DatabaseN.SQLServer Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Pay], [Rmoney], [Stock], [NoInv] , [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend] , [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = DatabaseN.M_Access Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Pay], [Rmoney], [Stock], [NoInv] , [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend] , [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = DatabaseN.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By Number, Pay, Rmoney, Stock, NoInv , NumInv, Date, Code, Name, SalesMan, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
@@ -212,7 +212,7 @@ Public Class FrmBAA43
         NH.Text = "نسبة الربح : " & "0"
         ' //////////////////////////////////////
         If DG.RowCount > 0 Then
-            If DatabaseType = DatabaseN.SQLServer Then
+            If DatabaseType = DBType.SqlServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SG_SolRet, Sum(CASE WHEN [QtyOut] = 0 And CodeInv <> 7 THEN [GG_Total] * [SolM] ELSE 0 END) AS TotalIn, Sum(CASE WHEN [QtyIn] = 0 And CodeInv <> 7 THEN [GG_Total] * [SolM] ELSE 0 END) AS TotalOut, [Number], [Pay], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Pay], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & ") AS STable"
                 Else
@@ -230,7 +230,7 @@ Public Class FrmBAA43
                     NH.Text = "نسبة الربح : " & "0"
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = DatabaseN.M_Access Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SG_SolRet, Sum(IIf ([QtyOut] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalOut, [Number], [Pay], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Pay], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & ")"
                 Else
@@ -248,7 +248,7 @@ Public Class FrmBAA43
                     NH.Text = "نسبة الربح : " & "0"
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = DatabaseN.MySQL Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SG_SolRet, Sum(CASE WHEN QtyOut = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalOut, Number, Pay, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, SalesMan, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And NoInv <> 'تصحيح' Group By Number, Pay, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, SalesMan, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & ") AS STable"
                 Else
@@ -509,7 +509,7 @@ Public Class FrmBAA43
         ' //////////////////////////////////////////////////////////////////////////////////////
         On Error Resume Next
         ' //////////////////////////////////////////////////////////////////////////////////////
-        If DatabaseType = DatabaseN.SQLServer Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader() : GDR.Read()
             If GDR.HasRows Then
@@ -517,7 +517,7 @@ Public Class FrmBAA43
             End If
             GDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = DatabaseN.M_Access Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
             If AccessDR.HasRows Then
@@ -525,7 +525,7 @@ Public Class FrmBAA43
             End If
             AccessDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = DatabaseN.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
             If MyDR.HasRows Then

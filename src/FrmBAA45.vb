@@ -398,7 +398,7 @@ Public Class FrmBAA45
                 CN = 1
                 Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "] Order By [Date], [Number]")
                 While Not TDataRc.EOF
-                    TDataRc!Number = CN
+                    TDataRc.Fields("Number").Value = CN
                     TDataRc.Update()
                     TDataRc.MoveNext()
                     Application.DoEvents()

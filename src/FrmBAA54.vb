@@ -289,10 +289,10 @@ Public Class FrmBAA54
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 If Users_Check(33) Then
-                    MySQLCmd.CommandText = "Select Sum(SolNet * (CASE WHEN [NoInv] IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) * SolM) AS STotal, Sum(SolRet * SolM) AS SSolRet" & _
+                    MySQLCmd.CommandText = "Select Sum(SolNet * (CASE WHEN NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) * SolM) AS STotal, Sum(SolRet * SolM) AS SSolRet" & _
                                            " From Stock_F" & SWhere & TSFilter
                 Else
-                    MySQLCmd.CommandText = "Select Sum(SolNet * (CASE WHEN [NoInv] IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) / SolM) AS STotal, Sum(SolRet / SolM) AS SSolRet" & _
+                    MySQLCmd.CommandText = "Select Sum(SolNet * (CASE WHEN NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) / SolM) AS STotal, Sum(SolRet / SolM) AS SSolRet" & _
                                            " From Stock_F" & SWhere & TSFilter
                 End If
 

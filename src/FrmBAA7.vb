@@ -153,7 +153,7 @@ Public Class FrmBAA7
                 STotal.Text = "القيمة الإجمالية : " & Math.Round(AccessDR("SAmount"), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
-                MySQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
+                MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
                 STotal.Text = "القيمة الإجمالية : " & Math.Round(MyDR("SAmount"), Users_Digits)
@@ -234,7 +234,7 @@ Public Class FrmBAA7
                     STotal.Text = "القيمة الإجمالية : " & Math.Round(AccessDR("SAmount"), Users_Digits)
                     AccessDR.Close()
                 ElseIf DatabaseType = 2 Then
-                    MySQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
+                    MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()
                     STotal.Text = "القيمة الإجمالية : " & Math.Round(MyDR("SAmount"), Users_Digits)

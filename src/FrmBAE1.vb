@@ -76,7 +76,7 @@ Public Class FrmBAE1
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
             S_Enabled()
         ElseIf DatabaseType = 1 Then
-            AccessCmd = New Data.OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
+            AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
             S_Enabled()
@@ -207,7 +207,7 @@ Public Class FrmBAE1
                         OldGSQLCmd = New Data.SqlClient.SqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader() : DT2.Load(OldGDR) : OldGDR.Close()
                     ElseIf DatabaseType = 1 Then
-                        OldAccessCmd = New Data.OleDb.OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, OldAccessConnection)
+                        OldAccessCmd = New OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader() : DT2.Load(OldAccessDR) : OldAccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         OldMySQLCmd = New MySqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, OldMySQLConnection)
@@ -218,7 +218,7 @@ Public Class FrmBAE1
                         GSQLCmd = New Data.SqlClient.SqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, GSQLConnection)
                         GDR = GSQLCmd.ExecuteReader() : DT2.Load(GDR) : GDR.Close()
                     ElseIf DatabaseType = 1 Then
-                        AccessCmd = New Data.OleDb.OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, AccessConnection)
+                        AccessCmd = New OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, AccessConnection)
                         AccessDR = AccessCmd.ExecuteReader() : DT2.Load(AccessDR) : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd = New MySqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, MySQLConnection)
@@ -358,7 +358,7 @@ Public Class FrmBAE1
                                      SW & W & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader() : DT1.Load(OldGDR) : OldGDR.Close()
                     ElseIf DatabaseType = 1 Then
-                        OldAccessCmd = New Data.OleDb.OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & _
+                        OldAccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & _
                                       Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & _
                                       SW & W & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader() : DT1.Load(OldAccessDR) : OldAccessDR.Close()
@@ -386,7 +386,7 @@ Public Class FrmBAE1
                                     SW & W & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
                     GDR = GSQLCmd.ExecuteReader() : DT1.Load(GDR) : GDR.Close()
                 ElseIf DatabaseType = 1 Then
-                    AccessCmd = New Data.OleDb.OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & _
+                    AccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & _
                                   Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & _
                                   SW & W & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
                     AccessDR = AccessCmd.ExecuteReader() : DT1.Load(AccessDR) : AccessDR.Close()

@@ -114,12 +114,12 @@ Public Class FrmBAE33
     Private Sub S_Enabled()
         On Error Resume Next
         If DG.RowCount > 0 Then
-            P08.Enabled = Users_EmpChk.Item(12)
-            P04.Enabled = Users_CheckL.Item(12)
-            P06.Enabled = Users_CheckL.Item(166)
-            P09.Enabled = Users_CheckL.Item(166)
-            P10.Enabled = Users_CheckL.Item(166)
-            P11.Enabled = Users_CheckL.Item(161)
+            P08.Enabled = Users_EmpChk(12)
+            P04.Enabled = Users_CheckL(12)
+            P06.Enabled = Users_CheckL(166)
+            P09.Enabled = Users_CheckL(166)
+            P10.Enabled = Users_CheckL(166)
+            P11.Enabled = Users_CheckL(161)
         Else
             P04.Enabled = False
             P06.Enabled = False
@@ -195,7 +195,7 @@ Public Class FrmBAE33
         ' only when its Type equals Stock_A.Type1, and in the second only when it equals Type2.
         ' Otherwise the first set sums QtyOut, the second sums SerialOut, and both types are shown
         ' as stored.
-        If Users_Check.Item(11) = True Then
+        If Users_Check(11) = True Then
             If DatabaseType = 0 Or DatabaseType = 2 Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
@@ -248,7 +248,7 @@ Public Class FrmBAE33
         End If
 
         If DatabaseType = 0 Or DatabaseType = 2 Then
-            If Users_Check.Item(33) = True Then
+            If Users_Check(33) = True Then
                 ' Users_Check(33) decides whether GG_Total is multiplied or divided by SolM. With
                 ' GG_Total 100 and SolM 4 a line adds 400 or 25. Only lines with QtyIn = 0 count
                 ' toward sales value.
@@ -266,7 +266,7 @@ Public Class FrmBAE33
             SGroupBy = SGroupBy & ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'Paid' ELSE '' END"
 
         ElseIf DatabaseType = 1 Then
-            If Users_Check.Item(33) = True Then
+            If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                 SumPaid = ", Round(Sum(IIf(Stock_F_G.SolNet = Stock_F_G.SolPay, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumPaid"
             Else
@@ -409,7 +409,7 @@ Public Class FrmBAE33
         YY = YY + 1 : DG.Columns(YY).Width = 70
         YY = YY + 1 : DG.Columns(YY).Width = 55
         ' The second quantity set is hidden rather than dropped, so later indexes stay the same.
-        If Users_Check.Item(9) = True Then
+        If Users_Check(9) = True Then
             YY = YY + 1 : DG.Columns(YY).Width = 70
             YY = YY + 1 : DG.Columns(YY).Width = 70
             YY = YY + 1 : DG.Columns(YY).Width = 70
@@ -552,23 +552,23 @@ Public Class FrmBAE33
         List1.Items.Clear()
         List2.Items.Clear()
 
-        If Users_CheckL.Item(61) Then
+        If Users_CheckL(61) Then
             List1.Items.Add("Sales", True) : List1.Items.Add("Returned Sales", True)
             List2.Items.Add("Sales", True) : List2.Items.Add("Returned Sales", True)
         Else
             List2.Items.Add("Sales", False) : List2.Items.Add("Returned Sales", False)
         End If
-        If Users_CheckL.Item(71) Then
+        If Users_CheckL(71) Then
             List1.Items.Add("Products Out", True) : List2.Items.Add("Products Out", True)
         Else
             List2.Items.Add("Products Out", False)
         End If
-        If Users_EmpChk.Item(31) Then
+        If Users_EmpChk(31) Then
             List1.Items.Add("Returned Out", True) : List2.Items.Add("Returned Out", True)
         Else
             List2.Items.Add("Returned Out", False)
         End If
-        If Users_CheckL.Item(101) Then
+        If Users_CheckL(101) Then
             List1.Items.Add("POS Cash", True) : List2.Items.Add("POS Cash", True)
         Else
             List2.Items.Add("POS Cash", False)
@@ -623,7 +623,7 @@ Public Class FrmBAE33
         ' window over a modal one.
         DG.Focus() : Is_Save(3) = False : New_Edit(3) = P04.Enabled() : GSearch(1) = "" : T_NumRec = Val(DG.Item(G_NumCode, DG.CurrentRow.Index).Value)
 
-        If Users_Check.Item(10) = True Then
+        If Users_Check(10) = True Then
             FrmANEE56.Show(Me)
         Else
             FrmANEE56.ShowDialog(Me)
@@ -651,7 +651,7 @@ Public Class FrmBAE33
         DG.Focus() : Is_Save(1) = False : T_NumRec = Val(DG.Item(NumCode, DG.CurrentRow.Index).Value)
         ' Val gives 0 for a missing or non-numeric customer number, and then nothing opens.
         If T_NumRec = 0 Then Exit Sub
-        If Users_Check.Item(10) Then
+        If Users_Check(10) Then
             FrmANE.Show(Me)
         Else
             FrmANE.ShowDialog(Me)
@@ -683,7 +683,7 @@ Public Class FrmBAE33
         If DG.RowCount > 0 Then
             Dim FrmAN As New FrmBAE44
             DG.Focus() : tColor = "" : tMensure = "" : tCode = DG.Item(NCode, DG.CurrentRow.Index).Value : tGroup = DG.Item(NumGroup, DG.CurrentRow.Index).Value
-            If Users_Check.Item(10) Then
+            If Users_Check(10) Then
                 FrmAN.Show(Me)
             Else
                 FrmAN.ShowDialog(Me)
@@ -841,7 +841,7 @@ Public Class FrmBAE33
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 And P04.Enabled = True Then
             Dim FrmANEE56 As New FrmANE6
             e.SuppressKeyPress = True : GSearch(1) = "" : New_Edit(3) = P04.Enabled() : Is_Save(3) = False : T_NumRec = Val(DG.Item(G_NumCode, DG.CurrentRow.Index).Value)
-            If Users_Check.Item(10) = True Then
+            If Users_Check(10) = True Then
                 FrmANEE56.Show(Me)
             Else
                 FrmANEE56.ShowDialog(Me)
@@ -853,7 +853,7 @@ Public Class FrmBAE33
         If DG.RowCount > 0 And P04.Enabled = True Then
             Dim FrmANEE56 As New FrmANE6
             New_Edit(3) = P04.Enabled() : Is_Save(3) = False : T_NumRec = Val(DG.Item(G_NumCode, DG.CurrentRow.Index).Value)
-            If Users_Check.Item(10) = True Then
+            If Users_Check(10) = True Then
                 GSearch(1) = "" : FrmANEE56.Show(Me)
             Else
                 GSearch(1) = "" : FrmANEE56.ShowDialog(Me)

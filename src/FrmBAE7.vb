@@ -201,7 +201,7 @@ Public Class FrmBAE7
                 Me.STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("SAmount"), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
-                MySQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
+                MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 Me.STotal.Text = "Total Amount : " & Math.Round(MyDR.Item("SAmount"), Users_Digits)
@@ -297,7 +297,7 @@ Public Class FrmBAE7
                     Me.STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("SAmount"), Users_Digits)
                     AccessDR.Close()
                 ElseIf DatabaseType = 2 Then
-                    MySQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
+                    MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
                     Me.STotal.Text = "Total Amount : " & Math.Round(MyDR.Item("SAmount"), Users_Digits)

@@ -52,7 +52,7 @@ Public Class FrmBNE44
         Field_List.Items.Add("Number") : Width_List.Items.Add("0")
         Caption1_List.Items.Add("") : Caption2_List.Items.Add("")
 
-        Call Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, TNum.BNE44)
+        Call Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 129)
 
         Field_List.Items.Add("NumInv") : Width_List.Items.Add("0")
         Caption1_List.Items.Add("") : Caption2_List.Items.Add("")
@@ -66,42 +66,42 @@ Public Class FrmBNE44
             Select Case Field_List.Items(i)
                 Case "SolRet"
                     ' SolRet needs both the global option and the user's right to be shown.
-                    If Not Checks(TCheck.DSRTL) Or Not Users_CheckL(TCheckL.DSRTL) Then
+                    If Not Checks(1) Or Not Users_CheckL(0) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Uprice", "Total"
-                    If Not Checks(TCheck.DPriceTotal) Then
+                    If Not Checks(2) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Note"
-                    If Not Checks(TCheck.DNote) Then
+                    If Not Checks(3) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "VAT", "Discount"
-                    If Not Checks(TCheck.DVatDis) Then
+                    If Not Checks(4) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Serial"
-                    If Not Checks(TCheck.DSerial) Then
+                    If Not Checks(5) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Stock"
-                    If Not Checks(TCheck.DStock) Then
+                    If Not Checks(6) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Color", "Mensure"
-                    If Not Checks(TCheck.DColorM) Then
+                    If Not Checks(7) Then
                         Width_List.Items(i) = 0
                     End If
-                    If Not Checks(TCheck.DColorM) Then
+                    If Not Checks(7) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Rased2"
-                    If Not Checks(TCheck.DMainSub) Then
+                    If Not Checks(8) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "SalesMan"
-                    If Not Checks(TCheck.DSalesMan) Then
+                    If Not Checks(10) Then
                         Width_List.Items(i) = 0
                     End If
             End Select
@@ -157,7 +157,7 @@ Public Class FrmBNE44
 
         ' Print, export, report and open-document actions need at least one row.
         If DG.RowCount > 0 Then
-            P04.Enabled = Users_CheckL(TCheckL.DRC)
+            P04.Enabled = Users_CheckL(12)
             P06.Enabled = Users_CheckL(162)
             P09.Enabled = Users_CheckL(162)
             P12.Enabled = Users_CheckL(162)
@@ -169,10 +169,10 @@ Public Class FrmBNE44
             P09.Enabled = False
         End If
         ' P08 is set outside the If, so it follows the user right whether or not rows exist.
-        P08.Enabled = Users_CheckL(TCheckL.STITs)
+        P08.Enabled = Users_CheckL(0)
 
-        NH.Visible = Users_CheckL(TCheckL.STITs)
-        SumRet.Visible = Users_CheckL(TCheckL.STITs)
+        NH.Visible = Users_CheckL(0)
+        SumRet.Visible = Users_CheckL(0)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -196,7 +196,7 @@ Public Class FrmBNE44
             OldDG.DataSource = DataSet1
             OldDG.DataMember = TableName1
             Call Flex_Size_Caption(OldDG, Field_List, Caption2_List, Width_List)
-            If Not Users_Check(TCheck.DCDebit) Then OldDG.Columns(16).DisplayIndex = 4
+            If Not Users_Check(11) Then OldDG.Columns(16).DisplayIndex = 4
         End If
 
         DG.DataBindings.Clear()
@@ -213,7 +213,7 @@ Public Class FrmBNE44
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         ' When DCDebit is off, column 16 is moved to display position 4. The index follows the
         ' SELECT column order, so it shifts if the columns in STable change.
-        If Not Users_Check(TCheck.DCDebit) Then DG.Columns(16).DisplayIndex = 4
+        If Not Users_Check(11) Then DG.Columns(16).DisplayIndex = 4
 
         ' The zero texts are set before the row check so an empty result still shows zeros.
         TQtyIn.Text = "Total Purchases : 0"
@@ -225,10 +225,10 @@ Public Class FrmBNE44
 
         If DG.RowCount > 0 Then
 
-            If Users_Check(TCheck.DCDebit) Then
+            If Users_Check(11) Then
                 ' CurrencyDot decides whether [SolM] multiplies or divides each value. Every query
                 ' variant below makes the same choice, and they must stay in step.
-                If Users_Check(TCheck.CurrencyDot) Then
+                If Users_Check(33) Then
                     ' With DCDebit on, totals are grouped by [Type], so up to two rows come back.
                     ' Row 0 feeds the "1" figures and row 1 the "2" figures. Correction Items rows
                     ' are left out here and added from DataSet3. Rows with CodeInv 7 count in
@@ -238,7 +238,7 @@ Public Class FrmBNE44
                     DataRc = New OleDb.OleDbDataAdapter("Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([SolRet] / [SolM]) AS SumRet, Sum(IIf ([QtyOut] = 0 And CodeInv <> 7, [Total] / [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And CodeInv <> 7, [Total] / [SolM], 0)) AS TotalOut, [Type] From [" & TableName & "] Where [Number] > 0" & TSFilter & " And [NoInv] <> 'Correction Items' Group By [Type]", TempCon)
                 End If
             Else
-                If Users_Check(TCheck.CurrencyDot) Then
+                If Users_Check(33) Then
                     ' With DCDebit off, a single ungrouped row comes back. The second quantity
                     ' figures come from Val([Serial]), summed separately for purchase rows (QtyOut
                     ' = 0) and sales rows (QtyIn = 0).
@@ -250,8 +250,8 @@ Public Class FrmBNE44
 
             DataRc.Fill(DataSet2, TableName)
 
-            If Users_Check(TCheck.DCDebit) Then
-                If Users_Check(TCheck.CurrencyDot) Then
+            If Users_Check(11) Then
+                If Users_Check(33) Then
                     ' Each Correction Items row is split by direction. When QtyOut > QtyIn, its
                     ' QtyIn and Total go to the "1" purchase side. When QtyOut < QtyIn, its QtyOut
                     ' and Total go to the "1" sales side. Everything else, including equal
@@ -309,7 +309,7 @@ Public Class FrmBNE44
                 SR2 = Math.Round(SR2, Users_Digits)
             End If
 
-            If Users_Check(TCheck.DCDebit) Then
+            If Users_Check(11) Then
                 If DataSet3.Tables(TableName).Rows.Count > 0 Then
                     Qn1 = Math.Round(Qn1 + Val(DataSet3.Tables(TableName).Rows(0).Item("SQtyIn1").ToString), Users_Digits)
                     Qt1 = Math.Round(Qt1 + Val(DataSet3.Tables(TableName).Rows(0).Item("SQtyOut1").ToString), Users_Digits)
@@ -375,7 +375,7 @@ Public Class FrmBNE44
 
         ' OldDG visibility is set once at load. Flex_Ref, the layout, the report and the table
         ' drop in FormClosing all branch on it.
-        OldDG.Visible = Checks(TCheck.SDShowOD)
+        OldDG.Visible = Checks(19)
 
         TSFilter = ""
         Call Auto_Size()
@@ -413,7 +413,7 @@ Public Class FrmBNE44
         Me.Close()
     End Sub
     Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
-        T_NumRec = TNum.BNE44
+        T_NumRec = 129
         FrmFilterE.ShowDialog(Me)
 
         ' The filter is applied only when the dialog sets PassGo; otherwise the previous filter
@@ -428,14 +428,14 @@ Public Class FrmBNE44
 
         Dim Form1 As New FrmANE6
 
-        New_Edit(TNum.ANE6) = P04.Enabled
+        New_Edit(3) = P04.Enabled
 
-        GSearch(TSearch.PS1) = ""
+        GSearch(1) = ""
 
-        Is_Save(TIs.ANE6) = False
+        Is_Save(3) = False
         T_NumRec = NumCode
 
-        If Users_Check(TCheck.AutoNew) Then
+        If Users_Check(10) Then
             Form1.Show(Me)
         Else
             Form1.ShowDialog(Me)
@@ -456,7 +456,7 @@ Public Class FrmBNE44
         Call Flex_Ref()
     End Sub
     Private Sub P08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P08.Click
-        T_NumRec = TNum.BNE44
+        T_NumRec = 129
         FrmFixedE.ShowDialog(Me)
         ' The field lists are rebuilt before the refresh so widths and captions match the new
         ' column choice.
@@ -537,7 +537,7 @@ Public Class FrmBNE44
 
         ReportCon.Close()
 
-        ClassReportE.Print_Crystal(DataReportSet, TSR.BNE44, False)
+        ClassReportE.Print_Crystal(DataReportSet, 166, False)
 
         ' Cleared so the next report does not append to these rows.
         DataReportSet.Clear()
@@ -558,13 +558,13 @@ Public Class FrmBNE44
 
                     Dim Form1 As New FrmVELLANO11
 
-                    New_Edit(TNum.VELLANO11) = Users_CheckL(TCheckL.SSI)
+                    New_Edit(9) = Users_CheckL(62)
 
-                    Is_Save(TIs.VELLANO11) = False
+                    Is_Save(9) = False
 
-                    GSearch(TSearch.BS1) = ""
+                    GSearch(3) = ""
 
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
@@ -574,13 +574,13 @@ Public Class FrmBNE44
 
                     Dim Form1 As New FrmVELLANO12
 
-                    New_Edit(TNum.VELLANO12) = Users_CheckL(TCheckL.SSI)
+                    New_Edit(10) = Users_CheckL(62)
 
-                    Is_Save(TIs.VELLANO12) = False
+                    Is_Save(10) = False
 
-                    GSearch(TSearch.BS1) = ""
+                    GSearch(3) = ""
 
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
@@ -593,12 +593,12 @@ Public Class FrmBNE44
 
                     Dim Form1 As New FrmVELLANO13
 
-                    New_Edit(TNum.VELLANO13) = Users_CheckL(TCheckL.SPOITL)
+                    New_Edit(11) = Users_CheckL(72)
 
-                    Is_Save(TIs.VELLANO13) = False
-                    GSearch(TSearch.BS1) = ""
+                    Is_Save(11) = False
+                    GSearch(3) = ""
 
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
@@ -608,12 +608,12 @@ Public Class FrmBNE44
 
                     Dim Form1 As New FrmVELLANO14
 
-                    New_Edit(TNum.VELLANO14) = Users_CheckL(52)
+                    New_Edit(13) = Users_CheckL(52)
 
-                    Is_Save(TIs.VELLANO14) = False
-                    GSearch(TSearch.BS1) = ""
+                    Is_Save(13) = False
+                    GSearch(3) = ""
 
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
@@ -623,12 +623,12 @@ Public Class FrmBNE44
 
                     Dim Form1 As New FrmVELLANO15
 
-                    New_Edit(TNum.VELLANO15) = Users_EmpChk(TCheck.SPRO)
+                    New_Edit(19) = Users_EmpChk(32)
 
-                    Is_Save(TIs.VELLANO15) = False
-                    GSearch(TSearch.BS1) = ""
+                    Is_Save(19) = False
+                    GSearch(3) = ""
 
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
@@ -639,11 +639,11 @@ Public Class FrmBNE44
             Case 6
                 Dim Form1 As New FrmVELLANO3
 
-                Is_Save(TIs.VELLANO3) = False
+                Is_Save(15) = False
 
-                New_Edit(TNum.VELLANO3) = Users_CheckL(TCheckL.SDITL)
+                New_Edit(15) = Users_CheckL(82)
 
-                If Users_Check(TCheck.AutoNew) Then
+                If Users_Check(10) Then
                     Form1.Show(Me)
                 Else
                     Form1.ShowDialog(Me)
@@ -654,11 +654,11 @@ Public Class FrmBNE44
 
                     Dim Form1 As New FrmVELLANO41
 
-                    Is_Save(TIs.VELLANO41) = False
+                    Is_Save(16) = False
 
-                    New_Edit(TNum.VELLANO41) = Users_CheckL(TCheckL.STOI)
+                    New_Edit(16) = Users_CheckL(92)
 
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
@@ -667,29 +667,29 @@ Public Class FrmBNE44
                 Else
                     Dim Form1 As New FrmVELLANO42
 
-                    Is_Save(TIs.VELLANO42) = False
+                    Is_Save(20) = False
 
-                    New_Edit(TNum.VELLANO42) = Users_CheckL(TCheckL.SOTL)
+                    New_Edit(20) = Users_CheckL(122)
 
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
                     End If
                 End If
             Case 8
-                New_Edit(TNum.VELLANO21) = Users_CheckL(TCheckL.SCONT)
+                New_Edit(18) = Users_CheckL(102)
 
-                If Not Users_EmpChk(TCheck.SECo) Then
+                If Not Users_EmpChk(100) Then
                     Dim Form1 As New FrmVELLANO21
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
                     End If
                 Else
                     Dim Form1 As New FrmVELLANO22
-                    If Users_Check(TCheck.AutoNew) Then
+                    If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)

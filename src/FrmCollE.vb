@@ -14,7 +14,7 @@ Public Class FrmCollE
     ''' </summary>
     Dim CodeInv As Byte = FoFo
     Dim Adapt As New System.Data.SqlClient.SqlDataAdapter
-    Dim AAdapt As New System.Data.OleDb.OleDbDataAdapter
+    Dim AAdapt As New OleDbDataAdapter
     Dim MAdapt As New MySql.Data.MySqlClient.MySqlDataAdapter
     ''' <summary>
     ''' These are running totals for the invoice that is kept. CmdOk_Click seeds them from that

@@ -1,8 +1,6 @@
 Partial Public Class FrmExpE1
     Inherits System.Windows.Forms.Form
 
-    Private tDS As DataSet
-
     ''' <summary>
     ''' With On Error Resume Next, any failing statement is skipped and the loop carries on, so one
     ''' bad voucher row does not stop the rest of the export.

@@ -4,8 +4,6 @@ Imports MySql.Data.MySqlClient
 Partial Public Class FrmExpE1
     Inherits System.Windows.Forms.Form
 
-    Dim tS_Date As String
-
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         ' An error does not stop the run. Later tables are still processed, and the success
         ' message still shows.

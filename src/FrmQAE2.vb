@@ -158,7 +158,7 @@ Public Class FrmQAE2
             GDR.Close()
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
-            AccessCmd = New Data.OleDb.OleDbCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Date, " & _
+            AccessCmd = New OleDb.OleDbCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Date, " & _
                 "Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.SNumInv, " & _
                 "Stock_F.SalesMan, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN " & _
                 "Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, " & _

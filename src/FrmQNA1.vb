@@ -69,7 +69,8 @@ Public Class FrmQNA1
 
             NoInv.Text = DS.Tables("ACC_D_E").Rows(0).Item("NoInv").ToString
 
-            Note.Text = DS.Tables("ACC_D_E").Rows(0).Item("Note").ToString
+            Notes.Text = DS.Tables("ACC_D_E").Rows(0).Item("Note").ToString
+            Note.Text = DS.Tables("ACC_D_E").Rows(0).Item("E_Note").ToString
 
             Amount.Text = Val(DS.Tables("ACC_D_E").Rows(0).Item("Maden").ToString) + Val(DS.Tables("ACC_D_E").Rows(0).Item("Daen").ToString)
 
@@ -171,7 +172,7 @@ Public Class FrmQNA1
         End If
 
         If NumRec = 0 Then
-            Read_NumB_ACC_D(NoInv.Text, i)
+            Read_NumB_ACC_D(NoInv.Text, i, "")
             NumB.Text = i
             NumRec = Add_Rec_Empty(12, "ACC_D")
         End If

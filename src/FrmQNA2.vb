@@ -527,11 +527,11 @@ Public Class FrmQNA2
         DS.Clear()
         '------------------------------------------------------------------------
         ReportCon.Open()
-        DataReportAdapter = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [ACC_D]", ReportCon)
+        DataReportAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM [ACC_D]", ReportCon)
         DataReportAdapter.Fill(DataReportSet, "ACC_D")
-        DataReportAdapter = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [ACC_E]", ReportCon)
+        DataReportAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM [ACC_E]", ReportCon)
         DataReportAdapter.Fill(DataReportSet, "ACC_E")
-        DataReportAdapter = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [Temp]", ReportCon)
+        DataReportAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM [Temp]", ReportCon)
         DataReportAdapter.Fill(DataReportSet, "Temp")
         ReportCon.Close()
         '------------------------------------------------------------------------

@@ -71,7 +71,8 @@ Public Class FrmQNE1
             LRMoney.Text = DS.Tables("ACC_D_E").Rows(0).Item("RMoney").ToString
             LSolM.Text = DS.Tables("ACC_D_E").Rows(0).Item("SolM").ToString
             NoInv.Text = DS.Tables("ACC_D_E").Rows(0).Item("NoInvE").ToString
-            Note.Text = DS.Tables("ACC_D_E").Rows(0).Item("Note").ToString
+            Notes.Text = DS.Tables("ACC_D_E").Rows(0).Item("Note").ToString
+            Note.Text = DS.Tables("ACC_D_E").Rows(0).Item("E_Note").ToString
             ' One of Maden and Daen is always 0 as saved, so their sum is the amount for either
             ' voucher type. For example, 0 + 150 gives 150.
             Amount.Text = Val(DS.Tables("ACC_D_E").Rows(0).Item("Maden").ToString) + Val(DS.Tables("ACC_D_E").Rows(0).Item("Daen").ToString)
@@ -118,9 +119,7 @@ Public Class FrmQNE1
             ' starts with no parameters.
             GSQLCmd.Parameters.Clear()
             GDR.Read()
-            If GDR.HasRows = False Then Ok = True
-            If GDR.Item("Number") = NumRec Then Ok = True
-            If GDR.Item("Number") <> NumRec Then Ok = False
+            If GDR.HasRows = False Then Ok = True Else Ok = (GDR.Item("Number") = NumRec)
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             ' OleDb binds parameters by position and ignores their names, so the AddWithValue
@@ -132,9 +131,7 @@ Public Class FrmQNE1
             AccessDR = AccessCmd.ExecuteReader
             AccessCmd.Parameters.Clear()
             AccessDR.Read()
-            If AccessDR.HasRows = False Then Ok = True
-            If AccessDR.Item("Number") = NumRec Then Ok = True
-            If AccessDR.Item("Number") <> NumRec Then Ok = False
+            If AccessDR.HasRows = False Then Ok = True Else Ok = (AccessDR.Item("Number") = NumRec)
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInvE = @NoInvE And NumRec = @NumRec"
@@ -144,9 +141,7 @@ Public Class FrmQNE1
             MyDR = MySQLCmd.ExecuteReader
             MySQLCmd.Parameters.Clear()
             MyDR.Read()
-            If MyDR.HasRows = False Then Ok = True
-            If MyDR.Item("Number") = NumRec Then Ok = True
-            If MyDR.Item("Number") <> NumRec Then Ok = False
+            If MyDR.HasRows = False Then Ok = True Else Ok = (MyDR.Item("Number") = NumRec)
             MyDR.Close()
         End If
     End Sub
@@ -278,7 +273,7 @@ Public Class FrmQNE1
         On Error Resume Next
         Open_Net()
         If NumCode = 0 Then
-            MsgBox(LMessage(0), MsgBoxStyle.Exclamation, STitle)
+            MsgBox("You may not save, without the customer Name", MsgBoxStyle.Exclamation, STitle)
             SCode.Focus()
             Ok = False
             Close_Net()
@@ -295,7 +290,7 @@ Public Class FrmQNE1
             ' MsgBoxResult.No, so the voucher is saved unposted.
             If Users_Check(12) = False And Send = False Then
                 If Users_Check(37) Then
-                    i = MsgBox(LMessage(1), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, STitle)
+                    i = MsgBox("Do you want to confirm receipt ?", MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, STitle)
                 Else
                     i = 7
                 End If

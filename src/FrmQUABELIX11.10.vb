@@ -11,50 +11,6 @@ Imports MySql.Data.MySqlClient
 Partial Public Class FrmQUABELIX11
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents CmdExit As System.Windows.Forms.Button
-    Friend WithEvents CmdSave As System.Windows.Forms.Button
-    Friend WithEvents DG As System.Windows.Forms.DataGridView
-    Friend WithEvents Text1 As System.Windows.Forms.TextBox
-    Friend WithEvents ACombo1 As System.Windows.Forms.ComboBox
-    Friend WithEvents Total As System.Windows.Forms.TextBox
-    Friend WithEvents NumInv As System.Windows.Forms.TextBox
-    Friend WithEvents TSale As System.Windows.Forms.ComboBox
-    Friend WithEvents SName As System.Windows.Forms.TextBox
-    Friend WithEvents SCode As System.Windows.Forms.TextBox
-    Friend WithEvents SolM As System.Windows.Forms.TextBox
-    Friend WithEvents RMoney As System.Windows.Forms.TextBox
-    Friend WithEvents SMoney As System.Windows.Forms.ComboBox
-    Friend WithEvents TDate As System.Windows.Forms.DateTimePicker
-    Friend WithEvents Audit As System.Windows.Forms.CheckBox
-    Friend WithEvents TPay As System.Windows.Forms.ComboBox
-    Friend WithEvents CCode As System.Windows.Forms.TextBox
-    Friend WithEvents Customer As System.Windows.Forms.TextBox
-    Friend WithEvents PayTime As System.Windows.Forms.TextBox
-    Friend WithEvents Discount As System.Windows.Forms.TextBox
-    Friend WithEvents SolH As System.Windows.Forms.TextBox
-    Friend WithEvents SolOther As System.Windows.Forms.TextBox
-    Friend WithEvents SolD As System.Windows.Forms.TextBox
-    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
-    Friend WithEvents CmdNew As System.Windows.Forms.Button
-    Friend WithEvents SolNet As System.Windows.Forms.Label
-
-    Dim NoInv As String
-    Dim MVAT As Double
-    Dim Ok As Boolean
-    Dim Send As Boolean
-    Dim dano As Boolean
-    Dim MSolM As Double
-    Dim SFind As String
-    Dim CodeR As String
-    Dim bDoNotEdit As Boolean
-    Dim NumRec As Integer
-    Dim NumCode As Integer
-    Dim NCustomer As Integer
-    Dim LRMoney As ListBox
-    Dim LSolM As ListBox
-    Dim LastCol As Integer
-    Dim LastRow As Integer
-    Dim i As Integer
     Private Function SqlText(ByVal Value As String) As String
         ' MySQL reads a backslash inside a quoted literal as an escape, so only there it is
         ' doubled. Every back end gets single quotes doubled. For example, O'Neil\ becomes

@@ -201,7 +201,7 @@ Partial Public Class FrmQUABELIX11
 
         DS.Clear()
 
-        Garsarex()
+        Majed()
 
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة المبيعات / " & Users_UserName & " - " & NumB

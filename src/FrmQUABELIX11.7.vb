@@ -73,7 +73,7 @@ Partial Public Class FrmQUABELIX11
         MoveAC.Enabled = Users_CheckL(153) : NumInv.ReadOnly = Not Users_CheckL(0) : If NumRec = 0 Then CmdPrint.Enabled = 0
     End Sub
 #End Region
-    Dim Maden, Daen, Betwen As Double : Dim NumRec, NumCode, i, NumB As Integer
+    Dim Maden As Double : Dim NumRec As Integer
     Private Sub Sum_Qty(ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         With DG
@@ -115,7 +115,7 @@ Partial Public Class FrmQUABELIX11
             End If
         End With
     End Sub
-    Private Sub SumNumbers(ByVal Index As Integer, ByVal Sam As Boolean)
+    Private Sub SumNumbers(ByVal Index As Integer, Optional ByVal Sam As Boolean = False)
         On Error Resume Next
         ' dano is a re-entry guard: cell and text writes below raise events that call back in, and
         ' those calls return at once. While dano is False the method does nothing, so it must be

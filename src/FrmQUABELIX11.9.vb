@@ -9,6 +9,7 @@ Imports System.Data.SQLite
 
 Partial Public Class FrmQUABELIX11
     Inherits System.Windows.Forms.Form
+    Dim Y1 As Integer
 
     ''' <summary>
     ''' Draws the whole receipt on a single page, 265 units wide starting at x = 5. Y1 is not

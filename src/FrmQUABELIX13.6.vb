@@ -383,7 +383,7 @@ Partial Public Class FrmQUABELIX13
         Next
         DS.Clear()
 
-        Garsarex()
+        Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "مذكرة إخراج وتسليم مواد / " & MdlConnection.Users_UserName & " - " & NumB
     End Sub

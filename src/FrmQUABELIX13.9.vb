@@ -1,5 +1,6 @@
 Partial Public Class FrmQUABELIX13
     Inherits System.Windows.Forms.Form
+    Dim Y As Integer
 
     ''' <summary>
     ''' Draws the whole note on one page. HasMorePages is set False at the end, so rows that run

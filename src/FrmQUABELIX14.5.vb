@@ -248,7 +248,7 @@ Partial Public Class FrmQUABELIX14
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = DatabaseTypes.SqlServer Then
+        If DatabaseType = DBType.SqlServer Then
             ' The command object is shared, so parameters are cleared before and after use to
             ' avoid leftovers from other calls.
             GSQLCmd.Parameters.Clear()
@@ -269,7 +269,7 @@ Partial Public Class FrmQUABELIX14
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = DatabaseTypes.Access2003 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             ' OleDb binds ? placeholders by position and ignores the names, so the order of these
             ' two AddWithValue calls must match the query.
@@ -289,7 +289,7 @@ Partial Public Class FrmQUABELIX14
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = DatabaseTypes.MySql Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = @NoInv And NumInv = @NumInv"
             MySQLCmd.Parameters.AddWithValue("@NoInv", NoInv & "")

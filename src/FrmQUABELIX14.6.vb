@@ -286,7 +286,7 @@ Partial Public Class FrmQUABELIX14
         DS.Clear()
 
         'تأكيد اضافي للحسابات
-        Garsarex()
+        Majed()
 
         Me.Cursor = Cursors.Default
 

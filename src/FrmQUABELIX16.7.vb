@@ -13,7 +13,7 @@ Partial Public Class FrmQUABELIX16
         Data_Delete("Stock_G", " Where [Number] = " & NumRec)
         Data_Delete("Stock_D", " Where [CodeB] <> '' And [NumInv] <> 0 And [NumInv] = " & NumRec)
         If NumRec = 0 Then
-            Read_NumB_Stock_F("4", NumB)
+            Read_NumB_Stock_F("4", NumB, "")
             NumRec = Add_Rec_Empty(13, "Stock_F")
         End If
         With DG
@@ -142,7 +142,7 @@ Partial Public Class FrmQUABELIX16
                     & "[SP] = " & Change_To_String(SP.Checked) & ", " _
                     & "[UserName] = '" & Users_UserName & "', " _
                     & "[LastDate] = '" & Format(Now.Date(), S_Date) & "'", " Where [Number] = " & NumRec)
-        Garsarex()
+        Majed()
         Cursor = Cursors.Default
         Text = NoInv & " / " & Users_UserName & " - " & NumB
     End Sub

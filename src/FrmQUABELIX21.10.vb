@@ -1,5 +1,6 @@
 Partial Public Class FrmQUABELIX21
     Inherits Form
+    Dim MY1 As Integer
 
     Private Sub PrintPageHandler2(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim T, A As Double

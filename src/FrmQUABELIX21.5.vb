@@ -406,7 +406,7 @@ Partial Public Class FrmQUABELIX21
         ' Removes the loaded rows so the next Read_To_DataSet into DS starts empty.
         DS.Clear()
         '------------------------------------
-        Garsarex()
+        Majed()
         '------------------------------------
         dano = True
         '------------------------------------

@@ -1,6 +1,7 @@
 Imports System.IO
 Partial Public Class FrmQUABELIX22
     Inherits System.Windows.Forms.Form
+    Dim iTop As Integer
 
     ''' <summary>
     ''' PrintPage handler for the narrow receipt. iTop is a field that moves down the page, and each

@@ -97,7 +97,7 @@ Partial Public Class FrmQUABELIX22
         Call Sub_Exit()
     End Sub
 
-    Sub ButtonHandler(ByVal sender As Button, ByVal e As EventArgs)
+    Sub ButtonHandler(ByVal sender As Object, ByVal e As EventArgs)
         If sender.Name = "btn_Group" Then
             For Each DynamicButton As Button In Panel2.Controls
                 ' Each dynamic button's Tag must hold its original Color.

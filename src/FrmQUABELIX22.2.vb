@@ -102,7 +102,7 @@ Partial Public Class FrmQUABELIX22
             newButton.Text = DS.Tables("Stock_W").Rows(i)("Name").ToString
             Panel2.Controls.Add(newButton)
             GroupList.Add(newButton)
-            AddHandler newButton.Click, AddressOf GroupList_click ' It will call the same GroupList_click method
+            AddHandler newButton.Click, AddressOf ButtonHandler ' It will call the same ButtonHandler method
             GroupList.Item(i).ForeColor = Color.Black
             ' Image.FromFile keeps the picture file locked while the button uses the image.
             If File.Exists(Users_Text04 & DS.Tables("Stock_W").Rows(i)("Note").ToString) And DS.Tables("Stock_W").Rows(i)("Note").ToString <> "" Then
@@ -200,7 +200,7 @@ Partial Public Class FrmQUABELIX22
             newButton.TabIndex = DS.Tables("Stock_A").Rows(i)("Number").ToString
             Panel1.Controls.Add(newButton)
             ItemsList.Add(newButton)
-            AddHandler newButton.Click, AddressOf ItemsList_click ' It will call the same ItemsList_click method
+            AddHandler newButton.Click, AddressOf ButtonHandler ' It will call the same ButtonHandler method
             ItemsList.Item(i).ForeColor = Color.Black
             ' White is the base, so a valid Style colour below overrides it even on picture
             ' buttons.

@@ -199,7 +199,7 @@ Partial Public Class FrmQUABELIX22
             Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(False), " Where [Number] = " & DS.Tables("ACC_E").Rows(i)("Number").ToString)
         Next
         DS.Clear()
-        Garsarex()
+        Majed()
         Me.Cursor = Cursors.Default
         Text = "فاتورة نقاط البيع / " & CStr(Users_UserName) & " - " & CStr(NumB)
     End Sub

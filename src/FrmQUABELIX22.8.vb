@@ -9,7 +9,7 @@ Partial Public Class FrmQUABELIX22
     ''' Index 1 totals the item grid DG1; any other value balances the account grid DG2. While dano
     ''' is false every call returns at once, and it is set back to true only at the very end.
     ''' </summary>
-    Private Sub SumNumbers(ByVal Index As Integer, ByVal Sam As Boolean)
+    Private Sub SumNumbers(ByVal Index As Integer, Optional ByVal Sam As Boolean = False)
         ' On Error Resume Next
         If Not dano Then Exit Sub
         dano = False

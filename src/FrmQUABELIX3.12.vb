@@ -189,7 +189,7 @@ Partial Public Class FrmQUABELIX3
                         ' makes the first added line index 0.
                         i = -1
                     ElseIf DatabaseType = 1 Then
-                        AccessCmd = New System.Data.OleDb.OleDbCommand( _
+                        AccessCmd = New OleDbCommand( _
                         "Select Stock_A.Code AS SCode, Stock_B.Stock AS SStock, Stock_A.Type1 AS SType1, Stock_A.Type2 AS SType2, Stock_B.Mensure AS SMensure, Stock_B.Color AS SColor, " & _
                         "Stock_B.NumNow1 AS SNumNow1, Stock_B.NumNow2 AS SNumNow2, Stock_A.NumType AS SNumType, Stock_A.NameA AS SNameA, Stock_A.SGroup AS SSGroup, " & _
                         "Stock_A.Serial1 AS SSerial1, Stock_A.Serial2 AS SSerial2, Stock_A.Money AS SMoney FROM Stock_A INNER JOIN Stock_B ON Stock_A.Number = Stock_B.Number" & _

@@ -12,7 +12,7 @@ Partial Public Class FrmQUABELIX3
         On Error Resume Next
         Dim J As Integer, I As Integer, X As Integer, K1 As Integer, K2 As Integer, K3 As Integer, B As Integer, C As Integer, K As Integer
         Dim Str2 As String, N As Integer
-        Dim [Type] As Integer = 0, L1 As Integer = -1, DG As DataGridView
+        Dim [Type] As Integer = 0, L1 As Integer = -1, DG As DataGridView, Stock_V As Boolean
         ' Index = 1
         If Index = 1 Then
             DG = DG1

@@ -95,7 +95,7 @@ Partial Public Class FrmQUABELIX41
         ' Save Bill
         Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 7, " & "[Date] = '" & Format(SDate.Value, S_Date) & "', " & "[NumInv] = '" & NumInv.Text & "', " & "[NoInv] = 'مناقلة', [Pay] = 'صالحة', [NoInvE] = 'Transfers Of Items', " & "[Total] = " & Val(SumNum.Text) & ", [Note] = '" & Note.Text & "', [CPay] = 0, " & "[Audit] = " & Change_To_String(Audit.Checked) & ", [SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", [SSend] = '" & ST_Send & "', [SSendE] = '" & To_English(ST_Send) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
-        Garsarex()
+        Majed()
         Cursor = Cursors.Default
         Text = "مناقلة المواد / " & Users_UserName & " - " & CStr(NumB)
 

@@ -308,7 +308,7 @@ Partial Public Class FrmQUABELIX42
             Me.Text = "مذكرة " & NoInv & " / " & Users_UserName & " - جديد - " & NumB
         End If
         DS.Clear()
-        Garsarex()
+        Majed()
         dano = True
         ' Ref and SumNumbers are skipped only when MR is False and Users_Check(24) is True.
         If MR = True Then

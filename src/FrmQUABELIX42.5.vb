@@ -62,7 +62,7 @@ Partial Public Class FrmQUABELIX42
         If Send = True Then TS = "مرحل" Else TS = "غير مرحل"
 
         Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 7, [Date] = '" & Format(SDate.Value, S_Date) & "', " & "[NumInv] = '" & NumInv.Text & "', " & "[NumOrder] = '" & NumOrder.Text & "', " & "[NoInv] = '" & NoInv & "', " & "[NoInvE] = '" & To_English(NoInv) & "', " & "[Name] = '" & SName.Text & "', " & "[Customer] = '" & Customer.Text & "', " & "[Total] = " & Val(SumNum.Text) & ", " & "[Pay] = '" & Pay.Text & "', " & "[SalesMan] = '" & SalesMan.Text & "', " & "[Note] = '" & Note.Text & "', " & "[CPay] = 0, " & "[Audit] = " & Change_To_String(Audit.Checked) & ", " & "[SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & TS & "', " & "[Payment] = 0, " & "[SSendE] = '" & To_English(TS) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
-        Call Garsarex()
+        Call Majed()
         Cursor = Cursors.Default
         Me.Text = "مذكرة " & NoInv & " / " & Users_UserName & " - " & NumB
     End Sub

@@ -54,7 +54,7 @@ Partial Public Class FrmQUABELIX5
                 Data_Delete("Stock_D", " Where [CodeB] <> '' And [NumInv] <> 0 And [NumInv] = " & NumRec)
                 If NoInv = "طلب بيع" And OptionsA.RadioButton1.Checked Or NoInv = "عرض سعر" And OptionsA.RadioButton6.Checked Then
                     tNoInv = "إخراج" : BType = 7 : CodeInv = 2
-                    Read_NumB_Stock_F(tNoInv, NumB)
+                    Read_NumB_Stock_F(tNoInv, NumB, "")
                     ' STT is the year prefix, then "1" for an issue, then the record number padded
                     ' by the digit format. For example, year 5, format "0000" and NumRec 37 give
                     ' "510037".
@@ -72,7 +72,7 @@ Partial Public Class FrmQUABELIX5
                     Read_NumB_Stock_F("0", NumB, STT)
                 ElseIf NoInv = "طلب مرتجع" And OptionsA.RadioButton4.Checked Then
                     tNoInv = "مر.إخراج" : BType = 7 : CodeInv = 2
-                    Read_NumB_Stock_F(tNoInv, NumB)
+                    Read_NumB_Stock_F(tNoInv, NumB, "")
                     ' Same layout as the issue number, but with "2" marking an issue return.
                     If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
                         STT = Users_ACC_T_Year & "2" & NumRec.ToString(tUsers_ACC_T_InvDigit)

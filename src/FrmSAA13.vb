@@ -27,11 +27,11 @@ Public Class FrmSAA13
         ElseIf Pay.Text = "تالفة" Then
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
-        If Users_CheckL(77) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(77) And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
+        If Not Users_CheckL(77) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_CheckL(77) And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
 
-        If Users_CheckL(78) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(78) And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
+        If Not Users_CheckL(78) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_CheckL(78) And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
 
         If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
         If CheckBox1.Checked And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = True"

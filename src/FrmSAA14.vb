@@ -41,7 +41,7 @@ Public Class FrmSAA14
         ' both NumInv and NumOrder.
         S1 = S1 & " And [Code] Like '%" & Sql_Like(SCode.Text) & "%' And [Name] Like '%" & Sql_Like(SName.Text) & "%' And [Note] Like '%" _
             & Sql_Like(Note.Text) & "%' And [Customer] Like '%" & Sql_Like(Customer.Text) & "%' And [SalesMan] Like '%" & Sql_Like(SalesMan.Text) & _
-            "%' And ([NumInv] Like '%" & Sql_Like(NumInv.Text) & "%' Or [NumOrder] Like '%" & Sql_Like(NumInv.Text) & "%') And [NoInv] = '" & Sql_Text(SSP(5)) & "'"
+            "%' And ([NumInv] Like '%" & Sql_Like(NumInv.Text) & "%' Or [NumOrder] Like '%" & Sql_Like(NumInv.Text) & "%') And [NoInv] = 'إدخال'" & SSP(5)
         ' Each status matches both its Arabic and its English stored value. Any other Pay text
         ' adds no status condition.
         If Pay.Text = "صالحة" Then
@@ -423,18 +423,18 @@ Public Class FrmSAA14
         tNumB = 1
         ' Every note of this NoInv is renumbered in Date then NumB order, counting from 1,
         ' whatever the screen filters show.
-        Read_To_DataSet("SELECT * FROM [Stock_F] Where [NoInv] = '" & Sql_Text(SSP(5)) & "' Order By [Date], [NumB]", "Stock_F", DS)
+        Read_To_DataSet("SELECT * FROM [Stock_F] Where [NoInv] = 'إدخال' Order By [Date], [NumB]", "Stock_F", DS)
         For I As Integer = 0 To DS.Tables("Stock_F").Rows.Count - 1
             If Users_Check(4) = True Then
                 If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
                     ' With tUsers_ACC_T_InvDigit "0000", counter 7 becomes "0007", placed after
-                    ' the year, SSP(9) and Users_ACC_T_Part. Without Users_Check(4) the existing
+                    ' the year, the digit 3 and Users_ACC_T_Part. Without Users_Check(4) the existing
                     ' NumInv is kept.
-                    tNumRet = Users_ACC_T_Year & SSP(9) & Users_ACC_T_Part & tNumB.ToString(tUsers_ACC_T_InvDigit)
+                    tNumRet = Users_ACC_T_Year & "3" & Users_ACC_T_Part & tNumB.ToString(tUsers_ACC_T_InvDigit)
                 ElseIf Users_ACC_T_Year = 0 And tUsers_ACC_T_InvDigit <> "" Then
-                    tNumRet = SSP(9) & Users_ACC_T_Part & tNumB.ToString(tUsers_ACC_T_InvDigit)
+                    tNumRet = "3" & Users_ACC_T_Part & tNumB.ToString(tUsers_ACC_T_InvDigit)
                 ElseIf Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit = "" Then
-                    tNumRet = Users_ACC_T_Year & SSP(9) & Users_ACC_T_Part & tNumB
+                    tNumRet = Users_ACC_T_Year & "3" & Users_ACC_T_Part & tNumB
                 Else
                     tNumRet = Users_ACC_T_Part & tNumB
                 End If

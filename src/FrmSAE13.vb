@@ -12,16 +12,16 @@ Public Class FrmSAE13
     Dim SWhere As String
     Dim STable As String
     Private Function Sql_Text(ByVal Value As String) As String
-        If DatabaseType = XConnection.MySQL Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = XConnection.SQL Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = XConnection.Access Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = XConnection.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & Sql_Text(SCode.Text) & "%' And [Name] Like '%" & Sql_Text(SName.Text) & "%' And [Note] Like '%" & Sql_Text(Note.Text) & "%' And [CCode] Like '%" & Sql_Text(CCode.Text) & "%' And [Customer] Like '%" & Sql_Text(Customer.Text) & "%' And [SalesMan] Like '%" & Sql_Text(SalesMan.Text) & "%' And ([NumInv] Like '%" & Sql_Text(NumInv.Text) & "%' Or [NumOrder] Like '%" & Sql_Text(NumInv.Text) & "%') And [NoInv] = 'إخراج'" & SSP(7)
@@ -31,50 +31,50 @@ Public Class FrmSAE13
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
 
-        If Not Users_CheckL(77) And DatabaseType = XConnection.SQL Then
+        If Not Users_CheckL(77) And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If Not Users_CheckL(77) And DatabaseType <> XConnection.SQL Then
+        If Not Users_CheckL(77) And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If Not Users_CheckL(78) And DatabaseType = XConnection.SQL Then
+        If Not Users_CheckL(78) And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If Not Users_CheckL(78) And DatabaseType <> XConnection.SQL Then
+        If Not Users_CheckL(78) And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox1.Checked And DatabaseType = XConnection.SQL Then
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked And DatabaseType <> XConnection.SQL Then
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If CheckBox2.Checked And DatabaseType = XConnection.SQL Then
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked And DatabaseType <> XConnection.SQL Then
+        If CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If CheckBox3.Checked And DatabaseType = XConnection.SQL Then
+        If CheckBox3.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked And DatabaseType <> XConnection.SQL Then
+        If CheckBox3.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = True"
         End If
-        If CheckBox4.Checked And DatabaseType = XConnection.SQL Then
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked And DatabaseType <> XConnection.SQL Then
+        If CheckBox4.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = False"
         End If
 
-        If CheckBox5.Checked And DatabaseType = XConnection.SQL Then
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked And DatabaseType <> XConnection.SQL Then
+        If CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [SP] = True"
         End If
 
@@ -86,7 +86,7 @@ Public Class FrmSAE13
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = XConnection.MySQL Then
+        If DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -148,19 +148,19 @@ Public Class FrmSAE13
 
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection()
         DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = XConnection.SQL Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = XConnection.Access Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = XConnection.MySQL Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
             MyDR = MySQLCmd.ExecuteReader()
@@ -172,7 +172,7 @@ Public Class FrmSAE13
 
         If DG.RowCount > 0 Then
             TQty.Text = "Delivery Notes Total : " & DG.Rows.Count
-            If DatabaseType = XConnection.SQL Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -180,7 +180,7 @@ Public Class FrmSAE13
                 SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round((GDR("STotal") - GDR("SSolPay")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = XConnection.Access Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -188,7 +188,7 @@ Public Class FrmSAE13
                 SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round((AccessDR("STotal") - AccessDR("SSolPay")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = XConnection.MySQL Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -273,7 +273,7 @@ Public Class FrmSAE13
         Close_Net()
         If DG.RowCount > 0 Then
             TQty.Text = "Delivery Notes Total : " & DG.Rows.Count
-            If DatabaseType = XConnection.SQL Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -281,7 +281,7 @@ Public Class FrmSAE13
                 SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round((GDR("STotal") - GDR("SSolPay")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = XConnection.Access Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -289,7 +289,7 @@ Public Class FrmSAE13
                 SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round((AccessDR("STotal") - AccessDR("SSolPay")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = XConnection.MySQL Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()

@@ -117,7 +117,7 @@ Public Class FrmSMA1
             DT.Clear()
         End If
     End Sub
-    Public Sub ButtonHandler(ByVal sender As System.Windows.Forms.Button, ByVal e As System.EventArgs)
+    Public Sub ButtonHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         T_NumRec = sender.TabIndex
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()

@@ -100,7 +100,7 @@ Public Class FrmSMA2
         End If
     End Sub
 
-    Public Sub ButtonHandler(ByVal sender As Button, ByVal e As EventArgs)
+    Public Sub ButtonHandler(ByVal sender As Object, ByVal e As EventArgs)
         T_NumRec = sender.TabIndex
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()

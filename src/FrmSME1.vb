@@ -89,7 +89,7 @@ Public Class FrmSME1
         DT.Clear()
     End Sub
     Private ItemsList As New List(Of Button)
-    Sub ButtonHandler(ByVal sender As Button, ByVal e As System.EventArgs)
+    Sub ButtonHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         T_NumRec = sender.TabIndex
         DialogResult = DialogResult.OK
         Me.Close()

@@ -20,14 +20,14 @@ Public Class FrmSME2
             ItemsList.Clear()
             DT.Clear()
             '**********************************************************************************
-            If DatabaseType = DatabaseTypes.SqlServer Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd = New SqlClient.SqlCommand("SELECT * FROM [Stock_F] Where [Date] >= '" & _
                     Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & _
                     "' And [CodeInv] = " & CodeInv & " And [SSendE] <> 'Draft' Order By [Date], [NumB]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader()
                 DT.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = DatabaseTypes.MSAccess Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Access needs # around dates, and the other two engines need quotes; both ends of
                 ' the range are inclusive.
                 AccessCmd = New OleDb.OleDbCommand("SELECT * FROM [Stock_F] Where [Date] >= #" & _
@@ -36,7 +36,7 @@ Public Class FrmSME2
                 AccessDR = AccessCmd.ExecuteReader()
                 DT.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = DatabaseTypes.MySQL Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * FROM Stock_F Where Date >= '" & _
                     Format(FDate.Value, R_Date) & "' And Date <= '" & Format(TDate.Value, R_Date) & _
                     "' And CodeInv = " & CodeInv & " And SSendE <> 'Draft' Order By Date, NumB", MySQLConnection)
@@ -107,7 +107,7 @@ Public Class FrmSME2
     ''' <summary>
     ''' DialogResult OK tells the caller that T_NumRec holds the picked receipt.
     ''' </summary>
-    Public Sub ButtonHandler(ByVal sender As System.Windows.Forms.Button, ByVal e As System.EventArgs)
+    Public Sub ButtonHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         T_NumRec = sender.TabIndex
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()

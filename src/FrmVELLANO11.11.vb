@@ -160,7 +160,7 @@ Partial Public Class FrmVELLANO11
             ' ContextMenuStrip.Show does not block, so T_NumRec, tCode and tGroup below are filled
             ' before any menu item's Click handler runs.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = DatabaseTypes.MSSQL Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -169,7 +169,7 @@ Partial Public Class FrmVELLANO11
                 If GDR.HasRows Then T_NumRec = GDR!Number
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = DatabaseTypes.MSAccess Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' OLE DB parameters bind by position to "?", so the "@Code" name here is not
                 ' matched against the SQL text.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -179,7 +179,7 @@ Partial Public Class FrmVELLANO11
                 If AccessDR.HasRows Then T_NumRec = AccessDR!Number
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = DatabaseTypes.MySQL Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -342,16 +342,16 @@ Partial Public Class FrmVELLANO11
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInvE = '" & Replace(NoInv, "'", "''") & "'"
                 ' SQL Server gets boolean flags compared as quoted text; the other databases get
                 ' bare True/False literals. Keep both branches of each pair in step.
-                If Not Users_CheckL(66) And DatabaseType = DatabaseTypes.MSSQL Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If Not Users_CheckL(66) And DatabaseType <> DatabaseTypes.MSSQL Then GSearch(3) = GSearch(3) & " And SP = False"
+                If Not Users_CheckL(66) And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If Not Users_CheckL(66) And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
 
                 ' When neither 67 nor 68 is granted, both Send = False and Send = True are
                 ' appended, and no invoice matches.
-                If Not Users_CheckL(67) And DatabaseType = DatabaseTypes.MSSQL Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-                If Not Users_CheckL(67) And DatabaseType <> DatabaseTypes.MSSQL Then GSearch(3) = GSearch(3) & " And Send = False"
+                If Not Users_CheckL(67) And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+                If Not Users_CheckL(67) And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
 
-                If Not Users_CheckL(68) And DatabaseType = DatabaseTypes.MSSQL Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-                If Not Users_CheckL(68) And DatabaseType <> DatabaseTypes.MSSQL Then GSearch(3) = GSearch(3) & " And Send = True"
+                If Not Users_CheckL(68) And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+                If Not Users_CheckL(68) And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
 
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"
             End If

@@ -1,9 +1,6 @@
 Partial Public Class FrmVELLANO11
     Inherits System.Windows.Forms.Form
 
-    Dim DS As DataSet
-    Dim Daen As Double
-
     ''' <summary>
     ''' Stretches the form to the main window and moves or widens each control by the size change.
     ''' Left-side fields get half the extra width and right-side controls shift by all of it.

@@ -2,8 +2,6 @@ Imports CrystalDecisions.CrystalReports.Engine
 Partial Public Class FrmVELLANO11
     Inherits System.Windows.Forms.Form
 
-    Private LastRow As Integer
-    Private i As Integer
     ''' <summary>
     ''' Writes the value of whichever inline editor is visible back into cell (Col, Row). Only one
     ''' editor is handled per call, checked in the order text, date, list. Errors are passed over,

@@ -4,10 +4,6 @@ Imports System.Data.SqlClient
 Partial Public Class FrmVELLANO11
     Inherits System.Windows.Forms.Form
 
-    Dim MVAT As Double
-    Dim PayE As String
-    Dim CodeR As String
-
     ''' <summary>
     ''' Opens the in-place editor for a DG cell: ACombo1 for lookup columns, TDate for the date
     ''' columns 16 and 17, and Text1 for all others. Column meaning shifts with Users_Check(11).
@@ -338,7 +334,7 @@ Partial Public Class FrmVELLANO11
         ' DS is reused by later reads, so its Stock_F rows are cleared once the header is copied
         ' out.
         DS.Clear()
-        Garsarex()
+        Majed()
         ' dano stays False while the fields are being filled and turns True only after Garsarex
         ' has run.
         dano = True

@@ -27,11 +27,11 @@ Partial Public Class FrmVELLANO11
         SolPay.Text = Val(SolPay.Text) + Val(SolD.Text)
 
         If NumRec = 0 Then
-            Read_NumB_Stock_F("0", NumB)
+            Read_NumB_Stock_F("0", NumB, "")
             NumRec = Add_Rec_Empty(13, "Stock_F")
         End If
         If NumQ = 0 Then
-            Read_NumB_ACC_D(NoInv, ACC_D_NumB)
+            Read_NumB_ACC_D(NoInv, ACC_D_NumB, "")
             NumQ = Add_Rec_Empty(12, "ACC_D")
         End If
         T_SolRet = 0
@@ -40,10 +40,10 @@ Partial Public Class FrmVELLANO11
             For I = 0 To .RowCount - 1
                 If .Item(2, I).Value <> "" Then
                     'اضافة قطع غيار
-                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A")
+                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V")
+                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             T_CodeA = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
@@ -51,7 +51,7 @@ Partial Public Class FrmVELLANO11
                         End If
 
                         DS.Tables("Stock_V").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W")
+                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             T_CodeA = Read_SCode_Stock("Stock_W")
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
@@ -86,7 +86,7 @@ Partial Public Class FrmVELLANO11
                         End If
 
 
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A")
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
                     End If
                     If .Item(16, I).Value = "" Then T_DateInv = Format(SDate.Value, S_Date) Else T_DateInv = Format(CDate(.Item(16, I).Value), S_Date)
                     If .Item(17, I).Value = "" Then T_DateEndInv = Format(SDate.Value, S_Date) Else T_DateEndInv = Format(CDate(.Item(17, I).Value), S_Date)
@@ -161,7 +161,7 @@ Partial Public Class FrmVELLANO11
 
 
                     'اضافة حسابات
-                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, I1).Value & "'", "ACC_A")
+                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, I1).Value & "'", "ACC_A", DS)
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
                         .Item(11, I1).Value = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
                     Else
@@ -182,7 +182,7 @@ Partial Public Class FrmVELLANO11
 
                     End If
                     If T_RMoney = "" Then
-                        Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & T_SMoney & "'", "ACC_Y")
+                        Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & T_SMoney & "'", "ACC_Y", DS)
                         T_RMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
@@ -225,7 +225,7 @@ Partial Public Class FrmVELLANO11
         Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", " & "[Code] = '" & SCode.Text & "', " & "[Name] = '" & SName.Text & "', " & "[SNumDoc] = '" & NumInv.Text & "'", " Where [NumDoc] = " & NumRec)
 
         '******************************************************************************************
-        Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E")
+        Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)
         For I = 0 To DS.Tables("ACC_E").Rows.Count - 1
             Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(False), " Where [Number] = " & DS.Tables("ACC_E").Rows(I).Item("Number").ToString)
         Next

@@ -2,7 +2,6 @@ Imports ADODB
 Partial Public Class FrmVELLANO11
     Inherits System.Windows.Forms.Form
 
-    Dim Betwen As Double
     ''' <summary>
     ''' Saves the invoice after recalculating it, and only when the customer, invoice number and
     ''' permission checks pass. Ok is left False whenever the save is refused.

@@ -1,8 +1,6 @@
 Partial Public Class FrmVELLANO11
     Inherits System.Windows.Forms.Form
 
-    Dim j As Integer
-
     Private Sub CmdQty_Click(sender As Object, e As EventArgs) Handles CmdQty.Click
         On Error Resume Next
         If DG.RowCount <= 0 Then Exit Sub

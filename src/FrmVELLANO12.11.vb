@@ -6,7 +6,7 @@ Imports CrystalDecisions.CrystalReports.Engine
 Partial Public Class FrmVELLANO12
     Inherits System.Windows.Forms.Form
 
-    Dim NumRec%, NumCode%, NCustomer%, LastCol%, LastRow%, i%, NumB%
+    Dim NumRec%
     Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
         On Error Resume Next
         If DG.RowCount <= 0 Then Exit Sub

@@ -245,7 +245,7 @@ Partial Public Class FrmVELLANO12
             Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(False), " Where [Number] = " & DS.Tables("ACC_E").Rows(NowI)("Number").ToString())
         Next
         DS.Clear()
-        Garsarex()
+        Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "Returned Sales Invoice / " & Users_UserName & " - " & NumB
     End Sub

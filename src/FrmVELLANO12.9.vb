@@ -1,5 +1,6 @@
 Partial Public Class FrmVELLANO12
     Inherits Form
+    Dim LastL As Integer
 
     ''' <summary>
     ''' Draws the returned-sales receipt in a 265-wide band from x 5 to 270, moving down by the
@@ -231,7 +232,7 @@ Partial Public Class FrmVELLANO12
                         e.Graphics.DrawString(Format(TotalV, "0.00"), f8, Brushes.Black, New RectangleF(220, LastL, 50, gap), strFormat)
 
                         'Write name of the Stock
-                        Module1.Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(Convert.ToString(.Item(2, i).Value), "'", "''") & "'", "Stock_A", DS)
+                        MdlConnection.Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(Convert.ToString(.Item(2, i).Value), "'", "''") & "'", "Stock_A", DS)
                         ' The stock name is looked up per printed row and placed right-aligned on
                         ' the 20-high line under the description.
                         If DS.Tables("Stock_A").Rows.Count > 0 Then

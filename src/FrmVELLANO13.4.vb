@@ -10,7 +10,7 @@ Partial Public Class FrmVELLANO13
                 ' Users_Check(11) switches between two column layouts. With it set, the quantity
                 ' is column 8 and the unit is column 9. Without it, the quantity is column 7.
                 ' Numeric columns are stored through Val and all other columns go through
-                ' Check_Wafa.
+                ' Check_Evdario.
                 If (Col = 8 Or (Col >= 10 And Col <= 14)) And Users_Check(11) = True Then
                     If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(0) = False Then
                         ' Column 18 holds the warehouse balance that the picker fills when
@@ -79,7 +79,7 @@ Partial Public Class FrmVELLANO13
                             DS.Clear()
                         End If
                     Else
-                        Call Check_Wafa(Text1.Text, Col, Row)
+                        Call Check_Evdario(Text1.Text, Col, Row)
                     End If
                 End If
                 Text1.Visible = False
@@ -90,7 +90,7 @@ Partial Public Class FrmVELLANO13
                 TDate.Visible = False
 
             ElseIf ACombo1.Visible = True Then
-                Call Check_Wafa(ACombo1.Text, Col, Row)
+                Call Check_Evdario(ACombo1.Text, Col, Row)
                 ACombo1.Visible = False
             End If
             ' Activation_Item sets this flag when an editor opens, and it is cleared only once the

@@ -9,7 +9,7 @@ Partial Public Class FrmVELLANO13
         Me.Cursor = Cursors.WaitCursor
 
         Dim bDaen As Double
-        Dim I, K, KK As Integer
+        Dim I, K, KK, KH As Integer
 
         Dim DDate, DDate1 As String
         Dim T_NumInv As Double

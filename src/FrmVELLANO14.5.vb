@@ -209,7 +209,7 @@ Partial Public Class FrmVELLANO14
         ' Empties DS so the next load into the same DataSet does not mix in these rows.
         DS.Clear()
 
-        Garsarex()
+        Majed()
         ' dano stays False while the fields are filled. It becomes True only after Garsarex has
         ' run.
         dano = True

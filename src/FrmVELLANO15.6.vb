@@ -319,7 +319,7 @@ Partial Public Class FrmVELLANO15
         DS.Clear()
 
 
-        Garsarex()
+        Majed()
 
         Me.Cursor = Cursors.Default
 

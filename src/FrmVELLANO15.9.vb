@@ -1,6 +1,7 @@
 Imports ADODB
 Partial Public Class FrmVELLANO15
     Inherits System.Windows.Forms.Form
+    Dim Y As Integer
 
     ''' <summary>
     ''' Draws the whole return receipt in a strip from x 5 to 270. Y is the form-level vertical

@@ -183,7 +183,7 @@ Partial Public Class FrmVELLANO16
             ' The menu opens without waiting for a choice, so the lookup below finishes and fills
             ' T_NumRec, tCode and tGroup before any menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If MdlConnection.DatabaseType = DatabaseTypes.SqlServer Then
+            If MdlConnection.DatabaseType = DBType.SqlServer Then
                 ' SQL Server and Access take bracketed names. The MySQL text uses plain names.
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -195,7 +195,7 @@ Partial Public Class FrmVELLANO16
                 GDR.Close()
                 ' The shared command is cleared again so later users of it do not inherit @Code.
                 GSQLCmd.Parameters.Clear()
-            ElseIf MdlConnection.DatabaseType = DatabaseTypes.MsAccess Then
+            ElseIf MdlConnection.DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value.ToString())
@@ -204,7 +204,7 @@ Partial Public Class FrmVELLANO16
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf MdlConnection.DatabaseType = DatabaseTypes.MySql Then
+            ElseIf MdlConnection.DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value.ToString())
@@ -339,8 +339,8 @@ Partial Public Class FrmVELLANO16
             GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & Replace(NoInv, "'", "''") & "'"
             ' Without right 116, SP invoices are left out. SQL Server compares against the text
             ' 'False', the others against the Boolean False.
-            If Not Users_CheckL(116) And MdlConnection.DatabaseType = DatabaseTypes.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-            If Not Users_CheckL(116) And MdlConnection.DatabaseType <> DatabaseTypes.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
+            If Not Users_CheckL(116) And MdlConnection.DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+            If Not Users_CheckL(116) And MdlConnection.DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
             ' Date then NumB sets the order the navigation buttons step through.
             GSearch(3) = GSearch(3) & " Order By Date, NumB"
         End If

@@ -152,7 +152,7 @@ Partial Public Class FrmVELLANO16
                     "[LastDate] = '" & Format(Now.Date, S_Date) & "'", _
                     " Where [Number] = " & NumRec)
 
-        Garsarex()
+        Majed()
 
         Me.Cursor = Cursors.Default
         Me.Text = NoInv & " / " & Users_UserName & " - " & NumB

@@ -245,7 +245,7 @@ Partial Public Class FrmVELLANO21
         Next
         DS.Clear()
 
-        Garsarex()
+        Majed()
         Cursor = Cursors.Default
         Me.Text = "Point of Sale Cash / " & Users_UserName & " - " & NumB
     End Sub

@@ -77,7 +77,7 @@ Partial Public Class FrmVELLANO22
         SExit = False
         Sub_Exit()
     End Sub
-    Public Sub ButtonHandler(ByVal sender As Button, ByVal e As System.EventArgs)
+    Public Sub ButtonHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         If sender.Name = "btn_Group" Then
             Dim C As Button
             For Each C In Panel2.Controls

@@ -105,7 +105,7 @@ Partial Public Class FrmVELLANO22
             ' GroupList(i) below must be the button just added, so GroupList has to be empty
             ' before this loop.
             GroupList.Add(Btn)
-            AddHandler Btn.Click, New EventHandler(AddressOf BntClick)
+            AddHandler Btn.Click, New EventHandler(AddressOf ButtonHandler)
 
             GroupList(i).ForeColor = Color.Black
             If IO.File.Exists(Users_Text04 & DS.Tables("Stock_W").Rows(i).Item("Note").ToString) = True And DS.Tables("Stock_W").Rows(i).Item("Note").ToString <> "" Then
@@ -207,7 +207,7 @@ Partial Public Class FrmVELLANO22
             Btn.TabIndex = CInt(DS.Tables("Stock_A").Rows(i).Item("Number").ToString)
             Panel1.Controls.Add(Btn)
             ItemsList.Add(Btn)
-            AddHandler Btn.Click, New EventHandler(AddressOf ItemsClick)
+            AddHandler Btn.Click, New EventHandler(AddressOf ButtonHandler)
 
             ItemsList(i).ForeColor = Color.Black
             ItemsList(i).BackColor = Color.White

@@ -102,7 +102,7 @@ Partial Public Class FrmVELLANO22
         ' The loaded rows are cleared so that the next call reads into an empty table.
         DS.Clear()
 
-        Majed()
+        Garsarex()
 
         ' dano stays False from the start of the reload until Majed has run.
         dano = True

@@ -37,7 +37,7 @@ Partial Public Class FrmVELLANO22
                 If TPay.Text = "Shift 4" Then
                     Call Read_NumB_Stock_F("إخراج", NumB, NumInv.Text)
                 Else
-                    Call Read_NumB_Stock_F("8", NumB)
+                    Call Read_NumB_Stock_F("8", NumB, "")
                     Call Read_PayTime_Stock_F("نقاط البيع", SDate.Value, TPay.Text, PayTime.Text)
                 End If
             Else

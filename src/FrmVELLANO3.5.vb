@@ -106,7 +106,7 @@ Partial Public Class FrmVELLANO3
         If (Index = 1) Then
             LastRow = DG1.CurrentCell.RowIndex
             LastCol = DG1.CurrentCell.ColumnIndex
-            If (A = PA.AC) Then
+            If (A = 1) Then
                 With DG1.CurrentCell
                     Dim oRect As Rectangle
                     ' True clips the rectangle to the visible part of the cell. A cell scrolled
@@ -141,7 +141,7 @@ Partial Public Class FrmVELLANO3
                     ACombo1.Visible = True
                     ACombo1.Focus()
                 End With
-            ElseIf (A = PA.AT) Then
+            ElseIf (A = 2) Then
                 With DG1.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG1.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)
@@ -164,7 +164,7 @@ Partial Public Class FrmVELLANO3
                     Text1.Visible = True
                     Text1.Focus()
                 End With
-            ElseIf (A = PA.AD) Then
+            ElseIf (A = 3) Then
                 With DG1.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG1.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)
@@ -182,7 +182,7 @@ Partial Public Class FrmVELLANO3
             ' Same steps as grid 1, using DG2 and its own editors.
             LastRow = DG2.CurrentCell.RowIndex
             LastCol = DG2.CurrentCell.ColumnIndex
-            If (A = PA.AC) Then
+            If (A = 1) Then
                 With DG2.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG2.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)
@@ -205,7 +205,7 @@ Partial Public Class FrmVELLANO3
                     ACombo2.Visible = True
                     ACombo2.Focus()
                 End With
-            ElseIf (A = PA.AT) Then
+            ElseIf (A = 2) Then
                 With DG2.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG2.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)
@@ -226,7 +226,7 @@ Partial Public Class FrmVELLANO3
                     Text2.Visible = True
                     Text2.Focus()
                 End With
-            ElseIf (A = PA.AD) Then
+            ElseIf (A = 3) Then
                 With DG2.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG2.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)
@@ -244,7 +244,7 @@ Partial Public Class FrmVELLANO3
             ' Same steps as grid 1, using DG3 and its own editors.
             LastRow = DG3.CurrentCell.RowIndex
             LastCol = DG3.CurrentCell.ColumnIndex
-            If (A = PA.AC) Then
+            If (A = 1) Then
                 With DG3.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG3.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)
@@ -267,7 +267,7 @@ Partial Public Class FrmVELLANO3
                     ACombo3.Visible = True
                     ACombo3.Focus()
                 End With
-            ElseIf (A = PA.AT) Then
+            ElseIf (A = 2) Then
                 With DG3.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG3.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)
@@ -288,7 +288,7 @@ Partial Public Class FrmVELLANO3
                     Text3.Visible = True
                     Text3.Focus()
                 End With
-            ElseIf (A = PA.AD) Then
+            ElseIf (A = 3) Then
                 With DG3.CurrentCell
                     Dim oRect As Rectangle
                     oRect = DG3.GetCellDisplayRectangle(.ColumnIndex, .RowIndex, True)

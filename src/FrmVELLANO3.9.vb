@@ -480,7 +480,7 @@ Partial Public Class FrmVELLANO3
                     "[Send] = " & Change_To_String(Send) & ", [SSend] = '" & SNSN & "', [Pay] = 'Valid', " &
                     "[SSendE] = '" & To_English(SNSN) & "', [UserName] = '" & Users_UserName & "', " &
                     "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
-        Garsarex()
+        Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "Collection & Dismantling / " & Users_UserName & " - " & NumB
     End Sub

@@ -384,7 +384,7 @@ Partial Public Class FrmVELLANO41
         Rs.Close() : dbTemp.Close()
 
         ReportCon.Open()
-        DataReportAdapter = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [Stock_F_G]", ReportCon)
+        DataReportAdapter = New OleDbDataAdapter("SELECT * FROM [Stock_F_G]", ReportCon)
         DataReportAdapter.Fill(DataReportSet, "Stock_F_G")
         ReportCon.Close()
 

@@ -11,7 +11,7 @@ Partial Public Class FrmVELLANO42
         ' filled rows.
         On Error Resume Next
         If Users_CheckL(11) = False Then Exit Sub
-        Dim FrmAL6 As New FrmALE6
+        Dim FrmAL6 As New FrmALE6, x As Integer
         tCode = ttCode
         tName = ttName
         tGroup = ttGroup

@@ -1,6 +1,5 @@
 Imports System.Drawing.Printing
 Imports Microsoft.VisualBasic.Compatibility.VB6
-Imports System.Windows.Forms.DataGridViewCellStyle
 
 Imports Analog
 Imports System.Management

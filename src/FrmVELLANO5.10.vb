@@ -243,7 +243,7 @@ Partial Public Class FrmVELLANO5
             ' next search text.
             SFind = InputBox("Enter order no. ...", STitle, SFind)
             If SFind = 0 Then Exit Sub
-            If DatabaseType = DataType.ServerSql Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The match is limited to entries whose NoInvE equals this form's NoInv.
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInvE] = '" & NoInv & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
@@ -257,7 +257,7 @@ Partial Public Class FrmVELLANO5
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = DataType.ServerAccess Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInvE] = '" & NoInv & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then
@@ -267,7 +267,7 @@ Partial Public Class FrmVELLANO5
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = DataType.ServerMySql Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL does not accept square brackets around names, so this query leaves them
                 ' out.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & Replace(SFind, "'", "''") & "' And NoInvE = '" & NoInv & "'"

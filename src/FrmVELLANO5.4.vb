@@ -1,8 +1,6 @@
 Partial Public Class FrmVELLANO5
     Inherits System.Windows.Forms.Form
 
-    Dim bDoNotEdit As Boolean
-
     ''' <summary>
     ''' Writes the value of whichever overlay editor is visible back into cell (Col, Row) and hides
     ''' that editor. The editors are checked in a fixed order: text box, then date picker, then

@@ -268,10 +268,4 @@ Partial Public Class FrmVELLANO5
 
     End Sub
 
-    Private Function SqlText(ByVal value As Object) As String
-        ' Doubling single quotes lets the text sit inside a quoted SQL literal. A Nothing value
-        ' becomes an empty string.
-        Return Convert.ToString(value).Replace("'", "''")
-    End Function
-
 End Class

@@ -25,8 +25,8 @@ Public Class FrmZAA9
             ' Movement rows change only their code, while group rows also take the target's
             ' number, name and group, so they match its Stock_A row. Quotes are doubled, so O'Neil
             ' becomes 'O''Neil'.
-            Call Module1.Data_UpDate("Stock_D", "[CodeB] = '" & Replace(T_Code.Text, "'", "''") & "'", " Where [CodeB] = '" & Replace(F_Code.Text, "'", "''") & "'")
-            Call Module1.Data_UpDate("Stock_G", "[NumCode] = " & TNumCode & ", [Code] = '" & Replace(T_Code.Text, "'", "''") & "', [Name] = '" & Replace(T_Name.Text, "'", "''") & "', [SGroup] = '" & Replace(SGroup, "'", "''") & "'", " Where [Code] = '" & Replace(F_Code.Text, "'", "''") & "'")
+            Call MdlConnection.Data_UpDate("Stock_D", "[CodeB] = '" & Replace(T_Code.Text, "'", "''") & "'", " Where [CodeB] = '" & Replace(F_Code.Text, "'", "''") & "'")
+            Call MdlConnection.Data_UpDate("Stock_G", "[NumCode] = " & TNumCode & ", [Code] = '" & Replace(T_Code.Text, "'", "''") & "', [Name] = '" & Replace(T_Name.Text, "'", "''") & "', [SGroup] = '" & Replace(SGroup, "'", "''") & "'", " Where [Code] = '" & Replace(F_Code.Text, "'", "''") & "'")
 
             Me.Cursor = Cursors.Default
             ' Balances are not recalculated here, so the message asks the user to do it.

@@ -19,7 +19,7 @@ Partial Module Module4
             MSolM = SolM
             Open_Stock_B(DS.Tables("Stock_A").Rows(0).Item("Number").ToString, BCode, BPay, Stock, Mensure, SColor)
             If Not DS.Tables("Stock_A").Rows(0).Item("Money").ToString = Money Then
-                Add_Money_To_Stock_D(Money, SDate, NumInv, DS.Tables("Stock_A").Rows(0).Item("Money").ToString)
+                Add_Money_To_Stock_D(Money, SDate, NumInv, DS.Tables("Stock_A").Rows(0).Item("Money").ToString, True)
                 Read_To_DataSet("SELECT * FROM [Stock_D] Where [CodeB] = '' And [Money] = '" & Replace(DS.Tables("Stock_A").Rows(0).Item("Money").ToString, "'", "''") & "' And [NumInv] = " & NumInv, "Stock_D", DS)
                 If DS.Tables("Stock_D").Rows.Count > 0 Then
                     ' If no row matches the item's currency for this invoice, the invoice rate
@@ -174,7 +174,7 @@ Partial Module Module4
 
             ' The totals are saved before the negative-stock check, so PassGo never blocks the
             ' update.
-            UpDate_Stock_A_B(BCode, BPay, Stock, Mensure, SColor, False)
+            UpDate_Stock_A_B(BCode, BPay, Stock, Mensure, SColor)
 
 
             ' PassGo is set only when either unit goes negative, the item's NoPec matches that

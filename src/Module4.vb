@@ -5,7 +5,7 @@ Imports CrystalDecisions.CrystalReports
 Imports CrystalDecisions.CrystalReports.Engine
 
 Partial Module Module4
-    Dim DS As New DataSet
+    Dim DS As DataSet = Stock_DS
 
     ''' <summary>
     ''' Posts an amount to account SCode and then to each parent reached through CodeR, until CodeR

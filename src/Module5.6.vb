@@ -15,7 +15,7 @@ Partial Module Module5
         ' anything.
         If IO.File.Exists(SS) Then Exit Function
         If DatabaseType = 0 Then
-            Dim SqlConnection As New SqlClient.SqlConnection(SrvrConnectionString) : Dim ServerConnection _
+            Dim SqlConnection As New Microsoft.Data.SqlClient.SqlConnection(SrvrConnectionString) : Dim ServerConnection _
             As New Microsoft.SqlServer.Management.Common.ServerConnection(SqlConnection) : Dim ThisServer _
             As New Microsoft.SqlServer.Management.Smo.Server(ServerConnection)
             Dim bbu As New Microsoft.SqlServer.Management.Smo.Backup
@@ -58,7 +58,7 @@ Partial Module Module5
     Public Function Database_Restore(ByVal SS As String) As Boolean
         Database_Restore = False
         If DatabaseType = 0 Then
-            Dim SqlConnection As New SqlClient.SqlConnection(SrvrConnectionString) : Dim ServerConnection As New Microsoft.SqlServer.Management.Common.ServerConnection(SqlConnection) : Dim ThisServer As New Microsoft.SqlServer.Management.Smo.Server(ServerConnection)
+            Dim SqlConnection As New Microsoft.Data.SqlClient.SqlConnection(SrvrConnectionString) : Dim ServerConnection As New Microsoft.SqlServer.Management.Common.ServerConnection(SqlConnection) : Dim ThisServer As New Microsoft.SqlServer.Management.Smo.Server(ServerConnection)
             Dim rb As New Microsoft.SqlServer.Management.Smo.Restore : rb.Action = Microsoft.SqlServer.Management.Smo.RestoreActionType.Database : rb.Checksum = True : rb.ContinueAfterError = True : rb.Database = DataName : rb.Devices.Add(New Microsoft.SqlServer.Management.Smo.BackupDeviceItem(SS, Microsoft.SqlServer.Management.Smo.DeviceType.File)) : rb.ReplaceDatabase = True : rb.Partial = False
             Try
                 ' The backup file is verified first, so an unreadable file never causes the open

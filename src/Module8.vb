@@ -1,7 +1,7 @@
 Imports MySql.Data.MySqlClient
 Imports CrystalDecisions.CrystalReports.Engine
 Partial Module Module8
-    Dim DS As DataSet
+    Dim DS As DataSet = Stock_DS
 
     ''' <summary>
     ''' Rewrites the item's Stock_A totals, then its matching Stock_B line. All values come from

@@ -93,7 +93,7 @@ Public Class Second_Screen
             ListView1.Left = Picx1.Width + 24
             ListView1.Width = Me.Width - ListView1.Left - 12
             ListView1.Height = Me.Height - 66 - 16 - 48 - 24
-            If xLang = LangType.Arabic Then
+            If xLang = 0 Then
                 ListView1.Columns(0).Text = "إسم الصنف"
                 ListView1.Columns(1).Text = "الكمية"
                 ListView1.Columns(2).Text = "السعر الإفرادي"

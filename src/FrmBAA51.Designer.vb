@@ -1,0 +1,142 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmBAA51
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.P01 = New System.Windows.Forms.ToolStripButton()
+        Me.P02 = New System.Windows.Forms.ToolStripButton()
+        Me.P06 = New System.Windows.Forms.ToolStripButton()
+        Me.P09 = New System.Windows.Forms.ToolStripButton()
+        Me.P08 = New System.Windows.Forms.ToolStripButton()
+        Me.P07 = New System.Windows.Forms.ToolStripButton()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.FDate = New System.Windows.Forms.DateTimePicker()
+        Me.TDate = New System.Windows.Forms.DateTimePicker()
+        Me.SCode = New System.Windows.Forms.TextBox()
+        Me.SName = New System.Windows.Forms.TextBox()
+        Me.SalesMan = New System.Windows.Forms.ComboBox()
+        Me.CheckBox1 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox2 = New System.Windows.Forms.CheckBox()
+        Me.List1 = New System.Windows.Forms.CheckedListBox()
+        Me.List2 = New System.Windows.Forms.CheckedListBox()
+        Me.DG = New System.Windows.Forms.DataGridView()
+        Me.SubTotal = New System.Windows.Forms.StatusStrip()
+        Me.Maden = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.Daen = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SumRet = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ToolStrip1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SubTotal.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.P01, Me.P02, Me.P06, Me.P09, Me.P08, Me.P07})
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.Professional
+        Me.P01.Name = "P01" : Me.P01.Text = "إغلاق"
+        Me.P02.Name = "P02" : Me.P02.Text = "تصفية"
+        Me.P06.Name = "P06" : Me.P06.Text = "طباعة"
+        Me.P09.Name = "P09" : Me.P09.Text = "إكسل"
+        Me.P08.Name = "P08" : Me.P08.Text = "الأعمدة"
+        Me.P07.Name = "P07" : Me.P07.Text = "كل التواريخ"
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.Label2, Me.Label3, Me.Label4, Me.FDate, Me.TDate, Me.SCode, Me.SName, Me.SalesMan, Me.CheckBox1, Me.CheckBox2, Me.List1, Me.List2})
+        Me.GroupBox1.Location = New System.Drawing.Point(12, 28)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(760, 110)
+        Me.Label3.AutoSize = True : Me.Label3.Location = New System.Drawing.Point(8, 18) : Me.Label3.Name = "Label3" : Me.Label3.Text = "من تاريخ"
+        Me.FDate.Format = System.Windows.Forms.DateTimePickerFormat.Short : Me.FDate.Location = New System.Drawing.Point(80, 14) : Me.FDate.Name = "FDate" : Me.FDate.Size = New System.Drawing.Size(110, 20)
+        Me.Label4.AutoSize = True : Me.Label4.Location = New System.Drawing.Point(200, 18) : Me.Label4.Name = "Label4" : Me.Label4.Text = "إلى تاريخ"
+        Me.TDate.Format = System.Windows.Forms.DateTimePickerFormat.Short : Me.TDate.Location = New System.Drawing.Point(270, 14) : Me.TDate.Name = "TDate" : Me.TDate.Size = New System.Drawing.Size(110, 20)
+        Me.Label1.AutoSize = True : Me.Label1.Location = New System.Drawing.Point(8, 46) : Me.Label1.Name = "Label1" : Me.Label1.Text = "الحساب"
+        Me.SCode.Location = New System.Drawing.Point(80, 42) : Me.SCode.Name = "SCode" : Me.SCode.Size = New System.Drawing.Size(80, 20)
+        Me.SName.Location = New System.Drawing.Point(164, 42) : Me.SName.Name = "SName" : Me.SName.Size = New System.Drawing.Size(216, 20)
+        Me.Label2.AutoSize = True : Me.Label2.Location = New System.Drawing.Point(8, 74) : Me.Label2.Name = "Label2" : Me.Label2.Text = "المندوب"
+        Me.SalesMan.Location = New System.Drawing.Point(80, 70) : Me.SalesMan.Name = "SalesMan" : Me.SalesMan.Size = New System.Drawing.Size(300, 21)
+        Me.CheckBox1.AutoSize = True : Me.CheckBox1.Location = New System.Drawing.Point(390, 16) : Me.CheckBox1.Name = "CheckBox1" : Me.CheckBox1.Text = "المسددة"
+        Me.CheckBox2.AutoSize = True : Me.CheckBox2.Location = New System.Drawing.Point(390, 44) : Me.CheckBox2.Name = "CheckBox2" : Me.CheckBox2.Text = "غير المسددة"
+        Me.List1.Location = New System.Drawing.Point(490, 12) : Me.List1.Name = "List1" : Me.List1.Size = New System.Drawing.Size(130, 94) : Me.List1.CheckOnClick = True
+        Me.List2.Location = New System.Drawing.Point(624, 12) : Me.List2.Name = "List2" : Me.List2.Size = New System.Drawing.Size(130, 94) : Me.List2.CheckOnClick = True
+        '
+        'DG
+        '
+        Me.DG.AllowUserToAddRows = False : Me.DG.AllowUserToDeleteRows = False : Me.DG.ReadOnly = True
+        Me.DG.Location = New System.Drawing.Point(12, 144) : Me.DG.Name = "DG" : Me.DG.Size = New System.Drawing.Size(760, 280)
+        '
+        'SubTotal
+        '
+        Me.SubTotal.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Maden, Me.Daen, Me.SumRet})
+        Me.SubTotal.Name = "SubTotal"
+        Me.Maden.Name = "Maden" : Me.Daen.Name = "Daen" : Me.SumRet.Name = "SumRet"
+        '
+        'FrmBAA51
+        '
+        Me.ClientSize = New System.Drawing.Size(784, 460)
+        Me.Controls.Add(Me.DG)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.SubTotal)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.KeyPreview = True
+        Me.Name = "FrmBAA51"
+        Me.RightToLeft = System.Windows.Forms.RightToLeft.Yes
+        Me.RightToLeftLayout = True
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SubTotal.ResumeLayout(False)
+        Me.SubTotal.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents P01 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P02 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P06 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P09 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P08 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P07 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents FDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents TDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents SCode As System.Windows.Forms.TextBox
+    Friend WithEvents SName As System.Windows.Forms.TextBox
+    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents List1 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents List2 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents DG As System.Windows.Forms.DataGridView
+    Friend WithEvents SubTotal As System.Windows.Forms.StatusStrip
+    Friend WithEvents Maden As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Daen As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SumRet As System.Windows.Forms.ToolStripStatusLabel
+End Class

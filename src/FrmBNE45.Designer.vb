@@ -1,0 +1,134 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmBNE45
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.P01 = New System.Windows.Forms.ToolStripButton()
+        Me.P02 = New System.Windows.Forms.ToolStripButton()
+        Me.P06 = New System.Windows.Forms.ToolStripButton()
+        Me.P12 = New System.Windows.Forms.ToolStripButton()
+        Me.P09 = New System.Windows.Forms.ToolStripButton()
+        Me.P08 = New System.Windows.Forms.ToolStripButton()
+        Me.P07 = New System.Windows.Forms.ToolStripButton()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.NameI = New System.Windows.Forms.Label()
+        Me.SMoney = New System.Windows.Forms.Label()
+        Me.SName = New System.Windows.Forms.Label()
+        Me.Customer = New System.Windows.Forms.Label()
+        Me.DG = New System.Windows.Forms.DataGridView()
+        Me.OldDG = New System.Windows.Forms.DataGridView()
+        Me.SubTotal = New System.Windows.Forms.StatusStrip()
+        Me.TQtyIn = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SumIn = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.TQtyOut = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SumOut = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.SumRet = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.NH = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ToolStrip1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.OldDG, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SubTotal.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.P01, Me.P02, Me.P06, Me.P12, Me.P09, Me.P08, Me.P07})
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.Professional
+        Me.P01.Name = "P01" : Me.P01.Text = "Close"
+        Me.P02.Name = "P02" : Me.P02.Text = "Filter"
+        Me.P06.Name = "P06" : Me.P06.Text = "Print"
+        Me.P12.Name = "P12" : Me.P12.Text = "Report"
+        Me.P09.Name = "P09" : Me.P09.Text = "Excel"
+        Me.P08.Name = "P08" : Me.P08.Text = "Columns"
+        Me.P07.Name = "P07" : Me.P07.Text = "Refresh"
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.NameI)
+        Me.GroupBox1.Controls.Add(Me.SMoney)
+        Me.GroupBox1.Controls.Add(Me.SName)
+        Me.GroupBox1.Controls.Add(Me.Customer)
+        Me.GroupBox1.Location = New System.Drawing.Point(12, 28)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(760, 60)
+        Me.NameI.AutoSize = True : Me.NameI.Location = New System.Drawing.Point(380, 14) : Me.NameI.Name = "NameI" : Me.NameI.Text = "Group : "
+        Me.SMoney.AutoSize = True : Me.SMoney.Location = New System.Drawing.Point(10, 14) : Me.SMoney.Name = "SMoney" : Me.SMoney.Text = "Currency : "
+        Me.SName.AutoSize = True : Me.SName.Location = New System.Drawing.Point(380, 36) : Me.SName.Name = "SName" : Me.SName.Text = "Account : "
+        Me.Customer.AutoSize = True : Me.Customer.Location = New System.Drawing.Point(10, 36) : Me.Customer.Name = "Customer" : Me.Customer.Text = "Salesman : "
+        '
+        'OldDG, DG
+        '
+        Me.OldDG.AllowUserToAddRows = False : Me.OldDG.AllowUserToDeleteRows = False : Me.OldDG.ReadOnly = True
+        Me.OldDG.Location = New System.Drawing.Point(12, 94) : Me.OldDG.Name = "OldDG" : Me.OldDG.Size = New System.Drawing.Size(760, 120)
+        Me.DG.AllowUserToAddRows = False : Me.DG.AllowUserToDeleteRows = False : Me.DG.ReadOnly = True
+        Me.DG.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DG.Location = New System.Drawing.Point(12, 94) : Me.DG.Name = "DG" : Me.DG.Size = New System.Drawing.Size(760, 330)
+        '
+        'SubTotal
+        '
+        Me.SubTotal.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TQtyIn, Me.SumIn, Me.TQtyOut, Me.SumOut, Me.SumRet, Me.NH})
+        Me.SubTotal.Name = "SubTotal"
+        Me.TQtyIn.Name = "TQtyIn" : Me.SumIn.Name = "SumIn" : Me.TQtyOut.Name = "TQtyOut"
+        Me.SumOut.Name = "SumOut" : Me.SumRet.Name = "SumRet" : Me.NH.Name = "NH"
+        '
+        'FrmBNE45
+        '
+        Me.ClientSize = New System.Drawing.Size(784, 460)
+        Me.Controls.Add(Me.DG)
+        Me.Controls.Add(Me.OldDG)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.SubTotal)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.KeyPreview = True
+        Me.Name = "FrmBNE45"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.OldDG, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SubTotal.ResumeLayout(False)
+        Me.SubTotal.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents P01 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P02 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P06 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P12 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P09 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P08 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents P07 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents NameI As System.Windows.Forms.Label
+    Friend WithEvents SMoney As System.Windows.Forms.Label
+    Friend WithEvents SName As System.Windows.Forms.Label
+    Friend WithEvents Customer As System.Windows.Forms.Label
+    Friend WithEvents DG As System.Windows.Forms.DataGridView
+    Friend WithEvents OldDG As System.Windows.Forms.DataGridView
+    Friend WithEvents SubTotal As System.Windows.Forms.StatusStrip
+    Friend WithEvents TQtyIn As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SumIn As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TQtyOut As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SumOut As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SumRet As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents NH As System.Windows.Forms.ToolStripStatusLabel
+End Class

@@ -1,0 +1,36 @@
+''' <summary>
+''' The lines of the start panel (the Panel table): each one's text, kind, alert and date. Rows
+''' added, changed or deleted in the grid are written back on OK.
+''' </summary>
+Public Class FrmPanelA
+
+    Private DSP As New DataSet
+
+    Private Sub FrmPanelA_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Open_Net()
+        Read_To_DataSet("SELECT [Number], [SDesc], [Type], [Alert], [SAlert], [Date] FROM [Panel] ORDER BY [Date]", "Panel", DSP)
+        DSP.Tables("Panel").Columns("Date").DefaultValue = Now.Date
+        DSP.Tables("Panel").Columns("Alert").DefaultValue = 0
+        DG.DataSource = DSP.Tables("Panel")
+        DG.Columns("Number").Visible = False
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        DG.EndEdit()
+        For Each Row As DataRow In DSP.Tables("Panel").Rows
+            Select Case Row.RowState
+                Case DataRowState.Added
+                    Data_Execute("INSERT INTO [Panel] ([SDesc], [Type], [Alert], [SAlert], [Date]) VALUES (@P0, @P1, @P2, @P3, @P4)",
+                                 Row("SDesc").ToString, Row("Type").ToString, Val(Row("Alert").ToString), Row("SAlert").ToString, CDate(Row("Date")))
+                Case DataRowState.Modified
+                    Data_Execute("UPDATE [Panel] SET [SDesc] = @P0, [Type] = @P1, [Alert] = @P2, [SAlert] = @P3, [Date] = @P4 WHERE [Number] = @P5",
+                                 Row("SDesc").ToString, Row("Type").ToString, Val(Row("Alert").ToString), Row("SAlert").ToString, CDate(Row("Date")), Row("Number"))
+                Case DataRowState.Deleted
+                    Data_Execute("DELETE FROM [Panel] WHERE [Number] = @P0", Row("Number", DataRowVersion.Original))
+            End Select
+        Next
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+End Class

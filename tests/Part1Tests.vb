@@ -1,0 +1,165 @@
+
+''' <summary>The start and the File menu's own jobs, driven through FrmMain as a user would.</summary>
+Public Class Part1Tests
+
+    Private Shared Function Start() As FrmMain
+        Dim F As New FrmMain
+        F.Show()
+        Return F
+    End Function
+
+    Private Shared Sub Run(ByVal F As Object, ByVal Name As String)
+        F.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, New Object() {Nothing, Nothing})
+    End Sub
+
+    Private Shared Sub Open(ByVal F As FrmMain, ByVal Name As String)
+        GetConnection()
+        Using Con As New MySqlConnection(SrvrConnectionString), Com As New MySqlCommand("DROP DATABASE IF EXISTS `" & Name & "`", Con)
+            Con.Open() : Com.ExecuteNonQuery()
+        End Using
+        ' The server's list: a new name; create it: Yes; sign in: Admin with no password.
+        Answer(Name, "Yes", "")
+        F.MenuF2.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub Start_ReadsSettingsAndKeepsCommandsOff()
+        Dim F = Start()
+        Assert.Equal(LMessage(0), F.Text)
+        Assert.False(F.MenuA1.Enabled)
+        Assert.True(F.MenuF2.Enabled)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpenNewName_CreatesDatabase_SignsIn_AndCloseTurnsCommandsOff()
+        Dim F = Start()
+        Open(F, "p1_open")
+        Assert.Equal("p1_open", DataName)
+        Assert.True(F.MenuA1.Enabled)
+        Assert.Equal("Admin", Users_UserName)
+        Assert.True(CLng(Scalar("SELECT COUNT(*) FROM [Users]")) = 1)
+        Assert.True(CLng(Scalar("SELECT COUNT(*) FROM [ACC_T] WHERE [Number] = 0")) = 19)
+        F.MenuF3.PerformClick()
+        Assert.Equal("", DataName)
+        Assert.False(F.MenuA1.Enabled)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SignIn_RefusesWrongPassword()
+        NewDatabase("p1_login")
+        Assert.False(Users_Login("Admin", "x"))
+        Assert.False(Users_Login("Nobody", ""))
+        Data_UpDate("Users", "[U61] = " & Change_To_String(False), " Where [UserName] = 'Admin'")
+        Assert.True(Users_Login("Admin", ""))
+        Assert.False(Users_CheckL(61))
+        Assert.True(Users_CheckL(62))
+    End Sub
+
+    <Fact>
+    Public Sub CreateMenu_MakesAnotherDatabase()
+        Dim F = Start()
+        Open(F, "p1_first")
+        Using Con As New MySqlConnection(SrvrConnectionString), Com As New MySqlCommand("DROP DATABASE IF EXISTS `p1_second`", Con)
+            Con.Open() : Com.ExecuteNonQuery()
+        End Using
+        Answer("p1_second", "Yes", "")
+        F.MenuF1.PerformClick()
+        Assert.Equal("p1_second", DataName)
+        Assert.True(CLng(Scalar("SELECT COUNT(*) FROM [Constants]")) = 1)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CreateAccessFile_FromTemplate()
+        Dim File As String = IO.Path.Combine(IO.Path.GetTempPath(), "p1_access.DAT")
+        IO.File.Delete(File)
+        DatabaseType = DBType.Access
+        Try
+            Create_Database(File)
+            Assert.True(PassGo)
+            Assert.True(Users_Login("Admin", ""))
+            Assert.True(IO.File.Exists(File))
+        Finally
+            AccessConnection.Close()
+            DatabaseType = DBType.MySQL
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Maintain_EmptiesTheStagingFiles()
+        Dim F = Start()
+        Open(F, "p1_maint")
+        ReportCon.Open()
+        Using C As New OleDbCommand("INSERT INTO [Save] ([SName]) VALUES ('x')", ReportCon) : C.ExecuteNonQuery() : End Using
+        ReportCon.Close()
+        Answer("Yes")
+        F.MenuF4.PerformClick()
+        ReportCon.Open()
+        Using C As New OleDbCommand("SELECT COUNT(*) FROM [Save]", ReportCon) : Assert.Equal(0L, CLng(C.ExecuteScalar())) : End Using
+        ReportCon.Close()
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Language_SwitchesAndIsKept()
+        Dim F = Start()
+        Dim Before As Byte = xLang
+        Dim Caption As String = F.MenuF2.Text
+        F.xLangMenu.PerformClick()
+        Assert.NotEqual(Before, xLang)
+        Assert.NotEqual(Caption, F.MenuF2.Text)
+        F.xLangMenu.PerformClick()
+        Assert.Equal(Before, xLang)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ToolbarChooser_HidesAButton()
+        Dim Chooser As New FrmFixed1
+        Chooser.Show()
+        Dim Row As Integer = 0
+        While Chooser.DG(0, Row).Value.ToString <> "ToolF2" : Row += 1 : End While
+        Dim Width As Object = Chooser.DG(2, Row).Value
+        Chooser.DG(2, Row).Value = 0
+        Chooser.OK_Button.PerformClick()
+        Dim F = Start()
+        Assert.False(F.ToolF2.Visible)
+        Chooser = New FrmFixed1 : Chooser.Show()
+        Chooser.DG(2, Row).Value = Width
+        Chooser.OK_Button.PerformClick()
+        Answer("Cancel")
+        F.GetType().GetMethod("ToolStrip1_MouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, New Object() {Nothing, Nothing})
+        Assert.True(F.ToolF2.Visible)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Panel_KeepsItsLinesAndShowsThem()
+        Dim F = Start()
+        Open(F, "p1_panel")
+        Dim Editor As New FrmPanelA
+        Editor.Show()
+        CType(Editor.DG.DataSource, DataTable).Rows.Add(Nothing, "Pay the rent", "", 0, "", Now.Date)
+        Editor.OK_Button.PerformClick()
+        Assert.Equal("Pay the rent", Scalar("SELECT [SDesc] FROM [Panel]"))
+        Answer("Cancel")
+        F.GetType().GetMethod("Panel1_MouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, New Object() {Nothing, Nothing})
+        Run(F, "Timer1_Tick")
+        Assert.Contains("Pay the rent", F.Label1.Text)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Exit_AsksAndCloses()
+        Dim F = Start()
+        Answer("No")
+        F.MenuExit.PerformClick()
+        Assert.True(F.Visible)
+        Answer("Yes")
+        F.MenuExit.PerformClick()
+        Assert.True(F.IsDisposed OrElse Not F.Visible)
+    End Sub
+
+End Class
