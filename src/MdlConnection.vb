@@ -391,7 +391,7 @@ Public Module MdlConnection
                 Caption2_List.Items.Add(Row("Def_Field_Caption2").ToString)
                 Width_List.Items.Add(Row("Def_Field_Width").ToString)
             End If
-            STable &= IIf(STable = "", "", ", ") & "[" & Row("Field_Name").ToString & "]"
+            STable &= IIf(STable = "", "", ", ") & Report_Column(TableNumber, Row("Field_Name").ToString)
         Next
         STable = Net_SQL(STable)
     End Sub

@@ -28,8 +28,8 @@ Public Module TestDb
     ''' Answers the next modal boxes the program shows, in order: each answer is typed into the
     ''' box's text field when it has one (InputBox, a list to type a name into) and then the box's
     ''' button with that text, or else its first button, is pressed. Call before the action that
-    ''' shows them. A box that comes when no answer is left is closed by its first button, and its
-    ''' text is kept in Unexpected, so that no test waits on it.
+    ''' shows them. A message box that comes when no answer is left is closed by its first button,
+    ''' and its text is kept in Unexpected, so that no test waits on it.
     ''' </summary>
     Public Sub Answer(ParamArray Answers() As String)
         Pending = New Queue(Of String)(Answers)
@@ -48,6 +48,7 @@ Public Module TestDb
     Private Sub Watch(ByVal sender As Object, ByVal e As EventArgs)
         For Each F As Form In Application.OpenForms
             If Not F.Modal OrElse Not F.Visible Then Continue For
+            If Pending.Count = 0 AndAlso Not F.GetType().FullName.Contains("MessageBox") Then Continue For
             Dim Buttons As New List(Of Button)
             Dim Boxes As New List(Of Control)
             Collect(F, Buttons, Boxes)

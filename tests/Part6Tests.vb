@@ -1,0 +1,212 @@
+
+''' <summary>
+''' The reports (menu B), each opened through FrmMain's menu handler in both languages on one
+''' database the program made, filled with two customers, two items, two salesmen, a goods-in note
+''' and two sales invoices (sales 100 and 15, profit 64 and 10).
+''' </summary>
+Public Class Part6Tests
+
+    Private Shared Main As FrmMain
+    Private Shared ReadOnly Today As String = Format(Now.Date, "yyyy/MM/dd")
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>A row added by the program's Add_Rec_Empty and filled; returns its Number.</summary>
+    Private Shared Function Add(ByVal Table As String, ByVal SetList As String) As Integer
+        Dim N As Integer = Add_Rec_Empty(0, Table)
+        Data_UpDate(Table, SetList, " Where [Number] = " & N)
+        Return N
+    End Function
+
+    Private Shared Sub Line(ByVal N As Integer, ByVal Num As Integer, ByVal Item As Integer, ByVal Qty As Double, ByVal Price As Double, ByVal Profit As Double)
+        Data_Execute("INSERT INTO [Stock_G] ([Number], [Num], [Stock], [SGroup], [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]) " &
+                     "SELECT @P0, @P1, 'ST1', [SGroup], [Number], [Code], [NameA], '', '', '', '', '', @P2, @P2, '', '', 0, 0, @P3, @P4, @P5, 1, @P6, 0 FROM [Stock_A] WHERE [Number] = @P7",
+                     N, Num, Now.Date, Qty, Price, Qty * Price, Profit, Item)
+    End Sub
+
+    Private Shared Sub Seed()
+        If Main IsNot Nothing Then Exit Sub
+        NewDatabase("p6_reports")
+        Users_Check(10) = True
+        Add("ACC_Y", "[Money] = 'ل.س', [RMoney] = 'SYP', [SolM] = 1")
+        Add("Stock_W", "[Name] = 'G1'") : Add("Stock_W", "[Name] = 'G2'") : Add("Stock_V", "[Name] = 'ST1'")
+        Dim C1 = Add("ACC_A", "[Code] = 'C1', [Name] = 'Ali', [Money] = 'ل.س', [Mos] = 1, [Rased] = 15, [SRased] = 'مدين', [SRasedE] = 'Debit'")
+        Dim C2 = Add("ACC_A", "[Code] = 'C2', [Name] = 'Sami', [Money] = 'ل.س', [Mos] = 1")
+        Dim I1 = Add("Stock_A", "[Code] = 'I1', [NameA] = 'قلم', [NameE] = 'Pen', [SGroup] = 'G1', [NoPec] = 'مخزنية', [Money] = 'ل.س'")
+        Dim I2 = Add("Stock_A", "[Code] = 'I2', [NameA] = 'دفتر', [NameE] = 'Book', [SGroup] = 'G2', [NoPec] = 'مخزنية', [Money] = 'ل.س'")
+        Add("ACC_B", "[Code] = 'E1', [Name] = 'Salem', [Allow] = 1")
+        Add("Employee", "[Code] = 'E1', [NameA] = 'سالم', [NameE] = 'Salem', [JobType] = 'مندوب'")
+        Dim Doc As String = "[Date] = '" & Today & "', [SolM] = 1, [Money] = 'ل.س', [SSend] = 'مرحل', [SSendE] = 'Posted', [Pay] = 'صالحة', [PayE] = 'Valid', "
+        Dim F1 = Add("Stock_F", Doc & "[NumInv] = '1', [CodeInv] = 2, [NoInv] = 'إدخال', [NoInvE] = 'Products In', [SolNet] = 90, [Total] = 90")
+        Line(F1, 1, I1, 10, 5, 0) : Line(F1, 2, I2, 5, 8, 0)
+        Dim F2 = Add("Stock_F", Doc & "[NumInv] = '1', [CodeInv] = 0, [NoInv] = 'مبيعات', [NoInvE] = 'Sales', [NumCode] = " & C1 & ", [Code] = 'C1', [Name] = 'Ali', [SalesMan] = 'Salem', [Total] = 100, [SolNet] = 100, [SolPay] = 100, [SolRet] = 64")
+        Line(F2, 1, I1, 4, 15, 40) : Line(F2, 2, I2, 2, 20, 24)
+        Dim F3 = Add("Stock_F", Doc & "[NumInv] = '2', [CodeInv] = 0, [NoInv] = 'مبيعات', [NoInvE] = 'Sales', [NumCode] = " & C2 & ", [Code] = 'C2', [Name] = 'Sami', [SalesMan] = 'Rami', [Total] = 15, [SolNet] = 15, [SolPay] = 0, [SolRet] = 10")
+        Line(F3, 1, I1, 1, 15, 10)
+        Data_Insert("Stock_B", "[Number], [Code], [Pay], [Stock], [Mensure], [Color], [NumIn1], [NumOut1], [NumNow1]", I1 & ", 'I1', 'صالحة', 'ST1', '', '', 10, 5, 5")
+        Data_Insert("Stock_B", "[Number], [Code], [Pay], [Stock], [Mensure], [Color], [NumIn1], [NumOut1], [NumNow1]", I2 & ", 'I2', 'صالحة', 'ST1', '', '', 5, 2, 3")
+        Add("ACC_K", "[FDate] = '" & Today & "', [NoInv] = 'زيارة', [NoInvE] = 'Visit', [UserName] = 'Salem', [Code1] = 'C1', [Name1] = 'Ali', [Amount] = 50")
+        Main = New FrmMain
+    End Sub
+
+    ''' <summary>Runs menu handler Menu in language Lang and returns the form it opened.</summary>
+    Private Shared Function Open(ByVal Menu As String, ByVal Lang As Byte) As Form
+        Seed()
+        xLang = Lang
+        Main.GetType().GetMethod(Menu & "_Click", Flags).Invoke(Main, New Object() {Nothing, Nothing})
+        Return Main.OwnedForms(Main.OwnedForms.Length - 1)
+    End Function
+
+    Private Shared Function Find(ByVal F As Form, ByVal Name As String) As Control
+        Return F.Controls.Find(Name, True)(0)
+    End Function
+
+    ''' <summary>Fills the criteria dialog of B44-B46 and presses OK; returns the statement it opened, or Nothing.</summary>
+    Private Shared Function Statement(ByVal F As Form, ByVal Box As String, ByVal Value As String) As Form
+        Find(F, Box).Text = Value
+        CType(Find(F, "CmdOk"), Button).PerformClick()
+        If F.OwnedForms.Length = 0 Then Return Nothing
+        Return F.OwnedForms(F.OwnedForms.Length - 1)
+    End Function
+
+    ''' <summary>Calls the form's own Flex_Ref (refresh), wherever in its classes it stands.</summary>
+    Private Shared Sub Refresh(ByVal F As Form)
+        Dim T As Type = F.GetType()
+        While T.GetMethod("Flex_Ref", Flags Or BindingFlags.DeclaredOnly) Is Nothing : T = T.BaseType : End While
+        T.GetMethod("Flex_Ref", Flags Or BindingFlags.DeclaredOnly).Invoke(F, Nothing)
+    End Sub
+
+    ''' <summary>The sum of a grid column of the shown rows.</summary>
+    Private Shared Function Sum(ByVal F As Form, ByVal Column As String) As Double
+        Dim DG As DataGridView = Find(F, "DG")
+        Return DG.Rows.Cast(Of DataGridViewRow).Sum(Function(R) Val(R.Cells(Column).Value.ToString))
+    End Function
+
+    ''' <summary>Runs Act on the next modal form that opens (the last one open).</summary>
+    Private Shared Sub OnDialog(ByVal Act As Action(Of Form), Optional ByVal Under As Form = Nothing)
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               Dim D As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(X) X.Modal AndAlso X.Visible)
+                               If D IsNot Nothing AndAlso D IsNot Under Then T.Stop() : Act(D)
+                           End Sub
+        T.Start()
+    End Sub
+
+    <Theory>
+    <InlineData("MenuB1", "Rased", 15)>
+    <InlineData("MenuB2", "Qty1", 8)>
+    <InlineData("MenuB31", "SSumOut", 100)>
+    <InlineData("MenuB32", "SQtyOut1", 6)>
+    <InlineData("MenuB33", "SSumPaid", 100)>
+    <InlineData("MenuB41", "G_Total", 205)>
+    <InlineData("MenuB42", "SG_SolRet", 74)>
+    <InlineData("MenuB43", "SGG_Total", 205)>
+    <InlineData("MenuB44", "SolRet", 50)>
+    <InlineData("MenuB45", "QtyOut", 5)>
+    <InlineData("MenuB46", "SolRet", 74)>
+    <InlineData("MenuB47", "QtyNow", 8)>
+    <InlineData("MenuB48", "SumOut", 115)>
+    <InlineData("MenuB49", "SG_SolRet", 74)>
+    <InlineData("MenuB51", "SSolRet", 74)>
+    <InlineData("MenuB52", "Daen", 100)>
+    <InlineData("MenuB53", "Maden", 115)>
+    <InlineData("MenuB54", "SolRet", 74)>
+    <InlineData("MenuB61", "QtyNow", 3)>
+    <InlineData("MenuB62", "SumOut", 115)>
+    <InlineData("MenuB63", "SSolRet", 74)>
+    <InlineData("MenuB64", "SSumOut", 115)>
+    <InlineData("MenuB65", "SQtyOut1", 7)>
+    <InlineData("MenuB66", "SSumIn2", 41)>
+    <InlineData("MenuB7", "Amount", 50)>
+    Public Sub Report_ShowsTheFiguresEntered(ByVal Menu As String, ByVal Column As String, ByVal Expected As Double)
+        For Lang As Byte = 0 To 1
+            Dim D As Form = Open(Menu, Lang), F As Form = D
+            If Menu = "MenuB44" Then F = Statement(D, "BCode", "I1")
+            If Menu = "MenuB45" Then F = Statement(D, "SGroup", "G1")
+            If Menu = "MenuB46" Then F = Statement(D, "SStock", "ST1")
+            ' Stagnant items: moved at most twice.
+            If Menu = "MenuB61" Then Find(F, "Text1").Text = "2" : Refresh(F)
+            Assert.Equal(Expected, Sum(F, Column))
+            F.Close() : D.Close()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ProfitsByCustomer_FilterByCodeDatesAndFilterDialog()
+        Dim F = Open("MenuB52", 0)
+        Find(F, "SCode").Text = "C2" : Refresh(F)
+        Assert.Equal(15, Sum(F, "Maden"))
+        Find(F, "SCode").Text = "" : CType(Find(F, "FDate"), DateTimePicker).Value = Now.Date.AddDays(1)
+        CType(Find(F, "TDate"), DateTimePicker).Value = Now.Date.AddDays(2) : Refresh(F)
+        Assert.Equal(0, CType(Find(F, "DG"), DataGridView).RowCount)
+        CType(Find(F, "FDate"), DateTimePicker).Value = Now.Date : CType(Find(F, "TDate"), DateTimePicker).Value = Now.Date
+        ' The filter dialog: sales over 50 keeps Ali alone.
+        OnDialog(Sub(D)
+                     Dim L As CheckedListBox = Find(D, "List1")
+                     L.SelectedIndex = L.Items.IndexOf("المبيعات") : L.SetItemChecked(L.SelectedIndex, True)
+                     Find(D, "ComboBox1").Text = "أكبر >" : Find(D, "Text1").Text = "50"
+                     CType(Find(D, "OK_Button"), Button).PerformClick()
+                 End Sub)
+        F.GetType().BaseType.GetMethod("P02_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
+        Assert.Equal(100, Sum(F, "Maden"))
+        Assert.Equal(1, CType(Find(F, "DG"), DataGridView).RowCount)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProfitsByItem_ExportsTheGridToExcel()
+        Dim F = Open("MenuB51", 1)
+        Dim File As String = IO.Path.Combine(IO.Path.GetTempPath(), "p6_items.xlsx")
+        IO.File.Delete(File)
+        ' The file box, then Export; the message that it is done is closed.
+        OnDialog(Sub(D)
+                     D.Controls(0).Text = File
+                     OnDialog(Sub(M) M.Close(), D)
+                     CType(D.Controls(2), Button).PerformClick()
+                 End Sub)
+        F.GetType().GetMethod("P09_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
+        Assert.True(IO.File.Exists(File))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StoreStatement_Report_StagesItsRows()
+        Dim D = Open("MenuB46", 1)
+        Dim F = Statement(D, "SStock", "ST1")
+        Answer("Cancel")
+        F.GetType().BaseType.GetMethod("P12_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
+        Dim Staged As New DataTable
+        Using A As New OleDbDataAdapter("SELECT * FROM [FrmIN24]", ReportCon)
+            A.Fill(Staged)
+        End Using
+        Assert.Equal(3, Staged.Rows.Count)
+        Assert.Equal(74, Staged.Rows.Cast(Of DataRow).Sum(Function(R) Val(R("SolRet").ToString)))
+        F.Close() : D.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ItemStatement_UnknownItem_KeepsOkOff()
+        Dim D = Open("MenuB44", 0)
+        Assert.Null(Statement(D, "BCode", "I9"))
+        Assert.False(Find(D, "CmdOk").Enabled)
+        Assert.NotNull(Statement(D, "BCode", "I2"))
+        D.OwnedForms(0).Close() : D.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Report_Field_FollowsTheRateRuleAndTheEngine()
+        Dim Keep As Boolean = Users_Check(33), KeepType As DBType = DatabaseType
+        Try
+            Users_Check(33) = True : DatabaseType = DBType.MySQL
+            Assert.Equal("Sum([SolRet] * [SolM])", Report_Field(115, "SSolRet"))
+            Assert.Contains("CASE WHEN [NoInv] = 'مر.مبيعات'", Report_Field(36, "Maden"))
+            Users_Check(33) = False : DatabaseType = DBType.Access
+            Assert.Equal("Sum([G_SolRet] / [SolM])", Report_Field(132, "SG_SolRet"))
+            Assert.StartsWith("Sum(IIf([NoInv] <> 'أول المدة'", Report_Field(40, "SumOut"))
+            Assert.Equal("ACC_K.FDate", Report_Column(4, "ACC_K.FDate"))
+            Assert.Equal("[Code]", Report_Column(36, "Code"))
+        Finally
+            Users_Check(33) = Keep : DatabaseType = KeepType
+        End Try
+    End Sub
+
+End Class
