@@ -810,9 +810,8 @@ Partial Public Class FrmMain
 #Region "Tools"
 
     Private Sub MenuZ1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuZ1.Click
-        ' Shell starts Calc.exe minimized with focus and does not wait for it to exit. The process
-        ' ID it returns is not kept.
-        Shell("Calc.exe", AppWinStyle.MinimizedFocus)
+        ' The program's own calculator: the system's Calc.exe is not there on every system.
+        Calculator.Show()
     End Sub
 
     Private Sub MenuZ2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuZ2.Click

@@ -15,8 +15,8 @@ Partial Public Class FrmQUABELIX41
         Dim SqlValue As String = Replace(TextValue, "'", "''")
         With DG
             If Col = 0 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlValue & "'", "Stock_W", DS)
-                If DS.Tables("Stock_W").Rows.Count > 0 Then .Item(0, Row).Value = TextValue
+                Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlValue & "'", "Stock_V", DS)
+                If DS.Tables("Stock_V").Rows.Count > 0 Then .Item(0, Row).Value = TextValue
                 ' The tables in DS are reused by name, so each branch empties them before the next
                 ' lookup counts rows.
                 DS.Clear()

@@ -236,7 +236,7 @@ Partial Public Class FrmQUABELIX42
                 ' second argument changes with the layout. tKg is read straight after this call.
                 Call Read_NameE(.Item(1, n).Value, .Item(8, n).Value)
                 .Item(14, n).Value = tKg
-
+                t += 1
             Next
             ' Fifty blank rows are left under the data for new lines.
             .RowCount += 50

@@ -371,7 +371,7 @@ Public Class FrmSAA14
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
         ' Show returns at once, so Is_Save(13) is read before the user can save. Only the
         ' ShowDialog path can trigger the refresh.
-        If Users_Check(13) = True Then Frm.Show(Me) Else Frm.ShowDialog(Me)
+        If Users_Check(10) = True Then Frm.Show(Me) Else Frm.ShowDialog(Me)
         If Is_Save(13) = True Then Flex_Ref()
     End Sub
     Private Sub P05_Click(sender As Object, e As EventArgs) Handles P05.Click

@@ -338,7 +338,7 @@ Public Class FrmSAE14
 
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
-        If Users_Check(13) Then
+        If Users_Check(10) Then
             Fm.Show(Me)
         Else
             Fm.ShowDialog(Me)

@@ -476,7 +476,7 @@ Partial Public Class FrmVELLANO3
                     "[NumInv] = '" & NumInv.Text & "', [NoInvE] = '" & NoInv.Text & "', [NoInv] = '" & To_Arabic(NoInv.Text) & "', [Total] = " & Val(Total1.Text) & ", " &
                     "[SolNet] = " & Val(Total2.Text) & ", [SolOther] = " & Val(SolOther.Text) & ", [TSaleE] = '" & TSale.Text & "', " &
                     "[TSale] = '" & To_Arabic(TSale.Text) & "', [Note] = '" & Note.Text & "', " &
-                    "[CPay] = 0, [Audit] = " & Change_To_String(Audit.Checked) & ", [SP] = " & Change_To_String(SP.Checked) & ", " &
+                    "[CPay] = 0, [Money] = '" & Users_Money & "', [SolM] = " & Users_SolM & ", [Audit] = " & Change_To_String(Audit.Checked) & ", [SP] = " & Change_To_String(SP.Checked) & ", " &
                     "[Send] = " & Change_To_String(Send) & ", [SSend] = '" & SNSN & "', [Pay] = 'Valid', " &
                     "[SSendE] = '" & To_English(SNSN) & "', [UserName] = '" & Users_UserName & "', " &
                     "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)

@@ -194,7 +194,7 @@ Partial Public Class FrmVELLANO42
                 ' Column 14 takes whatever tKg holds after Read_NameE, so that call must stay
                 ' before this line.
                 .Item(14, Rn).Value = tKg
-
+                k += 1
             Next
             ' Fifty blank rows are added after the loaded lines so new lines can be typed in
             ' directly.

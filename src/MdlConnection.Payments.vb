@@ -54,9 +54,9 @@ Partial Public Module MdlConnection
             Else
                 W = Ar_Hundreds(G, True) & " " & Names(K, 0)
             End If
-            S &= IIf(S = "", "", " و ") & W
+            S &= If(S = "", "", " و ") & W
         Next
-        If N > 0 Then S &= IIf(S = "", "", " و ") & Ar_Hundreds(N, Male)
+        If N > 0 Then S &= If(S = "", "", " و ") & Ar_Hundreds(N, Male)
         Return S
     End Function
 
@@ -76,7 +76,7 @@ Partial Public Module MdlConnection
         Else
             W = Ones(R Mod 10) & " و " & Tens(R \ 10)
         End If
-        If W <> "" Then S &= IIf(S = "", "", " و ") & W
+        If W <> "" Then S &= If(S = "", "", " و ") & W
         Return S
     End Function
 
@@ -90,15 +90,15 @@ Partial Public Module MdlConnection
         Dim Tens() As String = {"", "", "twenty", "thirty", "forty", "fifty", "sixty", "seventy", "eighty", "ninety"}
         Dim Names() As String = {"billion", "million", "thousand", ""}
         Dim Scale() As Long = {1000000000, 1000000, 1000, 1}
-        Dim S As String = IIf(N = 0, Ones(0), "")
+        Dim S As String = If(N = 0, Ones(0), "")
         For K As Integer = 0 To 3
             Dim G As Long = N \ Scale(K)
             N = N Mod Scale(K)
             If G = 0 Then Continue For
-            Dim W As String = IIf(G >= 100, Ones(G \ 100) & " hundred", "")
+            Dim W As String = If(G >= 100, Ones(G \ 100) & " hundred", "")
             G = G Mod 100
-            If G > 0 Then W &= IIf(W = "", "", " ") & IIf(G < 20, Ones(G), Tens(G \ 10) & IIf(G Mod 10 = 0, "", "-" & Ones(G Mod 10)))
-            S &= IIf(S = "", "", " ") & W & IIf(Names(K) = "", "", " " & Names(K))
+            If G > 0 Then W &= If(W = "", "", " ") & If(G < 20, Ones(G), Tens(G \ 10) & If(G Mod 10 = 0, "", "-" & Ones(G Mod 10)))
+            S &= If(S = "", "", " ") & W & If(Names(K) = "", "", " " & Names(K))
         Next
         If Title Then S = StrConv(S, VbStrConv.ProperCase)
         Return S

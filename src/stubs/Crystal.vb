@@ -29,8 +29,9 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
         Public Sub Load(ByVal Path As String)
         End Sub
 
+        ''' <summary>Keeps a copy of the data, so that a caller that clears its DataSet afterwards clears nothing here.</summary>
         Public Sub SetDataSource(ByVal Data As DataSet)
-            DataSource = Data
+            DataSource = Data.Copy()
         End Sub
 
         ''' <summary>Writes the report's text to the DiskFileName of the export options, whatever the format.</summary>
