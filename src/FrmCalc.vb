@@ -13,7 +13,7 @@ Public Class FrmCalc
         Text = "" : Width = 260 : Height = 320 : KeyPreview = True
         FormBorderStyle = FormBorderStyle.FixedDialog : StartPosition = FormStartPosition.CenterParent
         Dim Pad As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 3}
-        For Each K As String In New String() {"7", "8", "9", "4", "5", "6", "1", "2", "3", "0", ".", "C", "-", "%", "OK"}
+        For Each K As String In New String() {"OK", "C", "%", "7", "8", "9", "4", "5", "6", "1", "2", "3", "0", ".", "-"}
             Dim Btn As New Button With {.Text = K, .Dock = DockStyle.Fill, .Height = 40}
             AddHandler Btn.Click, AddressOf Key_Click
             Pad.Controls.Add(Btn)

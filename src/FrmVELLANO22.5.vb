@@ -104,7 +104,7 @@ Partial Public Class FrmVELLANO22
 
         Garsarex()
 
-        ' dano stays False from the start of the reload until Majed has run.
+        ' dano stays False from the start of the reload until Garsarex has run.
         dano = True
         PCash = Payment
         ' Whatever part of SolPay was not paid counts as credit. For example, SolPay 100 and

@@ -1,3 +1,4 @@
+<Assembly: ForgetAnswers>
 ''' <summary>
 ''' What the tests share: a fresh MariaDB database made by the program itself (Create_Database) on
 ''' the server that DataBase.Mdb names, with Admin signed in, and answers for the program's modal
@@ -75,3 +76,13 @@ Public Module TestDb
     End Sub
 
 End Module
+
+''' <summary>Drops the answers a test left unused, so that they can't press another test's buttons.</summary>
+Public Class ForgetAnswers
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+    Public Overrides Sub After(ByVal methodUnderTest As MethodInfo)
+        Answer()
+    End Sub
+
+End Class

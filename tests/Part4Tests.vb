@@ -1,0 +1,343 @@
+''' <summary>
+''' Statements (menu I) and the cash point of sale, on a database the program made: a customer,
+''' the user's accounts and two items in one store; each statement is typed into its form as a user
+''' would (cell by cell through the form's own editor), saved, and its effects read back.
+''' </summary>
+Public Class Part4Tests
+    Implements IDisposable
+    Private ReadOnly Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = Culture
+    End Sub
+
+    Private Shared Sub Fixture(ByVal Name As String)
+        NewDatabase(Name)
+        ' The English forms show dates as dd/MM/yyyy and read them back with CDate, as on the
+        ' machines the program was made for.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Row("ACC_Y", "[Money] = 'ليرة', [RMoney] = 'SP', [SolM] = 1")
+        For Each A As String() In {New String() {"1101", "زبون"}, New String() {"1201", "الصندوق"}, New String() {"4101", "المبيعات"}, New String() {"4201", "الحسومات"}, New String() {"5101", "المشتريات"}, New String() {"2101", "مورد"}}
+            Row("ACC_A", "[Code] = @P0, [Name] = @P1, [Mos] = @P2, [Money] = 'ليرة', [RMoney] = 'SP'", A(0), A(1), If(A(0) = "2101", 2, 1))
+        Next
+        Row("Stock_V", "[Code] = '1', [Name] = 'المستودع'") : Row("Stock_V", "[Code] = '2', [Name] = 'الفرع'")
+        For Each I As String() In {New String() {"I1", "مادة 1", "10"}, New String() {"I2", "مادة 2", "25"}}
+            Row("Stock_A", "[Code] = @P0, [NameA] = @P1, [NameE] = @P0, [SGroup] = 'عام', [Type1] = 'قطعة', [Serial1] = @P0, [NumType] = 1, [DefType] = True, [NoPec] = 'مخزنية', [Money] = 'ليرة', [RMoney] = 'SP', [Sale06] = @P2", I(0), I(1), Val(I(2)))
+        Next
+        Data_UpDate("Constants", "[Check10] = True, [Check12] = True, [Stock] = 'المستودع', [Money] = 'ليرة', [Code1] = '1201', [Code3] = '1101', [Name3] = 'زبون', [Code4] = '4201', [Code7] = '4101', [Code8] = '5101'", " Where [Number] = " & Users_Number)
+        ' The cashier may take less than the amount due (right 86 off).
+        Data_UpDate("Emp_Users", "[U86] = False", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+    End Sub
+
+    ''' <summary>A new row of Table made as the program makes one (Add_Rec_Empty), then given its values.</summary>
+    Private Shared Sub Row(ByVal Table As String, ByVal SetList As String, ParamArray Values() As Object)
+        Data_Execute("UPDATE [" & Table & "] SET " & SetList & " WHERE [Number] = " & Add_Rec_Empty(0, Table), Values)
+    End Sub
+
+    ''' <summary>Types Text into cell (Col, Row) of the form's grid through the form's own editor.</summary>
+    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String, Optional ByVal Index As Integer = 0)
+        Dim G As DataGridView = Member(F, If(Index = 0, "DG", "DG" & Index))
+        If TypeOf G.Parent Is TabPage Then CType(G.Parent.Parent, TabControl).SelectedTab = G.Parent
+        If G.RowCount <= Row Then G.RowCount = Row + 1
+        G.CurrentCell = G(Col, Row)
+        Dim T As TextBox = Member(F, "Text" & Math.Max(Index, 1))
+        T.Visible = True : T.Text = Text
+        If Index = 0 Then Call_(F, "PSetCellValue", Col, Row) Else Call_(F, "PSetCellValue", Index, Col, Row)
+    End Sub
+
+    Private Shared Function Member(ByVal F As Object, ByVal Name As String) As Object
+        Return F.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(F)
+    End Function
+
+    Private Shared Function Call_(ByVal F As Object, ByVal Name As String, ParamArray Args() As Object) As Object
+        Return F.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(F, Args)
+    End Function
+
+    ''' <summary>The last form the program opened (the statement opened from its list, modeless as the fixture's setting makes it).</summary>
+    Private Shared Function Opened() As Form
+        Return Application.OpenForms(Application.OpenForms.Count - 1)
+    End Function
+
+    ''' <summary>Control Name of form F (the designer's Friend fields).</summary>
+    Private Shared Function Ctl(ByVal F As Form, ByVal Name As String) As Control
+        Return Member(F, Name)
+    End Function
+
+    ''' <summary>Clicks button Name of F; Answers first answers the boxes it shows.</summary>
+    Private Shared Sub Click(ByVal F As Form, ByVal Name As String, ParamArray Answers() As String)
+        If Answers.Length > 0 Then Answer(Answers)
+        CType(Ctl(F, Name), Button).PerformClick()
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub SalesInvoice_SavedFoundEditedPrintedDeleted(ByVal Lang As Byte)
+        Fixture("p4_i11_" & Lang) : xLang = Lang
+        Dim L As FrmSList = If(Lang = 0, New FrmSAA11, CType(New FrmSAE11, FrmSList))
+        L.Show()
+        L.P(0).PerformClick()
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101" : CType(Ctl(F, "SMoney"), ComboBox).SelectedIndex = 0
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Type(F, 2, 1, "I2") : Type(F, 7, 1, "1")
+        Ctl(F, "SolH").Text = "5"
+        Click(F, "CmdSave")
+        F.Close() : L.P(4).PerformClick()
+        Assert.Equal(1, L.DG.RowCount)
+        Assert.Equal(40.0, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F] WHERE [NoInv] = 'مبيعات'")))
+        Assert.Equal(-2.0, CDbl(Scalar("SELECT [NumNow1] FROM [Stock_B] WHERE [Code] = 'I1'")))
+        Assert.Equal(40.0, CDbl(Scalar("SELECT [Maden] - [Daen] FROM [ACC_A] WHERE [Code] = '1101'")))
+        L.P(1).PerformClick()
+        F = Opened()
+        Type(F, 7, 0, "3")
+        Click(F, "CmdSave")
+        Click(F, "CmdPrint", If(Lang = 0, "معاينة", "Preview"), "")
+        F.Close()
+        Assert.Equal(3.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(50.0, CDbl(Scalar("SELECT [Maden] - [Daen] FROM [ACC_A] WHERE [Code] = '1101'")))
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM [Save]")))
+        L.P(2).PerformClick()
+        Assert.Equal(0, L.DG.RowCount)
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [Maden] - [Daen] FROM [ACC_A] WHERE [Code] = '1101'")))
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM [ACC_E]")))
+        L.Close()
+    End Sub
+
+    ''' <summary>Presses New, Open, Delete or Refresh on a statement list (FrmSList's buttons or a list's P05, P04, P03, P07).</summary>
+    Private Shared Sub List(ByVal L As Form, ByVal What As Integer)
+        If TypeOf L Is FrmSList Then CType(L, FrmSList).P(What).PerformClick() : Exit Sub
+        CType(Member(L, Choose(What + 1, "P05", "P04", "P03", "", "P07")), ToolStripButton).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' A statement through its list: added with two lines for the customer, found and edited
+    ''' (the first line 2 then 3), printed, deleted; Field of item I1 follows the lines by Sign.
+    ''' </summary>
+    Private Shared Sub Flow(ByVal L As Form, ByVal Field As String, ByVal Sign As Integer, Optional ByVal Account As String = "1101", Optional ByVal ToStock As String = "", Optional ByVal C As Integer = 2)
+        L.Show()
+        List(L, 0)
+        Dim F As Form = Opened()
+        If Account <> "" Then Ctl(F, If(C = 2, "SCode", "SName")).Text = Account
+        If C = 1 Then Ctl(F, "Customer").Text = ToStock
+        Type(F, C, 0, "I1") : Type(F, C + 5, 0, "2")
+        Type(F, C, 1, "I2") : Type(F, C + 5, 1, "1")
+        If ToStock <> "" And C = 2 Then Type(F, 10, 0, ToStock) : Type(F, 10, 1, ToStock)
+        Click(F, "CmdSave")
+        F.Close() : List(L, 4)
+        Assert.Equal(1, CType(Member(L, "DG"), DataGridView).RowCount)
+        Assert.Equal(2.0 * Sign, CDbl(Scalar(If(Field.StartsWith("SELECT"), Field, "SELECT [" & Field & "] FROM [Stock_A] WHERE [Code] = 'I1'"))))
+        Assert.Equal(3.0, CDbl(Scalar("SELECT SUM([Qty]) FROM [Stock_G] WHERE [Stock] <> 'الفرع'")))
+        List(L, 1)
+        F = Opened()
+        Type(F, C + 5, 0, "3")
+        Click(F, "CmdSave")
+        Click(F, "CmdPrint", If(xLang = 0, "معاينة", "Preview"), "")
+        F.Close()
+        Assert.Equal(3.0 * Sign, CDbl(Scalar(If(Field.StartsWith("SELECT"), Field, "SELECT [" & Field & "] FROM [Stock_A] WHERE [Code] = 'I1'"))))
+        Assert.Equal(4.0, CDbl(Scalar("SELECT SUM([Qty]) FROM [Stock_G] WHERE [Stock] <> 'الفرع'")))
+        List(L, 2)
+        Assert.Equal(0, CType(Member(L, "DG"), DataGridView).RowCount)
+        Assert.Equal(0.0, CDbl(Scalar(If(Field.StartsWith("SELECT"), Field, "SELECT [" & Field & "] FROM [Stock_A] WHERE [Code] = 'I1'"))))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT SUM([Maden] - [Daen]) FROM [ACC_A]")))
+        L.Close()
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub SalesReturn(ByVal Lang As Byte)
+        Fixture("p4_i12_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA12, CType(New FrmSAE12, Form)), "NumOut1", -1)
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub DeliveryNote(ByVal Lang As Byte)
+        Fixture("p4_i13_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA13, CType(New FrmSAE13, Form)), "NumOut1", 1)
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub GoodsInNote(ByVal Lang As Byte)
+        Fixture("p4_i14_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA14, CType(New FrmSAE14, Form)), "NumIn1", 1, "2101")
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub ReturnOutNote(ByVal Lang As Byte)
+        Fixture("p4_i15_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA15, CType(New FrmSAE15, Form)), "NumOut1", -1)
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub PurchaseRequest(ByVal Lang As Byte)
+        Fixture("p4_i16_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA16, CType(New FrmSAE16, Form)), "NumIn1", 0, "2101")
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub SalesOrder(ByVal Lang As Byte)
+        Fixture("p4_i5_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA5, CType(New FrmSAE5, Form)), "NumOut1", 0)
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub ItemTransfer(ByVal Lang As Byte)
+        Fixture("p4_i41_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA41, CType(New FrmSAE41, Form)), "SELECT [NumNow1] FROM [Stock_B] WHERE [Code] = 'I1' AND [Stock] = 'الفرع'", 1, "", "الفرع")
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub LoadingNote(ByVal Lang As Byte)
+        Fixture("p4_i42_" & Lang) : xLang = Lang
+        Flow(If(Lang = 0, New FrmSAA42, CType(New FrmSAE42, Form)), "SELECT [NumNow1] FROM [Stock_B] WHERE [Code] = 'I1' AND [Stock] = 'الفرع'", 1, "المستودع", "الفرع", 1)
+    End Sub
+
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub AssemblyVoucher(ByVal Lang As Byte)
+        Fixture("p4_i3_" & Lang) : xLang = Lang
+        Dim L As FrmSList = If(Lang = 0, New FrmSAA3, CType(New FrmSAE3, FrmSList))
+        L.Show()
+        L.P(0).PerformClick()
+        Dim F As Form = Opened()
+        Type(F, 2, 0, "I2", 1) : Type(F, 7, 0, "1", 1)
+        Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2)
+        Click(F, "CmdSave")
+        F.Close() : L.P(4).PerformClick()
+        Assert.Equal(1, L.DG.RowCount)
+        Assert.Equal(1.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I2'")))
+        Assert.Equal(2.0, CDbl(Scalar("SELECT [NumIn1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        L.P(1).PerformClick()
+        F = Opened()
+        Type(F, 7, 0, "3", 2)
+        Click(F, "CmdSave")
+        Click(F, "CmdPrint", If(Lang = 0, "معاينة", "Preview"), "")
+        F.Close()
+        Assert.Equal(3.0, CDbl(Scalar("SELECT [NumIn1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        L.P(2).PerformClick()
+        Assert.Equal(0, L.DG.RowCount)
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [NumOut1] + [NumIn1] FROM [Stock_A] WHERE [Code] = 'I2'")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [NumIn1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        L.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The cash point of sale from its list, on the plain screen (FrmQUABELIX21) or the touch
+    ''' screen (FrmQUABELIX22, right 100): items scanned by barcode, paid in cash, found, another
+    ''' item scanned, printed, deleted.
+    ''' </summary>
+    <Theory, InlineData(0, False), InlineData(1, False), InlineData(0, True), InlineData(1, True)>
+    Public Sub PointOfSale(ByVal Lang As Byte, ByVal Touch As Boolean)
+        Fixture("p4_i2_" & Lang & Touch) : xLang = Lang
+        Data_UpDate("Emp_Users", "[U88] = False, [U100] = " & Touch, " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As Form = If(Lang = 0, New FrmSAA2, CType(New FrmSAE2, Form))
+        L.Show()
+        List(L, 0)
+        Dim F As Form = Opened()
+        For Each Code As String In {"I1", "I1", "I2"}
+            Ctl(F, "BBarCode").Text = Code
+        Next
+        Click(F, "CmdCash", "Yes", If(Lang = 0, "طباعة", "Print"))
+        F.Close() : List(L, 4)
+        Assert.Equal(1, CType(Member(L, "DG"), DataGridView).RowCount)
+        Assert.Equal(45.0, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F] WHERE [NoInv] = 'نقاط البيع'")))
+        Assert.Equal(2.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(45.0, CDbl(Scalar("SELECT [Maden] FROM [ACC_A] WHERE [Code] = '1201'")))
+        List(L, 1)
+        F = Opened()
+        Ctl(F, "BBarCode").Text = "I1"
+        Click(F, "CmdCash", "Yes", If(Lang = 0, "طباعة", "Print"))
+        Click(F, "CmdPrint", If(Lang = 0, "معاينة", "Preview"), "")
+        F.Close()
+        Assert.Equal(3.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(55.0, CDbl(Scalar("SELECT [Maden] FROM [ACC_A] WHERE [Code] = '1201'")))
+        List(L, 2)
+        Assert.Equal(0, CType(Member(L, "DG"), DataGridView).RowCount)
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT SUM([Maden] - [Daen]) FROM [ACC_A]")))
+        L.Close()
+    End Sub
+
+    ''' <summary>Each statement command of menu I opens its list or, without the list right, the statement itself.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub MenuI_OpensListOrStatementByRight(ByVal Lang As Byte)
+        Fixture("p4_menu_" & Lang)
+        Dim M As New FrmMain
+        M.Show() : Call_(M, "UnMajeda") : xLang = Lang
+        Dim A As String = If(Lang = 0, "FrmQUABELIX", "FrmVELLANO"), S As String = If(Lang = 0, "FrmSAA", "FrmSAE")
+        For Each Job As String() In {New String() {"11", "69"}, New String() {"12", "69"}, New String() {"13", "79"}, New String() {"14", "79"}, New String() {"15", "-39"},
+                                     New String() {"16", "117"}, New String() {"2", "109"}, New String() {"3", "89"}, New String() {"41", "99"}, New String() {"42", "129"}, New String() {"5", "117"}}
+            For Each ListFirst As Boolean In {True, False}
+                If Val(Job(1)) < 0 Then Users_EmpChk(-Val(Job(1))) = ListFirst Else Users_CheckL(Val(Job(1))) = ListFirst
+                CType(Member(M, "MenuI" & Job(0)), ToolStripMenuItem).PerformClick()
+                Dim F As Form = Opened()
+                Assert.Equal(If(ListFirst, S & Job(0), A & Job(0) & If(Job(0) = "2", "2", "")), F.GetType().Name)
+                F.Close()
+            Next
+        Next
+        M.Close()
+    End Sub
+
+    ''' <summary>An unknown item code fills no line, and an invoice without its customer is refused and not saved.</summary>
+    <Fact>
+    Public Sub SalesInvoice_UnknownItemAndNoCustomer_SaveNothing()
+        Fixture("p4_err") : xLang = 0
+        T_NumRec = 0 : New_Edit(9) = True
+        Dim F As New FrmQUABELIX11
+        F.Show()
+        Answer("")
+        Type(F, 2, 0, "ZZ")
+        Assert.Equal("", F.DG(2, 0).Value & "")
+        Type(F, 2, 0, "I1")
+        Assert.Equal("I1", F.DG(2, 0).Value)
+        Click(F, "CmdSave", "OK")
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM [Stock_F]")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [UNumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        F.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The touch point of sale: a scale label read at the barcode (prefix 21, item 12345, weight
+    ''' 01250 in grams) sells 1.25 of the item; the amount pad then gives 10 % discount.
+    ''' </summary>
+    <Fact>
+    Public Sub PointOfSale_ScaleLabelAndPercentDiscount()
+        Fixture("p4_scale") : xLang = 0
+        For Each N As Integer() In {New Integer() {1, 0}, New Integer() {2, 21}, New Integer() {3, 2}, New Integer() {4, 3}, New Integer() {5, 5}, New Integer() {6, 8}, New Integer() {7, 5}, New Integer() {8, 3}}
+            Data_UpDate("ACC_T", "[Amount] = " & N(1), " Where [Number] = 0 And [Num] = " & N(0))
+        Next
+        Data_UpDate("Stock_A", "[Serial1] = '12345'", " Where [Code] = 'I1'")
+        Data_UpDate("Constants", "[Check23] = True", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        T_NumRec = 0 : New_Edit(18) = True
+        Dim F As New FrmQUABELIX22
+        F.Show()
+        F.BBarCode.Text = "2112345012505"
+        Call_(F, "BBarCode_KeyDown", F.BBarCode, New KeyEventArgs(Keys.Enter))
+        Answer("%", "10")
+        Call_(F, "Label20_Click", F.Label20, EventArgs.Empty)
+        Click(F, "CmdCash", "Yes", "طباعة")
+        Assert.Equal(1.25, CDbl(Scalar("SELECT [Qty] FROM [Stock_G] WHERE [Code] = 'I1'")))
+        Assert.Equal(11.25, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F]")))
+        F.Close()
+    End Sub
+
+    ''' <summary>A statement saved without posting moves only the unposted counts, not the stock or the accounts.</summary>
+    <Fact>
+    Public Sub SalesInvoice_NotPosted_MovesOnlyUnpostedCounts()
+        Fixture("p4_unposted") : xLang = 0
+        Data_UpDate("Constants", "[Check12] = False, [Check37] = True", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        T_NumRec = 0 : New_Edit(9) = True
+        Dim F As New FrmQUABELIX11
+        F.Show()
+        F.SCode.Text = "1101"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Click(F, "CmdSave", "No")
+        Assert.Equal("غير مرحل", Scalar("SELECT [SSend] FROM [Stock_F]"))
+        Assert.Equal(2.0, CDbl(Scalar("SELECT [UNumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT SUM([Maden]) FROM [ACC_A]")))
+        F.Close()
+    End Sub
+
+End Class
