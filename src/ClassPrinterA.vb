@@ -3,25 +3,60 @@ Imports System.Drawing.Printing
 ''' <summary>
 ''' Prints a list's grid as it is shown: Header above, the visible columns with their captions and
 ''' rows, Footer below the last row, over as many pages as it takes. The print preview comes
-''' first; its printer button prints. Arabic (xLang = 0) runs right to left.
+''' first (drawn here: it needs no printer); its button prints. Arabic (xLang = 0) runs right to left.
 ''' </summary>
 Public Class ClassPrinterA
     Private Shared Grid As DataGridView
     Private Shared NextRow As Integer
 
     Public Shared Sub Print_DataGridView(ByVal DG As DataGridView)
-        Using Doc As PrintDocument = Document(DG), Dlg As New PrintPreviewDialog
-            Dlg.Document = Doc
-            Dlg.WindowState = FormWindowState.Maximized
-            Dlg.ShowDialog()
+        Using Preview As New Form, Doc As PrintDocument = Document(DG)
+            Preview.Text = Header : Preview.WindowState = FormWindowState.Maximized : Preview.ShowInTaskbar = False
+            Dim Sheets As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .BackColor = Color.Gray}
+            For Each Page As Bitmap In Pages(DG)
+                Sheets.Controls.Add(New PictureBox With {.Image = Page, .SizeMode = PictureBoxSizeMode.AutoSize})
+            Next
+            Dim Print_Button As New Button With {.Text = If(xLang = 0, "طباعة", "Print"), .Dock = DockStyle.Top}
+            AddHandler Print_Button.Click, Sub() Print(Doc)
+            Preview.Controls.AddRange({Sheets, Print_Button})
+            Preview.ShowDialog()
         End Using
     End Sub
 
+    ''' <summary>The pages of DG drawn as A4 sheets at 100 dots an inch, for the preview.</summary>
+    Friend Shared Function Pages(ByVal DG As DataGridView) As List(Of Bitmap)
+        Grid = DG : NextRow = 0
+        Pages = New List(Of Bitmap)
+        Do
+            Dim Sheet As New Bitmap(827, 1169)
+            Sheet.SetResolution(100, 100)
+            Dim E As PrintPageEventArgs
+            Using G As Graphics = Graphics.FromImage(Sheet)
+                G.Clear(Color.White)
+                E = New PrintPageEventArgs(G, New Rectangle(50, 50, 727, 1069), New Rectangle(0, 0, 827, 1169), Nothing)
+                Print_Page(Nothing, E)
+            End Using
+            Pages.Add(Sheet)
+            If Not E.HasMorePages Then Exit Do
+        Loop
+    End Function
+
+    Private Shared Sub Print(ByVal Doc As PrintDocument)
+        Try
+            Using Dlg As New PrintDialog With {.Document = Doc, .UseEXDialog = True}
+                If Dlg.ShowDialog() = DialogResult.OK Then Doc.Print()
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, STitle)
+        End Try
+    End Sub
+
     ''' <summary>The document that prints DG.</summary>
-    Friend Shared Function Document(ByVal DG As DataGridView) As PrintDocument
-        Grid = DG
+    Private Shared Function Document(ByVal DG As DataGridView) As PrintDocument
         Dim Doc As New PrintDocument With {.DocumentName = Header}
-        AddHandler Doc.BeginPrint, Sub() NextRow = 0
+        AddHandler Doc.BeginPrint, Sub()
+                                       Grid = DG : NextRow = 0
+                                   End Sub
         AddHandler Doc.PrintPage, AddressOf Print_Page
         Return Doc
     End Function

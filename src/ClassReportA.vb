@@ -114,9 +114,9 @@ Public Class ClassReportA
                 MsgBox("تم حفظ التقرير بنجاح", MsgBoxStyle.Exclamation, STitle)
             ElseIf (Door.Send_Email = True) Then
                 Dim MailDiskOptions As New CrystalDecisions.Shared.DiskFileDestinationOptions
-                ' The e-mail copy goes to the TEMP folder under the startup path, named after the
+                ' The e-mail copy goes to the Temp folder under the startup path, named after the
                 ' report. A later export with the same report name writes to the same path.
-                MailDiskOptions.DiskFileName = Application.StartupPath & "\TEMP\" & Door.Report_Name & ".PDF"
+                MailDiskOptions.DiskFileName = Application.StartupPath & "\Temp\" & Door.Report_Name & ".PDF"
                 Dim MailExpOptions As CrystalDecisions.Shared.ExportOptions = Rep.ExportOptions
                 With MailExpOptions
                     .DestinationOptions = MailDiskOptions
@@ -219,7 +219,7 @@ Public Class ClassReportA
                 MsgBox("تم حفظ التقرير بنجاح", MsgBoxStyle.Exclamation, STitle)
             ElseIf (Door.Send_Email = True) Then
                 Dim MailDiskOptions As New CrystalDecisions.Shared.DiskFileDestinationOptions
-                MailDiskOptions.DiskFileName = Application.StartupPath & "\TEMP\" & Door.Report_Name & ".PDF"
+                MailDiskOptions.DiskFileName = Application.StartupPath & "\Temp\" & Door.Report_Name & ".PDF"
                 Dim MailExpOptions As CrystalDecisions.Shared.ExportOptions = Rep.ExportOptions
                 With MailExpOptions
                     .DestinationOptions = MailDiskOptions

@@ -142,8 +142,8 @@ Public Class ClassReportE
                 ElseIf _FrmReportE.Send_Email = True Then
                     DiskOpts_Mail = New DiskFileDestinationOptions
                     ' Every e-mail export for the same report name writes to the same file under
-                    ' TEMP, replacing the last one.
-                    DiskOpts_Mail.DiskFileName = Application.StartupPath & "\TEMP\" & _FrmReportE.Report_Name & ".PDF"
+                    ' Temp, replacing the last one.
+                    DiskOpts_Mail.DiskFileName = Application.StartupPath & "\Temp\" & _FrmReportE.Report_Name & ".PDF"
                     CrExportOptions_Mail = objRpt.ExportOptions
                     With CrExportOptions_Mail
                         .DestinationOptions = DiskOpts_Mail
@@ -283,7 +283,7 @@ Public Class ClassReportE
 
                 ElseIf _FrmReportE.Send_Email = True Then
                     DiskOpts_Mail = New DiskFileDestinationOptions
-                    DiskOpts_Mail.DiskFileName = Application.StartupPath & "\TEMP\" & _FrmReportE.Report_Name & ".PDF"
+                    DiskOpts_Mail.DiskFileName = Application.StartupPath & "\Temp\" & _FrmReportE.Report_Name & ".PDF"
                     CrExportOptions_Mail = objRpt.ExportOptions
                     With CrExportOptions_Mail
                         .DestinationOptions = DiskOpts_Mail

@@ -26,7 +26,7 @@ Public Class ExpExcelA
         Cancel_Button.DialogResult = DialogResult.Cancel : CancelButton = Cancel_Button
         AddHandler Browse_Button.Click, AddressOf Browse_Click
         AddHandler Export_Button.Click, AddressOf Export_Click
-        Controls.AddRange({File_Box, Browse_Button, Export_Button, Cancel_Button})
+        Controls.AddRange({File_Box, Export_Button, Cancel_Button, Browse_Button})
         File_Box.Text = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Excel.xlsx")
     End Sub
 

@@ -26,7 +26,7 @@ Public Class FrmExcelA
         Yes_Button.DialogResult = DialogResult.Yes : Cancel_Button.DialogResult = DialogResult.Cancel : CancelButton = Cancel_Button
         AddHandler Browse_Button.Click, AddressOf Browse_Click
         AddHandler Open_Button.Click, AddressOf Open_Click
-        Top.Controls.AddRange({File_Box, Browse_Button, Open_Button, Yes_Button, Cancel_Button})
+        Top.Controls.AddRange({File_Box, Open_Button, Yes_Button, Cancel_Button, Browse_Button})
         DG.Dock = DockStyle.Fill : DG.AllowUserToAddRows = False
         Controls.AddRange({DG, Top})
     End Sub

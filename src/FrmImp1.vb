@@ -20,7 +20,7 @@ Public Class FrmImp1
         AddHandler Browse_Button.Click, AddressOf Browse_Click
         AddHandler BackUp_Button.Click, AddressOf BackUp_Click
         AddHandler Restore_Button.Click, AddressOf Restore_Click
-        Controls.AddRange({File_Box, Browse_Button, BackUp_Button, Restore_Button, Close_Button})
+        Controls.AddRange({File_Box, BackUp_Button, Restore_Button, Close_Button, Browse_Button})
     End Sub
 
     Private Sub Me_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged

@@ -154,13 +154,12 @@ Public Class FrmListBase
             Next
             If Used = "" Then
                 Delete_Row(Val(Row("Number").ToString), Row)
-                DG.Rows.Remove(R)
             Else
                 MsgBox(IIf(Arabic, "لا تستطيع حذف " & Row(UsedKey).ToString & " لأنه مستخدم في ", "You can't delete " & Row(UsedKey).ToString & ", it is used in ") & Used, MsgBoxStyle.Exclamation, STitle)
             End If
         Next
         Me.Cursor = Cursors.Default
-        S_Enabled()
+        Flex_Ref()
     End Sub
 
     ''' <summary>Opens the card on Number Num (0 for a new row) and refreshes the list after a save.</summary>

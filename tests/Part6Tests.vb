@@ -161,7 +161,7 @@ Public Class Part6Tests
         OnDialog(Sub(D)
                      D.Controls(0).Text = File
                      OnDialog(Sub(M) M.Close(), D)
-                     CType(D.Controls(2), Button).PerformClick()
+                     CType(D.Controls(1), Button).PerformClick()
                  End Sub)
         F.GetType().GetMethod("P09_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
         Assert.True(IO.File.Exists(File))
