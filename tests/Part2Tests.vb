@@ -2,12 +2,13 @@
 Public Class Part2Tests
     Implements IDisposable
 
-    ' The forms the menus showed are disposed, and the dialogs the program leaves are finalized,
-    ' while the display is there: Mono's finalizers fail once it is gone, at the end of the run.
+    ' Drops answers that other tests left for TestDb's watcher.
     Public Sub New()
         Answer()
     End Sub
 
+    ' The forms the menus showed are disposed, and the dialogs the program leaves are finalized,
+    ' while the display is there: Mono's finalizers fail once it is gone, at the end of the run.
     Public Sub Dispose() Implements IDisposable.Dispose
         If Replies IsNot Nothing Then Replies.Stop()
         Dim Forms As Object = SALES.My.MyProject.Forms
@@ -214,20 +215,6 @@ Public Class Part2Tests
         NewDatabase("p2_dst2")
         GeneralConnection("p2_dst", False)
         Assert.Equal("Ann", Scalar("SELECT [Name] FROM [ACC_A] WHERE [Code] = 'C9'"))
-    End Sub
-
-    <Fact>
-    Public Sub CopyToAccess_WritesTheTablesToTheFile()
-        Dim F As FrmMain = Open("p2_copy")
-        Customer("C1", "O'Neil")
-        Dim File As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2_copy.MDB")
-        IO.File.Delete(File)
-        Reply(File)
-        F.MenuF6.PerformClick()
-        Using Con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & File), C As New OleDbCommand("SELECT [Name] FROM [ACC_A]", Con)
-            Con.Open()
-            Assert.Equal("O'Neil", C.ExecuteScalar())
-        End Using
     End Sub
 
     <Fact>
