@@ -75,7 +75,7 @@ Partial Public Class FrmANE6
 
         Call Is_Older()
 
-        If Ok = True Then
+        If Ok And Oky1 And Oky2 Then
             Dim Show_Win As Boolean
             ' A change to the code, name, group or either type decides whether the renames below
             ' run.
