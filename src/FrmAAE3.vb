@@ -243,9 +243,9 @@ Public Class FrmAAE3
         ' Captions and widths can only be applied once binding has created the columns.
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
-            TQty.Text = "Paths Total : " & DG.Rows.Count
+            TQty.Text = "Salesmen Total : " & DG.Rows.Count
         Else
-            TQty.Text = "Paths Total : 0"
+            TQty.Text = "Salesmen Total : 0"
         End If
         Me.Cursor = Cursors.Default
     End Sub
@@ -325,9 +325,9 @@ Public Class FrmAAE3
             Call Close_Net()
 
             If DG.RowCount > 0 Then
-                TQty.Text = "Paths Total : " & DG.Rows.Count
+                TQty.Text = "Salesmen Total : " & DG.Rows.Count
             Else
-                TQty.Text = "Paths Total : 0"
+                TQty.Text = "Salesmen Total : 0"
             End If
         End If
     End Sub

@@ -10,7 +10,7 @@ Public Class FrmALA6
         STableName = "Stock_A" : NameField = "NameA" : HasGroup = True : IsSearch = True : SWhereFix = SSP(1) : NCard = 3
         R_Edit = 12 : R_New = 13
         SFields = "[Code], [NameA], [SGroup], [Mensure], [Color], [NumNow1], [SSelect]"
-        SCaptions = {"الرمز", "اسم المادة", "المجموعة", "الوحدة", "اللون", "الكمية", "#"}
+        SCaptions = {"الرمز", "اسم المادة", "المجموعة", "القياس", "اللون", "الكمية", "#"}
         SHeader = "البحث عن مادة" : SCount = "عدد المواد : "
     End Sub
 

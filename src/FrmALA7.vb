@@ -98,7 +98,7 @@ Public Class FrmALA7
         DT.Clear()
 
         If DatabaseType = DBType.SqlServer Then
-            GSQLCmd = New SqlCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName] FROM Emp_A Where [CCode] Like @CCode And [Customer] Like @Customer And [UserName] Like @UserName And [Note] Like @Note And [Shift] Like @Shift Order By [CCode]", GSQLConnection)
+            GSQLCmd = New SqlCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName], [Note] FROM Emp_A Where [CCode] Like @CCode And [Customer] Like @Customer And [UserName] Like @UserName And [Note] Like @Note And [Shift] Like @Shift Order By [CCode]", GSQLConnection)
             ' Each filter is wrapped in % so an empty box matches any value. A row with NULL in
             ' any filtered column never matches, because NULL LIKE is not true.
             GSQLCmd.Parameters.AddWithValue("@CCode", "%" & CCode.Text & "%")
@@ -119,7 +119,7 @@ Public Class FrmALA7
         ElseIf DatabaseType = DBType.Access Then
             ' OleDb binds ? placeholders by position and ignores the names, so parameters must be
             ' added in the same order as the placeholders in the WHERE clause.
-            AccessCmd = New OleDbCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName] FROM Emp_A Where [CCode] Like ? And [Customer] Like ? And [UserName] Like ? And [Note] Like ? And [Shift] Like ? Order By [CCode]", AccessConnection)
+            AccessCmd = New OleDbCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName], [Note] FROM Emp_A Where [CCode] Like ? And [Customer] Like ? And [UserName] Like ? And [Note] Like ? And [Shift] Like ? Order By [CCode]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@CCode", "%" & CCode.Text & "%")
             AccessCmd.Parameters.AddWithValue("@Customer", "%" & Customer.Text & "%")
             AccessCmd.Parameters.AddWithValue("@UserName", "%" & UserName.Text & "%")
@@ -134,7 +134,7 @@ Public Class FrmALA7
             S_Enabled()
 
         ElseIf DatabaseType = DBType.MySQL Then
-            MySQLCmd = New MySqlCommand("SELECT Number, Ccode, Customer, Shift, Date, LastDate, Times, UserName FROM Emp_A Where CCode Like @CCode And Customer Like @Customer And UserName Like @UserName And Note Like @Note And Shift Like @Shift Order By CCode", MySQLConnection)
+            MySQLCmd = New MySqlCommand("SELECT Number, Ccode, Customer, Shift, Date, LastDate, Times, UserName, Note FROM Emp_A Where CCode Like @CCode And Customer Like @Customer And UserName Like @UserName And Note Like @Note And Shift Like @Shift Order By CCode", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", "%" & CCode.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@Customer", "%" & Customer.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@UserName", "%" & UserName.Text & "%")

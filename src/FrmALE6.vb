@@ -4,7 +4,7 @@ Public Class FrmALE6
 
     Public Sub New()
         Arabic = False
-        SCaptions = {"Code", "Name", "Group", "Unit", "Color", "Qty", "#"}
+        SCaptions = {"Code", "Name", "Group", "Size", "Color", "Qty", "#"}
         SHeader = "Find a Product" : SCount = "Products : "
     End Sub
 

@@ -150,7 +150,7 @@ Public Class FrmANE1
                 MsgBox("Supplier code entry already exists, will be changed automatically, save again !", vbExclamation, STitle)
                 ' The code belongs to another record, so a new one is proposed and the user must
                 ' save again.
-                SCode.Text = Read_SCode("", "", "", "1", True, "ACC_A") : SCode.Focus()
+                SCode.Text = Read_SCode("", "", "", "2", True, "ACC_A") : SCode.Focus()
                 Ok = False
             End If
         End If

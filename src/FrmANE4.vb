@@ -7,6 +7,8 @@ Public Class FrmANE4
     Dim Ok As Boolean = False
     Dim LCode As String, LName As String
     Dim FileName As String
+    ' The card's title and messages; FrmANA4 sets them in Arabic.
+    Protected SCard As String = "Group Card / ", SNew As String = "New", SMsg() As String = {"Type the group code !", "Type the group name !", "Code or group name already exists"}
     Private Sub Fill_Card()
         ' Errors are skipped, so a missing photo file does not stop the rest of the card from
         ' filling.
@@ -21,7 +23,7 @@ Public Class FrmANE4
         SCode.Text = Read_SCode_Stock("Stock_W")
         Picx1.ImageLocation = "" : Picx1.Refresh()
 
-        Me.Text = "Group Card / New"
+        Me.Text = SCard & SNew
 
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec : GDR = GSQLCmd.ExecuteReader : GDR.Read()
@@ -38,7 +40,7 @@ Public Class FrmANE4
                     UserName.Checked = True
                 End If
 
-                Me.Text = "Group Card / " & GDR.Item("LastDate")
+                Me.Text = SCard & GDR.Item("LastDate")
                 Picx1.Load(Users_Text04 & FileName)
             End If
             GDR.Close()
@@ -55,7 +57,7 @@ Public Class FrmANE4
                     UserName.Checked = True
                 End If
 
-                Me.Text = "Group Card / " & AccessDR.Item("LastDate")
+                Me.Text = SCard & AccessDR.Item("LastDate")
                 Picx1.Load(Users_Text04 & FileName)
             End If
             AccessDR.Close()
@@ -72,7 +74,7 @@ Public Class FrmANE4
                     UserName.Checked = True
                 End If
 
-                Me.Text = "Group Card / " & MyDR.Item("LastDate")
+                Me.Text = SCard & MyDR.Item("LastDate")
                 Picx1.Load(Users_Text04 & FileName)
             End If
             MyDR.Close()
@@ -159,10 +161,10 @@ Public Class FrmANE4
         If UserName.Checked = True Then gStr = "X"
 
         If SCode.Text.Trim = "" Then
-            MsgBox("Type the group code !", MsgBoxStyle.Exclamation, STitle)
+            MsgBox(SMsg(0), MsgBoxStyle.Exclamation, STitle)
             SCode.Focus() : SCode.SelectAll() : Ok = False
         ElseIf SName.Text.Trim = "" Then
-            MsgBox("Type the group name !", MsgBoxStyle.Exclamation, STitle)
+            MsgBox(SMsg(1), MsgBoxStyle.Exclamation, STitle)
             SName.Focus() : SName.SelectAll() : Ok = False
         Else
             Call Is_Older()
@@ -190,7 +192,7 @@ Public Class FrmANE4
                 LCode = SCode.Text : LName = SName.Text
                 Is_Save(7) = True : SCode.Focus()
             Else
-                MsgBox("Code or group name already exists", MsgBoxStyle.Exclamation, STitle)
+                MsgBox(SMsg(2), MsgBoxStyle.Exclamation, STitle)
                 SCode.Focus() : Ok = False
             End If
         End If

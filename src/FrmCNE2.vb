@@ -73,7 +73,7 @@ Public Class FrmCNE2
             Next
             Data_UpDate("Emp_Users", Up & "[U100] = " & ChkEmpList(100), " Where [Number] = " & NumRec)
             Up = ""
-            For i = 85 To 98
+            For i = 85 To 99
                 Up += "[U" & Trim(Str(i)) & "] = " & ChkEmpList(i) & ", "
             Next
             Data_UpDate("Emp_Users", Up & "[U100] = " & ChkEmpList(100), " Where [Number] = " & NumRec)

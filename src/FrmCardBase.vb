@@ -68,7 +68,7 @@ Public Class FrmCardBase
         End If
         For Each F As String In SUnique
             Dim T As TextBox = Boxes(Array.IndexOf(SFieldNames, F))
-            If Read_Table("SELECT [Number] FROM [" & STableName & "] WHERE [" & F & "] = @P0 AND [Number] <> @P1", T.Text.Trim, NumRec).Rows.Count > 0 Then
+            If T.Text.Trim <> "" AndAlso Read_Table("SELECT [Number] FROM [" & STableName & "] WHERE [" & F & "] = @P0 AND [Number] <> @P1", T.Text.Trim, NumRec).Rows.Count > 0 Then
                 MsgBox(IIf(Arabic, "القيمة المدخلة موجودة مسبقاً : ", "This value already exists : ") & T.Text, MsgBoxStyle.Exclamation, STitle)
                 T.Focus() : Exit Sub
             End If

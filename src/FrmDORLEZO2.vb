@@ -81,7 +81,7 @@ Public Class FrmDORLEZO2
             Next
             Call Data_UpDate("Emp_Users", SRec & "[U100] = " & ChkEmpList(100), " Where [Number] = " & NumRec)
             SRec = ""
-            For I = 85 To 98
+            For I = 85 To 99
                 SRec += "[U" & Trim(Str(I)) & "] = " & ChkEmpList(I) & ", "
             Next
             Call Data_UpDate("Emp_Users", SRec & "[U100] = " & ChkEmpList(100), " Where [Number] = " & NumRec)

@@ -120,6 +120,27 @@ Public Class Part3Tests
         F.Close()
     End Sub
 
+    ''' <summary>
+    ''' The English supplier card, given a code a customer already holds, refuses it and proposes
+    ''' the next supplier code (Mos = 2), not the next customer code.
+    ''' </summary>
+    <Fact>
+    Public Sub Suppliers_English_CodeUsed_ProposesASupplierCode()
+        Dim F = Start("p3_a1_code", 1)
+        Data_Insert("ACC_A", "[Code], [Name], [Mos]", "'1001', 'Customer', 1")
+        F.MenuA1.PerformClick()
+        Dim L As Form = Last()
+        Click(L, "P05")
+        Dim C As Form = Last()
+        CType(M(C, "SCode"), Control).Text = "1001"
+        CType(M(C, "SName"), Control).Text = "Supplier" : CType(M(C, "SMoney"), Control).Text = "Dinar"
+        Click(C, "CmdSave")
+        Assert.Equal("0001", CType(M(C, "SCode"), Control).Text)
+        Assert.Equal(0L, Count("[ACC_A] WHERE [Mos] = 2"))
+        C.Close() : L.Close()
+        F.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub Customers(ByVal Lang As Byte)
         Dim F = Start("p3_a2_" & Lang, Lang)
@@ -184,10 +205,10 @@ Public Class Part3Tests
                       L.P05.PerformClick()
                       Dim C As FrmCardBase = Last()
                       C.CmdSave.PerformClick()                                  ' no name
-                      C.Boxes(0).Text = "Main" : C.Boxes(1).Text = "1" : C.CmdSave.PerformClick()
+                      C.Boxes(0).Text = "Main" : C.CmdSave.PerformClick()                         ' no code
                       Data_Insert("Stock_B", "[Number], [Code], [Stock], [NumNow1]", "1, '1001', 'Main', 5")
                       C.CmdNew.PerformClick()
-                      C.Boxes(0).Text = "Main" : C.Boxes(1).Text = "2" : C.CmdSave.PerformClick()  ' a name already used
+                      C.Boxes(0).Text = "Main" : C.CmdSave.PerformClick()   ' a name already used
                       C.Boxes(0).Text = "Shop" : C.CmdSave.PerformClick() : C.Close()
                       L.P07.PerformClick()
                       L.DG.CurrentCell = L.DG(1, 0) : L.P04.PerformClick()
@@ -332,6 +353,7 @@ Public Class Part3Tests
         If Lang = 0 Then Modal(Of FrmDORLEZO2)(F.MenuC2, Act) Else Modal(Of FrmCNE2)(F.MenuC2, Act)
         Assert.Equal(1L, Count("[Users] WHERE [UserName] = 'Sara' AND [PassWord] = '123'"))
         Assert.Equal(2L, Count("[Emp_Users]"))
+        Assert.Equal(0L, Count("[Emp_Users] WHERE [U99] = " & Change_To_String(False)))  ' a new user gets every right
         Assert.True(Users_Login("Sara", "123"))
         F.Close()
     End Sub
