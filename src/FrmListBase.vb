@@ -209,10 +209,14 @@ Public Class FrmListBase
         Flex_Ref()
     End Sub
 
-    ''' <summary>Enter or a double click takes the row: a search list hands it back (OK), a list opens its card.</summary>
-    Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
-        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then e.SuppressKeyPress = True : Take_Row()
-    End Sub
+    ''' <summary>
+    ''' Enter or a double click takes the row: a search list hands it back (OK), a list opens its card.
+    ''' Enter is taken before the grid sees it, or the grid would first move on to the next row.
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If keyData = Keys.Enter And DG.Focused And DG.RowCount > 0 Then Take_Row() : Return True
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
     Private Sub DG_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDoubleClick
         If DG.RowCount > 0 Then Take_Row()
