@@ -666,13 +666,13 @@ Public Class FrmIAA1
             If DatabaseType = 1 Then
                 AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= #" & Format(FDate.Value, R_Date) & "# And ACC_D_E.E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
-                DT2.Load(AccessDR)
+                Load_Joined(DT2, AccessDR, "ACC_D_E", "Stock_F")
                 AccessDR.Close()
             Else
                 If DatabaseType = 2 Then
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader
-                    DT2.Load(MyDR)
+                    Load_Joined(DT2, MyDR, "ACC_D_E", "Stock_F")
                     MyDR.Close()
                 End If
             End If
@@ -690,13 +690,13 @@ Public Class FrmIAA1
             If DatabaseType = 1 Then
                 AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
-                DT1.Load(AccessDR)
+                Load_Joined(DT1, AccessDR, "ACC_D_E", "Stock_F")
                 AccessDR.Close()
             Else
                 If DatabaseType = 2 Then
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader
-                    DT1.Load(MyDR)
+                    Load_Joined(DT1, MyDR, "ACC_D_E", "Stock_F")
                     MyDR.Close()
                 End If
             End If

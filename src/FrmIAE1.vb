@@ -621,7 +621,7 @@ Public Class FrmIAE1
                                      Format(TDate.Value, R_Date) & "# And " & S1 & S2 & S3 & _
                                      " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
-            DT2.Load(AccessDR)
+            Load_Joined(DT2, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
@@ -629,7 +629,7 @@ Public Class FrmIAE1
                                      Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & _
                                      " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
-            DT2.Load(MyDR)
+            Load_Joined(DT2, MyDR, "ACC_D_E", "Stock_F")
             MyDR.Close()
         End If
         If DatabaseType = 0 Then
@@ -646,14 +646,14 @@ Public Class FrmIAE1
                                      " WHERE " & S1 & S3 & _
                                      " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
-            DT1.Load(AccessDR)
+            Load_Joined(DT1, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                      " WHERE " & S1 & S3 & _
                                      " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
-            DT1.Load(MyDR)
+            Load_Joined(DT1, MyDR, "ACC_D_E", "Stock_F")
             MyDR.Close()
         End If
 

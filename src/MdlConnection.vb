@@ -277,6 +277,28 @@ Public Module MdlConnection
         If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
     End Sub
 
+    ''' <summary>
+    ''' Loads the rows of a join of two tables into DT as Jet names their columns, which the
+    ''' statement forms read: a name that both tables give is Table.Name (ACC_D_E.NoInv), the first
+    ''' one of First, the second of Second; any other keeps its own name.
+    ''' </summary>
+    Public Sub Load_Joined(ByVal DT As DataTable, ByVal R As IDataReader, ByVal First As String, ByVal Second As String)
+        Dim Names(R.FieldCount - 1) As String, V(R.FieldCount - 1) As Object
+        For I As Integer = 0 To R.FieldCount - 1
+            Names(I) = R.GetName(I)
+            For J As Integer = 0 To R.FieldCount - 1
+                If J <> I And String.Equals(R.GetName(J), Names(I), StringComparison.OrdinalIgnoreCase) Then Names(I) = IIf(J > I, First, Second) & "." & Names(I) : Exit For
+            Next
+            If Not DT.Columns.Contains(Names(I)) Then DT.Columns.Add(Names(I), R.GetFieldType(I))
+        Next
+        Do While R.Read()
+            R.GetValues(V)
+            Dim Row As DataRow = DT.NewRow()
+            For I As Integer = 0 To V.Length - 1 : Row(Names(I)) = V(I) : Next
+            DT.Rows.Add(Row)
+        Loop
+    End Sub
+
     ''' <summary>Fills table TableName of DSet with the rows of SQL, replacing the rows it held.</summary>
     Public Sub Read_To_DataSet(ByVal SQL As String, ByVal TableName As String, ByRef DSet As DataSet)
         If DSet.Tables.Contains(TableName) Then DSet.Tables(TableName).Clear()

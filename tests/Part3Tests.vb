@@ -141,6 +141,24 @@ Public Class Part3Tests
         F.Close()
     End Sub
 
+    ''' <summary>The supplier card's statement names each entry's document, a column its join gives twice.</summary>
+    <Fact>
+    Public Sub SupplierStatement_NamesEachEntrysDocument()
+        Dim F = Start("p3_a1_st", 1)
+        Data_Insert("ACC_A", "[Code], [Name], [Mos], [Money]", "'2001', 'Supplier', 2, 'Dinar'")
+        Data_Insert("ACC_D", "[Number], [NumB], [NumInv], [Code], [NoInv], [NoInvE], [SSend], [SP], [Money]", "7, 7, 31, 1, 'سند قبض', 'Receipt', 'مرحل', False, 'Dinar'")
+        Data_Insert("ACC_E", "[Number], [Num], [Code], [Date], [Maden], [Daen], [Money]", "7, 1, '2001', '" & Format(Today, S_Date) & "', 50, 0, 'Dinar'")
+        F.MenuA1.PerformClick()
+        Dim L As Form = Last()
+        Dim DG As DataGridView = M(L, "DG")
+        DG.CurrentCell = DG(1, 0) : Click(L, "P04")
+        Click(Last(), "CmdMove")
+        Click(Last(), "CmdOk")
+        DG = M(Last(), "DG")
+        Assert.Contains(DG.Rows.Cast(Of DataGridViewRow), Function(R) R.Cells.Cast(Of DataGridViewCell).Any(Function(C) "" & C.Value = "Receipt"))
+        F.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub Customers(ByVal Lang As Byte)
         Dim F = Start("p3_a2_" & Lang, Lang)
