@@ -47,7 +47,9 @@ Public Module TestDb
     Private Watcher As Timer
 
     Private Sub Watch(ByVal sender As Object, ByVal e As EventArgs)
-        For Each F As Form In Application.OpenForms
+        ' The newest modal form is the one waiting for an answer; an older one may be left by another test.
+        For I As Integer = Application.OpenForms.Count - 1 To 0 Step -1
+            Dim F As Form = Application.OpenForms(I)
             If Not F.Modal OrElse Not F.Visible Then Continue For
             If Pending.Count = 0 AndAlso Not F.GetType().FullName.Contains("MessageBox") Then Continue For
             Dim Buttons As New List(Of Button)
