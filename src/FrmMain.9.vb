@@ -110,7 +110,7 @@ Partial Public Class FrmMain
         SP2.Enabled = Control.IsKeyLocked(Keys.CapsLock)
         SP3.Enabled = Control.IsKeyLocked(Keys.NumLock)
         SP4.Enabled = Control.IsKeyLocked(Keys.Scroll)
-        SP5.Text = Format(Now, "hh:mm:ss")
+        SP5.Text = Format(Now, "HH:mm:ss")
         SP6.Text = Format(Now, R_Date)
         If Panel_Open And DataName <> "" Then
             Panel_Open = False
