@@ -4,7 +4,6 @@
 ''' so that the test drives them after the click; the menus that always open modal are driven by
 ''' Modal. A message box nobody answers is closed and its text kept in Unexpected.
 ''' </summary>
-<ForgetAnswers>
 Public Class Part3Tests
 
     Private Shared Function Start(ByVal Name As String, ByVal Lang As Byte) As FrmMain
