@@ -369,15 +369,15 @@ Public Class FrmINA2
             Data_UpDate("ACC_A", "[Date] = '" & Format(T_Date, S_Date) & _
             "'", " Where [Number] = " & NumCode)
             If DatabaseType = 0 Then
-                Data_UpDate("ACC_E", "[Velverio] = 'True'", " Where [Date] >= '" & _
+                Data_UpDate("ACC_E", "[Abeer] = 'True'", " Where [Date] >= '" & _
     Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & _
     "' And [NumCode] = " & NumCode)
             ElseIf DatabaseType = 1 Then
-                Data_UpDate("ACC_E", "[Velverio] = True", " Where [Date] >= #" & _
+                Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= #" & _
     Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & _
     "# And [NumCode] = " & NumCode)
             ElseIf DatabaseType = 2 Then
-                Data_UpDate("ACC_E", "[Velverio] = True", " Where [Date] >= '" & _
+                Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= '" & _
     Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & _
     "' And [NumCode] = " & NumCode)
             End If

@@ -150,6 +150,32 @@ Public Class Part5Tests
         C.CmdSave.PerformClick() : C.Close()
         Assert.Equal(120.0, CDbl(Scalar("SELECT [SolPay] FROM [Stock_F] WHERE [Number] = " & Inv)))
         Assert.Equal(120.0, Balance("1101", "Daen"))
+        Assert.Equal(120.0, CDbl(Scalar("SELECT SUM([Daen]) FROM [ACC_E]")))   ' the payment keeps its line
+        L.P07.PerformClick()
+        Assert.Equal(1, L.DG.RowCount)
+        L.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SettlingInvoices_EditThroughTheCard_KeepsThePaymentLine()
+        Setup("p5_q2a")
+        Dim Inv As Integer = New_Invoice()
+        Dim L As New FrmQAA2
+        L.Show()
+        L.P05.PerformClick()
+        Dim M = Card(Of FrmQMA2)()
+        Run(M, "Check_Wafa", "S1", 3, 0)
+        Run(M, "S_Save")
+        M.Close()
+        L.P07.PerformClick()
+        L.P04.PerformClick()
+        Dim C = Card(Of FrmQNA2)()
+        C.Amount.Text = "60"
+        C.CmdSave.PerformClick() : C.Close()
+        Assert.Equal(60.0, CDbl(Scalar("SELECT [SolPay] FROM [Stock_F] WHERE [Number] = " & Inv)))
+        Assert.Equal(60.0, CDbl(Scalar("SELECT SUM([Daen]) FROM [ACC_E]")))
+        L.P07.PerformClick()
+        Assert.Equal(1, L.DG.RowCount)
         L.Close()
     End Sub
 
