@@ -51,7 +51,7 @@ Namespace Global.ADODB
         Private ReadOnly Rows As New List(Of Object())
         Private ReadOnly Ids As New List(Of Long)
         Private ReadOnly Changed As New List(Of Integer)
-        Private ReadOnly Dated As New List(Of Boolean)
+        Private ReadOnly Types As New List(Of String)
         Private Pos As Integer
 
         Public ReadOnly Property State As Integer
@@ -81,7 +81,7 @@ Namespace Global.ADODB
             Using C As New SALES.OleDbCommand(Regex.Replace(Source, "^\s*SELECT\s+\*", "SELECT rowid AS [Jet_RowId], *", RegexOptions.IgnoreCase), ActiveConnection.Jet), R As SALES.OleDbDataReader = C.ExecuteReader()
                 For I As Integer = 1 To R.FieldCount - 1
                     Names.Add(R.GetName(I))
-                    Dated.Add(R.GetDataTypeName(I).ToUpper().Contains("DATE"))
+                    Types.Add(R.GetDataTypeName(I).ToUpper())
                 Next
                 Do While R.Read()
                     Dim V(R.FieldCount - 1) As Object
@@ -96,7 +96,7 @@ Namespace Global.ADODB
 
         Public Sub Close()
             Con = Nothing
-            Names.Clear() : Dated.Clear() : Rows.Clear() : Ids.Clear() : Changed.Clear()
+            Names.Clear() : Types.Clear() : Rows.Clear() : Ids.Clear() : Changed.Clear()
         End Sub
 
         Public Sub AddNew()
@@ -144,8 +144,10 @@ Namespace Global.ADODB
             End Get
             Set(ByVal NewValue As Object)
                 Dim I As Integer = Names.FindIndex(Function(N) String.Equals(N, Name, StringComparison.OrdinalIgnoreCase))
-                ' Like Jet, a date field takes a date written as text.
-                If Dated(I) AndAlso TypeOf NewValue Is String Then NewValue = If(SALES.Jet_Date(NewValue), NewValue)
+                ' Like Jet, a date field takes a date written as text in the regional order (day first),
+                ' and a yes/no field takes True or False written as text.
+                If Types(I).Contains("DATE") AndAlso TypeOf NewValue Is String Then NewValue = If(SALES.Jet_Date(NewValue, True), NewValue)
+                If Types(I) = "BIT" AndAlso TypeOf NewValue Is String Then NewValue = CBool(NewValue)
                 Rows(Pos)(I) = If(NewValue, DBNull.Value)
                 If Not Changed.Contains(I) Then Changed.Add(I)
             End Set

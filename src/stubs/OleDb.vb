@@ -6,9 +6,10 @@ Imports System.Text.RegularExpressions
 ''' Stand-in for System.Data.OleDb with the Microsoft.Jet.OLEDB.4.0 provider, which Mono lacks.
 ''' Being a module of the root namespace, its classes win over Imports System.Data.OleDb in every
 ''' file, both as OleDbCommand and as OleDb.OleDbCommand. Each Jet file (.mdb) named by Data
-''' Source is an SQLite file at that path, and the Jet SQL the program sends is turned into
-''' SQLite's: #date# literals, 'yyyy/MM/dd' texts, DELETE * FROM, @name and ? parameters, INSERT
-''' INTO t IN 'file' SELECT * and the functions CDate, Val, IsNumeric and DateAdd.
+''' Source is an SQLite file at that path (found whatever the case of its letters, as on Windows),
+''' and the Jet SQL the program sends is turned into SQLite's: #date# literals, 'yyyy/MM/dd' texts,
+''' DELETE * FROM, @name and ? parameters, INSERT INTO t IN 'file' SELECT * and the functions CDate,
+''' Val, IsNumeric and DateAdd.
 ''' </summary>
 Public Module OleDb
 
@@ -20,6 +21,15 @@ Public Module OleDb
     Friend Function Jet_File(ByVal ConnectionString As String) As String
         Dim M As Match = Regex.Match(ConnectionString, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase)
         Return M.Groups(1).Value.Trim().Replace("\"c, IO.Path.DirectorySeparatorChar)
+    End Function
+
+    ''' <summary>An existing file found whatever the case of its letters, as Jet finds it on Windows; else Path.</summary>
+    Friend Function Jet_Found(ByVal Path As String) As String
+        Dim Folder As String = IO.Path.GetDirectoryName(Path)
+        If IO.File.Exists(Path) OrElse IO.Directory.Exists(Path) OrElse String.IsNullOrEmpty(Folder) Then Return Path
+        Folder = Jet_Found(Folder)
+        If Not IO.Directory.Exists(Folder) Then Return Path
+        Return If(IO.Directory.GetFileSystemEntries(Folder).FirstOrDefault(Function(E) String.Equals(IO.Path.GetFileName(E), IO.Path.GetFileName(Path), StringComparison.OrdinalIgnoreCase)), Path)
     End Function
 
     ''' <summary>A date as Jet reads it (a 4-digit year first, else month first, else day first).</summary>
@@ -146,10 +156,10 @@ Public Module OleDb
             End Get
         End Property
 
-        ''' <summary>Opens the file of Data Source; like Jet, a missing file is an error.</summary>
+        ''' <summary>Opens the file of Data Source, whatever the case of its letters; like Jet, a missing file is an error.</summary>
         Public Overrides Sub Open()
             If Lite IsNot Nothing Then Throw New InvalidOperationException("The connection is already open.")
-            Dim B As New SQLiteConnectionStringBuilder With {.DataSource = DataSource, .FailIfMissing = True}
+            Dim B As New SQLiteConnectionStringBuilder With {.DataSource = Jet_Found(DataSource), .FailIfMissing = True}
             Dim L As New SQLiteConnection(B.ConnectionString)
             L.Open()
             L.BindFunction(New SQLiteFunctionAttribute("CDate", 1, FunctionType.Scalar), New SQLiteInvokeDelegate(AddressOf Jet_CDate), Nothing)
