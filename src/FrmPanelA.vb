@@ -11,12 +11,18 @@ Public Class FrmPanelA
         Read_To_DataSet("SELECT [Number], [SDesc], [Type], [Alert], [SAlert], [Date] FROM [Panel] ORDER BY [Date]", "Panel", DSP)
         DSP.Tables("Panel").Columns("Date").DefaultValue = Now.Date
         DSP.Tables("Panel").Columns("Alert").DefaultValue = 0
-        DG.DataSource = DSP.Tables("Panel")
-        DG.Columns("Number").Visible = False
+        ' The grid's columns: the table's but Number, with the captions of grid 52 of the List table.
+        Dim Fields As New ListBox, Captions1 As New ListBox, Captions As New ListBox, Widths As New ListBox
+        Read_Records("", Fields, Captions1, Captions, Widths, 52)
+        For Each C As DataColumn In DSP.Tables("Panel").Columns
+            If C.ColumnName <> "Number" Then DG.Columns(DG.Columns.Add(C.ColumnName, C.ColumnName)).ValueType = C.DataType
+        Next
+        Flex_Size_Caption(DG, Fields, Captions, Widths)
+        Table_To_Grid(DG, DSP.Tables("Panel"))
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        DG.EndEdit()
+        Grid_To_Table(DG, DSP.Tables("Panel"))
         For Each Row As DataRow In DSP.Tables("Panel").Rows
             Select Case Row.RowState
                 Case DataRowState.Added

@@ -1068,7 +1068,7 @@ Public Class FrmQMA2
     ''' Every typed character starts editing; pEditGrid filters out Enter and Escape.
     ''' </summary>
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
-        pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+        If DG.CurrentCell IsNot Nothing Then pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
     ''' <summary>

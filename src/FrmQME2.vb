@@ -14,4 +14,11 @@ Public Class FrmQME2
             DG.Columns(I).HeaderText = Captions(I)
         Next
     End Sub
+
+    ''' <summary>FrmQMA2 marks a payment full or partial in Arabic in the reference column (11): here in English.</summary>
+    Private Sub DG_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DG.CellValueChanged
+        If e.ColumnIndex <> 11 OrElse e.RowIndex < 0 Then Exit Sub
+        If DG(11, e.RowIndex).Value = "دفعة كاملة" Then DG(11, e.RowIndex).Value = "Full Payment"
+        If DG(11, e.RowIndex).Value = "دفعة جزئية" Then DG(11, e.RowIndex).Value = "Partial Payment"
+    End Sub
 End Class

@@ -22,6 +22,8 @@ Partial Class FrmZAA4
         CType(Me.DG, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.P01, Me.P02, Me.P03, Me.P06, Me.Label1, Me.SName})
+        ' Mono sizes the box to its text, empty at first: its least width keeps it drawn.
+        Me.SName.TextBox.MinimumSize = New System.Drawing.Size(180, 0)
         Me.SName.Size = New System.Drawing.Size(180, 25)
         Me.DG.Dock = System.Windows.Forms.DockStyle.Fill
         Me.DG.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.RowHeaderSelect

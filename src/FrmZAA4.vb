@@ -15,18 +15,19 @@ Public Class FrmZAA4
     Private Sub Flex_Ref()
         Read_To_DataSet_P("SELECT [Number], [" & Join(Fields, "], [") & "] FROM [Phones] Where [FirstName] Like @P0 Or [LastName] Like @P1 Or [Phone1] Like @P2 Or [Phone2] Like @P3 Or [Phone3] Like @P4 Order By [FirstName], [LastName]", "Phones", DS, "%" & SName.Text & "%", "%" & SName.Text & "%", "%" & SName.Text & "%", "%" & SName.Text & "%", "%" & SName.Text & "%")
         DS.Tables("Phones").AcceptChanges()
-        DG.DataSource = DS.Tables("Phones")
         Dim Captions() As String = IIf(English, New String() {"", "Code", "First Name", "Last Name", "Phone 1", "Phone 2", "Mobile", "Fax", "E-Mail", "Address", "Job", "Notes"}, New String() {"", "الرمز", "الإسم", "الكنية", "هاتف 1", "هاتف 2", "جوال", "فاكس", "البريد الإلكتروني", "العنوان", "العمل", "ملاحظات"})
-        For I As Integer = 0 To DG.ColumnCount - 1
-            DG.Columns(I).HeaderText = Captions(I)
-        Next
-        DG.Columns(0).Visible = False
+        If DG.ColumnCount = 0 Then
+            For I As Integer = 0 To Fields.Length - 1
+                DG.Columns.Add(Fields(I), Captions(I + 1))
+            Next
+        End If
+        Table_To_Grid(DG, DS.Tables("Phones"))
     End Sub
 
     ''' <summary>Writes the added, changed and deleted rows; False (nothing written) when a row has no name.</summary>
     Private Function S_Save() As Boolean
-        DG.EndEdit()
         Dim Table As DataTable = DS.Tables("Phones")
+        Grid_To_Table(DG, Table)
         For Each R As DataRow In Table.Rows
             If R.RowState <> DataRowState.Deleted AndAlso Trim(R("FirstName").ToString & R("LastName").ToString) = "" Then
                 MsgBox(T("أدخل الإسم أولاً", "Enter the name first"), MsgBoxStyle.Exclamation, STitle)

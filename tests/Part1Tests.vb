@@ -141,7 +141,7 @@ Public Class Part1Tests
         Open(F, "p1_panel")
         Dim Editor As New FrmPanelA
         Editor.Show()
-        CType(Editor.DG.DataSource, DataTable).Rows.Add(Nothing, "Pay the rent", "", 0, "", Now.Date)
+        Editor.DG.Rows.Add("Pay the rent")
         Editor.OK_Button.PerformClick()
         Assert.Equal("Pay the rent", Scalar("SELECT [SDesc] FROM [Panel]"))
         Answer("Cancel")
@@ -160,6 +160,32 @@ Public Class Part1Tests
         Answer("Yes")
         F.MenuExit.PerformClick()
         Assert.True(F.IsDisposed OrElse Not F.Visible)
+    End Sub
+
+    ''' <summary>Types Text into cell (Col, Row) of DG as a user does, leaving the cell in edit.</summary>
+    Friend Shared Sub Type_In(ByVal DG As DataGridView, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String)
+        DG.CurrentCell = DG(Col, Row)
+        DG.BeginEdit(True)
+        DG.EditingControl.Text = Text
+    End Sub
+
+    <Fact>
+    Public Sub Panel_GridKeepsWhatIsTyped_AddsNoBlankLine_ShowsCaptions()
+        Dim F = Start()
+        Open(F, "i14_panel")
+        Data_Execute("INSERT INTO [Panel] ([SDesc], [Type], [Alert], [SAlert], [Date]) VALUES ('Old', '', 0, '', @P0)", Now.Date)
+        Dim Editor As New FrmPanelA
+        Editor.Show()
+        Assert.Equal("النص", Editor.DG.Columns(0).HeaderText)
+        Assert.True(Editor.DG.Columns.Cast(Of DataGridViewColumn).All(Function(C) C.Visible))  ' Tab finds no hidden cell
+        Editor.DG.CurrentCell = Editor.DG(0, Editor.DG.NewRowIndex)    ' the new row entered and left
+        Type_In(Editor.DG, 0, 0, "Old line")
+        Type_In(Editor.DG, 0, Editor.DG.NewRowIndex, "Pay the rent")   ' not left before OK
+        Editor.OK_Button.PerformClick()
+        Assert.Equal(2L, CLng(Scalar("SELECT COUNT(*) FROM [Panel]")))
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM [Panel] WHERE [SDesc] = 'Old line'")))
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM [Panel] WHERE [SDesc] = 'Pay the rent'")))
+        F.Close()
     End Sub
 
 End Class

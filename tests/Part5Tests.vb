@@ -248,20 +248,19 @@ Public Class Part5Tests
         Setup("p5_z4")
         Dim F As New FrmZAA4
         F.Show()
-        Dim T As DataTable = F.DG.DataSource
-        T.Rows.Add(Nothing, "1", "سامي", "خليل", "0791111111")
-        T.Rows.Add(Nothing, "2", "", "", "0792222222")     ' no name: refused, nothing written
+        F.DG.Rows.Add("1", "سامي", "خليل", "0791111111")
+        F.DG.Rows.Add("2", "", "", "0792222222")     ' no name: refused, nothing written
         Answer("OK")
         F.P02.PerformClick()
         Application.DoEvents()
         Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM [Phones]")))
-        T.Rows(1)("FirstName") = "ريم"
+        F.DG(1, 1).Value = "ريم"
         F.P02.PerformClick()
         Assert.Equal(2L, CLng(Scalar("SELECT COUNT(*) FROM [Phones]")))
         F.SName.Text = "0792"
         Run(F, "Flex_Ref")
-        Assert.Equal(1, T.Rows.Count)
-        Assert.Equal("ريم", T.Rows(0)("FirstName"))
+        Assert.Equal(2, F.DG.RowCount)
+        Assert.Equal("ريم", F.DG(1, 0).Value)
         F.DG.Rows(0).Selected = True
         Answer("Yes")
         F.P03.PerformClick()
@@ -269,7 +268,7 @@ Public Class Part5Tests
         F.Close()
         Dim E As New FrmZAE4
         E.Show()
-        Assert.Equal("First Name", E.DG.Columns(2).HeaderText)
+        Assert.Equal("First Name", E.DG.Columns(1).HeaderText)
         E.Close()
     End Sub
 
@@ -366,6 +365,53 @@ Public Class Part5Tests
         Assert.Equal(150.0, Balance("1101", "Daen"))
         L.Close()
         Users_CheckL(40) = True
+    End Sub
+
+    <Fact>
+    Public Sub PhoneBook_English_KeepsRowsTypedInTheGrid_ShowsThemAllAfterSave()
+        Setup("i14_z4e")
+        Dim F As New FrmZAE4
+        F.Show()
+        Application.DoEvents()
+        Assert.True(F.SName.Width >= 180)                                  ' the search box after "Find :"
+        Part1Tests.Type_In(F.DG, 1, 0, "Adam")
+        F.DG.EndEdit()                                                     ' on to the new row
+        F.DG.CurrentCell = F.DG(0, 0)                                      ' which is left empty
+        Part1Tests.Type_In(F.DG, 1, F.DG.NewRowIndex, "Basil")
+        Part1Tests.Type_In(F.DG, 3, F.DG.CurrentCell.RowIndex, "0793333333")
+        Answer()
+        F.P02.PerformClick()
+        Assert.Equal("", Unexpected)
+        Assert.Equal(2L, CLng(Scalar("SELECT COUNT(*) FROM [Phones]")))
+        Assert.Equal("0793333333", Scalar("SELECT [Phone1] FROM [Phones] WHERE [FirstName] = 'Basil'"))
+        Assert.Equal(2, F.DG.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow))
+        F.SName.Text = "Bas"
+        Run(F, "Flex_Ref")
+        Part1Tests.Type_In(F.DG, 2, 0, "Smith")
+        F.P02.PerformClick()
+        Assert.Equal("Smith", Scalar("SELECT [LastName] FROM [Phones] WHERE [FirstName] = 'Basil'"))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SettlingInvoices_English_KeyWithoutCell_AndEnglishReference()
+        Setup("i14_q2e")
+        New_Invoice("S1")
+        Dim L As New FrmQAE2
+        L.Show()
+        L.P05.PerformClick()
+        Dim M = Card(Of FrmQME2)()
+        M.DG.CurrentCell = Nothing
+        Run(M, "DG_KeyPress", M.DG, New KeyPressEventArgs("5"c))          ' no cell to edit: nothing happens
+        Run(M, "Check_Wafa", "S1", 3, 0)
+        Assert.Equal("Full Payment", M.DG.Item(11, 0).Value)
+        M.DG.CurrentCell = M.DG.Item(5, 0)
+        Run(M, "Activation_Item", CByte(2)) : M.Text1.Text = "100" : Run(M, "PSetCellValue", 5, 0)
+        Assert.Equal("Partial Payment", M.DG.Item(11, 0).Value)
+        Run(M, "S_Save")
+        M.Close()
+        Assert.Equal("Partial Payment", Scalar("SELECT [Note] FROM [ACC_D]"))
+        L.Close()
     End Sub
 
 End Class
