@@ -438,8 +438,9 @@ Partial Public Class FrmMain
             xLangMenu.Text = "&عربي"
         End If
 
-        ' Both branches fill the same indexes, 0 to 37. A message added to only one branch keeps
-        ' whatever text that slot held before, possibly in the other language, after a switch.
+        ' Both branches fill the same indexes, 0 to 37, 48, 49 and 69. A message added to only one
+        ' branch keeps whatever text that slot held before, possibly in the other language, after a
+        ' switch.
         If xLang = 0 Then
             ' Index 0 is the program name used in the window title by Majeda and UnMajeda. The
             ' title only changes after one of them runs again.
@@ -481,6 +482,9 @@ Partial Public Class FrmMain
             LMessage(35) = "هل أنت متأكد من النقل ؟"
             LMessage(36) = "هل أنت متأكد من التصدير ؟"
             LMessage(37) = "هل أنت متأكد من الحفظ والتسديد ؟"
+            LMessage(48) = "لا تستطيع الحفظ دون إدخال الزبون"
+            LMessage(49) = "رقم البطاقة المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد"
+            LMessage(69) = "رقم القائمة المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد"
         Else
             LMessage(0) = "The Developed Software Group ( Sales Program )"
             LMessage(1) = "Please, enter the security circuit"
@@ -520,6 +524,9 @@ Partial Public Class FrmMain
             LMessage(35) = "Are you sure for moving ?"
             LMessage(36) = "Are you sure for export ?"
             LMessage(37) = "Are you sure for save & pay ?"
+            LMessage(48) = "You cannot save, without the customer entry"
+            LMessage(49) = "Card number entry already exists, will be changed automatically, save again !"
+            LMessage(69) = "Return List number entry already exists, will be changed automatically, save again !"
         End If
 
     End Sub

@@ -397,7 +397,7 @@ Partial Public Class FrmQUABELIX22
                         .Item(17, i).Value = Read_Balance(.Item(2, i).Value, .Item(0, i).Value, .Item(6, i).Value, .Item(7, i).Value, .Item(9, i).Value, Pay)
                     Else
                         .Item(12, i).Value = Get_UPrice(.Item(2, i).Value, SCode, DS.Tables("Stock_A").Rows(0).Item("Type1").ToString, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        .Item(17, i).Value = Read_Balance(.Item(2, i).Value, .Item(0, i).Value, .Item(6, i).Value, .Item(7, i).Value, "", Pay)
+                        .Item(17, i).Value = Read_Balance(.Item(2, i).Value, .Item(0, i).Value, .Item(5, i).Value, .Item(6, i).Value, "", Pay)
                     End If
 
                     .Item(16, i).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString

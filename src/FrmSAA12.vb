@@ -321,7 +321,7 @@ Public Class FrmSAA12
 
                 DS.Clear()
                 Application.DoEvents()
-                DG.Rows.RemoveAt(ROW.Index)
+                DT.DefaultView.Delete(ROW.Index)
             Next
             Me.Cursor = Cursors.Default
             S_Enabled()

@@ -210,7 +210,7 @@ Public Class FrmSAA13
                     Call Data_Delete("Stock_F", " Where [Number] = " & T_NumRec) : Call Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
                     Call Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec)
                     Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
-                    Call RemoveVouchersBalance(T_NumRec) : DS.Clear() : System.Windows.Forms.Application.DoEvents() : DG.Rows.RemoveAt(DGR.Index)
+                    Call RemoveVouchersBalance(T_NumRec) : DS.Clear() : System.Windows.Forms.Application.DoEvents() : DT.DefaultView.Delete(DGR.Index)
                 End If
             Next
             Me.Cursor = Cursors.Default : S_Enabled() : Call Close_Net()

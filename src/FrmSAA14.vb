@@ -318,7 +318,7 @@ Public Class FrmSAA14
             RemoveVouchersBalance(T_NumRec)
             DS.Clear()
             Application.DoEvents()
-            DG.Rows.RemoveAt(R.Index)
+            DT.DefaultView.Delete(R.Index)
         Next R
         Cursor = Cursors.Default
         S_Enabled()

@@ -309,7 +309,7 @@ Public Class FrmSAA15
                     RemoveVouchersBalance(T_NumRec)
                     DS.Clear()
                     Application.DoEvents()
-                    DG.Rows.RemoveAt(DGR.Index)
+                    DT.DefaultView.Delete(DGR.Index)
                 End If
             Next
             Me.Cursor = Cursors.Default

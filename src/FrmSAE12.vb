@@ -166,7 +166,7 @@ Public Class FrmSAE12
                 End If
                 RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
                 Data_Delete("ACC_D", " Where [Number] = " & tNumInv) : Data_Delete("Stock_F", " Where [Number] = " & T_NumRec) : Data_Delete("Stock_I", " Where [Number] = " & T_NumRec) : Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec) : Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
-                RemoveVouchersBalance(T_NumRec) : DS.Clear() : Application.DoEvents() : DG.Rows.RemoveAt(R.Index)
+                RemoveVouchersBalance(T_NumRec) : DS.Clear() : Application.DoEvents() : DT.DefaultView.Delete(R.Index)
             Next
             Me.Cursor = Cursors.Default : S_Enabled() : Close_Net()
             If DG.RowCount > 0 Then

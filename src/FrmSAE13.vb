@@ -266,7 +266,7 @@ Public Class FrmSAE13
             RemoveVouchersBalance(T_NumRec)
 
             DS.Clear() : Application.DoEvents()
-            DG.Rows.RemoveAt(Net_Row.Index)
+            DT.DefaultView.Delete(Net_Row.Index)
         Next
         Me.Cursor = Cursors.Default
         S_Enabled()

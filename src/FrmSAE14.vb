@@ -284,7 +284,7 @@ Public Class FrmSAE14
                 RemoveVouchersBalance(T_NumRec)
                 DS.Clear()
                 Application.DoEvents()
-                DG.Rows.RemoveAt(SelRows.Index)
+                DT.DefaultView.Delete(SelRows.Index)
             Next
             Cursor = Cursors.Default
             S_Enabled()

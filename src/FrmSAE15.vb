@@ -359,7 +359,7 @@ Public Class FrmSAE15
                     RemoveVouchersBalance(T_NumRec)
                     DS.Clear()
                     Application.DoEvents()
-                    DG.Rows.RemoveAt(selectRW.Index)
+                    DT.DefaultView.Delete(selectRW.Index)
 
                 End If
 

@@ -30,7 +30,7 @@ Public Class FrmSList
             AddHandler P(i).Click, AddressOf P_Click
             Bar.Controls.Add(P(i))
         Next
-        FDate.Format = DateTimePickerFormat.Short : TDate.Format = DateTimePickerFormat.Short
+        FDate.Format = DateTimePickerFormat.Short : TDate.Format = DateTimePickerFormat.Short : FDate.Width = 120 : TDate.Width = 120
         Bar.Controls.Add(FDate) : Bar.Controls.Add(TDate)
         AddHandler FDate.ValueChanged, AddressOf Dates_Changed : AddHandler TDate.ValueChanged, AddressOf Dates_Changed
         DG.Dock = DockStyle.Fill : DG.ReadOnly = True : DG.AllowUserToAddRows = False
@@ -54,7 +54,7 @@ Public Class FrmSList
         If Kind = 3 Then SWhere = " AND [CodeInv] = 6"
         If Kind = 41 Then SWhere = " AND [CodeInv] = 7 AND [NoInv] = @P2"
         If Kind = 16 Then SWhere = " AND [CodeInv] = 4 AND ([NoInv] = @P2 OR [NoInv] = @P3)"
-        Dim Cols As String = "[Number], [NumInv], [Date], [" & If(Arabic, "NoInv", "NoInvE") & "], [Customer], [SolNet], [Note]"
+        Dim Cols As String = "[Number], [NumInv], [Date], [" & If(Arabic, "NoInv", "NoInvE") & "], [" & If(Kind = 16, "Name", "Customer") & "], [SolNet], [Note]"
         DG.DataSource = Stock_Query("SELECT " & Cols & " FROM [Stock_F] WHERE [Date] >= @P0 AND [Date] <= @P1" & SWhere & SSP(B \ 10) & " ORDER BY [Date], [NumB]", _
                                     FDate.Value.Date, TDate.Value.Date, If(Kind = 11, "مبيعات", If(Kind = 41, "مناقلة", "طلب شراء")), "عرض شراء")
         Dim Heads() As String = If(Arabic, New String() {"", "الرقم", "التاريخ", "النوع", "الزبون", "الصافي", "البيان"}, New String() {"", "No.", "Date", "Kind", "Customer", "Net", "Note"})

@@ -32,7 +32,7 @@ Partial Public Class FrmVELLANO12
             If Users_Check(37) Then
                 i = MsgBox("Do you want to confirm invoice ?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
             Else
-                i = vbYes
+                i = vbNo
             End If
             If i = vbCancel Then Ok = False : Call Close_Net() : Exit Sub
             If Not i = vbYes Then Send = False Else Send = True

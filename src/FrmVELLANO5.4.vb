@@ -42,7 +42,7 @@ Partial Public Class FrmVELLANO5
                         ' so it is emptied after each use.
                         DS.Clear()
                     End If
-                ElseIf (Col = 7 Or Col = 8 Or Col >= 10 And Col <= 14) And Not Users_Check(11) Then
+                ElseIf (Col >= 7 And Col <= 14) And Not Users_Check(11) Then
                     .Item(Col, Row).Value = Val(Text1.Text) : Sum_Qty(Col, Row)
                     If Users_Check(18) And (Col = 10 Or Col = 12 Or Col = 13) And Not Users_CheckL(0) Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'" & SSP(1), "Stock_A", DS)

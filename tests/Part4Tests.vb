@@ -340,4 +340,126 @@ Public Class Part4Tests
         F.Close()
     End Sub
 
+    ''' <summary>An Arabic return-out note without its customer is refused with its message, and nothing is saved.</summary>
+    <Fact>
+    Public Sub ReturnOutNote_NoCustomer_SaysWhy()
+        Fixture("i15_msg") : xLang = 0
+        Call_(New FrmMain, "View_By_Lang")
+        Dim L As New FrmSAA15
+        L.Show()
+        List(L, 0)
+        Dim F As Form = Opened()
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Answer()
+        Click(F, "CmdSave")
+        Assert.Contains("لا تستطيع الحفظ دون إدخال الزبون", Unexpected)
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM [Stock_F]")))
+        F.Close() : L.Close()
+    End Sub
+
+    ''' <summary>Without the confirm question (right 37) an English sales return is saved as a draft, as the Arabic one is.</summary>
+    <Fact>
+    Public Sub SalesReturn_NoConfirmQuestion_SavesDraft()
+        Fixture("i15_draft") : xLang = 1
+        Data_UpDate("Constants", "[Check12] = False, [Check37] = False", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As New FrmSAE12
+        L.Show()
+        List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Click(F, "CmdSave")
+        F.Close() : L.Close()
+        Assert.False(CBool(Scalar("SELECT [Send] FROM [Stock_F]")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Assert.Equal(0.0, CDbl(Scalar("SELECT SUM([Maden] + [Daen]) FROM [ACC_A]")))
+    End Sub
+
+    ''' <summary>Deleting the first of two statements from its list drops that one from the grid and keeps the second.</summary>
+    <Theory, InlineData(12, 0, "1101"), InlineData(13, 1, "1101"), InlineData(14, 0, "2101"), InlineData(15, 1, "1101")>
+    Public Sub StatementList_Delete_DropsTheDeletedRow(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
+        Fixture("i15_del" & Kind) : xLang = Lang
+        Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
+        L.Show()
+        For Each Qty As String In {"1", "2"}
+            List(L, 0)
+            Dim F As Form = Opened()
+            Ctl(F, "SCode").Text = Account
+            Type(F, 2, 0, "I1") : Type(F, 7, 0, Qty)
+            Click(F, "CmdSave")
+            F.Close()
+        Next
+        List(L, 4)
+        Dim G As DataGridView = Member(L, "DG"), Second As Integer = G(0, 1).Value
+        G.ClearSelection() : G.Rows(0).Selected = True
+        List(L, 2)
+        Assert.Equal(1, G.RowCount)
+        Assert.Equal(Second, CInt(G(0, 0).Value))
+        Assert.Equal(CLng(Second), CLng(Scalar("SELECT MAX([Number]) FROM [Stock_F] HAVING COUNT(*) = 1")))
+        L.Close()
+    End Sub
+
+    ''' <summary>A quantity typed in an English sales order's Qty column gives the line's total and the order's net.</summary>
+    <Fact>
+    Public Sub SalesOrder_QtyColumn_MakesTheTotal()
+        Fixture("i15_qty") : xLang = 1
+        Dim L As FrmSList = New FrmSAE5
+        L.Show()
+        L.P(0).PerformClick()
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101"
+        Type(F, 2, 0, "I1") : Type(F, 12, 0, "2") : Type(F, 9, 0, "10")
+        Assert.Equal(20.0, Val(CType(Member(F, "DG"), DataGridView)(13, 0).Value))
+        Click(F, "CmdSave")
+        F.Close() : L.Close()
+        Assert.Equal(20.0, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F]")))
+    End Sub
+
+    '''
+    ''' <summary>
+    ''' The cash point reads the store's count of a scanned item (its card has a colour, so its stock
+    ''' rows do), on the plain and the touch screen, after a goods-in note of 40 in the same language.
+    ''' </summary>
+    <Theory, InlineData(0, False), InlineData(1, False), InlineData(0, True), InlineData(1, True)>
+    Public Sub PointOfSale_ShowsTheStoreCount(ByVal Lang As Byte, ByVal Touch As Boolean)
+        Fixture("i15_from" & Lang & Touch) : xLang = Lang
+        Data_UpDate("Stock_A", "[Color] = 'أحمر'", " Where [Code] = 'I1'")
+        Data_UpDate("Emp_Users", "[U88] = False, [U100] = " & Touch, " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As Form = If(Lang = 0, New FrmSAA14, CType(New FrmSAE14, Form))
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "2101"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "40")
+        Click(F, "CmdSave")
+        F.Close() : L.Close()
+        L = If(Lang = 0, New FrmSAA2, CType(New FrmSAE2, Form))
+        L.Show() : List(L, 0)
+        F = Opened()
+        Ctl(F, "BBarCode").Text = "I1"
+        Assert.Equal(40.0, Val(CType(Member(F, "DG1"), DataGridView)(17, 0).Value))
+        F.Close() : L.Close()
+    End Sub
+
+    ''' <summary>The purchase request list shows both dates on its bar and the supplier of each request.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub PurchaseRequestList_DatesAndSupplier(ByVal Lang As Byte)
+        Fixture("i15_list" & Lang) : xLang = Lang
+        Dim L As FrmSList = If(Lang = 0, New FrmSAA16, CType(New FrmSAE16, FrmSList))
+        L.Show()
+        Dim Bar As Control = L.P(0).Parent
+        For Each D As Control In Bar.Controls
+            Assert.True(D.Bottom <= Bar.ClientSize.Height, D.GetType().Name & " wraps")
+        Next
+        L.P(0).PerformClick()
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "2101"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Click(F, "CmdSave")
+        F.Close() : L.P(4).PerformClick()
+        Assert.Equal("مورد", L.DG(4, 0).Value)
+        L.Close()
+    End Sub
+
 End Class

@@ -60,6 +60,7 @@ Public Module TestDb
                 Text = Pending.Dequeue()
             Else
                 For Each C As Control In F.Controls : Unexpected &= C.Text & " " : Next
+                Unexpected &= F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(F)
             End If
             If Boxes.Count > 0 AndAlso Text <> "" AndAlso Not Buttons.Exists(Function(B) B.Text.Replace("&", "") = Text) Then Boxes(0).Text = Text
             Dim Chosen As Button = Buttons.Find(Function(B) B.Text.Replace("&", "") = Text)
