@@ -40,7 +40,7 @@ Partial Public Class FrmExpA1
                     tAccessConnection.Open()
                 Else
                     If tDatabaseType = 2 Then
-                        tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+                        tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                         tMySQLConnection.Open()
                     End If
                 End If
@@ -419,7 +419,7 @@ Partial Public Class FrmExpA1
                     AccessConnection.Open()
                 Else
                     If DatabaseType = 2 Then
-                        MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+                        MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                         MySQLConnection.Open()
                     End If
                 End If
@@ -454,9 +454,8 @@ Partial Public Class FrmExpA1
         CmdServer.Enabled = True
         Bar1.Value = 0
         FileName.Text = ""
-        ' S_Date is saved here and put back in FormClosing, so changes made to it while this form
-        ' is open do not outlast the form.
-        tS_Date = S_Date
+        ' S_Date was saved when the form was created (tS_Date), before its first Check_Connection
+        ' set the target's format, and is put back in FormClosing.
         Check_Connection()
     End Sub
     Private Sub FrmExpA1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -31,7 +31,7 @@ Partial Public Class FrmExpE1
             ElseIf tDatabaseType = 1 Then
                 tAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=MyPassowrd;Data Source=" & DataName & ";") : tAccessConnection.Open()
             ElseIf tDatabaseType = 2 Then
-                tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";" : tMySQLConnection.Open()
+                tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";" : tMySQLConnection.Open()
             End If
             '---------------------------------------------------------------------------------------
             If DatabaseType = 0 Then
@@ -384,7 +384,7 @@ Partial Public Class FrmExpE1
             ElseIf DatabaseType = 1 Then
                 AccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=MyPassowrd;Data Source=" & DataName & ";") : AccessConnection.Open()
             ElseIf DatabaseType = 2 Then
-                MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";" : MySQLConnection.Open()
+                MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";" : MySQLConnection.Open()
             End If
             '---------------------------------------------------------------------------------------
             Me.Cursor = Cursors.Default
@@ -411,9 +411,8 @@ Partial Public Class FrmExpE1
         CmdServer.Enabled = True
         Bar1.Value = 0
         FileName.Text = ""
-        ' S_Date is saved on load and restored on close, so any change made to it while this form
-        ' is open is undone.
-        tS_Date = S_Date
+        ' S_Date was saved when the form was created (tS_Date), before its first Check_Connection
+        ' set the target's format, and is restored on close.
         '---------------------
         Check_Connection()
     End Sub

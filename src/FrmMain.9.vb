@@ -37,6 +37,7 @@ Partial Public Class FrmMain
             SName = Trim(InputBox(LMessage(4), STitle))
         End If
         If SName = "" Then Exit Sub
+        If Database_Exists(SName) Then MsgBox(LMessage(26), MsgBoxStyle.Exclamation, STitle) : Exit Sub
         If MsgBox(LMessage(8), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) <> MsgBoxResult.Yes Then Exit Sub
         Open_Database(SName, True)
     End Sub
@@ -75,6 +76,14 @@ Partial Public Class FrmMain
         If NewData Then Create_Database(SName) Else GeneralConnection(SName, False)
         Me.Cursor = Cursors.Default
         If Not PassGo Then Exit Sub
+        ' A database without the program's Users table is not one of its own: none stays open.
+        Try
+            Read_To_DataSet("SELECT [Number] FROM [Users] WHERE 1 = 0", "Users", New DataSet)
+        Catch ex As Exception
+            MsgBox(LMessage(28), MsgBoxStyle.Critical, STitle)
+            MenuF3_Click(Nothing, Nothing)
+            Exit Sub
+        End Try
         Dim Login As Form
         If xLang = 0 Then Login = New FrmUserA Else Login = New FrmUserE
         Login.Tag = 1

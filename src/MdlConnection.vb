@@ -567,6 +567,21 @@ Public Module MdlConnection
         Return True
     End Function
 
+    ''' <summary>Whether database SName is already on the server of the settings (for Access: its file); False when the server can't be asked.</summary>
+    Public Function Database_Exists(ByVal SName As String) As Boolean
+        If DatabaseType = DBType.Access Then Return IO.File.Exists(SName)
+        Try
+            Using Con As Common.DbConnection = If(DatabaseType = DBType.SqlServer, CType(New SqlConnection(SrvrConnectionString), Common.DbConnection), New MySqlConnection(SrvrConnectionString)), Com As Common.DbCommand = Con.CreateCommand
+                Com.CommandText = IIf(DatabaseType = DBType.SqlServer, "SELECT COUNT(*) FROM sys.databases WHERE [name] = @P0", "SELECT COUNT(*) FROM information_schema.SCHEMATA WHERE SCHEMA_NAME = @P0")
+                Dim P As Common.DbParameter = Com.CreateParameter : P.ParameterName = "@P0" : P.Value = SName : Com.Parameters.Add(P)
+                Con.Open()
+                Return CInt(Com.ExecuteScalar()) > 0
+            End Using
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
     ''' <summary>Creates database SName with its tables and first rows, and leaves it open. PassGo tells whether it worked.</summary>
     Public Sub Create_Database(ByVal SName As String)
         GeneralConnection(SName, True)

@@ -89,7 +89,7 @@ Partial Module Module5
                     Using mb As New MySqlBackup(cmdBackup) : cmdBackup.Connection = MySQLConnection : mb.ImportFromFile(SS) : End Using
                 End Using
             Catch ex As Exception
-                MessageBox.Show(LMessage(13) & vbNewLine & "Exception message :" & vbNewLine & vbTab & ex.Message, STitle, _
+                MessageBox.Show(LMessage(14) & vbNewLine & "Exception message :" & vbNewLine & vbTab & ex.Message, STitle, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Error) : Database_Restore = True
             End Try
         End If

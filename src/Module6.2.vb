@@ -52,11 +52,10 @@ Partial Module Module6
             FrmMain.Cursor = Cursors.WaitCursor
             ' Backup.db in the application folder supplies the schema. This method only inserts
             ' rows, so every table and column named below must already exist in that template. The
-            ' copy runs before the Try, so a missing or locked template raises to the caller
-            ' rather than reaching the message box in the Catch.
-            File.Copy(Application.StartupPath & "\Backup.db", FrmMain.SaveFileDialog1.FileName)
-
+            ' copy runs inside the Try, so a missing template or an unwritable path reaches the
+            ' message box in the Catch.
             Try
+                File.Copy(Application.StartupPath & "\Backup.db", FrmMain.SaveFileDialog1.FileName)
                 ' The connection targets the freshly copied file, never the template in the
                 ' application folder, so the template stays unchanged for the next backup.
                 SQLiteConnection.ConnectionString = "Data Source=" & FrmMain.SaveFileDialog1.FileName & ";Version=3;"

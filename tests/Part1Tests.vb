@@ -162,4 +162,25 @@ Public Class Part1Tests
         Assert.True(F.IsDisposed OrElse Not F.Visible)
     End Sub
 
+    <Fact>
+    Public Sub NewWithAnExistingName_AndOpenOfAForeignDatabase_AreRefused()
+        Dim F = Start()
+        Open(F, "i13_have")
+        ' File > New with the name of a database that is there: LMessage(26), the open one stays.
+        Answer("i13_have")
+        F.MenuF1.PerformClick()
+        Assert.Equal("i13_have", DataName)
+        Assert.True(F.MenuA1.Enabled)
+        Assert.True(CLng(Scalar("SELECT COUNT(*) FROM [Users]")) = 1)
+        ' File > Open of a database of the server without the program's tables: LMessage(28), none open.
+        Using Con As New MySqlConnection(SrvrConnectionString), Com As New MySqlCommand("CREATE DATABASE IF NOT EXISTS `i13_other`; CREATE TABLE IF NOT EXISTS `i13_other`.`x` (`a` INT)", Con)
+            Con.Open() : Com.ExecuteNonQuery()
+        End Using
+        Answer("i13_other")
+        F.MenuF2.PerformClick()
+        Assert.Equal("", DataName)
+        Assert.False(F.MenuA1.Enabled)
+        F.Close()
+    End Sub
+
 End Class

@@ -345,4 +345,65 @@ Public Class Part2Tests
         Fx.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub Exit_WithTheDailyBackup_WritesItBesideTheProgram()
+        Dim F As FrmMain = Open("i13_exit")
+        Dim File As String = Application.StartupPath & "\BackUp\i13_exit_" & Format(Now, "ddMMyyyy") & ".BAK"
+        If IO.File.Exists(File) Then IO.File.Delete(File)
+        Users_Check(2) = True
+        Try
+            F.MenuExit.PerformClick()
+        Finally
+            Users_Check(2) = False
+        End Try
+        Assert.True(IO.File.Exists(File))
+    End Sub
+
+    ' The export settings (DataBase.Mdb) of Lang row 2: 1 an Access file, 2 a MySQL server.
+    Private Shared Sub Export_Type(ByVal SType As Byte)
+        Using Con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\DataBase.Mdb"), C As New OleDbCommand("UPDATE [ConnectionExport] SET [SType] = ? WHERE [Lang] = 2", Con)
+            Con.Open() : C.Parameters.AddWithValue("@T", SType) : C.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportItems_ToAnAccessFile_KeepsTheProgramOnItsServer()
+        Dim File As String = Temp("I13_EXP.MDB")
+        IO.File.Copy(Application.StartupPath & "\Backup.dat", File)
+        Dim F As FrmMain = Open("i13_exp")
+        Data_Execute("UPDATE [Stock_A] SET [Code] = 'I1', [NameA] = 'Tea' WHERE [Number] = @P0", Add_Rec_Empty(1, "Stock_A"))
+        Point("ConnectionExport", File) : Export_Type(1)
+        Try
+            SALES.My.MyProject.Forms.FrmExpA1.CheckBox2.Checked = True
+            Reply("موافق")
+            F.MenuF9.PerformClick()
+        Finally
+            Export_Type(2)
+        End Try
+        ' The program goes on with its own server and dates: a new card, and the item marked as sent.
+        Customer("C1", "Ann")
+        Assert.Equal(1L, CLng(Scalar("SELECT [GNum] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        Using Con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & File), C As New OleDbCommand("SELECT [NameA] FROM [Stock_A] WHERE [Code] = 'I1'", Con)
+            Con.Open() : Assert.Equal("Tea", C.ExecuteScalar())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportFromList_SentByOutlook_WritesTheMessage()
+        Open("i13_outlook")
+        Customer("C1", "Ann")
+        Users_ACC_T_ToEmail = "boss@example.com" : Users_ACC_T_EmailType = "Outlook"
+        Dim Box As String = IO.Path.Combine(Application.StartupPath, "Outlook")
+        If IO.Directory.Exists(Box) Then IO.Directory.Delete(Box, True)
+        Dim L As New FrmAAA2
+        L.Show()
+        ' No closes the mail box, should the sending fail.
+        Reply("إرسال بالإيميل", "نعم", "لا")
+        L.P10.PerformClick()
+        L.Close()
+        Dim Mail As String = IO.File.ReadAllText(IO.Directory.GetFiles(Box, "*.eml").Single)
+        Assert.Contains("To: boss@example.com", Mail)
+        Assert.Contains("attachment; filename=", Mail)
+    End Sub
+
 End Class
