@@ -18,7 +18,7 @@ Partial Public Class FrmQUABELIX15
             If Users_Check(12) = False And Send = False Then
                 ' 1 + 2 = 3 is the Yes/No/Cancel box. Without permission 37, 7 stands for No and
                 ' the user is not asked.
-                If Users_Check(37) = True Then i = MsgBox(LMessage(12), vbOKCancel + vbAbortRetryIgnore + vbQuestion, STitle) Else i = 7
+                If Users_Check(37) = True Then i = MsgBox("هل تريد ترحيل القائمة ؟", vbOKCancel + vbAbortRetryIgnore + vbQuestion, STitle) Else i = 7
                 ' Cancel closes the connection here and leaves before the label.
                 If i = vbCancel Then Ok = False : Close_Net() : Exit Sub
                 If i = vbYes Then Send = True Else Send = False

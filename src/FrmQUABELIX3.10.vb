@@ -23,7 +23,7 @@ Partial Public Class FrmQUABELIX3
             ' True.
             If Users_Check(12) = False And Send = False And NoInv.Text <> "نموذج صنع" Then
                 If Users_Check(37) = True Then
-                    i = MsgBox(LMessage(31), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, STitle)
+                    i = MsgBox("هل تريد ترحيل البطاقة ؟", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, STitle)
                 Else
                     ' 7 is the value of MsgBoxResult.No, so without right 37 there is no prompt
                     ' and the save goes ahead with Send left False.

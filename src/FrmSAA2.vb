@@ -375,7 +375,7 @@ Public Class FrmSAA2
 
                 ' The row is removed from the grid only; the list is not reloaded, and the totals
                 ' below are requeried.
-                DG.Rows.RemoveAt(DRow.Index)
+                DT.DefaultView.Delete(DRow.Index)
 
             Next
 

@@ -319,7 +319,7 @@ Public Class FrmSAA42
 
                     Application.DoEvents()
 
-                    DG.Rows.RemoveAt(DRow.Index)
+                    DT.DefaultView.Delete(DRow.Index)
                 End If
 
             Next

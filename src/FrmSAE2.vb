@@ -214,7 +214,7 @@ Public Class FrmSAE2
                     Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
                     Call RemoveVouchersBalance(T_NumRec)
                     DS.Clear()
-                    Application.DoEvents() : DG.Rows.RemoveAt(GRows.Index)
+                    Application.DoEvents() : DT.DefaultView.Delete(GRows.Index)
                 End If
             Next
             Me.Cursor = Cursors.Default : Call S_Enabled() : Call Close_Net()

@@ -434,7 +434,7 @@ Public Class FrmSAE42
                     Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
                     DS.Clear()
                     Application.DoEvents()
-                    DG.Rows.RemoveAt(row.Index)
+                    DT.DefaultView.Delete(row.Index)
                 End If
             Next
             Cursor = Windows.Forms.Cursors.Default

@@ -376,18 +376,46 @@ Public Class Part4Tests
         Assert.Equal(0.0, CDbl(Scalar("SELECT SUM([Maden] + [Daen]) FROM [ACC_A]")))
     End Sub
 
+    ''' <summary>With the confirm question on (right 37), the Arabic return-out note and assembly card ask to post, and the first answer (Yes, OK) posts them.</summary>
+    <Theory, InlineData(15), InlineData(3)>
+    Public Sub ConfirmQuestion_AsksToPost_YesPosts(ByVal Kind As Integer)
+        Fixture("lead_confirm" & Kind) : xLang = 0
+        Data_UpDate("Constants", "[Check12] = False, [Check37] = True", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As Form = If(Kind = 15, New FrmSAA15, CType(New FrmSAA3, Form))
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        If Kind = 15 Then
+            Ctl(F, "SCode").Text = "1101" : Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Else
+            Type(F, 2, 0, "I2", 1) : Type(F, 7, 0, "1", 1) : Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2)
+        End If
+        Answer()                                ' the question's first button (Yes, OK) posts
+        Click(F, "CmdSave")
+        Assert.Contains("هل تريد ترحيل", Unexpected)
+        Assert.True(CBool(Scalar("SELECT [Send] FROM [Stock_F]")))
+        F.Close() : L.Close()
+    End Sub
+
     ''' <summary>Deleting the first of two statements from its list drops that one from the grid and keeps the second.</summary>
-    <Theory, InlineData(12, 0, "1101"), InlineData(13, 1, "1101"), InlineData(14, 0, "2101"), InlineData(15, 1, "1101")>
+    <Theory, InlineData(12, 0, "1101"), InlineData(13, 1, "1101"), InlineData(14, 0, "2101"), InlineData(15, 1, "1101"), InlineData(42, 1, "المستودع"), InlineData(2, 0, "")>
     Public Sub StatementList_Delete_DropsTheDeletedRow(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
         Fixture("i15_del" & Kind) : xLang = Lang
         Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
         L.Show()
+        Dim C As Integer = If(Kind = 42, 1, 2)
         For Each Qty As String In {"1", "2"}
             List(L, 0)
             Dim F As Form = Opened()
-            Ctl(F, "SCode").Text = Account
-            Type(F, 2, 0, "I1") : Type(F, 7, 0, Qty)
-            Click(F, "CmdSave")
+            If Kind = 2 Then                        ' the cash point: a scanned item, paid in cash
+                Ctl(F, "BBarCode").Text = "I1"
+                Click(F, "CmdCash", "Yes", "طباعة")
+            Else
+                Ctl(F, If(C = 2, "SCode", "SName")).Text = Account
+                If C = 1 Then Ctl(F, "Customer").Text = "الفرع"
+                Type(F, C, 0, "I1") : Type(F, C + 5, 0, Qty)
+                Click(F, "CmdSave")
+            End If
             F.Close()
         Next
         List(L, 4)
