@@ -573,8 +573,8 @@ Public Class FrmBAA1
 
         If Open_Rec(dbTemp, TDataRc, "Select * From [Save]") = 0 Then
             TDataRc.AddNew()
-            TDataRc.Fields("FDate").Value = F_Date
-            TDataRc.Fields("TDate").Value = T_Date
+            TDataRc.Fields("FDate").Value = FDate.Value
+            TDataRc.Fields("TDate").Value = TDate.Value
             TDataRc.Update()
         End If
         TDataRc.Close()

@@ -65,25 +65,25 @@ Partial Class FrmBAA51
         Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.Label2, Me.Label3, Me.Label4, Me.FDate, Me.TDate, Me.SCode, Me.SName, Me.SalesMan, Me.CheckBox1, Me.CheckBox2, Me.List1, Me.List2})
         Me.GroupBox1.Location = New System.Drawing.Point(12, 28)
         Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Size = New System.Drawing.Size(760, 110)
-        Me.Label3.AutoSize = True : Me.Label3.Location = New System.Drawing.Point(8, 18) : Me.Label3.Name = "Label3" : Me.Label3.Text = "من تاريخ"
-        Me.FDate.Format = System.Windows.Forms.DateTimePickerFormat.Short : Me.FDate.Location = New System.Drawing.Point(80, 14) : Me.FDate.Name = "FDate" : Me.FDate.Size = New System.Drawing.Size(110, 20)
-        Me.Label4.AutoSize = True : Me.Label4.Location = New System.Drawing.Point(200, 18) : Me.Label4.Name = "Label4" : Me.Label4.Text = "إلى تاريخ"
-        Me.TDate.Format = System.Windows.Forms.DateTimePickerFormat.Short : Me.TDate.Location = New System.Drawing.Point(270, 14) : Me.TDate.Name = "TDate" : Me.TDate.Size = New System.Drawing.Size(110, 20)
-        Me.Label1.AutoSize = True : Me.Label1.Location = New System.Drawing.Point(8, 46) : Me.Label1.Name = "Label1" : Me.Label1.Text = "الحساب"
-        Me.SCode.Location = New System.Drawing.Point(80, 42) : Me.SCode.Name = "SCode" : Me.SCode.Size = New System.Drawing.Size(80, 20)
-        Me.SName.Location = New System.Drawing.Point(164, 42) : Me.SName.Name = "SName" : Me.SName.Size = New System.Drawing.Size(216, 20)
-        Me.Label2.AutoSize = True : Me.Label2.Location = New System.Drawing.Point(8, 74) : Me.Label2.Name = "Label2" : Me.Label2.Text = "المندوب"
-        Me.SalesMan.Location = New System.Drawing.Point(80, 70) : Me.SalesMan.Name = "SalesMan" : Me.SalesMan.Size = New System.Drawing.Size(300, 21)
-        Me.CheckBox1.AutoSize = True : Me.CheckBox1.Location = New System.Drawing.Point(390, 16) : Me.CheckBox1.Name = "CheckBox1" : Me.CheckBox1.Text = "المسددة"
-        Me.CheckBox2.AutoSize = True : Me.CheckBox2.Location = New System.Drawing.Point(390, 44) : Me.CheckBox2.Name = "CheckBox2" : Me.CheckBox2.Text = "غير المسددة"
-        Me.List1.Location = New System.Drawing.Point(490, 12) : Me.List1.Name = "List1" : Me.List1.Size = New System.Drawing.Size(130, 94) : Me.List1.CheckOnClick = True
-        Me.List2.Location = New System.Drawing.Point(624, 12) : Me.List2.Name = "List2" : Me.List2.Size = New System.Drawing.Size(130, 94) : Me.List2.CheckOnClick = True
+        Me.GroupBox1.Size = New System.Drawing.Size(836, 118)
+        Me.Label3.AutoSize = False : Me.Label3.Location = New System.Drawing.Point(738, 23) : Me.Label3.Size = New System.Drawing.Size(90, 20) : Me.Label3.Name = "Label3" : Me.Label3.Text = "من تاريخ"
+        Me.FDate.Format = System.Windows.Forms.DateTimePickerFormat.Short : Me.FDate.Location = New System.Drawing.Point(616, 20) : Me.FDate.Name = "FDate" : Me.FDate.Size = New System.Drawing.Size(120, 22)
+        Me.Label4.AutoSize = False : Me.Label4.Location = New System.Drawing.Point(518, 23) : Me.Label4.Size = New System.Drawing.Size(90, 20) : Me.Label4.Name = "Label4" : Me.Label4.Text = "إلى تاريخ"
+        Me.TDate.Format = System.Windows.Forms.DateTimePickerFormat.Short : Me.TDate.Location = New System.Drawing.Point(396, 20) : Me.TDate.Name = "TDate" : Me.TDate.Size = New System.Drawing.Size(120, 22)
+        Me.Label1.AutoSize = False : Me.Label1.Location = New System.Drawing.Point(738, 51) : Me.Label1.Size = New System.Drawing.Size(90, 20) : Me.Label1.Name = "Label1" : Me.Label1.Text = "الحساب"
+        Me.SCode.Location = New System.Drawing.Point(616, 48) : Me.SCode.Name = "SCode" : Me.SCode.Size = New System.Drawing.Size(120, 22)
+        Me.SName.Location = New System.Drawing.Point(392, 48) : Me.SName.Name = "SName" : Me.SName.Size = New System.Drawing.Size(218, 22)
+        Me.Label2.AutoSize = False : Me.Label2.Location = New System.Drawing.Point(738, 79) : Me.Label2.Size = New System.Drawing.Size(90, 20) : Me.Label2.Name = "Label2" : Me.Label2.Text = "المندوب"
+        Me.SalesMan.Location = New System.Drawing.Point(392, 76) : Me.SalesMan.Name = "SalesMan" : Me.SalesMan.Size = New System.Drawing.Size(344, 22)
+        Me.CheckBox1.AutoSize = False : Me.CheckBox1.Location = New System.Drawing.Point(258, 21) : Me.CheckBox1.Size = New System.Drawing.Size(126, 20) : Me.CheckBox1.Name = "CheckBox1" : Me.CheckBox1.Text = "المسددة"
+        Me.CheckBox2.AutoSize = False : Me.CheckBox2.Location = New System.Drawing.Point(258, 49) : Me.CheckBox2.Size = New System.Drawing.Size(126, 20) : Me.CheckBox2.Name = "CheckBox2" : Me.CheckBox2.Text = "غير المسددة"
+        Me.List1.Location = New System.Drawing.Point(132, 16) : Me.List1.Name = "List1" : Me.List1.Size = New System.Drawing.Size(120, 94) : Me.List1.CheckOnClick = True
+        Me.List2.Location = New System.Drawing.Point(8, 16) : Me.List2.Name = "List2" : Me.List2.Size = New System.Drawing.Size(120, 94) : Me.List2.CheckOnClick = True
         '
         'DG
         '
         Me.DG.AllowUserToAddRows = False : Me.DG.AllowUserToDeleteRows = False : Me.DG.ReadOnly = True
-        Me.DG.Location = New System.Drawing.Point(12, 144) : Me.DG.Name = "DG" : Me.DG.Size = New System.Drawing.Size(760, 280)
+        Me.DG.Location = New System.Drawing.Point(12, 152) : Me.DG.Name = "DG" : Me.DG.Size = New System.Drawing.Size(836, 360)
         '
         'SubTotal
         '
@@ -93,7 +93,7 @@ Partial Class FrmBAA51
         '
         'FrmBAA51
         '
-        Me.ClientSize = New System.Drawing.Size(784, 460)
+        Me.ClientSize = New System.Drawing.Size(860, 540)
         Me.Controls.Add(Me.DG)
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.SubTotal)

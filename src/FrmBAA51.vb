@@ -60,8 +60,13 @@ Public Class FrmBAA51
 
     Private Sub FrmBAA51_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         On Error Resume Next
-        GroupBox1.Width = Me.ClientSize.Width - 24 : DG.Width = GroupBox1.Width
-        DG.Height = Me.ClientSize.Height - DG.Top - SubTotal.Height - 6
+        ' As FrmBAA54: the boxes keep to the right edge, the kind lists to the left.
+        Dim Xi As Integer = GroupBox1.Width
+        GroupBox1.Width = Me.Width - 40 : Xi = GroupBox1.Width - Xi : DG.Width = GroupBox1.Width
+        Label3.Left = Label3.Left + Xi : FDate.Left = FDate.Left + Xi : Label4.Left = Label4.Left + Xi : TDate.Left = TDate.Left + Xi
+        Label1.Left = Label1.Left + Xi : SCode.Left = SCode.Left + Xi : Label2.Left = Label2.Left + Xi
+        SName.Width = SName.Width + Xi : SalesMan.Width = SalesMan.Width + Xi
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
         Maden.Width = SubTotal.Width / 3 : Daen.Width = SubTotal.Width / 3 : SumRet.Width = SubTotal.Width / 3
     End Sub
 

@@ -418,7 +418,7 @@ Public Class FrmBAE1
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Report\Report.mdb", , , -1)
         dbTemp.Execute("Delete * From [Save]") : dbTemp.Execute("Delete * From FrmAN2")
         If Open_Rec(dbTemp, TDataRc, "Select * From [Save]") = 0 Then
-            TDataRc.AddNew() : TDataRc.Fields("FDate").Value = F_Date : TDataRc.Fields("TDate").Value = T_Date : TDataRc.Update()
+            TDataRc.AddNew() : TDataRc.Fields("FDate").Value = FDate.Value : TDataRc.Fields("TDate").Value = TDate.Value : TDataRc.Update()
         End If
         TDataRc.Close() : dbTemp.Close()
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Temp\Temp.mdb", , , -1)

@@ -60,8 +60,12 @@ Public Class FrmBAE51
 
     Private Sub FrmBAE51_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         On Error Resume Next
-        GroupBox1.Width = Me.ClientSize.Width - 24 : DG.Width = GroupBox1.Width
-        DG.Height = Me.ClientSize.Height - DG.Top - SubTotal.Height - 6
+        ' As FrmBAE53: the boxes keep to the left edge, the kind lists to the right.
+        Dim Xi As Integer = GroupBox1.Width
+        GroupBox1.Width = Me.Width - 40 : Xi = GroupBox1.Width - Xi : DG.Width = GroupBox1.Width
+        List1.Left = List1.Left + Xi : List2.Left = List2.Left + Xi : CheckBox1.Left = CheckBox1.Left + Xi : CheckBox2.Left = CheckBox2.Left + Xi
+        SName.Width = SName.Width + Xi : SalesMan.Width = SalesMan.Width + Xi
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
         Maden.Width = SubTotal.Width / 3 : Daen.Width = SubTotal.Width / 3 : SumRet.Width = SubTotal.Width / 3
     End Sub
 

@@ -41,9 +41,16 @@ Public Class FrmBNA45
 
     Private Sub FrmBNA45_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         On Error Resume Next
-        GroupBox1.Width = Me.ClientSize.Width - 24 : DG.Width = GroupBox1.Width : OldDG.Width = GroupBox1.Width
-        DG.Height = Me.ClientSize.Height - DG.Top - SubTotal.Height - 6
-        If OldDG.Visible Then DG.Top = OldDG.Top + OldDG.Height + 10 : DG.Height = DG.Height - OldDG.Height - 10
+        ' As FrmBNA44: the group box follows the form, and the grids sit under it above the totals.
+        Xi = GroupBox1.Width : GroupBox1.Width = Me.Width - 40 : Xi = GroupBox1.Width - Xi
+        DG.Width = GroupBox1.Width : OldDG.Width = GroupBox1.Width
+        NameI.Left = NameI.Left + Xi : SName.Left = SName.Left + Xi : Customer.Left = Customer.Left + Xi : SMoney.Left = SMoney.Left + Xi
+        If OldDG.Visible Then
+            DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - OldDG.Height - 72
+            DG.Top = OldDG.Top + OldDG.Height + 10
+        Else
+            DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
+        End If
         For Each L As ToolStripItem In SubTotal.Items
             L.Width = SubTotal.Width / 6
         Next

@@ -66,19 +66,19 @@ Partial Class FrmBNE45
         Me.GroupBox1.Controls.Add(Me.Customer)
         Me.GroupBox1.Location = New System.Drawing.Point(12, 28)
         Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Size = New System.Drawing.Size(760, 60)
-        Me.NameI.AutoSize = True : Me.NameI.Location = New System.Drawing.Point(380, 14) : Me.NameI.Name = "NameI" : Me.NameI.Text = "Group : "
-        Me.SMoney.AutoSize = True : Me.SMoney.Location = New System.Drawing.Point(10, 14) : Me.SMoney.Name = "SMoney" : Me.SMoney.Text = "Currency : "
-        Me.SName.AutoSize = True : Me.SName.Location = New System.Drawing.Point(380, 36) : Me.SName.Name = "SName" : Me.SName.Text = "Account : "
-        Me.Customer.AutoSize = True : Me.Customer.Location = New System.Drawing.Point(10, 36) : Me.Customer.Name = "Customer" : Me.Customer.Text = "Salesman : "
+        Me.GroupBox1.Size = New System.Drawing.Size(860, 72)
+        Me.NameI.AutoSize = False : Me.NameI.Location = New System.Drawing.Point(8, 18) : Me.NameI.Size = New System.Drawing.Size(420, 20) : Me.NameI.Name = "NameI" : Me.NameI.Text = "Group : "
+        Me.SMoney.AutoSize = False : Me.SMoney.Location = New System.Drawing.Point(440, 44) : Me.SMoney.Size = New System.Drawing.Size(220, 20) : Me.SMoney.Name = "SMoney" : Me.SMoney.Text = "Currency : "
+        Me.SName.AutoSize = False : Me.SName.Location = New System.Drawing.Point(8, 44) : Me.SName.Size = New System.Drawing.Size(420, 20) : Me.SName.Name = "SName" : Me.SName.Text = "Account : "
+        Me.Customer.AutoSize = False : Me.Customer.Location = New System.Drawing.Point(440, 18) : Me.Customer.Size = New System.Drawing.Size(220, 20) : Me.Customer.Name = "Customer" : Me.Customer.Text = "Salesman : "
         '
         'OldDG, DG
         '
         Me.OldDG.AllowUserToAddRows = False : Me.OldDG.AllowUserToDeleteRows = False : Me.OldDG.ReadOnly = True
-        Me.OldDG.Location = New System.Drawing.Point(12, 94) : Me.OldDG.Name = "OldDG" : Me.OldDG.Size = New System.Drawing.Size(760, 120)
+        Me.OldDG.Location = New System.Drawing.Point(12, 106) : Me.OldDG.Name = "OldDG" : Me.OldDG.Size = New System.Drawing.Size(860, 150) : Me.OldDG.Visible = False
         Me.DG.AllowUserToAddRows = False : Me.DG.AllowUserToDeleteRows = False : Me.DG.ReadOnly = True
         Me.DG.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.DG.Location = New System.Drawing.Point(12, 94) : Me.DG.Name = "DG" : Me.DG.Size = New System.Drawing.Size(760, 330)
+        Me.DG.Location = New System.Drawing.Point(12, 106) : Me.DG.Name = "DG" : Me.DG.Size = New System.Drawing.Size(860, 400)
         '
         'SubTotal
         '
@@ -89,7 +89,7 @@ Partial Class FrmBNE45
         '
         'FrmBNE45
         '
-        Me.ClientSize = New System.Drawing.Size(784, 460)
+        Me.ClientSize = New System.Drawing.Size(884, 600)
         Me.Controls.Add(Me.DG)
         Me.Controls.Add(Me.OldDG)
         Me.Controls.Add(Me.GroupBox1)

@@ -7,6 +7,10 @@ Public Class FrmQAE1
         English = True
         Me.RightToLeft = RightToLeft.No
         Me.RightToLeftLayout = False
+        ' Each label to the left of its box, as FrmQAE2 mirrors FrmQAA2.
+        For Each C As Control In GroupBox1.Controls
+            C.Left = GroupBox1.Width - C.Right
+        Next
     End Sub
 
     Protected Overrides Function New_Card() As Form

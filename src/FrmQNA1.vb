@@ -506,7 +506,8 @@ Public Class FrmQNA1
         On Error Resume Next
         If Amount.Text.Contains(".") Then
             Label9.Text = NumberToArWord(Val(Amount.Text.Substring(0, Amount.Text.IndexOf("."))), True) & " , "
-            Label9.Text = Label9.Text & NumberToArWord(Val(Amount.Text.Substring(Amount.Text.IndexOf("."))) * 100, True)
+            Read_To_DataSet_P("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, SMoney.Text)
+            Label9.Text = Label9.Text & NumberToArWord(Val(Amount.Text.Substring(Amount.Text.IndexOf("."))) * Val(DS.Tables("ACC_Y").Rows(0).Item("SolO").ToString), True)
         Else : Label9.Text = NumberToArWord(Val(Amount.Text), True)
         End If
         NCustomer.Text = Int(Val(Amount.Text))

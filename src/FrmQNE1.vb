@@ -520,9 +520,9 @@ Public Class FrmQNE1
         On Error Resume Next
         If Amount.Text.Contains(".") Then
             Label9.Text = NumberToEnWord(Val(Amount.Text.Substring(0, Amount.Text.IndexOf("."))), True) & " , "
-            ' This preview always scales the fraction by 100, whereas printing uses the currency's
-            ' SolO. "7.25" shows the words for 7 and for 25.
-            Label9.Text &= NumberToEnWord(Val(Amount.Text.Substring(Amount.Text.IndexOf("."))) * 100, True)
+            ' The fraction is scaled by SolO of the chosen currency, as printing does.
+            Read_To_DataSet_P("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, SMoney.Text)
+            Label9.Text &= NumberToEnWord(Val(Amount.Text.Substring(Amount.Text.IndexOf("."))) * Val(DS.Tables("ACC_Y").Rows(0).Item("SolO").ToString), True)
         Else
             Label9.Text = NumberToEnWord(Val(Amount.Text), True)
         End If

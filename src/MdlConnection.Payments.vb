@@ -32,10 +32,11 @@ Partial Public Module MdlConnection
 
     ''' <summary>
     ''' A whole amount in Arabic words, e.g. 1250 gives "ألف و مائتان و خمسون". Male True counts a
-    ''' masculine noun (دينار), False a feminine one (ليرة) for one and two.
+    ''' masculine noun (دينار), False a feminine one (ليرة) for one and two. The amount is rounded,
+    ''' as a fraction counted in parts comes as 0.57 × 100 = 56.99...
     ''' </summary>
     Public Function NumberToArWord(ByVal Number As Double, ByVal Male As Boolean) As String
-        Dim N As Long = Math.Floor(Math.Abs(Number))
+        Dim N As Long = Math.Round(Math.Abs(Number))
         If N = 0 Then Return "صفر"
         Dim Names(,) As String = {{"مليار", "ملياران", "مليارات"}, {"مليون", "مليونان", "ملايين"}, {"ألف", "ألفان", "آلاف"}}
         Dim Scale() As Long = {1000000000, 1000000, 1000}
@@ -82,10 +83,11 @@ Partial Public Module MdlConnection
 
     ''' <summary>
     ''' A whole amount in English words, e.g. 1250 gives "One Thousand Two Hundred Fifty" with Title
-    ''' True (each word capitalised) or "one thousand two hundred fifty" with False.
+    ''' True (each word capitalised) or "one thousand two hundred fifty" with False. Rounded as in
+    ''' NumberToArWord.
     ''' </summary>
     Public Function NumberToEnWord(ByVal Number As Double, ByVal Title As Boolean) As String
-        Dim N As Long = Math.Floor(Math.Abs(Number))
+        Dim N As Long = Math.Round(Math.Abs(Number))
         Dim Ones() As String = {"zero", "one", "two", "three", "four", "five", "six", "seven", "eight", "nine", "ten", "eleven", "twelve", "thirteen", "fourteen", "fifteen", "sixteen", "seventeen", "eighteen", "nineteen"}
         Dim Tens() As String = {"", "", "twenty", "thirty", "forty", "fifty", "sixty", "seventy", "eighty", "ninety"}
         Dim Names() As String = {"billion", "million", "thousand", ""}

@@ -577,7 +577,8 @@ Public Module MdlConnection
 
     ''' <summary>
     ''' The first rows of a new database: the grid columns of List from the settings file, the
-    ''' shared settings of ACC_T, and a user "Admin" with an empty password and every right.
+    ''' shared settings of ACC_T, and a user "Admin" with an empty password and every right, whose
+    ''' item units are linked by their conversion rate (option 11), as the grids' columns read them.
     ''' </summary>
     Public Sub New_Data_Rows()
         Dim Rights As String = "[UserName] = 'Admin', [PassWord] = '', [Net] = " & Change_To_String(True) & ", [Code] = " & Change_To_String(True)
@@ -587,7 +588,7 @@ Public Module MdlConnection
         Dim N As Integer = Add_Rec_Empty(2, "Users")
         Data_UpDate("Users", Rights, " Where [Number] = " & N)
         N = Add_Rec_Empty(4, "Constants")
-        Data_UpDate("Constants", "[Digits] = 2, [UserName] = 'Admin'", " Where [Number] = " & N)
+        Data_UpDate("Constants", "[Digits] = 2, [UserName] = 'Admin', [Check11] = " & Change_To_String(True), " Where [Number] = " & N)
         Add_Rec_Empty(6, "Others")
         N = Add_Rec_Empty(15, "Emp_Users")
         Rights = "[U1] = " & Change_To_String(True)

@@ -387,4 +387,23 @@ Public Class Part3Tests
         F.Close()
     End Sub
 
+    ''' <summary>The routes list shows the city and the area typed on the route card under their own captions.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub Routes_ListShowsCityAndArea(ByVal Lang As Byte)
+        Dim F = Start("i16_p3_a7_" & Lang, Lang)
+        F.MenuA7.PerformClick()
+        Dim L As Form = Last()
+        Click(L, "P05")
+        Dim C As Form = Last()
+        CType(M(C, "Customer"), Control).Text = "North" : CType(M(C, "UserName"), Control).Text = "Amman" : CType(M(C, "Note"), Control).Text = "Abdali"
+        Click(C, "CmdSave") : C.Close()
+        Click(L, "P07")
+        Dim DG As DataGridView = M(L, "DG")
+        Dim Cell = Function(Caption As String) DG(DG.Columns.Cast(Of DataGridViewColumn).First(Function(X) X.HeaderText = Caption).Index, 0).Value
+        Assert.Equal("Amman", Cell(If(Lang = 0, "المدينة", "City")))
+        Assert.Equal("Abdali", Cell(If(Lang = 0, "المنطقة", "Area")))
+        L.Close()
+        F.Close()
+    End Sub
+
 End Class

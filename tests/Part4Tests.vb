@@ -24,7 +24,8 @@ Public Class Part4Tests
         For Each I As String() In {New String() {"I1", "مادة 1", "10"}, New String() {"I2", "مادة 2", "25"}}
             Row("Stock_A", "[Code] = @P0, [NameA] = @P1, [NameE] = @P0, [SGroup] = 'عام', [Type1] = 'قطعة', [Serial1] = @P0, [NumType] = 1, [DefType] = True, [NoPec] = 'مخزنية', [Money] = 'ليرة', [RMoney] = 'SP', [Sale06] = @P2", I(0), I(1), Val(I(2)))
         Next
-        Data_UpDate("Constants", "[Check10] = True, [Check12] = True, [Stock] = 'المستودع', [Money] = 'ليرة', [Code1] = '1201', [Code3] = '1101', [Name3] = 'زبون', [Code4] = '4201', [Code7] = '4101', [Code8] = '5101'", " Where [Number] = " & Users_Number)
+        ' The statements are typed in the layout of option 11 off, the quantity in column 7.
+        Data_UpDate("Constants", "[Check10] = True, [Check11] = False, [Check12] = True, [Stock] = 'المستودع', [Money] = 'ليرة', [Code1] = '1201', [Code3] = '1101', [Name3] = 'زبون', [Code4] = '4201', [Code7] = '4101', [Code8] = '5101'", " Where [Number] = " & Users_Number)
         ' The cashier may take less than the amount due (right 86 off).
         Data_UpDate("Emp_Users", "[U86] = False", " Where [Number] = " & Users_Number)
         Users_Login("Admin", "")

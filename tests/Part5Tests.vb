@@ -368,4 +368,28 @@ Public Class Part5Tests
         Users_CheckL(40) = True
     End Sub
 
+    ''' <summary>
+    ''' The receipt card writes the fraction of the amount in the parts of its currency, as the
+    ''' printout does: 125.5 dinars of 1000 fils are 125 and 500 fils, 10.57 dollars of 100 cents
+    ''' 10 and 57 cents.
+    ''' </summary>
+    <Fact>
+    Public Sub Receipts_AmountInWords_CountsTheFractionInTheCurrencysParts()
+        Setup("i16_p5_words")
+        Data_Insert("ACC_Y", "[Money], [RMoney], [PMoney], [SolM], [SolN], [SolO]", "'دولار', 'USD', 'سنت', 1, 1, 100")
+        For Lang As Byte = 0 To 1
+            Dim L As FrmQAA1 = If(Lang = 0, New FrmQAA1, New FrmQAE1)
+            L.Show()
+            L.P05.PerformClick()
+            Dim C As Form = If(Lang = 0, CType(Card(Of FrmQNA1)(), Form), Card(Of FrmQNE1)())
+            Dim Words = Function(Money As String, Amount As String) As String
+                            C.Controls.Find("SMoney", True)(0).Text = Money : C.Controls.Find("Amount", True)(0).Text = Amount
+                            Return C.Controls.Find("Label9", True)(0).Text
+                        End Function
+            Assert.Equal(If(Lang = 0, "مائة و خمسة و عشرون , خمسمائة", "One Hundred Twenty-Five , Five Hundred"), Words("دينار", "125.5"))
+            Assert.Equal(If(Lang = 0, "عشرة , سبعة و خمسون", "Ten , Fifty-Seven"), Words("دولار", "10.57"))
+            C.Close() : L.Close()
+        Next
+    End Sub
+
 End Class

@@ -160,7 +160,7 @@ Public Class Part6Tests
         ' The file box, then Export; the message that it is done is closed.
         OnDialog(Sub(D)
                      D.Controls(0).Text = File
-                     OnDialog(Sub(M) M.Close(), D)
+                     Answer()  ' Answer's watcher closes it (a timer waiting for it outlived the test once the watcher ran)
                      CType(D.Controls(1), Button).PerformClick()
                  End Sub)
         F.GetType().GetMethod("P09_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
@@ -207,6 +207,66 @@ Public Class Part6Tests
         Finally
             Users_Check(33) = Keep : DatabaseType = KeepType
         End Try
+    End Sub
+
+    ''' <summary>The account statement's report carries the period chosen on the form, not one another screen left.</summary>
+    <Fact>
+    Public Sub AccountStatement_Report_CarriesTheFormsPeriod()
+        For Lang As Byte = 0 To 1
+            Dim F = Open("MenuB1", Lang)
+            F_Date = #1/1/2001# : T_Date = #1/1/2001#
+            CType(Find(F, "FDate"), DateTimePicker).Value = Now.Date.AddDays(-3)
+            Answer(If(Lang = 0, "إلغاء", "Cancel"))
+            F.GetType().GetMethod("P05_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
+            Dim Staged As New DataTable
+            Using A As New OleDbDataAdapter("SELECT [FDate], [TDate] FROM [Save]", ReportCon)
+                A.Fill(Staged)
+            End Using
+            Assert.Equal(Now.Date.AddDays(-3), CDate(Staged.Rows(0)(0)))
+            Assert.Equal(Now.Date, CDate(Staged.Rows(0)(1)))
+            F.Close()
+        Next
+    End Sub
+
+    ''' <summary>A new database's item statement: the quantities in and out under In and Out, and their sums in the footer.</summary>
+    <Fact>
+    Public Sub ItemStatement_NewDatabase_QuantitiesUnderInAndOut()
+        For Lang As Byte = 0 To 1
+            Dim D As Form = Open("MenuB44", Lang), F As Form = Statement(D, "BCode", "I1")
+            Assert.Equal(10, Sum(F, "QtyIn"))
+            Assert.Equal(5, Sum(F, "QtyOut"))
+            Dim TQtyIn As ToolStripItem = F.GetType().GetProperty("TQtyIn", Flags).GetValue(F)
+            Assert.EndsWith(": 10", TQtyIn.Text)
+            F.Close() : D.Close()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The count adjustment takes store, item and quantity from the inventory's rows, and saves
+    ''' the difference to the quantity counted as a line of a goods-in note.
+    ''' </summary>
+    <Fact>
+    Public Sub CountAdjustment_TakesTheInventoryRows_AndSavesTheDifference()
+        For Lang As Byte = 0 To 1
+            Dim F = Open("MenuB2", Lang), Seen() As String = Nothing
+            CType(Find(F, "Option6"), RadioButton).Checked = True
+            OnDialog(Sub(A)
+                         Try
+                             Dim DG As DataGridView = Find(A, "DG")
+                             Seen = {DG(1, 0).Value & "", DG(3, 0).Value & "", DG(8, 0).Value & ""}
+                             Find(A, "Text1").Visible = True : Find(A, "Text1").Text = "7"
+                             A.GetType().GetMethod("PSetCellValue", Flags).Invoke(A, New Object() {9, 0})
+                             Answer("Yes")
+                             A.GetType().GetMethod("S_Save", Flags).Invoke(A, Nothing)
+                         Finally
+                             A.Close()
+                         End Try
+                     End Sub)
+            F.GetType().GetMethod("P12_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
+            Assert.Equal({"ST1", "I1", "5"}, Seen)
+            Assert.Equal(2.0, CDbl(Scalar("SELECT [Qty] FROM [Stock_G] WHERE [Code] = 'I1' AND [Stock] = 'ST1' AND [Number] = (SELECT Max([Number]) FROM [Stock_F])")))
+            F.Close()
+        Next
     End Sub
 
 End Class
