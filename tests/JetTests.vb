@@ -13,9 +13,11 @@ Public Class JetTests
         Answer()
     End Sub
 
-    ' The import settings go back to the server; the forms are disposed while the display is there.
+    ' The import settings go back to the server; the forms are disposed while the display is there,
+    ' and the menus' default instances with them, so that no option chosen here is left for another test.
     Public Sub Dispose() Implements IDisposable.Dispose
         Point(1, "") : Point(2, "") : xLang = 0
+        With SALES.My.MyProject.Forms : .FrmImpA2 = Nothing : .FrmImpE2 = Nothing : .FrmCServer = Nothing : .FrmMain = Nothing : End With
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList : F.Dispose() : Next
         GC.Collect() : GC.WaitForPendingFinalizers()
     End Sub
@@ -99,8 +101,9 @@ Public Class JetTests
         Data_UpDate("Stock_A", "[Code] = 'I1', [NameA] = 'Pen', [NameE] = 'Pen', [NoPec] = 'مخزنية'", " Where [Number] = " & Item)
         Data_Execute("UPDATE [Stock_F] SET [Date] = @P0, [NumInv] = '1', [CodeInv] = 0, [NoInv] = 'مبيعات', [NoInvE] = 'Sales', [SSend] = 'مرحل', [Pay] = 'صالحة', [PayE] = 'Valid', [Money] = 'Dinar', [SolM] = 1 WHERE [Number] = @P1", Day, Doc)
         Data_Execute("INSERT INTO [Stock_G] ([Number], [Num], [Stock], [NumCode], [Code], [Name], [Date1], [Date2], [Qty], [UPrice], [Total]) VALUES (@P0, 1, 'ST1', @P1, 'I1', 'Pen', @P2, @P2, 2, 5, 10)", Doc, Item, Day)
-        Dim B44 As New FrmBAE44
-        B44.Show()
+        SALES.My.MyProject.Forms.FrmMain.Show() : xLang = 1
+        Menu("MenuB44")
+        Dim B44 As FrmBAE44 = Application.OpenForms.OfType(Of FrmBAE44).Single
         B44.BCode.Text = "I1"
         B44.CmdOk.PerformClick()
         Dim Statement As DataGridView = B44.OwnedForms(0).Controls.Find("DG", True)(0)
