@@ -383,8 +383,11 @@ Public Class Part2Tests
         ' The program goes on with its own server and dates: a new card, and the item marked as sent.
         Customer("C1", "Ann")
         Assert.Equal(1L, CLng(Scalar("SELECT [GNum] FROM [Stock_A] WHERE [Code] = 'I1'")))
-        Using Con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & File), C As New OleDbCommand("SELECT [NameA] FROM [Stock_A] WHERE [Code] = 'I1'", Con)
-            Con.Open() : Assert.Equal("Tea", C.ExecuteScalar())
+        Using Con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & File), C As New OleDbCommand("SELECT [NameA], [LastDate] FROM [Stock_A] WHERE [Code] = 'I1'", Con)
+            Con.Open()
+            Dim R As OleDbDataReader = C.ExecuteReader() : R.Read()
+            Assert.Equal("Tea", R("NameA"))
+            Assert.Equal(Now.Date, CDate(R("LastDate")))    ' a date, as Jet keeps it, for a later import
         End Using
     End Sub
 

@@ -8,8 +8,8 @@ Imports System.Text.RegularExpressions
 ''' file, both as OleDbCommand and as OleDb.OleDbCommand. Each Jet file (.mdb) named by Data
 ''' Source is an SQLite file at that path (found whatever the case of its letters, as on Windows),
 ''' and the Jet SQL the program sends is turned into SQLite's: #date# literals, 'yyyy/MM/dd' texts,
-''' DELETE * FROM, @name and ? parameters, INSERT INTO t IN 'file' SELECT * and the functions CDate,
-''' Val, IsNumeric and DateAdd.
+''' day-first texts written to date columns, DELETE * FROM, @name and ? parameters, INSERT INTO t
+''' IN 'file' SELECT * and the functions CDate, Val, IsNumeric and DateAdd.
 ''' </summary>
 Public Module OleDb
 
@@ -328,11 +328,32 @@ Public Module OleDb
 
         Public Overrides Function ExecuteNonQuery() As Integer
             Try
-                Return Ready().ExecuteNonQuery()
+                Dim N As Integer = Ready().ExecuteNonQuery()
+                Jet_Dates(Lite.CommandText)
+                Return N
             Finally
                 Detach()
             End Try
         End Function
+
+        ''' <summary>
+        ''' Like Jet, a date column takes a date written as text in the regional order (day first), as
+        ''' the export to an Access file writes them: such texts in the date columns of the table
+        ''' written are kept as dates.
+        ''' </summary>
+        Private Sub Jet_Dates(ByVal Sql As String)
+            Dim M As Match = Regex.Match(Sql, "^\s*(?:INSERT\s+INTO|UPDATE)\s+(\[[^\]]+\]|\w+)", RegexOptions.IgnoreCase)
+            If Not M.Success OrElse Not Regex.IsMatch(Sql, "'\d{1,2}/\d{1,2}/\d{4}'") Then Return
+            Dim Cols As New List(Of String)
+            Using Info As New SQLiteCommand("PRAGMA table_info(" & M.Groups(1).Value & ")", Con.Lite), R As SQLiteDataReader = Info.ExecuteReader()
+                Do While R.Read()
+                    If R("type").ToString().ToUpper().Contains("DATE") Then Cols.Add("[" & R("name").ToString() & "]")
+                Loop
+            End Using
+            For Each C As String In Cols
+                Using Fix As New SQLiteCommand("UPDATE " & M.Groups(1).Value & " SET " & C & " = CDate(" & C & ") WHERE " & C & " LIKE '%/%/%'", Con.Lite) : Fix.ExecuteNonQuery() : End Using
+            Next
+        End Sub
 
         Public Overrides Function ExecuteScalar() As Object
             Return Ready().ExecuteScalar()
