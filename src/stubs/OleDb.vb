@@ -298,11 +298,7 @@ Public Module OleDb
             Dim M As Match = Regex.Match(Sql, "^\s*INSERT\s+INTO\s+(\[[^\]]+\]|\S+)\s+IN\s+'([^']*)'\s+SELECT\s+\*\s+FROM\s+(\[[^\]]+\]|\S+)(.*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             If M.Success Then
                 ' Jet appends SELECT * by column name, so the source's names are listed.
-                Dim Cols As New List(Of String)
-                Using Info As New SQLiteCommand("PRAGMA table_info(" & M.Groups(3).Value & ")", Con.Lite), R As SQLiteDataReader = Info.ExecuteReader()
-                    Do While R.Read() : Cols.Add("[" & R("name").ToString() & "]") : Loop
-                End Using
-                Dim Names As String = String.Join(", ", Cols)
+                Dim Names As String = String.Join(", ", Columns(M.Groups(3).Value))
                 Using Attach As New SQLiteCommand("ATTACH DATABASE ? AS Jet_In", Con.Lite)
                     Attach.Parameters.AddWithValue(Nothing, M.Groups(2).Value.Replace("\"c, IO.Path.DirectorySeparatorChar))
                     Attach.ExecuteNonQuery()
@@ -317,6 +313,16 @@ Public Module OleDb
                 P.ParameterName = Nothing
             Next
             Return Lite
+        End Function
+
+        ''' <summary>The [names] of the columns of Table, only those whose type holds Kind when one is given.</summary>
+        Private Function Columns(ByVal Table As String, Optional ByVal Kind As String = "") As List(Of String)
+            Columns = New List(Of String)
+            Using Info As New SQLiteCommand("PRAGMA table_info(" & Table & ")", Con.Lite), R As SQLiteDataReader = Info.ExecuteReader()
+                Do While R.Read()
+                    If R("type").ToString().ToUpper().Contains(Kind) Then Columns.Add("[" & R("name").ToString() & "]")
+                Loop
+            End Using
         End Function
 
         Private Sub Detach()
@@ -344,13 +350,7 @@ Public Module OleDb
         Private Sub Jet_Dates(ByVal Sql As String)
             Dim M As Match = Regex.Match(Sql, "^\s*(?:INSERT\s+INTO|UPDATE)\s+(\[[^\]]+\]|\w+)", RegexOptions.IgnoreCase)
             If Not M.Success OrElse Not Regex.IsMatch(Sql, "'\d{1,2}/\d{1,2}/\d{4}'") Then Return
-            Dim Cols As New List(Of String)
-            Using Info As New SQLiteCommand("PRAGMA table_info(" & M.Groups(1).Value & ")", Con.Lite), R As SQLiteDataReader = Info.ExecuteReader()
-                Do While R.Read()
-                    If R("type").ToString().ToUpper().Contains("DATE") Then Cols.Add("[" & R("name").ToString() & "]")
-                Loop
-            End Using
-            For Each C As String In Cols
+            For Each C As String In Columns(M.Groups(1).Value, "DATE")
                 Using Fix As New SQLiteCommand("UPDATE " & M.Groups(1).Value & " SET " & C & " = CDate(" & C & ") WHERE " & C & " LIKE '%/%/%'", Con.Lite) : Fix.ExecuteNonQuery() : End Using
             Next
         End Sub
