@@ -21,7 +21,20 @@ Public Class FrmPanelA
         Table_To_Grid(DG, DSP.Tables("Panel"))
     End Sub
 
+    ''' <summary>
+    ''' Mono's grid keeps any text typed into a cell: text that the table's column can't hold (as
+    ''' Grid_To_Table would store it) is refused, and the cell stays in edit.
+    ''' </summary>
+    Private Sub DG_CellValidating(ByVal sender As Object, ByVal e As DataGridViewCellValidatingEventArgs) Handles DG.CellValidating
+        Try
+            If DG.IsCurrentCellInEditMode Then DSP.Tables("Panel").NewRow()(DG.Columns(e.ColumnIndex).Name) = e.FormattedValue
+        Catch ex As ArgumentException
+            e.Cancel = True
+        End Try
+    End Sub
+
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        If Not DG.EndEdit() Then Exit Sub
         Grid_To_Table(DG, DSP.Tables("Panel"))
         For Each Row As DataRow In DSP.Tables("Panel").Rows
             Select Case Row.RowState

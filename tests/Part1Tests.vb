@@ -189,6 +189,26 @@ Public Class Part1Tests
     End Sub
 
     <Fact>
+    Public Sub Panel_RefusesAValueItsColumnCantHold_KeepsItOpen()
+        Dim F = Start()
+        Open(F, "i20_panel")
+        Dim Editor As New FrmPanelA
+        Editor.Show()
+        Type_In(Editor.DG, 0, Editor.DG.NewRowIndex, "Pay the rent")
+        For Each Typed In {New With {.Col = 2, .Wrong = "abc", .Right = "3"}, New With {.Col = 4, .Wrong = "45/45/2026", .Right = "01/03/2026"}}
+            Type_In(Editor.DG, Typed.Col, 0, Typed.Wrong)
+            Editor.OK_Button.PerformClick()
+            Assert.True(Editor.Visible)
+            Assert.Equal(Typed.Wrong, Editor.DG.EditingControl.Text)
+            Editor.DG.EditingControl.Text = Typed.Right
+        Next
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM [Panel]")))
+        Editor.OK_Button.PerformClick()
+        Assert.Equal(3, CInt(Scalar("SELECT [Alert] FROM [Panel] WHERE [SDesc] = 'Pay the rent' AND [Date] = '2026-03-01'")))
+        F.Close()
+    End Sub
+
+    <Fact>
     Public Sub NewWithAnExistingName_AndOpenOfAForeignDatabase_AreRefused()
         Dim F = Start()
         Open(F, "i13_have")
