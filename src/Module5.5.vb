@@ -409,9 +409,9 @@ Partial Module Module5
         End If
         Safe_Datafile = ""
         N = Len(SFile)
-        ' Scans from the end, so the last "\" counts.
+        ' Scans from the end, so the last "\" or "/" counts.
         While N >= 1
-            If Mid(SFile, N, 1) = "\" Then
+            If Mid(SFile, N, 1) = "\" Or Mid(SFile, N, 1) = "/" Then
                 e = N + 1
                 Exit While
             End If

@@ -359,6 +359,20 @@ Public Class Part2Tests
         Assert.True(IO.File.Exists(File))
     End Sub
 
+    <Fact>
+    Public Sub Exit_WithTheDailyBackup_OfAnAccessFile_NamesItByTheFile()
+        Dim File As String = Application.StartupPath & "\BackUp\i23_exit_" & Format(Now, "ddMMyyyy") & ".BAK"
+        If IO.File.Exists(File) Then IO.File.Delete(File)
+        DatabaseType = DBType.Access : Users_Check(2) = True
+        Try
+            Create_Database(Temp("i23_exit.DAT"))
+            Main().MenuExit.PerformClick()
+        Finally
+            Users_Check(2) = False : AccessConnection.Close() : DatabaseType = DBType.MySQL
+        End Try
+        Assert.True(IO.File.Exists(File))
+    End Sub
+
     ' The export settings (DataBase.Mdb) of Lang row 2: 1 an Access file, 2 a MySQL server.
     Private Shared Sub Export_Type(ByVal SType As Byte)
         Using Con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\DataBase.Mdb"), C As New OleDbCommand("UPDATE [ConnectionExport] SET [SType] = ? WHERE [Lang] = 2", Con)
