@@ -111,7 +111,7 @@ Public Class FrmBNA2
                         .RowCount = .RowCount + 1
                         h += 1
                         .Item(0, h).Value = TempDG.Item(0, R1).Value
-                        If TempDG.Item(0, R1).Visible = True Then
+                        If TempDG.Item(1, R1).Visible = True Then
                             .Item(1, h).Value = TempDG.Item(1, R1).Value
                         Else
                             .Item(1, h).Value = Users_Stock

@@ -102,7 +102,7 @@ Public Class FrmBNE2
                         .RowCount = .RowCount + 1
                         iRow = iRow + 1
                         .Item(0, iRow).Value = TempDG.Item(0, j).Value
-                        If TempDG.Item(0, j).Visible Then
+                        If TempDG.Item(1, j).Visible Then
                             .Item(1, iRow).Value = TempDG.Item(1, j).Value
                         Else
                             .Item(1, iRow).Value = Users_Stock

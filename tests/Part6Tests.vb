@@ -32,7 +32,7 @@ Public Class Part6Tests
         Dim C1 = Add("ACC_A", "[Code] = 'C1', [Name] = 'Ali', [Money] = 'ل.س', [Mos] = 1, [Rased] = 15, [SRased] = 'مدين', [SRasedE] = 'Debit'")
         Dim C2 = Add("ACC_A", "[Code] = 'C2', [Name] = 'Sami', [Money] = 'ل.س', [Mos] = 1")
         Dim I1 = Add("Stock_A", "[Code] = 'I1', [NameA] = 'قلم', [NameE] = 'Pen', [SGroup] = 'G1', [NoPec] = 'مخزنية', [Money] = 'ل.س'")
-        Dim I2 = Add("Stock_A", "[Code] = 'I2', [NameA] = 'دفتر', [NameE] = 'Book', [SGroup] = 'G2', [NoPec] = 'مخزنية', [Money] = 'ل.س'")
+        Dim I2 = Add("Stock_A", "[Code] = 'I2', [NameA] = 'دفتر', [NameE] = 'Book', [SGroup] = 'G2', [NoPec] = 'مخزنية', [Money] = 'ل.س', [Type2] = 'علبة'")
         Add("ACC_B", "[Code] = 'E1', [Name] = 'Salem', [Allow] = 1")
         Add("Employee", "[Code] = 'E1', [NameA] = 'سالم', [NameE] = 'Salem', [JobType] = 'مندوب'")
         Dim Doc As String = "[Date] = '" & Today & "', [SolM] = 1, [Money] = 'ل.س', [SSend] = 'مرحل', [SSendE] = 'Posted', [Pay] = 'صالحة', [PayE] = 'Valid', "
@@ -42,8 +42,9 @@ Public Class Part6Tests
         Line(F2, 1, I1, 4, 15, 40) : Line(F2, 2, I2, 2, 20, 24)
         Dim F3 = Add("Stock_F", Doc & "[NumInv] = '2', [CodeInv] = 0, [NoInv] = 'مبيعات', [NoInvE] = 'Sales', [NumCode] = " & C2 & ", [Code] = 'C2', [Name] = 'Sami', [SalesMan] = 'Rami', [Total] = 15, [SolNet] = 15, [SolPay] = 0, [SolRet] = 10")
         Line(F3, 1, I1, 1, 15, 10)
-        Data_Insert("Stock_B", "[Number], [Code], [Pay], [Stock], [Mensure], [Color], [NumIn1], [NumOut1], [NumNow1]", I1 & ", 'I1', 'صالحة', 'ST1', '', '', 10, 5, 5")
-        Data_Insert("Stock_B", "[Number], [Code], [Pay], [Stock], [Mensure], [Color], [NumIn1], [NumOut1], [NumNow1]", I2 & ", 'I2', 'صالحة', 'ST1', '', '', 5, 2, 3")
+        ' I2 has 2 in its second unit too; the second-unit columns hold 0, not NULL, as the statements write them.
+        Data_Insert("Stock_B", "[Number], [Code], [Pay], [Stock], [Mensure], [Color], [NumIn1], [NumOut1], [NumNow1], [NumIn2], [NumOut2], [NumNow2]", I1 & ", 'I1', 'صالحة', 'ST1', '', '', 10, 5, 5, 0, 0, 0")
+        Data_Insert("Stock_B", "[Number], [Code], [Pay], [Stock], [Mensure], [Color], [NumIn1], [NumOut1], [NumNow1], [NumIn2], [NumOut2], [NumNow2]", I2 & ", 'I2', 'صالحة', 'ST1', '', '', 5, 2, 3, 2, 0, 2")
         Add("ACC_K", "[FDate] = '" & Today & "', [NoInv] = 'زيارة', [NoInvE] = 'Visit', [UserName] = 'Salem', [Code1] = 'C1', [Name1] = 'Ali', [Amount] = 50")
         Main = New FrmMain
     End Sub
@@ -242,8 +243,9 @@ Public Class Part6Tests
     End Sub
 
     ''' <summary>
-    ''' The count adjustment takes store, item and quantity from the inventory's rows, and saves
-    ''' the difference to the quantity counted as a line of a goods-in note.
+    ''' The count adjustment takes store, item, quantity and unit from the inventory's rows, one row
+    ''' per quantity an item has, and saves the difference to the quantity counted as a line of a
+    ''' goods-in note.
     ''' </summary>
     <Fact>
     Public Sub CountAdjustment_TakesTheInventoryRows_AndSavesTheDifference()
@@ -253,7 +255,7 @@ Public Class Part6Tests
             OnDialog(Sub(A)
                          Try
                              Dim DG As DataGridView = Find(A, "DG")
-                             Seen = {DG(1, 0).Value & "", DG(3, 0).Value & "", DG(8, 0).Value & ""}
+                             Seen = DG.Rows.Cast(Of DataGridViewRow).Select(Function(R) $"{R.Cells(1).Value} {R.Cells(3).Value} {R.Cells(8).Value} {R.Cells(10).Value}").ToArray
                              Find(A, "Text1").Visible = True : Find(A, "Text1").Text = "7"
                              A.GetType().GetMethod("PSetCellValue", Flags).Invoke(A, New Object() {9, 0})
                              Answer("Yes")
@@ -263,7 +265,7 @@ Public Class Part6Tests
                          End Try
                      End Sub)
             F.GetType().GetMethod("P12_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
-            Assert.Equal({"ST1", "I1", "5"}, Seen)
+            Assert.Equal({"ST1 I1 5 ", "ST1 I2 3 ", "ST1 I2 2 علبة"}, Seen)
             Assert.Equal(2.0, CDbl(Scalar("SELECT [Qty] FROM [Stock_G] WHERE [Code] = 'I1' AND [Stock] = 'ST1' AND [Number] = (SELECT Max([Number]) FROM [Stock_F])")))
             F.Close()
         Next
