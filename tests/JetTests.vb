@@ -33,7 +33,7 @@ Public Class JetTests
     ''' Runs each act in turn on the next modal form that opens (message boxes are left to TestDb's
     ''' watcher), from that form's message loop, and then closes the form if the act left it open.
     ''' </summary>
-    Private Shared Sub OnForms(ParamArray Acts() As Action(Of Form))
+    Friend Shared Sub OnForms(ParamArray Acts() As Action(Of Form))
         Dim Q As New Queue(Of Action(Of Form))(Acts), Done As New List(Of Form), T As New Timer With {.Interval = 200}
         AddHandler T.Tick, Sub()
                                Dim F As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.Modal AndAlso X.Visible AndAlso Not Done.Contains(X) AndAlso Not X.GetType.Name.Contains("MessageBox"))

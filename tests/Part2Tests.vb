@@ -391,6 +391,36 @@ Public Class Part2Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Customers and items go to a database chosen in the server's list, which FrmCServer gives
+    ''' upper-cased: the server finds it when it compares names as MySQL on Windows does.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportCustomersAndItems_ToADatabaseChosenInTheServersList()
+        NewDatabase("i22_dst")
+        Customer("", "Head")
+        Dim F As FrmMain = Open("i22_exp")
+        Customer("C9", "Ann")
+        Data_Execute("UPDATE [Stock_A] SET [Code] = 'I1', [NameA] = 'Tea' WHERE [Number] = @P0", Add_Rec_Empty(1, "Stock_A"))
+        SALES.My.MyProject.Forms.FrmExpA1.CheckBox2.Checked = True
+        ' OnForms closes what its act leaves open: a name the server can't find fails here, not hangs.
+        JetTests.OnForms(Sub(E)
+                             CType(E, FrmExpA1).CmdServer.PerformClick()
+                             CType(E, FrmExpA1).CmdOk.PerformClick()
+                         End Sub,
+                         Sub(S)
+                             CType(S, FrmCServer).CmdEdit.PerformClick()
+                             CType(S, FrmCServer).OK_Button.PerformClick()
+                         End Sub,
+                         Sub(L)
+                             CType(L, FrmCLServer).List1.SelectedItem = "i22_dst"
+                             CType(L, FrmCLServer).OK_Button.PerformClick()
+                         End Sub)
+        F.MenuF9.PerformClick()
+        Assert.Equal("Ann", Scalar("SELECT [Name] FROM [i22_dst].[ACC_A] WHERE [Code] = 'C9'"))
+        Assert.Equal("Tea", Scalar("SELECT [NameA] FROM [i22_dst].[Stock_A] WHERE [Code] = 'I1'"))
+    End Sub
+
     <Fact>
     Public Sub ReportFromList_SentByOutlook_WritesTheMessage()
         Open("i13_outlook")
