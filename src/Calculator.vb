@@ -65,10 +65,13 @@ Public Class Calculator
                     Exit Sub
                 End If
 
+            Case Else
+                Res = Operand2
+
         End Select
 
         ' Results are rounded to three decimals before display, so 10 / 3 shows 3.333.
-        LBlDisplay.Text = Math.Round(Res, 3)
+        LBlDisplay.Text = Math.Round(Res, 3).ToString(System.Globalization.CultureInfo.InvariantCulture)
         ClearDisplay = True
     End Sub
     Private Sub Bttn06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bttn06.Click
@@ -84,6 +87,10 @@ Public Class Calculator
     End Sub
     Private Sub Bttn08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bttn08.Click
         'Add a decimal point to the display
+        If ClearDisplay Then
+            LBlDisplay.Text = "0"
+            ClearDisplay = False
+        End If
         If LBlDisplay.Text.IndexOf(".") > 0 Then
             'The display already has a decimal point, so
             'don't add another
@@ -101,7 +108,7 @@ Public Class Calculator
     ''' </summary>
     Private Sub Bttn10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bttn10.Click
         'Add or remove a negative sign
-        LBlDisplay.Text = -1 * Val(LBlDisplay.Text)
+        LBlDisplay.Text = (-1 * Val(LBlDisplay.Text)).ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Sub
     ''' <summary>
     ''' The designer sets KeyPreview, so Escape and Enter reach the form even when a button has
