@@ -22,6 +22,8 @@ Public Class ClassReportA
     ''' database row (True) or the separate report database (False).
     ''' </summary>
     Public Shared Sub Print_Crystal(ByVal DataSet1 As DataSet, ByVal SType As Byte, ByVal Ok As Boolean)
+        Dim Rep As ReportDocument = Nothing
+        Dim Previewed As Boolean = False
         Try
             Dim Door As New FrmRepA(SType)
             Dim i As Integer
@@ -64,6 +66,7 @@ Public Class ClassReportA
                 ' ReportCon stays open across the delete, insert, update and fill, and is closed
                 ' only after the fill.
                 ReportCon.Open()
+                Try
                 ' An empty condition clears the whole table, so the insert below leaves exactly
                 ' one settings row.
                 Call Data_Report_Delete("Constants", "")
@@ -78,10 +81,12 @@ Public Class ClassReportA
                 Call Data_Report_UpDate("Constants", "[Check39] = " & Door.Preview_Header & ", [Check38] = " & Users_EmpChk(99), "")
                 AdoAdapter = New OleDbDataAdapter("SELECT * FROM [Constants]", ReportCon)
                 AdoAdapter.Fill(DataSet1, "Constants")
+                Finally
                 ReportCon.Close()
+                End Try
             End If
             Dim Report1 As New FrmReport
-            Dim Rep As New ReportDocument
+            Rep = New ReportDocument
             ' Report files are looked up in the Report folder under the program's startup path.
             Rep.Load(Application.StartupPath & "\Report\" & Door.Report_File)
             ' The data source is set after Load, since it binds to the loaded report.
@@ -138,10 +143,15 @@ Public Class ClassReportA
                 End With
             Else
                 Report1.Show()
+                Previewed = True
             End If
         Catch ex As Exception
-            MsgBox("ملف التقرير غير موجود", MsgBoxStyle.Exclamation, STitle)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, STitle)
         Finally
+            If Rep IsNot Nothing AndAlso Not Previewed Then
+                Rep.Close()
+                Rep.Dispose()
+            End If
         End Try
     End Sub
 
@@ -149,6 +159,8 @@ Public Class ClassReportA
     ''' Same steps as Print_Crystal, but F owns both the options dialog and the preview window.
     ''' </summary>
     Public Shared Sub Print_Crystal_Over(ByVal F As Windows.Forms.Form, ByVal DataSet1 As DataSet, ByVal SType As Byte, ByVal Ok As Boolean)
+        Dim Rep As ReportDocument = Nothing
+        Dim Previewed As Boolean = False
         Try
             Dim Door As New FrmRepA(SType)
             Dim i As Integer
@@ -181,6 +193,7 @@ Public Class ClassReportA
                     S2 = S2 & Change_To_String(Users_Check(i)) & ", "
                 Next
                 ReportCon.Open()
+                Try
                 Call Data_Report_Delete("Constants", "")
                 Call Data_Report_Insert("Constants", _
                                         S1 & "[Stock], [SGroup], [Kind], [Money], [SalePrice], [SalePriceE], [PurPrice], [PurPriceE], [Code1], [Name1], [Code2], [Name2], [Code3], [Name3], [Code4], [Name4], [Code5], [Name5], [Code6], [Name6], [Code7], [Name7], [Code8], [Name8], [Code9], [Name9], [Code10], [Name10], [Code11], [Name11], [Code12], [Name12], [Code13], [Name13], [Code14], [Name14], [NumCode1], [NumCode2], [NumCode3], [NumCode4], [NumCode5], [NumCode6], [NumCode7], [NumCode8], [NumCode9], [NumCode10], [NumCode11], [NumCode12], [NumCode13], [NumCode14], [UserName], [Title1], [Title2], [Title3], [Digits], SDataBase", _
@@ -189,10 +202,12 @@ Public Class ClassReportA
                 Call Data_Report_UpDate("Constants", "[Check39] = " & Door.Preview_Header & ", [Check38] = False", "")
                 AdoAdapter = New OleDbDataAdapter("SELECT * FROM [Constants]", ReportCon)
                 AdoAdapter.Fill(DataSet1, "Constants")
+                Finally
                 ReportCon.Close()
+                End Try
             End If
             Dim Report1 As New FrmReport
-            Dim Rep As New ReportDocument
+            Rep = New ReportDocument
             Rep.Load(Application.StartupPath & "\Report\" & Door.Report_File)
             Rep.SetDataSource(DataSet1)
             Report1.Text = Door.Report_Name & "  -  " & Application.StartupPath & "\Report\" & Door.Report_File
@@ -240,10 +255,15 @@ Public Class ClassReportA
             Else
                 ' Shows the preview with F as its owner, so it stays above that form.
                 Report1.Show(F)
+                Previewed = True
             End If
         Catch ex As Exception
-            MsgBox("ملف التقرير غير موجود", MsgBoxStyle.Exclamation, STitle)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, STitle)
         Finally
+            If Rep IsNot Nothing AndAlso Not Previewed Then
+                Rep.Close()
+                Rep.Dispose()
+            End If
         End Try
     End Sub
 End Class

@@ -22,11 +22,17 @@ End Namespace
 
 Namespace Global.CrystalDecisions.CrystalReports.Engine
     Public Class ReportDocument
+        Inherits Global.System.ComponentModel.Component
         Public ReadOnly Property ExportOptions As New CrystalDecisions.Shared.ExportOptions
         Friend Property DataSource As DataSet
 
         ''' <summary>The layout is not read, so a missing .rpt file is no error.</summary>
         Public Sub Load(ByVal Path As String)
+        End Sub
+
+        ''' <summary>Lets the data go.</summary>
+        Public Sub Close()
+            DataSource = Nothing
         End Sub
 
         ''' <summary>Keeps a copy of the data, so that a caller that clears its DataSet afterwards clears nothing here.</summary>
