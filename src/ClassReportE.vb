@@ -164,8 +164,14 @@ Public Class ClassReportE
                     ' viewer keeps objRpt as its source.
                     cryRpt.Show()
                 End If
-            Catch
-                MsgBox("The reporter file is not found !", MsgBoxStyle.Exclamation, STitle)
+                If Not cryRpt.Visible Then
+                    objRpt.Close()
+                    objRpt.Dispose()
+                    cryRpt.Dispose()
+                End If
+            Catch ex As Exception
+                If Ok = False AndAlso ReportCon.State = System.Data.ConnectionState.Open Then ReportCon.Close()
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, STitle)
             End Try
         Finally
         End Try
@@ -303,8 +309,14 @@ Public Class ClassReportE
                     ' The viewer opens non-modal with F as owner.
                     cryRpt.Show(F)
                 End If
-            Catch
-                MsgBox("The reporter file is not found !", MsgBoxStyle.Exclamation, STitle)
+                If Not cryRpt.Visible Then
+                    objRpt.Close()
+                    objRpt.Dispose()
+                    cryRpt.Dispose()
+                End If
+            Catch ex As Exception
+                If Ok = False AndAlso ReportCon.State = System.Data.ConnectionState.Open Then ReportCon.Close()
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, STitle)
             End Try
         Finally
         End Try
