@@ -120,7 +120,7 @@ Public Class FrmAAA2
         If SCodeR <> "" Then Kind.Enabled = False
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         If Is_SP = False Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
@@ -130,7 +130,7 @@ Public Class FrmAAA2
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT = New DataTable
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
@@ -167,34 +167,34 @@ Public Class FrmAAA2
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(GDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                 GDR.Close()
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(GDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(AccessDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                 AccessDR.Close()
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(AccessDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(MyDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                 MyDR.Close()
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(MyDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                 MyDR.Close()
             End If
         Else
@@ -214,7 +214,11 @@ Public Class FrmAAA2
 
 
         Me.Cursor = Cursors.Default
+        Exit Sub
 
+Flex_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightGreen
@@ -269,6 +273,7 @@ Public Class FrmAAA2
         Me.Cursor = Cursors.WaitCursor
         Open_Net()
         For Each R In DG.SelectedRows
+            Err.Clear()
             PassGo = True
             If PassGo Then
 
@@ -293,6 +298,7 @@ Public Class FrmAAA2
                 End If
 
             End If
+            If Err.Number <> 0 Then PassGo = False
 
             If PassGo Then
                 If DatabaseType = 0 Then
@@ -314,6 +320,7 @@ Public Class FrmAAA2
                     If MyDR.HasRows Then PassGo = False
                     MyDR.Close()
                 End If
+                If Err.Number <> 0 Then PassGo = False
                 If PassGo Then
                     Data_Delete("ACC_A", " Where [Number] = " & DG(0, R.Index).Value)
                     Data_Delete("Stock_D", " Where [CodeA] = '" & SqlText(DG(1, R.Index).Value & "") & "'")
@@ -337,34 +344,34 @@ Public Class FrmAAA2
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(GDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                 GDR.Close()
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(GDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(AccessDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                 AccessDR.Close()
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(AccessDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(MyDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                 MyDR.Close()
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(MyDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                 MyDR.Close()
             End If
         Else
