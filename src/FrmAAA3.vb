@@ -86,7 +86,7 @@ Public Class FrmAAA3
         If E_JobType.Text = "" Then P05.Enabled = False
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Err_Ref
         If Not Is_SP Then Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         Reading_Record(SWhere)
@@ -94,7 +94,7 @@ Public Class FrmAAA3
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT = New DataTable
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", GSQLConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code"
@@ -120,6 +120,7 @@ Public Class FrmAAA3
             MyDR.Close()
             S_Enabled()
         End If
+        On Error Resume Next
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد البائعين : " & DG.Rows.Count
@@ -127,6 +128,12 @@ Public Class FrmAAA3
             TQty.Text = "عدد البائعين : 0"
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+Err_Ref:
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        TQty.Text = "عدد البائعين : 0"
+        S_Enabled()
     End Sub
     Private Sub DG_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightGreen
@@ -176,13 +183,19 @@ Public Class FrmAAA3
         If T_NumRec = 6 Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
+            Err.Clear()
             For Each row As DataGridViewRow In DG.SelectedRows
                 Data_Delete("ACC_B", " Where [Number] = " & DG.Item(0, row.Index).Value)
+                If Err.Number <> 0 Then Exit For
                 Data_Delete("Employee", " Where [Code] = '" & Sql_Text(DG.Item(1, row.Index).Value & "") & "'")
+                If Err.Number <> 0 Then Exit For
                 Data_Delete("ACC_Z", " Where [Ras] = '" & Sql_Text(DG.Item(2, row.Index).Value & "") & "'")
+                If Err.Number <> 0 Then Exit For
                 DG.Rows.RemoveAt(row.Index)
                 Application.DoEvents()
+                Err.Clear()
             Next
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Me.Cursor = Cursors.Default
             S_Enabled()
             Close_Net()
@@ -202,6 +215,7 @@ Public Class FrmAAA3
         tCodeR = E_JobType.Text
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then
+            AddHandler FrmANA3.FormClosed, AddressOf Edit_Closed
             FrmANA3.Show(Me)
         Else
             FrmANA3.ShowDialog(Me)
@@ -216,10 +230,14 @@ Public Class FrmAAA3
         Is_Save(23) = False
         New_Edit(23) = True
         If Users_Check(10) Then
+            AddHandler FrmANA3.FormClosed, AddressOf Edit_Closed
             FrmANA3.Show(Me)
         Else
             FrmANA3.ShowDialog(Me)
         End If
+        If Is_Save(23) Then Flex_Ref()
+    End Sub
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(23) Then Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
@@ -267,6 +285,7 @@ Public Class FrmAAA3
             tCodeR = E_JobType.Text
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler FrmANA3.FormClosed, AddressOf Edit_Closed
                 FrmANA3.Show(Me)
             Else
                 FrmANA3.ShowDialog(Me)
