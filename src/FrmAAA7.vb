@@ -27,13 +27,13 @@ Public Class FrmAAA7
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        ' Empty boxes give Like '%%', which matches any non-null value. Rows with NULL in any of
-        ' these five columns are never listed.
-        S1 = " Where [CCode] Like '%" & Sql_Text(CCode.Text) & _
-             "%' And [Customer] Like '%" & Sql_Text(Customer.Text) & _
-             "%' And [UserName] Like '%" & Sql_Text(UserName.Text) & _
-             "%' And [Note] Like '%" & Sql_Text(Note.Text) & _
-             "%' And [Shift] Like '%" & Sql_Text(Shift.Text) & "%'"
+        ' An empty box adds no condition, so rows with NULL in that column are still listed.
+        S1 = " Where 1 = 1"
+        If CCode.Text <> "" Then S1 = S1 & " And [CCode] Like '%" & Sql_Text(CCode.Text) & "%'"
+        If Customer.Text <> "" Then S1 = S1 & " And [Customer] Like '%" & Sql_Text(Customer.Text) & "%'"
+        If UserName.Text <> "" Then S1 = S1 & " And [UserName] Like '%" & Sql_Text(UserName.Text) & "%'"
+        If Note.Text <> "" Then S1 = S1 & " And [Note] Like '%" & Sql_Text(Note.Text) & "%'"
+        If Shift.Text <> "" Then S1 = S1 & " And [Shift] Like '%" & Sql_Text(Shift.Text) & "%'"
         ' While Is_SP is False, only rows with Number = 0 are matched.
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
         If DatabaseType = 2 Then S1 = Replace_MySql(S1)
@@ -114,7 +114,7 @@ Public Class FrmAAA7
         DG.ClearSelection()
         DG.DataSource = Nothing
 
-        DT.Clear()
+        DT = New DataTable
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & " Order By [CCode]", GSQLConnection)
@@ -202,9 +202,10 @@ Public Class FrmAAA7
 
                 ' Each record is deleted by the Number in column 0, and its grid row is removed
                 ' right after.
+                Err.Clear()
                 Data_Delete("Emp_A", " Where [Number] = " & DG(0, DR.Index).Value)
 
-                DG.Rows.RemoveAt(DR.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(DR.Index)
                 Application.DoEvents()
             Next
             Me.Cursor = Cursors.Default
@@ -229,13 +230,16 @@ Public Class FrmAAA7
         New_Edit(24) = P04.Enabled
         Is_Save(24) = False
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-        ' Show returns at once, so in modeless mode Is_Save(24) is still False on the next line
-        ' and the grid is not refreshed after the edit.
+        ' Show returns at once, so in modeless mode the grid is refreshed when the form closes.
         If Users_Check(10) = True Then
+            AddHandler FN.FormClosed, AddressOf Edit_Closed
             FN.Show(Me)
         Else
             FN.ShowDialog(Me)
         End If
+        If Is_Save(24) = True Then Flex_Ref()
+    End Sub
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(24) = True Then Flex_Ref()
     End Sub
     Private Sub P05_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P05.Click
@@ -246,6 +250,7 @@ Public Class FrmAAA7
         T_NumRec = 0
         Is_Save(24) = False
         If Users_Check(10) = True Then
+            AddHandler FN.FormClosed, AddressOf Edit_Closed
             FN.Show(Me)
         Else
             FN.ShowDialog(Me)
@@ -293,9 +298,8 @@ Public Class FrmAAA7
             New_Edit(24) = P04.Enabled
             Is_Save(24) = False
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-            ' Same rule as P04: when the form opens modeless, the refresh below never follows the
-            ' save.
             If Users_Check(10) = True Then
+                AddHandler FN.FormClosed, AddressOf Edit_Closed
                 FN.Show(Me)
             Else
                 FN.ShowDialog(Me)
