@@ -217,7 +217,7 @@ Public Class FrmAAE2
     ''' Reloads the grid and totals from the current filters plus TSFilter.
     ''' </summary>
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
 
         ' Load fills the combo boxes with Is_SP False, so their change events do not query before
         ' setup is done.
@@ -234,7 +234,7 @@ Public Class FrmAAE2
         DG.ClearSelection()
         DG.DataSource = Nothing
 
-        DT.Clear()
+        DT = New DataTable
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter &
@@ -285,39 +285,39 @@ Public Class FrmAAE2
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                Maden.Text = "Debits Balance : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
+                Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(GDR.Item("SMaden")), 0, GDR.Item("SMaden")), Users_Digits)
                 GDR.Close()
 
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                Daen.Text = "Credits Balance : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
+                Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR.Item("SDaen")), 0, GDR.Item("SDaen")), Users_Digits)
                 GDR.Close()
 
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
-                Maden.Text = "Debits Balance : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
+                Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(AccessDR.Item("SMaden")), 0, AccessDR.Item("SMaden")), Users_Digits)
                 AccessDR.Close()
 
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
-                Daen.Text = "Credits Balance : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
+                Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR.Item("SDaen")), 0, AccessDR.Item("SDaen")), Users_Digits)
                 AccessDR.Close()
 
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
-                Maden.Text = "Debits Balance : " & Math.Round(MyDR.Item("SMaden"), Users_Digits)
+                Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(MyDR.Item("SMaden")), 0, MyDR.Item("SMaden")), Users_Digits)
                 MyDR.Close()
 
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
-                Daen.Text = "Credits Balance : " & Math.Round(MyDR.Item("SDaen"), Users_Digits)
+                Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(MyDR.Item("SDaen")), 0, MyDR.Item("SDaen")), Users_Digits)
                 MyDR.Close()
 
             End If
@@ -337,7 +337,11 @@ Public Class FrmAAE2
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
 
+Flex_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -429,6 +433,7 @@ Public Class FrmAAE2
             ' Column 1 is taken as the customer code.
             For Each Row In DG.SelectedRows
 
+                Err.Clear()
                 PassGo = True
                 If PassGo Then
 
@@ -457,6 +462,7 @@ Public Class FrmAAE2
 
                     End If
                 End If
+                If Err.Number <> 0 Then PassGo = False
 
                 If PassGo Then
 
@@ -484,6 +490,7 @@ Public Class FrmAAE2
 
                     End If
 
+                    If Err.Number <> 0 Then PassGo = False
                     If PassGo Then
                         ' The ACC_A row is deleted by Number, then Stock_D rows are deleted by the
                         ' customer code.
@@ -515,39 +522,39 @@ Public Class FrmAAE2
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
-                    Maden.Text = "Debits Balance : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
+                    Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(GDR.Item("SMaden")), 0, GDR.Item("SMaden")), Users_Digits)
                     GDR.Close()
 
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
-                    Daen.Text = "Credits Balance : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
+                    Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR.Item("SDaen")), 0, GDR.Item("SDaen")), Users_Digits)
                     GDR.Close()
 
                 ElseIf DatabaseType = 1 Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
-                    Maden.Text = "Debits Balance : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
+                    Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(AccessDR.Item("SMaden")), 0, AccessDR.Item("SMaden")), Users_Digits)
                     AccessDR.Close()
 
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
-                    Daen.Text = "Credits Balance : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
+                    Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR.Item("SDaen")), 0, AccessDR.Item("SDaen")), Users_Digits)
                     AccessDR.Close()
 
                 ElseIf DatabaseType = 2 Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
-                    Maden.Text = "Debits Balance : " & Math.Round(MyDR.Item("SMaden"), Users_Digits)
+                    Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(MyDR.Item("SMaden")), 0, MyDR.Item("SMaden")), Users_Digits)
                     MyDR.Close()
 
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
-                    Daen.Text = "Credits Balance : " & Math.Round(MyDR.Item("SDaen"), Users_Digits)
+                    Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(MyDR.Item("SDaen")), 0, MyDR.Item("SDaen")), Users_Digits)
                     MyDR.Close()
 
                 End If
