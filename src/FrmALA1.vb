@@ -94,6 +94,7 @@ OKIREF:
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(Me.SCode.Text) & "%' And [Name] Like '%" & SqlText(Me.SName.Text) & "%' And [NameKh] Like '" & SqlText(NameKh.Text) & "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & "%' And [Mos] = 2" & S1 & TSFilter _
                        & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Err.Clear()
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -106,6 +107,7 @@ OKIREF:
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(Me.SCode.Text) & "%' And [Name] Like '%" & SqlText(Me.SName.Text) & "%' And [NameKh] Like '" & SqlText(NameKh.Text) & "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & "%' And [Mos] = 2" & S1 & TSFilter _
                        & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Err.Clear()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -118,6 +120,7 @@ OKIREF:
             GSearch(0) = "SELECT Number FROM ACC_A Where Code Like '%" & SqlText(Me.SCode.Text) & "%' And Name Like '%" & SqlText(Me.SName.Text) & "%' And NameKh Like '" & SqlText(NameKh.Text) & "%' And NameKhE Like '%" & SqlText(NameKhE.Text) & "%' And Mos = 2" & S1 & TSFilter _
                        & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Err.Clear()
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
