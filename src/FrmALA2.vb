@@ -17,7 +17,7 @@ Public Class FrmALA2
 
     Private Sub Write_DG()
 
-        On Error Resume Next
+        On Error GoTo Write_Err
         If DatabaseType = 0 Then
 
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
@@ -81,6 +81,13 @@ Public Class FrmALA2
             MyDR.Close()
 
         End If
+        Exit Sub
+
+Write_Err:
+        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
     End Sub
     Private Sub S_Enabled()
@@ -98,7 +105,7 @@ Public Class FrmALA2
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         If Is_SP = False Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
 
@@ -199,6 +206,13 @@ Public Class FrmALA2
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+
+Flex_Err:
+        Me.Cursor = Cursors.Default
+        TQty.Text = "عدد الزبائن : 0"
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        S_Enabled()
 
     End Sub
 
