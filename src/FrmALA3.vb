@@ -5,48 +5,52 @@ Public Class FrmALA3
     Private TSFilter As String, S1 As String
     Private SCodeR As String
     Private Sub Write_DG()
-        On Error Resume Next
+        On Error GoTo 1
         If DatabaseType = 0 Then
-            GSQLCmd.CommandText = "SELECT * FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
+            GSQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.JobType, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
-            DG.Item(1, DG.CurrentRow.Index).Value = GDR.Item("ACC_B.Code")
-            DG.Item(2, DG.CurrentRow.Index).Value = GDR.Item("ACC_B.Name")
-            DG.Item(3, DG.CurrentRow.Index).Value = GDR.Item("Employee.JobType")
-            DG.Item(4, DG.CurrentRow.Index).Value = GDR.Item("Employee.NameA")
-            DG.Item(5, DG.CurrentRow.Index).Value = GDR.Item("Employee.NameE")
-            DG.Item(6, DG.CurrentRow.Index).Value = GDR.Item("ACC_B.NameR")
-            DG.Item(7, DG.CurrentRow.Index).Value = GDR.Item("ACC_B.Note")
-            DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("ACC_B.Sselect")
+            DG.Item(1, DG.CurrentRow.Index).Value = GDR.Item("Code")
+            DG.Item(2, DG.CurrentRow.Index).Value = GDR.Item("Name")
+            DG.Item(3, DG.CurrentRow.Index).Value = GDR.Item("JobType")
+            DG.Item(4, DG.CurrentRow.Index).Value = GDR.Item("NameA")
+            DG.Item(5, DG.CurrentRow.Index).Value = GDR.Item("NameE")
+            DG.Item(6, DG.CurrentRow.Index).Value = GDR.Item("NameR")
+            DG.Item(7, DG.CurrentRow.Index).Value = GDR.Item("Note")
+            DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("Sselect")
             GDR.Close()
         ElseIf DatabaseType = 1 Then
-            AccessCmd.CommandText = "SELECT * FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
+            AccessCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.JobType, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
-            DG.Item(1, DG.CurrentRow.Index).Value = AccessDR.Item("ACC_B.Code")
-            DG.Item(2, DG.CurrentRow.Index).Value = AccessDR.Item("ACC_B.Name")
-            DG.Item(3, DG.CurrentRow.Index).Value = AccessDR.Item("Employee.JobType")
-            DG.Item(4, DG.CurrentRow.Index).Value = AccessDR.Item("Employee.NameA")
-            DG.Item(5, DG.CurrentRow.Index).Value = AccessDR.Item("Employee.NameE")
-            DG.Item(6, DG.CurrentRow.Index).Value = AccessDR.Item("ACC_B.NameR")
-            DG.Item(7, DG.CurrentRow.Index).Value = AccessDR.Item("ACC_B.Note")
-            DG.Item(8, DG.CurrentRow.Index).Value = AccessDR.Item("ACC_B.Sselect")
+            DG.Item(1, DG.CurrentRow.Index).Value = AccessDR.Item("Code")
+            DG.Item(2, DG.CurrentRow.Index).Value = AccessDR.Item("Name")
+            DG.Item(3, DG.CurrentRow.Index).Value = AccessDR.Item("JobType")
+            DG.Item(4, DG.CurrentRow.Index).Value = AccessDR.Item("NameA")
+            DG.Item(5, DG.CurrentRow.Index).Value = AccessDR.Item("NameE")
+            DG.Item(6, DG.CurrentRow.Index).Value = AccessDR.Item("NameR")
+            DG.Item(7, DG.CurrentRow.Index).Value = AccessDR.Item("Note")
+            DG.Item(8, DG.CurrentRow.Index).Value = AccessDR.Item("Sselect")
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
-            MySQLCmd.CommandText = "SELECT * FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
+            MySQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.JobType, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
-            DG.Item(1, DG.CurrentRow.Index).Value = MyDR.Item("ACC_B.Code")
-            DG.Item(2, DG.CurrentRow.Index).Value = MyDR.Item("ACC_B.Name")
-            DG.Item(3, DG.CurrentRow.Index).Value = MyDR.Item("Employee.JobType")
-            DG.Item(4, DG.CurrentRow.Index).Value = MyDR.Item("Employee.NameA")
-            DG.Item(5, DG.CurrentRow.Index).Value = MyDR.Item("Employee.NameE")
-            DG.Item(6, DG.CurrentRow.Index).Value = MyDR.Item("ACC_B.NameR")
-            DG.Item(7, DG.CurrentRow.Index).Value = MyDR.Item("ACC_B.Note")
-            DG.Item(8, DG.CurrentRow.Index).Value = MyDR.Item("ACC_B.Sselect")
+            DG.Item(1, DG.CurrentRow.Index).Value = MyDR.Item("Code")
+            DG.Item(2, DG.CurrentRow.Index).Value = MyDR.Item("Name")
+            DG.Item(3, DG.CurrentRow.Index).Value = MyDR.Item("JobType")
+            DG.Item(4, DG.CurrentRow.Index).Value = MyDR.Item("NameA")
+            DG.Item(5, DG.CurrentRow.Index).Value = MyDR.Item("NameE")
+            DG.Item(6, DG.CurrentRow.Index).Value = MyDR.Item("NameR")
+            DG.Item(7, DG.CurrentRow.Index).Value = MyDR.Item("Note")
+            DG.Item(8, DG.CurrentRow.Index).Value = MyDR.Item("Sselect")
             MyDR.Close()
         End If
-
+        Exit Sub
+1:      If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        MsgBox(Err.Description)
     End Sub
     Private Sub S_Enabled()
         On Error Resume Next
@@ -221,6 +225,7 @@ Public Class FrmALA3
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         Ni = T_NumRec
         tFrm.ShowDialog(Me)
+        tFrm.Dispose()
         If Is_Save(23) Then Write_DG()
     End Sub
     Private Sub P05_Click(sender As Object, e As EventArgs) Handles P05.Click
@@ -231,6 +236,7 @@ Public Class FrmALA3
         Is_Save(23) = False
         New_Edit(23) = True
         tFrm.ShowDialog(Me)
+        tFrm.Dispose()
         If Is_Save(23) Then Flex_Ref()
     End Sub
     Private Sub P06_Click(sender As Object, e As EventArgs) Handles P06.Click
