@@ -77,6 +77,7 @@ Public Class FrmALE1
         If Is_SP = False Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         S1 = SSP(0)
+        Dim QErr As String = ""
 
         DG.DataBindings.Clear()
         DG.DataMember = ""
@@ -87,6 +88,7 @@ Public Class FrmALE1
         If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And SP = 'True'"
         If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And SP = True"
         If CheckBox2.Checked = True Then S1 = S1 & " And Rased <> 0"
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [Addr6], " & _
@@ -104,6 +106,7 @@ Public Class FrmALE1
                          "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & _
                          "%' And [Mos] = 2" & S1 & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then QErr = Err.Description
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -125,6 +128,7 @@ Public Class FrmALE1
                          "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & _
                          "%' And [Mos] = 2" & S1 & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then QErr = Err.Description
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -146,10 +150,20 @@ Public Class FrmALE1
                          "%' And NameKhE Like '%" & SqlText(NameKhE.Text) & _
                          "%' And Mos = 2" & S1 & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then QErr = Err.Description
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
             S_Enabled()
+        End If
+
+        If QErr <> "" Then
+            DG.DataSource = Nothing
+            S_Enabled()
+            TQty.Text = "Suppliers Total : 0"
+            Me.Cursor = Cursors.Default
+            MsgBox(QErr, MsgBoxStyle.Critical)
+            Exit Sub
         End If
 
         DG.Columns(1).HeaderText = "Supplier Code"
