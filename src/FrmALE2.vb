@@ -12,7 +12,7 @@ Public Class FrmALE2
     End Function
 
     Private Sub Write_DG()
-        On Error Resume Next
+        On Error GoTo ErrH
 
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
@@ -71,6 +71,12 @@ Public Class FrmALE2
             MyDR.Close()
 
         End If
+        Exit Sub
+ErrH:
+        MsgBox("Unable to reload the edited record: " & Err.Description, MsgBoxStyle.Exclamation)
+        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
     End Sub
 
     Private Sub S_Enabled()
@@ -88,7 +94,7 @@ Public Class FrmALE2
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo ErrH
         If Not Is_SP Then Return
         Me.Cursor = Cursors.WaitCursor
         S1 = SSP(14)
@@ -178,6 +184,15 @@ Public Class FrmALE2
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+ErrH:
+        Me.Cursor = Cursors.Default
+        TQty.Text = "Customers Total : 0"
+        MsgBox("Unable to load the customer list: " & Err.Description, MsgBoxStyle.Exclamation)
+        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        S_Enabled()
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
