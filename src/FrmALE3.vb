@@ -8,48 +8,53 @@ Public Class FrmALE3
     Private S1 As String
     Private SCodeR As String
     Private Sub Write_DG()
-        On Error Resume Next
+        On Error GoTo 1
         If DatabaseType = 0 Then
-            GSQLCmd.CommandText = "SELECT * FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
+            GSQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
-            DG(1, DG.CurrentRow.Index).Value = GDR("ACC_B.Code")
-            DG(2, DG.CurrentRow.Index).Value = GDR("ACC_B.Name")
-            DG(3, DG.CurrentRow.Index).Value = GDR("Employee.UserName")
-            DG(4, DG.CurrentRow.Index).Value = GDR("Employee.NameA")
-            DG(5, DG.CurrentRow.Index).Value = GDR("Employee.NameE")
-            DG(6, DG.CurrentRow.Index).Value = GDR("ACC_B.NameR")
-            DG(7, DG.CurrentRow.Index).Value = GDR("ACC_B.Note")
-            DG(8, DG.CurrentRow.Index).Value = GDR("ACC_B.Sselect")
+            DG(1, DG.CurrentRow.Index).Value = GDR("Code")
+            DG(2, DG.CurrentRow.Index).Value = GDR("Name")
+            DG(3, DG.CurrentRow.Index).Value = GDR("UserName")
+            DG(4, DG.CurrentRow.Index).Value = GDR("NameA")
+            DG(5, DG.CurrentRow.Index).Value = GDR("NameE")
+            DG(6, DG.CurrentRow.Index).Value = GDR("NameR")
+            DG(7, DG.CurrentRow.Index).Value = GDR("Note")
+            DG(8, DG.CurrentRow.Index).Value = GDR("Sselect")
             GDR.Close()
         ElseIf DatabaseType = 1 Then
-            AccessCmd.CommandText = "SELECT * FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
+            AccessCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
-            DG(1, DG.CurrentRow.Index).Value = AccessDR("ACC_B.Code")
-            DG(2, DG.CurrentRow.Index).Value = AccessDR("ACC_B.Name")
-            DG(3, DG.CurrentRow.Index).Value = AccessDR("Employee.UserName")
-            DG(4, DG.CurrentRow.Index).Value = AccessDR("Employee.NameA")
-            DG(5, DG.CurrentRow.Index).Value = AccessDR("Employee.NameE")
-            DG(6, DG.CurrentRow.Index).Value = AccessDR("ACC_B.NameR")
-            DG(7, DG.CurrentRow.Index).Value = AccessDR("ACC_B.Note")
-            DG(8, DG.CurrentRow.Index).Value = AccessDR("ACC_B.Sselect")
+            DG(1, DG.CurrentRow.Index).Value = AccessDR("Code")
+            DG(2, DG.CurrentRow.Index).Value = AccessDR("Name")
+            DG(3, DG.CurrentRow.Index).Value = AccessDR("UserName")
+            DG(4, DG.CurrentRow.Index).Value = AccessDR("NameA")
+            DG(5, DG.CurrentRow.Index).Value = AccessDR("NameE")
+            DG(6, DG.CurrentRow.Index).Value = AccessDR("NameR")
+            DG(7, DG.CurrentRow.Index).Value = AccessDR("Note")
+            DG(8, DG.CurrentRow.Index).Value = AccessDR("Sselect")
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
 
-            MySQLCmd.CommandText = "SELECT * FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
+            MySQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
-            DG(1, DG.CurrentRow.Index).Value = MyDR("ACC_B.Code")
-            DG(2, DG.CurrentRow.Index).Value = MyDR("ACC_B.Name")
-            DG(3, DG.CurrentRow.Index).Value = MyDR("Employee.UserName")
-            DG(4, DG.CurrentRow.Index).Value = MyDR("Employee.NameA")
-            DG(5, DG.CurrentRow.Index).Value = MyDR("Employee.NameE")
-            DG(6, DG.CurrentRow.Index).Value = MyDR("ACC_B.NameR")
-            DG(7, DG.CurrentRow.Index).Value = MyDR("ACC_B.Note")
-            DG(8, DG.CurrentRow.Index).Value = MyDR("ACC_B.Sselect")
+            DG(1, DG.CurrentRow.Index).Value = MyDR("Code")
+            DG(2, DG.CurrentRow.Index).Value = MyDR("Name")
+            DG(3, DG.CurrentRow.Index).Value = MyDR("UserName")
+            DG(4, DG.CurrentRow.Index).Value = MyDR("NameA")
+            DG(5, DG.CurrentRow.Index).Value = MyDR("NameE")
+            DG(6, DG.CurrentRow.Index).Value = MyDR("NameR")
+            DG(7, DG.CurrentRow.Index).Value = MyDR("Note")
+            DG(8, DG.CurrentRow.Index).Value = MyDR("Sselect")
             MyDR.Close()
         End If
+        Exit Sub
+1:      If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        MsgBox(Err.Description)
     End Sub
     Private Sub S_Enabled()
         On Error Resume Next
@@ -251,6 +256,7 @@ Public Class FrmALE3
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)    'Number
         Ni = T_NumRec
         newMDIChild.ShowDialog(Me)
+        newMDIChild.Dispose()
         If Is_Save(23) = True Then
             Write_DG()
         End If
@@ -265,6 +271,7 @@ Public Class FrmALE3
         Is_Save(23) = False
         New_Edit(23) = True
         newMDIChild.ShowDialog(Me)
+        newMDIChild.Dispose()
         If Is_Save(23) = True Then
             Flex_Ref()
         End If
