@@ -74,7 +74,7 @@ Public Class FrmALE7
         End If
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         If Is_SP = False Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         DG.DataBindings.Clear()
@@ -131,6 +131,8 @@ Public Class FrmALE7
             MySQLCmd.Parameters.Clear()
             S_Enabled()
         End If
+Flex_End:
+        On Error Resume Next
 
         ' Column indexes follow the SELECT column order. Index 0 is Number, which is hidden but
         ' read by P04 and Write_DG.
@@ -158,6 +160,14 @@ Public Class FrmALE7
         If DG.RowCount > 0 Then TQty.Text = ("Paths Total : " & DG.Rows.Count) Else TQty.Text = "Paths Total : 0"
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        Call S_Enabled()
+        Resume Flex_End
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightPink
