@@ -30,7 +30,7 @@ Public Class FrmANA3
         Option2.Checked = False
 
         SCode.Text = "" : SName.Text = ""
-        LCode = "" : LName = ""
+        LCode = "" : LName = "" : NumQ = 0
         Phone1.Text = ""
         E_Salary.Text = 0 : FRased.Text = 0
         Addr1.Text = ""
