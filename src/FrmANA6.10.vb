@@ -106,10 +106,10 @@ Partial Public Class FrmANA6
                             Exit While
                         End If
                     End While
-                    ' When i has reached the last column index, jump to column 0 of the next row.
+                    ' When no later visible column was found, jump to column 0 of the next row.
                     ' On the last row that row does not exist, On Error Resume Next skips the
                     ' error and the current cell stays put.
-                    If i = DG2.ColumnCount - 1 Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
+                    If i = DG2.ColumnCount - 1 And Not DG2.Columns(i).Visible Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
                 Else
                     ' MOVE DOWN
                     If DG2.CurrentRow.Index + 1 <> DG2.RowCount Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
