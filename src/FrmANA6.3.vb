@@ -74,32 +74,32 @@ Partial Public Class FrmANA6
                                      "[Code] = '" & Replace(SCode.Text, "'", "''") & "' Group By [Stock] Order By [Stock]", _
                                      "Stock_B", DS)
                 For I = 1 To DS.Tables("Stock_B").Rows.Count
-                    If Val(DS.Tables("Stock_B").Rows(I1).Item("SFNum1").ToString) <> 0 Or _
-                       Val(DS.Tables("Stock_B").Rows(I1).Item("SFNum2").ToString) <> 0 Or _
-                       Val(DS.Tables("Stock_B").Rows(I1).Item("SNumIn1").ToString) <> 0 Or _
-                       Val(DS.Tables("Stock_B").Rows(I1).Item("SNumIn2").ToString) <> 0 Or _
-                       Val(DS.Tables("Stock_B").Rows(I1).Item("SNumOut1").ToString) <> 0 Or _
-                       Val(DS.Tables("Stock_B").Rows(I1).Item("SNumOut2").ToString) <> 0 Or _
-                       Val(DS.Tables("Stock_B").Rows(I1).Item("SNumNow1").ToString) <> 0 Or _
-                       Val(DS.Tables("Stock_B").Rows(I1).Item("SNumNow2").ToString) <> 0 Then
-                        ' The grid grows by one row before I1 moves to it, so the grid row and the
-                        ' data row share the index I1.
+                    If Val(DS.Tables("Stock_B").Rows(I - 1).Item("SFNum1").ToString) <> 0 Or _
+                       Val(DS.Tables("Stock_B").Rows(I - 1).Item("SFNum2").ToString) <> 0 Or _
+                       Val(DS.Tables("Stock_B").Rows(I - 1).Item("SNumIn1").ToString) <> 0 Or _
+                       Val(DS.Tables("Stock_B").Rows(I - 1).Item("SNumIn2").ToString) <> 0 Or _
+                       Val(DS.Tables("Stock_B").Rows(I - 1).Item("SNumOut1").ToString) <> 0 Or _
+                       Val(DS.Tables("Stock_B").Rows(I - 1).Item("SNumOut2").ToString) <> 0 Or _
+                       Val(DS.Tables("Stock_B").Rows(I - 1).Item("SNumNow1").ToString) <> 0 Or _
+                       Val(DS.Tables("Stock_B").Rows(I - 1).Item("SNumNow2").ToString) <> 0 Then
+                        ' The grid grows by one row before I1 moves to it, so I1 is the grid row
+                        ' and I - 1 is the data row.
                         DGV.RowCount += 1
                         I1 += 1
                         ' The Stock list holds the same warehouses as the grid rows, so branch 3
                         ' can only pick a warehouse shown here.
-                        Stock.Items.Add(DS.Tables("Stock_B").Rows(I1).Item("Stock").ToString)
-                        DGV.Item(0, I1).Value = DS.Tables("Stock_B").Rows(I1).Item("Stock").ToString
+                        Stock.Items.Add(DS.Tables("Stock_B").Rows(I - 1).Item("Stock").ToString)
+                        DGV.Item(0, I1).Value = DS.Tables("Stock_B").Rows(I - 1).Item("Stock").ToString
                         ' Values are rounded to Users_Digits decimal places. For example, 12.3456
                         ' with 2 digits becomes 12.35.
-                        Call Add_To_DG(1, I1, 1, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SFNum1").ToString), Users_Digits), 0)
-                        Call Add_To_DG(1, I1, 2, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SFNum2").ToString), Users_Digits), 0)
-                        Call Add_To_DG(1, I1, 3, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SNumIn1").ToString), Users_Digits), 0)
-                        Call Add_To_DG(1, I1, 4, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SNumIn2").ToString), Users_Digits), 0)
-                        Call Add_To_DG(1, I1, 5, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SNumOut1").ToString), Users_Digits), 0)
-                        Call Add_To_DG(1, I1, 6, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SNumOut2").ToString), Users_Digits), 0)
-                        Call Add_To_DG(1, I1, 7, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SNumNow1").ToString), Users_Digits), 0)
-                        Call Add_To_DG(1, I1, 8, Math.Round(Val(DS.Tables("Stock_B").Rows(I1).Item(US & "SNumNow2").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 1, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SFNum1").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 2, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SFNum2").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 3, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SNumIn1").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 4, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SNumIn2").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 5, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SNumOut1").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 6, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SNumOut2").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 7, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SNumNow1").ToString), Users_Digits), 0)
+                        Call Add_To_DG(1, I1, 8, Math.Round(Val(DS.Tables("Stock_B").Rows(I - 1).Item(US & "SNumNow2").ToString), Users_Digits), 0)
                     End If
                 Next I
                 DS.Tables("Stock_B").Clear()
