@@ -344,9 +344,10 @@ Partial Public Class FrmANA6
                 ' The Row argument is replaced here by the grid's current row.
                 Row = DG4.CurrentRow.Index
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [SSelect] = 'X' Order By [Code]", "ACC_A", DS)
-                ' Every account marked with SSelect = 'X' is written to the same row, so the row
-                ' ends up holding the last one in code order.
+                ' Every account marked with SSelect = 'X' gets its own row, in code order; each
+                ' further account gets a row inserted below, so no row under it is overwritten.
                 For j As Integer = 1 To DS.Tables("ACC_A").Rows.Count
+                    If j > 1 Then Row = Row + 1 : DG4.Rows.Insert(Row)
                     DG4.Item(0, Row).Value = DS.Tables("ACC_A").Rows(j - 1).Item("Code").ToString
                     DG4.Item(1, Row).Value = DS.Tables("ACC_A").Rows(j - 1).Item("Name").ToString
                     ' DoEvents lets the grid repaint while rows are written.
@@ -356,12 +357,13 @@ Partial Public Class FrmANA6
             ElseIf i = MsgBoxResult.Ok Then
                 i = 0
                 Row = DG4.CurrentRow.Index
-                ' Each row selected in the picker is looked up by Number and written over the same
-                ' grid row, so only the last one processed stays.
+                ' Each row selected in the picker is looked up by Number; each account found gets
+                ' its own grid row, inserted below the one before.
                 For Each DRow As DataGridViewRow In X.DG.SelectedRows
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Number] = " & X.DG.Item(0, DRow.Index).Value, "ACC_A", DS)
-                    i = i + 1
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
+                        i = i + 1
+                        If i > 1 Then Row = Row + 1 : DG4.Rows.Insert(Row)
                         DG4.Item(0, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
                         DG4.Item(1, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
                         Application.DoEvents()
@@ -369,6 +371,7 @@ Partial Public Class FrmANA6
                     DS.Clear()
                 Next
             End If
+            X.Dispose()
         End If
     End Sub
 
