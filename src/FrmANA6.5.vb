@@ -9,6 +9,7 @@ Partial Public Class FrmANA6
         On Error Resume Next
         If Users_CheckL(11) = True Then
             Dim Frm As New FrmALA6
+            Dim Added As Boolean = False
             tCode = ttCode
             tName = ttName
             tGroup = ""
@@ -22,6 +23,14 @@ Partial Public Class FrmANA6
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [SSelect] = 'X'" & SSP(1) & " Order By [Code]", "Stock_A", DS)
                 For j As Integer = 1 To DS.Tables("Stock_A").Rows.Count
                     If DS.Tables("Stock_A").Rows(j - 1).Item("Gather").ToString = False Then
+                        ' A new grid row is inserted only once an item has been written, so
+                        ' gathered items take no grid row and no empty row is left behind.
+                        If Added Then
+                            Row = Row + 1
+                            DG2.Rows.Insert(Row)
+                            DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
+                        End If
+                        Added = True
                         DG2.Item(0, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Code").ToString
                         DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("NameA").ToString
                         DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Mensure").ToString
@@ -41,13 +50,6 @@ Partial Public Class FrmANA6
                         ' rounds halves to even. 3 × 2.75 = 8.25 with Users_Digits = 1 gives 8.2.
                         ' An empty quantity cell counts as 0.
                         DG2.Item(8, Row).Value = Math.Round(Val(DG2.Item(5, Row).Value) * Val(DG2.Item(7, Row).Value), Users_Digits)
-                        ' A new grid row is inserted only after a non-Gather row that is not the
-                        ' last table row, so gathered items take no grid row.
-                        If j < DS.Tables("Stock_A").Rows.Count Then
-                            Row = Row + 1
-                            DG2.Rows.Insert(Row)
-                            DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
-                        End If
                     End If
                     ' DoEvents lets the grid repaint during long fills. It also lets other queued
                     ' events run in the middle of the loop.
@@ -67,6 +69,12 @@ Partial Public Class FrmANA6
                     i = i + 1
                     If DS.Tables("Stock_A").Rows.Count > 0 Then
                         If DS.Tables("Stock_A").Rows(0).Item("Gather").ToString = False Then
+                            If Added Then
+                                Row = Row + 1
+                                DG2.Rows.Insert(Row)
+                                DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
+                            End If
+                            Added = True
                             DG2.Item(0, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                             DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
                             DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Mensure").ToString
@@ -81,14 +89,6 @@ Partial Public Class FrmANA6
                             End If
                             DG2.Item(7, Row).Value = Get_UPrice(DG2.Item(0, Row).Value, "", DG2.Item(6, Row).Value, DG2.Item(4, Row).Value, LSolM.Text, SMoney.Text, True)
                             DG2.Item(8, Row).Value = Math.Round(Val(DG2.Item(5, Row).Value) * Val(DG2.Item(7, Row).Value), Users_Digits)
-                            ' i counts every selected row, whether found or not and gathered or
-                            ' not. A grid row is only filled and inserted for found non-Gather
-                            ' items.
-                            If i < Frm.DG.SelectedRows.Count Then
-                                Row = Row + 1
-                                DG2.Rows.Insert(Row)
-                                DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
-                            End If
                         End If
                         System.Windows.Forms.Application.DoEvents()
                     End If
@@ -97,6 +97,7 @@ Partial Public Class FrmANA6
                 Next
                 SumNumbers()
             End If
+            Frm.Dispose()
         End If
     End Sub
     Private Sub pEditGrid(ByVal Index As Integer, ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
@@ -138,26 +139,26 @@ Partial Public Class FrmANA6
                         ACombo2.Text = ""
                         ' The editor is emptied first so the typed character starts a new value
                         ' instead of adding to the old one.
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 3 Then
                         Read_Text(ACombo2, "Stock_B", "Color")
                         Activation_Item(Index, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 Then
                         Read_TSale(ACombo2)
                         Activation_Item(Index, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then
                         Read_Type(ACombo2, DG2.Item(0, Row).Value)
                         Activation_Item(Index, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     Else
                         Activation_Item(Index, 2)
                         Text2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                         ' Only the text editor gets {End} after the typed key; the combo editors
                         ' do not.
                         SendKeys.Send("{End}")
@@ -187,17 +188,22 @@ Partial Public Class FrmANA6
                             ACombo4.Items.Add(Type2.Text)
                             Activation_Item(Index, 1)
                             ACombo4.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(SendKeyText(KeyCode))
                         Else
                             Activation_Item(Index, 2)
                             Text4.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(SendKeyText(KeyCode))
                             SendKeys.Send("{End}")
                         End If
                     End If
                 End If
             End If
     End Sub
+
+    Private Function SendKeyText(ByVal c As Char) As String
+        If "+^%~(){}[]".IndexOf(c) >= 0 Then Return "{" & c & "}"
+        Return c.ToString
+    End Function
     ''' <summary>
     ''' Expects DS1 to hold at least one Stock_A row. There is no error handler here, so an empty
     ''' table raises. The default is Type1 when DefType reads True, otherwise Type2.
