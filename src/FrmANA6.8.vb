@@ -12,6 +12,7 @@ Partial Public Class FrmANA6
         T_NumRec = NumRec
         Frm.Tag = 0
         Frm.ShowDialog(Me)
+        Frm.Dispose()
     End Sub
     Private Sub CmdBar2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdBar2.Click
         On Error Resume Next
@@ -22,6 +23,7 @@ Partial Public Class FrmANA6
         ' This handler differs from CmdBar1_Click only in this Tag value.
         Frm.Tag = 1
         Frm.ShowDialog(Me)
+        Frm.Dispose()
     End Sub
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
         ' The grid is assigned before the dialog is shown, so the export uses DG2's current rows.
@@ -114,7 +116,7 @@ Partial Public Class FrmANA6
         Next
 
         Open_Rec(dbTemp, Rs_Temp, "Select * From [Stock_G]")
-        For I As Integer = 0 To DS.Tables("Stock_G").Rows.Count - 1
+        For I As Integer = 0 To DS.Tables("Stock_F_G").Rows.Count - 1
             Rs_Temp.AddNew()
             Rs_Temp.Fields("Num").Value = I + 1
             Rs_Temp.Fields("Number").Value = NumRec
