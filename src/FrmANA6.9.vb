@@ -14,6 +14,7 @@ Partial Public Class FrmANA6
             Dim Rs As New ADODB.Recordset
             Dim k As Integer
             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumRec, "Stock_A", DS)
+            If DS.Tables("Stock_A") Is Nothing OrElse DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
 
             ' The connection is closed first because opening an ADODB connection that is already
             ' open raises an error.
@@ -412,6 +413,7 @@ Partial Public Class FrmANA6
             If i = 1 Or i = 6 Then
                 CodeG.Text = NewFrmSearch.DG.Item(1, NewFrmSearch.DG.CurrentRow.Index).Value
             End If
+            NewFrmSearch.Dispose()
         End If
     End Sub
     '------------------------------------------------------------------ 
@@ -432,9 +434,9 @@ Partial Public Class FrmANA6
                             Exit Do
                         End If
                     Loop
-                    ' When the scan reaches the last column, the cursor moves to the first cell of
-                    ' the next row.
-                    If i = DG2.ColumnCount - 1 Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
+                    ' When the scan finds no visible column to the right, the cursor moves to the
+                    ' first cell of the next row.
+                    If i = DG2.ColumnCount - 1 And Not DG2.Columns(i).Visible Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
                 Else
                     ' On the last row the cursor stays where it is.
                     If DG2.CurrentRow.Index + 1 <> DG2.RowCount Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
@@ -473,7 +475,7 @@ Partial Public Class FrmANA6
                             Exit Do
                         End If
                     Loop
-                    If i = DG2.ColumnCount - 1 Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
+                    If i = DG2.ColumnCount - 1 And Not DG2.Columns(i).Visible Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
                 Else
                     If DG2.CurrentRow.Index + 1 <> DG2.RowCount Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
                 End If
