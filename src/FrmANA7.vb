@@ -9,6 +9,7 @@ Public Class FrmANA7
     Private Sub Fill_Card()
         On Error Resume Next
         Customer.Text = ""
+        Shift.Text = ""
         LCode = ""
         Times.Text = ""
         UserName.Text = ""
@@ -85,6 +86,7 @@ Public Class FrmANA7
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
     Private Function Sql_Text(ByVal Value As String) As String
         Sql_Text = Value
@@ -111,6 +113,7 @@ Public Class FrmANA7
             ' A new record is first inserted empty, then filled by the update below; keeping its
             ' number in NumRec makes later saves update the same row.
             If NumRec = 0 Then NumRec = Add_Rec_Empty(7, "Emp_A")
+            Err.Clear()
             Data_UpDate("Emp_A", "[CCode] = '" & Sql_Text(CCode.Text) & "', " & _
                                  "[Shift] = '" & Sql_Text(Shift.Text) & "', " & _
                                  "[Customer] = '" & Sql_Text(Customer.Text) & "', " & _
@@ -120,6 +123,12 @@ Public Class FrmANA7
                                  "[UserName] = '" & Sql_Text(UserName.Text) & "', " & _
                                  "[Note] = '" & Sql_Text(Note.Text) & "'", _
                                  " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                Ok = False
+                Close_Net()
+                Exit Sub
+            End If
             Is_Save(24) = True
             CCode.Focus()
             LCode = CCode.Text
