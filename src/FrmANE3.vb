@@ -17,7 +17,7 @@ Public Class FrmANE3
         Option1.Checked = True
         Option2.Checked = False
 
-        SCode.Text = "" : SName.Text = "" : LCode = "" : LName = ""
+        SCode.Text = "" : SName.Text = "" : LCode = "" : LName = "" : NumQ = 0
         Phone1.Text = "" : E_Salary.Text = 0 : FRased.Text = 0
         Addr1.Text = ""
         SP.Checked = False : Addr6.Text = ""
@@ -249,7 +249,7 @@ Public Class FrmANE3
                             "[Nationality] = '" & Replace(E_Nationality.Text, "'", "''") & "', " & _
                             "[JoiningDate] = '" & Format(E_JoiningDate.Value, S_Date) & "', " & _
                             "[LeavingDate] = '" & Format(E_LeavingDate.Value, S_Date) & "', " & _
-                            "[UserName] = '" & E_UserName.Text & "'", _
+                            "[UserName] = '" & Replace(E_UserName.Text, "'", "''") & "'", _
                          " Where [Number] = " & NumQ)
                 '****************************************************************************
                 Is_Save(23) = True
