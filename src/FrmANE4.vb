@@ -101,13 +101,13 @@ Public Class FrmANE4
 
     End Sub
     Private Sub Is_Older()
-        On Error Resume Next
+        On Error GoTo Is_OlderFailed
         If DatabaseType = 0 Then
             GSQLCmd.Parameters.Clear()
-            ' Code and name are checked in one query. Only the first matching row is read. Saving
-            ' is allowed when there is no match, or when that first match is this record itself.
-            GSQLCmd.CommandText = "Select [Number] From [Stock_W] Where [Code] = @Code Or [Name] = @Name"
-            GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text) : GSQLCmd.Parameters.AddWithValue("@Name", SName.Text)
+            ' Code and name are checked in one query that leaves out this record itself. Saving
+            ' is allowed when there is no match.
+            GSQLCmd.CommandText = "Select [Number] From [Stock_W] Where ([Code] = @Code Or [Name] = @Name) And [Number] <> @Number"
+            GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text) : GSQLCmd.Parameters.AddWithValue("@Name", SName.Text) : GSQLCmd.Parameters.AddWithValue("@Number", NumRec)
             GDR = GSQLCmd.ExecuteReader() : GDR.Read()
 
             If GDR.HasRows = False Then
@@ -122,8 +122,8 @@ Public Class FrmANE4
             GDR.Close() : GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
             AccessCmd.Parameters.Clear()
-            AccessCmd.CommandText = "Select [Number] From [Stock_W] Where [Code] = ? Or [Name] = ?"
-            AccessCmd.Parameters.AddWithValue("@Code", SCode.Text) : AccessCmd.Parameters.AddWithValue("@Name", SName.Text)
+            AccessCmd.CommandText = "Select [Number] From [Stock_W] Where ([Code] = ? Or [Name] = ?) And [Number] <> ?"
+            AccessCmd.Parameters.AddWithValue("@Code", SCode.Text) : AccessCmd.Parameters.AddWithValue("@Name", SName.Text) : AccessCmd.Parameters.AddWithValue("@Number", NumRec)
             AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
 
             If AccessDR.HasRows = False Then
@@ -138,8 +138,8 @@ Public Class FrmANE4
             AccessDR.Close() : AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.Parameters.Clear()
-            MySQLCmd.CommandText = "Select Number From Stock_W Where Code = @Code Or Name = @Name"
-            MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text) : MySQLCmd.Parameters.AddWithValue("@Name", SName.Text)
+            MySQLCmd.CommandText = "Select Number From Stock_W Where (Code = @Code Or Name = @Name) And Number <> @Number"
+            MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text) : MySQLCmd.Parameters.AddWithValue("@Name", SName.Text) : MySQLCmd.Parameters.AddWithValue("@Number", NumRec)
             MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
 
             If MyDR.HasRows = False Then
@@ -153,6 +153,9 @@ Public Class FrmANE4
             End If
             MyDR.Close() : MySQLCmd.Parameters.Clear()
         End If
+        Exit Sub
+Is_OlderFailed:
+        Ok = False
     End Sub
     Private Sub S_Save()
         On Error Resume Next
@@ -171,6 +174,7 @@ Public Class FrmANE4
             If Ok = True Then
                 ' NumRec = 0 marks an unsaved card. An empty row is added first so that the update
                 ' below always has a Number to target.
+                Err.Clear()
                 If NumRec = 0 Then NumRec = Add_Rec_Empty(17, "Stock_W")
                 Call Data_UpDate("Stock_W", "[Code] = '" & SCode.Text.Replace("'", "''") & "', [Name] = '" & SName.Text.Replace("'", "''") & "', [Note] = '" & FileName.Replace("'", "''") & "', [UserName] = '" & gStr & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
@@ -184,13 +188,18 @@ Public Class FrmANE4
                         Call Data_UpDate("Constants", "[SGroup] = '" & SName.Text.Replace("'", "''") & "'", " Where [SGroup] = '" & LName.Replace("'", "''") & "'")
                     End If
                 End If
-                ' This keeps the current user's group in step with the rename.
-                If Users_Group = LName Then Users_Group = SName.Text
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                    SCode.Focus() : Ok = False
+                Else
+                    ' This keeps the current user's group in step with the rename.
+                    If Users_Group = LName Then Users_Group = SName.Text
 
-                ' The saved values become the new baseline, so saving again without changes does
-                ' not repeat the rename in other tables.
-                LCode = SCode.Text : LName = SName.Text
-                Is_Save(7) = True : SCode.Focus()
+                    ' The saved values become the new baseline, so saving again without changes does
+                    ' not repeat the rename in other tables.
+                    LCode = SCode.Text : LName = SName.Text
+                    Is_Save(7) = True : SCode.Focus()
+                End If
             Else
                 MsgBox(SMsg(2), MsgBoxStyle.Exclamation, STitle)
                 SCode.Focus() : Ok = False
