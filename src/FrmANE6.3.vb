@@ -60,23 +60,23 @@ Partial Public Class FrmANE6
                 For y = 1 To DS.Tables("Stock_B").Rows.Count
                     ' Only the plain sums are tested; a warehouse whose eight sums are all zero
                     ' gets no grid row and no list entry.
-                    If Val(DS.Tables("Stock_B").Rows(Row)("SFNum1").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(Row)("SFNum2").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(Row)("SNumIn1").ToString) <> 0 _
-                     Or Val(DS.Tables("Stock_B").Rows(Row)("SNumIn2").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(Row)("SNumOut1").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(Row)("SNumOut2").ToString) <> 0 _
-                     Or Val(DS.Tables("Stock_B").Rows(Row)("SNumNow1").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(Row)("SNumNow2").ToString) <> 0 Then
+                    If Val(DS.Tables("Stock_B").Rows(y - 1)("SFNum1").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(y - 1)("SFNum2").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(y - 1)("SNumIn1").ToString) <> 0 _
+                     Or Val(DS.Tables("Stock_B").Rows(y - 1)("SNumIn2").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(y - 1)("SNumOut1").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(y - 1)("SNumOut2").ToString) <> 0 _
+                     Or Val(DS.Tables("Stock_B").Rows(y - 1)("SNumNow1").ToString) <> 0 Or Val(DS.Tables("Stock_B").Rows(y - 1)("SNumNow2").ToString) <> 0 Then
                         DG.RowCount += 1
                         Row += 1
-                        Stock.Items.Add(DS.Tables("Stock_B").Rows(Row)("Stock").ToString)
-                        DG(0, Row).Value = DS.Tables("Stock_B").Rows(Row)("Stock").ToString
+                        Stock.Items.Add(DS.Tables("Stock_B").Rows(y - 1)("Stock").ToString)
+                        DG(0, Row).Value = DS.Tables("Stock_B").Rows(y - 1)("Stock").ToString
                         ' Values are rounded to Users_Digits places, e.g. 12.3456 with 2 digits
                         ' shows as 12.35.
-                        Add_To_DG(Index, Row, 1, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SFNum1").ToString), Users_Digits), 0)
-                        Add_To_DG(Index, Row, 2, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SFNum2").ToString), Users_Digits), 0)
-                        Add_To_DG(Index, Row, 3, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SNumIn1").ToString), Users_Digits), 0)
-                        Add_To_DG(Index, Row, 4, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SNumIn2").ToString), Users_Digits), 0)
-                        Add_To_DG(Index, Row, 5, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SNumOut1").ToString), Users_Digits), 0)
-                        Add_To_DG(Index, Row, 6, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SNumOut2").ToString), Users_Digits), 0)
-                        Add_To_DG(Index, Row, 7, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SNumNow1").ToString), Users_Digits), 0)
-                        Add_To_DG(Index, Row, 8, Math.Round(Val(DS.Tables("Stock_B").Rows(Row)(US & "SNumNow2").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 1, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SFNum1").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 2, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SFNum2").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 3, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SNumIn1").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 4, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SNumIn2").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 5, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SNumOut1").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 6, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SNumOut2").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 7, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SNumNow1").ToString), Users_Digits), 0)
+                        Add_To_DG(Index, Row, 8, Math.Round(Val(DS.Tables("Stock_B").Rows(y - 1)(US & "SNumNow2").ToString), Users_Digits), 0)
                     End If
                 Next
                 ' Rows are dropped after use so the table holds nothing from this refresh when it
