@@ -406,6 +406,8 @@ Partial Public Class FrmANE6
                 Row = DG4.CurrentRow.Index
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [SSelect] = 'X' Order By [Code]", "ACC_A", DS)
                 For J = 1 To DS.Tables("ACC_A").Rows.Count
+                    ' Each further account gets a new row below, so no row under it is overwritten.
+                    If J > 1 Then Row = Row + 1 : DG4.Rows.Insert(Row)
                     DG4.Item(0, Row).Value = DS.Tables("ACC_A").Rows(J - 1)("Code").ToString
                     DG4.Item(1, Row).Value = DS.Tables("ACC_A").Rows(J - 1)("Name").ToString
                     ' DoEvents lets the grid repaint while rows are being written.
@@ -413,14 +415,15 @@ Partial Public Class FrmANE6
                 Next
                 DS.Clear()
             ElseIf i = 1 Then
-                ' i is reused here to count the selected rows.
+                ' i is reused here to count the accounts found.
                 i = 0
                 Row = DG4.CurrentRow.Index
                 For Each O As DataGridViewRow In D.DG.SelectedRows
                     ' Number is put into the SQL without quotes, so it must be numeric.
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Number] = " & D.DG.Item(0, O.Index).Value, "ACC_A", DS)
-                    i = i + 1
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
+                        i = i + 1
+                        If i > 1 Then Row = Row + 1 : DG4.Rows.Insert(Row)
                         DG4.Item(0, Row).Value = DS.Tables("ACC_A").Rows(0)("Code").ToString
                         DG4.Item(1, Row).Value = DS.Tables("ACC_A").Rows(0)("Name").ToString
                         System.Windows.Forms.Application.DoEvents()
@@ -428,6 +431,7 @@ Partial Public Class FrmANE6
                     DS.Clear()
                 Next
             End If
+            D.Dispose()
         End If
     End Sub
 
