@@ -13,6 +13,7 @@ Partial Public Class FrmANE6
 
         If Users_CheckL(11) = True Then
             Dim dlg = New FrmALE6
+            Dim Added As Boolean = False
             tCode = ttCode : tName = ttName : tGroup = ""
 
             ' ShowDialog returns a DialogResult. 6 is Yes (fill from every marked product) and 1
@@ -26,6 +27,13 @@ Partial Public Class FrmANE6
                 For j As Integer = 1 To DS.Tables("Stock_A").Rows.Count
                     ' Products with Gather set write no grid row and do not move Row.
                     If DS.Tables("Stock_A").Rows(j - 1)("Gather").ToString = False Then
+                        '........................Row new
+                        If Added Then
+                            ' A row is inserted below only once a product has been written, so
+                            ' no empty trailing row is left. The current cell moves down in the
+                            ' same column so this pass writes there.
+                            Row = Row + 1 : DG2.Rows.Insert(Row) : DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
+                        End If : Added = True
                         DG2.Item(0, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("Code").ToString
                         DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("NameA").ToString
                         DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("Mensure").ToString
@@ -49,13 +57,6 @@ Partial Public Class FrmANE6
                         ' example, 2 × 1.234 with 2 digits gives 2.47. Val turns an empty quantity
                         ' into 0, so the amount is then 0.
                         DG2.Item(8, Row).Value = Math.Round(Val(DG2.Item(5, Row).Value) * Val(DG2.Item(7, Row).Value), Users_Digits)
-                        '........................Row new
-                        If j < DS.Tables("Stock_A").Rows.Count Then
-                            ' A row is inserted below only while more products remain, so the last
-                            ' product adds no trailing row. The current cell moves down in the
-                            ' same column so the next pass writes there.
-                            Row = Row + 1 : DG2.Rows.Insert(Row) : DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
-                        End If
                     End If
                     ' Lets the form repaint during long fills. Other queued events can also run
                     ' between rows.
@@ -66,8 +67,7 @@ Partial Public Class FrmANE6
 
             ElseIf i = 1 Then '✘✘✘ Select Items
 
-                ' i is reused here as a counter. It counts every selected row, found or not, and
-                ' that count decides when to stop inserting rows.
+                ' i is reused here as a counter. It counts every selected row, found or not.
                 i = 0 : Row = DG2.CurrentRow.Index
                 For Each row1 As DataGridViewRow In dlg.DG.SelectedRows
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & dlg.DG.Item(0, row1.Index).Value, "Stock_A", DS)
@@ -75,6 +75,10 @@ Partial Public Class FrmANE6
                     ' next product's record.
                     i += 1 : If DS.Tables("Stock_A").Rows.Count > 0 Then
                         If DS.Tables("Stock_A").Rows(0)("Gather").ToString = False Then
+                            '........................Row new
+                            If Added Then
+                                Row = Row + 1 : DG2.Rows.Insert(Row) : DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
+                            End If : Added = True
 
                             DG2.Item(0, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                             DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
@@ -91,10 +95,6 @@ Partial Public Class FrmANE6
 
                             DG2.Item(7, Row).Value = Get_UPrice(DG2.Item(0, Row).Value, "", DG2.Item(6, Row).Value, DG2.Item(4, Row).Value, LSolM.Text, SMoney.Text, True)
                             DG2.Item(8, Row).Value = Math.Round(Val(DG2.Item(5, Row).Value) * Val(DG2.Item(7, Row).Value), Users_Digits)
-                            '........................Row new
-                            If i < dlg.DG.SelectedRows.Count Then
-                                Row = Row + 1 : DG2.Rows.Insert(Row) : DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
-                            End If
                         End If
                         Application.DoEvents()
                     End If : DS.Clear()
@@ -103,6 +103,7 @@ Partial Public Class FrmANE6
                 SumNumbers()
 
             End If
+            dlg.Dispose()
         End If
     End Sub
     Private Sub pEditGrid(ByVal Index As Integer, ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
@@ -129,14 +130,14 @@ Partial Public Class FrmANE6
 
                 Else
                     If Col = 2 Then
-                        Read_Text(ACombo2, "Stock_B", "Mensure") : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Read_Text(ACombo2, "Stock_B", "Mensure") : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 3 Then
-                        Read_Text(ACombo2, "Stock_B", "Color") : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Read_Text(ACombo2, "Stock_B", "Color") : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 Then
-                        Read_TSale(ACombo2) : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Read_TSale(ACombo2) : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then
-                        Read_Type(ACombo2, DG2.Item(0, Row).Value) : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(KeyCode)
-                    Else : Activation_Item(Index, 2) : Text2.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
+                        Read_Type(ACombo2, DG2.Item(0, Row).Value) : Activation_Item(Index, 1) : ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
+                    Else : Activation_Item(Index, 2) : Text2.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                     End If
 
                 End If
@@ -159,13 +160,18 @@ Partial Public Class FrmANE6
                 Else
                     If Col = 3 Then
                         ACombo4.Items.Clear() : ACombo4.Items.Add(Type1.Text) : ACombo4.Items.Add(Type2.Text)
-                        Activation_Item(Index, 1) : ACombo4.Text = "" : SendKeys.Send(KeyCode)
-                    Else : Activation_Item(Index, 2) : Text4.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
+                        Activation_Item(Index, 1) : ACombo4.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
+                    Else : Activation_Item(Index, 2) : Text4.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                     End If
                 End If
             End If
         End If
     End Sub
+
+    Private Function SendKeyText(ByVal c As Char) As String
+        If "+^%~(){}[]".IndexOf(c) >= 0 Then Return "{" & c & "}"
+        Return c.ToString
+    End Function
 
     ''' <summary>
     ''' Needs at least one Stock_A row in DS1. No error trap here, so an empty table raises an
