@@ -135,7 +135,8 @@ Partial Public Class FrmANE6
     ''' item itself and does not count as a clash.
     ''' </summary>
     Private Sub Is_Older()
-        ' Any error is skipped, so a query that fails leaves its flag at the True set below.
+        ' Any error is skipped so the readers still close, and all three flags are set False at the
+        ' end if any query failed.
         On Error Resume Next
         ' All three flags start True. Each check can only turn its own flag False, and a skipped
         ' check leaves it True.
@@ -313,6 +314,8 @@ Partial Public Class FrmANE6
                 MySQLCmd.Parameters.Clear()
             End If
         End If
+
+        If Err.Number <> 0 Then Ok = False : Oky1 = False : Oky2 = False
 
     End Sub
 
