@@ -211,26 +211,33 @@ Partial Public Class FrmANE6
             ' fields changed. The code references are moved first, so the type updates after them
             ' can match on the new code.
             If LCode <> "" And Show_Win = True Then
+                ' First-type rows are parked under a placeholder so a swap of the two types keeps
+                ' them apart.
+                Dim Temp_Type As String = Chr(1)
                 Call Data_UpDate("Stock_A", "[CodeG] = '" & Sql_Text(SCode.Text) & "'", " Where [CodeG] = '" & Sql_Text(LCode) & "'")
-                Call Data_UpDate("Stock_A", "[TypeG1] = '" & Sql_Text(Type1.Text) & "'", " Where [CodeG] = '" & Sql_Text(SCode.Text) & "' And [TypeG1] = '" & Sql_Text(LType1) & "'")
+                Call Data_UpDate("Stock_A", "[TypeG1] = '" & Temp_Type & "'", " Where [CodeG] = '" & Sql_Text(SCode.Text) & "' And [TypeG1] = '" & Sql_Text(LType1) & "'")
                 Call Data_UpDate("Stock_A", "[TypeG1] = '" & Sql_Text(Type2.Text) & "'", " Where [CodeG] = '" & Sql_Text(SCode.Text) & "' And [TypeG1] = '" & Sql_Text(LType2) & "'")
+                Call Data_UpDate("Stock_A", "[TypeG1] = '" & Sql_Text(Type1.Text) & "'", " Where [CodeG] = '" & Sql_Text(SCode.Text) & "' And [TypeG1] = '" & Temp_Type & "'")
                 Call Data_UpDate("Stock_B", "[Code] = '" & Sql_Text(SCode.Text) & "'", " Where [Code] = '" & Sql_Text(LCode) & "'")
                 ' Rows where this product is a component of other products.
                 Call Data_UpDate("Stock_C", "[Code] = '" & Sql_Text(SCode.Text) & "', [Name] = '" & Sql_Text(NameA.Text) & "'", " Where [Code] <> '' And [NumCode] = " & NumRec)
                 ' This product's own unit lines.
                 Call Data_UpDate("Stock_C", "[Code] = '" & Sql_Text(SCode.Text) & "', [Name] = '" & Sql_Text(NameA.Text) & "'", " Where [NumCode] = 0 And [Number] = " & NumRec)
-                Call Data_UpDate("Stock_C", "[Type] = '" & Sql_Text(Type1.Text) & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Sql_Text(LType1) & "'")
+                Call Data_UpDate("Stock_C", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Sql_Text(LType1) & "'")
                 Call Data_UpDate("Stock_C", "[Type] = '" & Sql_Text(Type2.Text) & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Sql_Text(LType2) & "'")
+                Call Data_UpDate("Stock_C", "[Type] = '" & Sql_Text(Type1.Text) & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'")
                 Call Data_UpDate("Stock_D", "[CodeB] = '" & Sql_Text(SCode.Text) & "'", " Where [CodeB] = '" & Sql_Text(LCode) & "'")
-                Call Data_UpDate("Stock_D", "[Type] = '" & Sql_Text(Type1.Text) & "'", " Where [CodeB] = '" & Sql_Text(SCode.Text) & "' And [Type] = '" & Sql_Text(LType1) & "'")
+                Call Data_UpDate("Stock_D", "[Type] = '" & Temp_Type & "'", " Where [CodeB] = '" & Sql_Text(SCode.Text) & "' And [Type] = '" & Sql_Text(LType1) & "'")
                 Call Data_UpDate("Stock_D", "[Type] = '" & Sql_Text(Type2.Text) & "'", " Where [CodeB] = '" & Sql_Text(SCode.Text) & "' And [Type] = '" & Sql_Text(LType2) & "'")
+                Call Data_UpDate("Stock_D", "[Type] = '" & Sql_Text(Type1.Text) & "'", " Where [CodeB] = '" & Sql_Text(SCode.Text) & "' And [Type] = '" & Temp_Type & "'")
                 ' The group "*" leaves the code, name and group in Stock_G unchanged, but the type
                 ' renames below still run.
                 If SGroup.Text <> "*" Then
                     Call Data_UpDate("Stock_G", "[Code] = '" & Sql_Text(SCode.Text) & "', [Name] = '" & Sql_Text(NameA.Text) & "', [SGroup] = '" & Sql_Text(SGroup.Text) & "'", " Where [Code] <> '' And [NumCode] = " & NumRec)
                 End If
-                Call Data_UpDate("Stock_G", "[Type] = '" & Sql_Text(Type1.Text) & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Sql_Text(LType1) & "'")
+                Call Data_UpDate("Stock_G", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Sql_Text(LType1) & "'")
                 Call Data_UpDate("Stock_G", "[Type] = '" & Sql_Text(Type2.Text) & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Sql_Text(LType2) & "'")
+                Call Data_UpDate("Stock_G", "[Type] = '" & Sql_Text(Type1.Text) & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'")
             End If
             Is_Save(3) = True
             SCode.Focus()
