@@ -12,6 +12,7 @@ Partial Public Class FrmANE6
         Dim RTemp As New ADODB.Recordset
         ' Only the current record (NumRec) is read, and every label copies its first row.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumRec, "Stock_A", DS)
+        If DS.Tables("Stock_A") Is Nothing OrElse DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
         '/// Open New Connection To Report.mdb ///
         If dbTemp.State = 1 Then dbTemp.Close()
         ' ADO State 1 means open. The report database is closed and reopened so it always points
@@ -402,6 +403,7 @@ Partial Public Class FrmANE6
                 ' A DialogResult of 1 (OK) or 6 (Yes) copies column 1 of the chosen row into
                 ' CodeG, which then runs the code lookup.
                 If i = 1 Or i = 6 Then CodeG.Text = FrmTemp.DG.Item(1, FrmTemp.DG.CurrentRow.Index).Value
+                FrmTemp.Dispose()
             End If
         End If
     End Sub
@@ -420,7 +422,7 @@ Partial Public Class FrmANE6
                         i += 1
                         If DG2.Columns(i).Visible Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index).Cells(i) : Exit Do
                     Loop
-                    If i = DG2.ColumnCount - 1 Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
+                    If i = DG2.ColumnCount - 1 AndAlso Not DG2.Columns(i).Visible Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
                 Else
                     ' On the last row the cursor stays put, so no row index past the end is used.
                     If (DG2.CurrentRow.Index + 1 = DG2.RowCount) Then Exit Select
@@ -456,7 +458,7 @@ Partial Public Class FrmANE6
                         i += 1
                         If DG2.Columns(i).Visible Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index).Cells(i) : Exit Do
                     Loop
-                    If i = DG2.ColumnCount - 1 Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
+                    If i = DG2.ColumnCount - 1 AndAlso Not DG2.Columns(i).Visible Then DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
                 Else
                     If (DG2.CurrentRow.Index + 1 = DG2.RowCount) Then Exit Select
                     DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
