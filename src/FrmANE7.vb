@@ -11,6 +11,7 @@ Public Class FrmANE7
     Private Sub Fill_Card()
         On Error Resume Next
         Me.Customer.Text = ""
+        Me.Shift.Text = ""
         LCode = ""
         Me.Times.Text = ""
         Me.UserName.Text = ""
@@ -109,6 +110,7 @@ Public Class FrmANE7
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -126,6 +128,7 @@ Public Class FrmANE7
         Else
             Call Is_Older()
             If Ok = True Then
+                Err.Clear()
                 If NumRec = 0 Then
                     ' A new record first gets an empty row, and the update below fills it by
                     ' Number.
@@ -139,12 +142,17 @@ Public Class FrmANE7
                                 "[Times] = " & Val(Me.Times.Text) & ", " & _
                                 "[UserName] = '" & Replace(UserName.Text, "'", "''") & "', " & _
                                 "[Note] = '" & Replace(Note.Text, "'", "''") & "'", " Where [Number] = " & NumRec)
-                Is_Save(24) = True
-                If LCode <> "" Then
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Ok = False
+                Else
+                    Is_Save(24) = True
+                    If LCode <> "" Then
+                    End If
+                    Me.CCode.Focus()
+                    LCode = Me.CCode.Text
+                    Call Majed()
                 End If
-                Me.CCode.Focus()
-                LCode = Me.CCode.Text
-                Call Majed()
             Else
                 MsgBox("Path code entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
                 ' A duplicate code is replaced here and nothing is written, so the user must save
