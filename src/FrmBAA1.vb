@@ -151,34 +151,34 @@ Public Class FrmBAA1
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(GDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0.0, GDR("SMaden")), Users_Digits)
                 GDR.Close()
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(GDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0.0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(AccessDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0.0, AccessDR("SMaden")), Users_Digits)
                 AccessDR.Close()
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(AccessDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0.0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(MyDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0.0, MyDR("SMaden")), Users_Digits)
                 MyDR.Close()
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(MyDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0.0, MyDR("SDaen")), Users_Digits)
                 MyDR.Close()
             End If
         Else
@@ -467,8 +467,9 @@ Public Class FrmBAA1
         On Error Resume Next
         Dim S1, SD As String
         S1 = "" : SD = ""
+        If Not Is_SP Then Exit Sub
         Cursor = Cursors.WaitCursor
-        CN = 0
+        CN = 0 : Is_SP = False
         If dbTemp.State = 1 Then dbTemp.Close()
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Temp\Temp.mdb")
         TTi = Get_TableName()
@@ -601,7 +602,7 @@ Public Class FrmBAA1
         ReportCon.Close()
         ClassReportA.Print_Crystal(DataReportSet, 76, False)
 
-        DataReportSet.Clear()
+        DataReportSet.Clear() : Is_SP = True
     End Sub
     Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
         Close()
