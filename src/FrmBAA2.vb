@@ -377,7 +377,7 @@ Public Class FrmBAA2
 
         Reading_Record(SWhere)
 
-        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT = New DataTable
 
         If DatabaseType = 0 Then
             If Option5.Checked = True Then
@@ -558,8 +558,9 @@ Public Class FrmBAA2
 
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
         ' This user's Constants row holds the quantity column and price list name while the report
-        ' prints. The last line of this handler puts back Users_SalePrice and Users_Money1.
+        ' prints. The Finally block puts back Users_SalePrice and Users_Money1.
         Data_UpDate("Constants", "[SalePrice] = '" & SQty1 & "', [SalePriceE] = '" & PriceType.Text & "'", " Where [Number] = " & Users_Number)
+        Try
 
         If Option5.Checked = True Then
             ' SELECT * gives the report every column, not only the visible ones. Report 77, 78 or
@@ -578,7 +579,9 @@ Public Class FrmBAA2
             End If
         End If
 
+        Finally
         Data_UpDate("Constants", "[SalePrice] = '" & Users_SalePrice & "', [SalePriceE] = '" & Users_Money1 & "'", " Where [Number] = " & Users_Number)
+        End Try
     End Sub
 
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
