@@ -213,6 +213,7 @@ Public Class FrmBAA33
         ' YY starts at -1 so the first increment lands on column 0. S4 and S6 are not reset here;
         ' both branches below assign them.
         S2 = "" : DT1.Clear() : DT2.Clear() : YY = -1 : S3 = "" : S5 = ""
+        Sales = 0 : Paid = 0
 
         ' Item columns appear only in per-item mode (Option2).
         If Option2.Checked = True Then
@@ -420,6 +421,7 @@ Public Class FrmBAA33
 
         ' The joins link ACC_B to Employee by Code and to Stock_F_G by the account name matching
         ' SalesMan. Only sales by salespeople who have an ACC_B row appear.
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code)" & _
                         " INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A" & _
@@ -475,6 +477,11 @@ Public Class FrmBAA33
 
             MyDR.Close()
             Call S_Enabled()
+        End If
+
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Err.Clear()
         End If
         '-----------------------------------------------------------------------------------------
         YY = YY + 1 : DG.Columns(YY).HeaderText = "إسم المدير"
