@@ -189,7 +189,7 @@ Public Class FrmBAA43
         Me.Cursor = Cursors.WaitCursor : Reading_Record(SWhere)
         ' //////////////////////////////////////
         DG.DataBindings.Clear() : DG.DataMember = ""
-        DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear() : Err.Clear()
         ' //////////////////////////////////////
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Pay], [Rmoney], [Stock], [NoInv] , [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend] , [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
@@ -201,6 +201,7 @@ Public Class FrmBAA43
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By Number, Pay, Rmoney, Stock, NoInv , NumInv, Date, Code, Name, SalesMan, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
         ' //////////////////////////////////////
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         ' //////////////////////////////////////
@@ -506,14 +507,16 @@ Public Class FrmBAA43
         If Not DG.RowCount = 0 Then Open_Form()
     End Sub
     Private Sub Open_Form()
+        Dim Found As Boolean = False
         ' //////////////////////////////////////////////////////////////////////////////////////
         On Error Resume Next
         ' //////////////////////////////////////////////////////////////////////////////////////
         If DatabaseType = DBType.SqlServer Then
+            Found = False
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader() : GDR.Read()
             If GDR.HasRows Then
-                tNoInv = GDR("NoInv") : tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number")
+                tNoInv = GDR("NoInv") : tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number") : Found = True
             End If
             GDR.Close()
             Is_Save(3) = False
@@ -521,7 +524,7 @@ Public Class FrmBAA43
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
             If AccessDR.HasRows Then
-                tNoInv = AccessDR("NoInv") : tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number")
+                tNoInv = AccessDR("NoInv") : tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number") : Found = True
             End If
             AccessDR.Close()
             Is_Save(3) = False
@@ -529,11 +532,12 @@ Public Class FrmBAA43
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
             If MyDR.HasRows Then
-                tNoInv = MyDR("NoInv") : tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number")
+                tNoInv = MyDR("NoInv") : tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number") : Found = True
             End If
             MyDR.Close() : Is_Save(3) = False
         End If
         ' //////////////////////////////////////////////////////////////////////////////////////
+        If Not Found Then Exit Sub
         Select Case tNumInv
             Case 0
                 If tNoInv = "مبيعات" Then
