@@ -19,6 +19,7 @@ Public Class FrmBAA44
     Private AAdapt As New OleDbDataAdapter
     Private MAdapt As New MySqlDataAdapter
     Private LRMoney As New ListBox, LSolM As New ListBox
+    Private Running As Boolean
 
     ''' <summary>
     ''' Returns text ready to sit inside a single-quoted SQL literal, and returns an empty string
@@ -107,7 +108,7 @@ Public Class FrmBAA44
                 Else
                     ' Users_Check(33) decides the direction of the rate. Example: the row's SolM
                     ' is 1500 and the chosen SolM is 1. With the check R1 = 1500, without it R1 =
-                    ' 1/1500. SolM_TextChanged keeps the chosen SolM from being zero.
+                    ' 1/1500. SolM_Leave keeps the chosen SolM from being zero.
                     If Users_Check(33) = True Then
                         R1 = Val(DT2.Rows(X).Item("SolM").ToString) / Val(SolM.Text)
                     Else
@@ -572,6 +573,7 @@ Public Class FrmBAA44
                     DT2.Clear() : TDataRc.Close()
 
                     J = J + 1
+                    SS = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -711,8 +713,9 @@ Public Class FrmBAA44
     ''' globals, some under names that do not match their contents.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdOk.Click
+        If Running Then Exit Sub
         Dim F1 As New FrmBNA44
-        MoveAC() : Me.Text = "حركة مادة محددة ..."
+        Running = True : SolM_Leave(SolM, e) : MoveAC() : Running = False : Me.Text = "حركة مادة محددة ..."
         tCode = BCode.Text : tName = BName.Text
         tColor = SCode.Text & " - " & SName.Text : tCodeR = SMoney.Text
         T_NumRec = NumCode : F_Date = FDate.Value : T_Date = TDate.Value
@@ -727,7 +730,7 @@ Public Class FrmBAA44
         If Users_Check(10) = True Then
             F1.Show(Me)
         Else
-            F1.ShowDialog(Me)
+            F1.ShowDialog(Me) : F1.Dispose()
         End If
     End Sub
 
@@ -866,8 +869,9 @@ Public Class FrmBAA44
         SolM.Text = LSolM.Text : RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SolM.TextChanged
-        ' An empty or zero rate becomes 1, so the conversion in Add_To_Ti never divides by zero.
+    Private Sub SolM_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles SolM.Leave
+        ' An empty or zero rate becomes 1 when the box is left or OK runs, so the conversion in
+        ' Add_To_Ti never divides by zero.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 
