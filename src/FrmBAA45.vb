@@ -359,6 +359,7 @@ Public Class FrmBAA45
                     TDataRc.Close()
 
                     KK = KK + 1
+                    DB = ""
                     If DatabaseType = 0 Then
                         ' This reads the name of the next database in the chain from the current
                         ' database's Constants table.
@@ -517,7 +518,9 @@ Public Class FrmBAA45
         Dim FNew1 As New FrmBNA45
 
         ' The temp tables are filled before the results window is created and shown.
+        CmdOk.Enabled = False
         MoveAC()
+        CmdOk.Enabled = True
         Me.Text = "حركة مجموعة محددة ..."
 
         ' Selections are stored in shared variables before the results window opens.
@@ -539,6 +542,7 @@ Public Class FrmBAA45
             FNew1.Show(Me)
         Else
             FNew1.ShowDialog(Me)
+            FNew1.Dispose()
         End If
     End Sub
 
