@@ -5,6 +5,7 @@ Public Class FrmBAA46
     Dim R1 As Double, CN As Integer, S As String, S1 As String, DS As New DataSet, DT1 As New DataTable
     Dim Adapt As New SqlDataAdapter, TDataRc As New ADODB.Recordset, AAdapt As New OleDbDataAdapter
     Dim MAdapt As New MySqlDataAdapter, LRMoney As New ListBox, LSolM As New ListBox
+    Dim MoveFailed As Boolean
     Private Sub Add_To_Ti(ByVal Sam As Byte, ByVal X As Integer)
         ' A field that fails to assign is skipped, and the record is still written by Update.
         On Error Resume Next
@@ -172,6 +173,13 @@ Public Class FrmBAA46
             DT1.Load(MyDR)
             MyDR.Close()
         End If
+        MoveFailed = (Err.Number <> 0)
+        If MoveFailed Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            DT1.Clear() : TDataRc.Close() : dbTemp.Close()
+            Me.Cursor = Cursors.Default
+            Exit Sub
+        End If
         For X = 0 To DT1.Rows.Count - 1
             Add_To_Ti(1, X)
             Application.DoEvents()
@@ -194,6 +202,7 @@ Public Class FrmBAA46
                     ' TTi1 is created only on the first database that opens, and every later
                     ' database appends into the same table.
                     If TRecords = 0 Then TTi1 = Get_TableName() : Create_Tables(TTi1, 1)
+                    Err.Clear()
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
                     If DatabaseType = 0 Then
                         ' Older databases get no date filter, so every row matching S1 is read.
@@ -223,6 +232,7 @@ Public Class FrmBAA46
                         DT1.Load(OldMyDR)
                         OldMyDR.Close()
                     End If
+                    If Err.Number <> 0 Then MoveFailed = True : MsgBox(Err.Description, MsgBoxStyle.Critical)
                     For X = 0 To DT1.Rows.Count - 1
                         Add_To_Ti(1, X)
                         Application.DoEvents()
@@ -368,6 +378,7 @@ Public Class FrmBAA46
         Dim FrmView As New FrmBNA46
         Call MoveAC()
         Me.Text = "حركة مستودع محدد ..."
+        If MoveFailed Then FrmView.Dispose() : Exit Sub
         tColor = SCode.Text & " - " & SName.Text : tCodeR = SMoney.Text : tGroup = SStock.Text
         F_Date = FDate.Value : T_Date = TDate.Value
         Checks(1) = Check01.Checked : Checks(2) = Check02.Checked : Checks(6) = Check06.Checked
