@@ -236,8 +236,10 @@ Public Class FrmBAA48
         If Label5.Checked = False Then
             S1 = Replace(S1, "Pay, ", "")
             S1 = Replace(S1, "[Pay], ", "")
+            S1 = Replace(S1, "[SGroup], [Pay]", "[SGroup]")
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -262,6 +264,7 @@ Public Class FrmBAA48
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
 
         ' Totals are reset first, so an empty result or a failed query shows zeros rather than the
         ' previous figures.
