@@ -270,8 +270,10 @@ Public Class FrmBAA49
         If Not Label5.Checked Then
             S1 = Replace(S1, "Pay, ", "")
             S1 = Replace(S1, "[Pay], ", "")
+            S1 = Replace(S1, " Group By [Stock], [Pay]", " Group By [Stock]")
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -305,6 +307,7 @@ Public Class FrmBAA49
 
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description)
 
         SumIn1.Text = "قيمة المشتريات : 0"
         SumIn2.Text = "كلفة المبيعات : 0"
