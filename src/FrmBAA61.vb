@@ -195,6 +195,7 @@ Public Class FrmBAA61
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
         If Not Users_Check(11) Then
             STable = Replace(STable, "Type, ", "Max(Type) AS Type , ")
             STable = Replace(STable, "[Type], ", "Max([Type]) AS [Type] , ")
@@ -249,12 +250,14 @@ Public Class FrmBAA61
             S1 = Replace(S1, "[Pay], ", "")
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
@@ -262,6 +265,7 @@ Public Class FrmBAA61
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 2 Then
             S1 = Replace_MySql(S1)
@@ -271,6 +275,7 @@ Public Class FrmBAA61
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         End If
         SumIn1.Text = "قيمة المشتريات : 0"
