@@ -227,6 +227,7 @@ Public Class FrmBAA62
 
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
 
         If Not Users_Check(11) Then
             STable = Replace(STable, "Type, ", "Max(Type) AS Type , ")
@@ -286,6 +287,8 @@ Public Class FrmBAA62
             S1 = Replace(S1, "[Pay], ", "")
         End If
 
+        Err.Clear()
+
         If DatabaseType = 0 Then
 
             GSQLCmd = New SqlClient.SqlCommand(S1 + S2, GSQLConnection)
@@ -293,6 +296,7 @@ Public Class FrmBAA62
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -302,6 +306,7 @@ Public Class FrmBAA62
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -313,6 +318,7 @@ Public Class FrmBAA62
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
