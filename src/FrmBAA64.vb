@@ -11,6 +11,7 @@ Public Class FrmBAA64
     ''' List2 are concatenated as they are.
     ''' </summary>
     Private Function SqlText(ByVal S As String) As String
+        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
