@@ -115,12 +115,14 @@ Public Class FrmBAA7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", AccessConnection)
@@ -128,6 +130,7 @@ Public Class FrmBAA7
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", MySQLConnection)
@@ -135,6 +138,7 @@ Public Class FrmBAA7
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
@@ -144,19 +148,19 @@ Public Class FrmBAA7
                 GSQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                STotal.Text = "القيمة الإجمالية : " & Math.Round(GDR("SAmount"), Users_Digits)
+                STotal.Text = "القيمة الإجمالية : " & Math.Round(If(IsDBNull(GDR("SAmount")), 0, GDR("SAmount")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
-                STotal.Text = "القيمة الإجمالية : " & Math.Round(AccessDR("SAmount"), Users_Digits)
+                STotal.Text = "القيمة الإجمالية : " & Math.Round(If(IsDBNull(AccessDR("SAmount")), 0, AccessDR("SAmount")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
-                STotal.Text = "القيمة الإجمالية : " & Math.Round(MyDR("SAmount"), Users_Digits)
+                STotal.Text = "القيمة الإجمالية : " & Math.Round(If(IsDBNull(MyDR("SAmount")), 0, MyDR("SAmount")), Users_Digits)
                 MyDR.Close()
             End If
         Else
@@ -216,9 +220,9 @@ Public Class FrmBAA7
                 Data_Delete("ACC_K", " Where [Number] = " & DG(0, I.Index).Value)
                 Application.DoEvents()
             Next
+            Flex_Ref()
             Cursor = Cursors.Default
             S_Enabled()
-            Close_Net()
             If DG.RowCount > 0 Then
                 SQty.Text = "عدد الزيارات : " & DG.Rows.Count
                 If DatabaseType = 0 Then
@@ -244,6 +248,7 @@ Public Class FrmBAA7
                 SQty.Text = "عدد الزيارات : 0"
                 STotal.Text = "القيمة الإجمالية : 0"
             End If
+            Close_Net()
         End If
     End Sub
     Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
@@ -256,10 +261,14 @@ Public Class FrmBAA7
         Is_Save(2) = False
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
+            AddHandler FF.FormClosed, AddressOf FF_FormClosed
             FF.Show(Me)
         Else
             FF.ShowDialog(Me)
         End If
+        If Is_Save(2) = True Then Flex_Ref()
+    End Sub
+    Private Sub FF_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(2) = True Then Flex_Ref()
     End Sub
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
@@ -270,6 +279,7 @@ Public Class FrmBAA7
         New_Edit(2) = True
         T_NumRec = 0
         If Users_Check(10) = True Then
+            AddHandler FF.FormClosed, AddressOf FF_FormClosed
             FF.Show(Me)
         Else
             FF.ShowDialog(Me)
@@ -314,7 +324,7 @@ Public Class FrmBAA7
             E_NameA.Text = ""
             E_NameE.Text = ""
             If E_JobType.Text = "" Then
-                Read_Text(SalesMan, "Stock_F", "SalesMan")
+                Read_Text(SalesMan, "ACC_K", "UserName")
                 Read_Text_Where(E_NameA, "Employee", "NameA", " Where Mos = 0")
                 Read_Text_Where(E_NameE, "Employee", "NameE", " Where Mos = 0")
             Else
@@ -352,7 +362,7 @@ Public Class FrmBAA7
             SalesMan.Text = ""
             E_NameA.Text = ""
             If E_JobType.Text = "" And E_NameE.Text = "" Then
-                Read_Text(SalesMan, "Stock_F", "SalesMan")
+                Read_Text(SalesMan, "ACC_K", "UserName")
                 Read_Text_Where(E_NameA, "Employee", "NameA", " Where Mos = 0")
             Else
                 Dim I As Integer
@@ -391,7 +401,7 @@ Public Class FrmBAA7
             SalesMan.Text = ""
             SalesMan.Items.Clear()
             If E_JobType.Text = "" And E_NameE.Text = "" And E_NameA.Text = "" Then
-                Read_Text(SalesMan, "Stock_F", "SalesMan")
+                Read_Text(SalesMan, "ACC_K", "UserName")
             Else
                 Dim I As Integer
                 Dim DS As DataSet = New DataSet
