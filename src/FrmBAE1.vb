@@ -88,7 +88,7 @@ Public Class FrmBAE1
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
-            TQty.Text = "Customers Total : " & DG.Rows.Count
+            TQty.Text = "Customers Total : " & DG.Rows.Count : Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(GDR.Item("SMaden"), Users_Digits) : GDR.Close()
@@ -325,7 +325,8 @@ Public Class FrmBAE1
     Private Sub MoveAC(ByVal Sel As Boolean)
         On Error Resume Next
         Dim W As String = "" : Dim SW As String = ""
-        Me.Cursor = Cursors.WaitCursor : CN = 0
+        If Not Is_SP Then Exit Sub
+        Me.Cursor = Cursors.WaitCursor : CN = 0 : Is_SP = False
         'Temp-------------------------------------------------------------------------
         If dbTemp.State = 1 Then dbTemp.Close()
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Temp\Temp.mdb", , , -1)
@@ -439,7 +440,7 @@ Public Class FrmBAE1
         DataReportAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM [Save]", ReportCon)
         DataReportAdapter.Fill(DataReportSet, "Save")
         ReportCon.Close()
-        Print_Crystal(DataReportSet, 176, False) : DataReportSet.Clear()
+        Print_Crystal(DataReportSet, 176, False) : DataReportSet.Clear() : Is_SP = True
     End Sub
     '--------------------------------------------------------------------------------------------------------------------
     Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
