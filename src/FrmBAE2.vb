@@ -395,6 +395,7 @@ Public Class FrmBAE2
   Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
     '-----------------------------------------------------------
     Data_UpDate("Constants", "[SalePrice] = '" & Fix_Quote(SQty1) & "', [SalePriceE] = '" & Fix_Quote(PriceType.Text) & "'", " Where [Number] = " & Users_Number)
+    Try
     '-----------------------------------------------------------
     If Option5.Checked Then
       Read_To_DataSet("SELECT * FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", "Stock_0", DS)
@@ -410,7 +411,9 @@ Public Class FrmBAE2
       DS.Clear()
     End If
     '-----------------------------------------------------------
+    Finally
     Data_UpDate("Constants", "[SalePrice] = '" & Fix_Quote(Users_SalePrice) & "', [SalePriceE] = '" & Fix_Quote(Users_Money1) & "'", " Where [Number] = " & Users_Number)
+    End Try
     '-----------------------------------------------------------
   End Sub
   '--------------------------------------------------------------------------------------------------------------------
