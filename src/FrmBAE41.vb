@@ -227,7 +227,8 @@ Public Class FrmBAE41
         DG.DataMember = ""
 
         DT1.Clear() : DG.ClearSelection() : DG.DataSource = Nothing
-        DT.Clear()
+        DT.Clear() : DT.Reset()
+        Err.Clear()
 
         ' The serial view lists only rows with a non-empty Serial, grouped per product, warehouse,
         ' colour, size and serial. Its columns are fixed by this SELECT order, so the captions and
@@ -256,6 +257,7 @@ Public Class FrmBAE41
                 MyDR = MySQLCmd.ExecuteReader
                 DT1.Load(MyDR) : DG.DataSource = DT1 : MyDR.Close() : Call S_Enabled()
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
 
             DG.Columns(0).HeaderText = "Warehouse" : DG.Columns(1).HeaderText = "Group"
             DG.Columns(2).HeaderText = "Product Code" : DG.Columns(3).HeaderText = "Product Name"
@@ -287,6 +289,7 @@ Public Class FrmBAE41
                 MyDR = MySQLCmd.ExecuteReader
                 DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : Call S_Enabled()
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
 
             Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
             ' Assumes the result has at least 18 columns. With On Error Resume Next a shorter
