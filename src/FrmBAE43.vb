@@ -164,7 +164,7 @@ Public Class FrmBAE43
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT.Clear() : Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Pay], [Rmoney], [Stock], [NoInvE], [NumInv], [Date], [Code], [Name], [SalesMan], [SsendE], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -187,6 +187,7 @@ Public Class FrmBAE43
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         TQtyIn.Text = "Total Purchases : 0"
         SumIn.Text = "Purchases Value : 0"
@@ -464,6 +465,7 @@ Public Class FrmBAE43
         If DG.RowCount > 0 Then Open_Form()
     End Sub
     Private Sub Open_Form()
+        Dim Found As Boolean = False
         On Error Resume Next
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
@@ -473,6 +475,7 @@ Public Class FrmBAE43
                 tNoInv = GDR("NoInvE")
                 tNumInv = GDR("CodeInv")
                 T_NumRec = GDR("Number")
+                Found = True
             End If
             GDR.Close()
         ElseIf DatabaseType = 1 Then
@@ -483,6 +486,7 @@ Public Class FrmBAE43
                 tNoInv = AccessDR("NoInvE")
                 tNumInv = AccessDR("CodeInv")
                 T_NumRec = AccessDR("Number")
+                Found = True
             End If
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
@@ -493,9 +497,11 @@ Public Class FrmBAE43
                 tNoInv = MyDR("NoInvE")
                 tNumInv = MyDR("CodeInv")
                 T_NumRec = MyDR("Number")
+                Found = True
             End If
             MyDR.Close()
         End If
+        If Not Found Then Exit Sub
         Select Case tNumInv
             Case 0
                 If tNoInv = "Sales" Then
