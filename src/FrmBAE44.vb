@@ -21,6 +21,7 @@ Public Class FrmBAE44
     Dim MAdapt As New MySqlDataAdapter
     Dim LRMoney, LSolM As New ListBox
     Dim S1Vals As New System.Collections.Generic.List(Of Object)
+    Dim Running As Boolean
     ''' <summary>
     ''' Appends one row to the temp table through TDataRc, which must already be open. Sam 0 writes
     ''' the opening-balance row and any other value copies DT2 row X. On Error Resume Next skips a
@@ -101,7 +102,7 @@ Public Class FrmBAE44
                     ' Rows in another currency are converted by the SolM ratio, and option 33 sets
                     ' its direction. Example: a row SolM of 1500 and a selected SolM of 1 with
                     ' option 33 set give R1 = 1500, so a unit price of 2 becomes 3000.
-                    ' SolM_TextChanged keeps the selected SolM nonzero.
+                    ' SolM_Leave keeps the selected SolM nonzero.
                     If Users_Check(33) Then
                         R1 = Val(DT2.Rows(X)("SolM").ToString) / Val(SolM.Text)
                     Else
@@ -552,6 +553,7 @@ Public Class FrmBAE44
                     DT2.Clear()
                     TDataRc.Close()
                     Busey += 1
+                    DB = ""
                     If DatabaseType = 0 Then
                         ' The command is reused for the Constants lookup, so the product
                         ' parameters are cleared first.
@@ -727,8 +729,12 @@ Public Class FrmBAE44
         Check08.Enabled = Users_Check(11)
     End Sub
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
+        If Running Then Exit Sub
         Dim T As New FrmBNE44
+        Running = True
+        SolM_Leave(SolM, e)
         MoveAC()
+        Running = False
         Me.Text = "Product Statement ..."
         tCode = BCode.Text
         tName = BName.Text
@@ -756,6 +762,7 @@ Public Class FrmBAE44
             T.Show(Me)
         Else
             T.ShowDialog(Me)
+            T.Dispose()
         End If
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
@@ -898,9 +905,8 @@ Public Class FrmBAE44
         RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Keeps SolM nonzero, since Add_To_Ti divides by it. Setting it to 1 raises TextChanged
-        ' again, which then stops.
+    Private Sub SolM_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Keeps SolM nonzero when the box is left or OK runs, since Add_To_Ti divides by it.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 
