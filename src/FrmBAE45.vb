@@ -12,6 +12,7 @@ Public Class FrmBAE45
     Private R1 As Double
     Private S1 As String
     Private CN As Integer
+    Private MoveFailed As Boolean
     Private DS As New DataSet
     Private DT1 As New DataTable
     Private Adapt As New SqlDataAdapter
@@ -137,6 +138,7 @@ Public Class FrmBAE45
         Me.Cursor = Cursors.WaitCursor
         S1 = ""
         CN = 0
+        MoveFailed = False : Err.Clear()
         ' dbTemp may still be open from an earlier run. State 1 is the ADO open state.
         If dbTemp.State = 1 Then dbTemp.Close()
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Temp\Temp.mdb")
@@ -202,6 +204,7 @@ Public Class FrmBAE45
             DT1.Load(MyDR)
             MyDR.Close()
         End If
+        If Err.Number <> 0 Or TDataRc.State <> 1 Then MoveFailed = True
 
         For X = 0 To DT1.Rows.Count - 1
             Add_To_Ti(1, X)
@@ -227,6 +230,7 @@ Public Class FrmBAE45
                         TTi1 = Get_TableName()
                         Create_Tables(TTi1, 1)
                     End If
+                    Err.Clear()
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
                     If DatabaseType = 0 Then
                         ' Older databases have no date range. Every row with Number > 0 that
@@ -246,6 +250,7 @@ Public Class FrmBAE45
                         DT1.Load(OldMyDR)
                         OldMyDR.Close()
                     End If
+                    If Err.Number <> 0 Or TDataRc.State <> 1 Then MoveFailed = True
                     For X = 0 To DT1.Rows.Count - 1
                         Add_To_Ti(1, X)
                         Application.DoEvents()
@@ -255,6 +260,7 @@ Public Class FrmBAE45
                     ' Z counts the databases read. A failed connection subtracts one, so a chain
                     ' that ends on a failure after one read leaves Z at 0.
                     Z = Z + 1
+                    Y = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -401,6 +407,11 @@ Public Class FrmBAE45
         ' The temp tables must be filled before the report opens.
         MoveAC()
         Text = "Group Statement ..."
+        If MoveFailed Then
+            MsgBox("The statement data could not be loaded.", MsgBoxStyle.Critical)
+            Me.DialogResult = Windows.Forms.DialogResult.None
+            Exit Sub
+        End If
         tColor = SCode.Text & " - " & SName.Text
         tCodeR = SMoney.Text : tGroup = SGroup.Text : F_Date = FDate.Value : T_Date = TDate.Value
         Checks(1) = Check01.Checked : Checks(2) = Check02.Checked : Checks(6) = Check06.Checked
