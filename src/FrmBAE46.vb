@@ -103,7 +103,8 @@ Public Class FrmBAE46
     End Sub
 
     Private Sub MoveAC()
-        On Error Resume Next
+        Dim FailErr As Exception = Nothing
+        On Error GoTo MoveAC_Err
         Me.Cursor = Cursors.WaitCursor
         S1 = "" : CN = 0
 
@@ -308,6 +309,17 @@ Public Class FrmBAE46
         dbTemp.Close()
 
         Me.Cursor = Cursors.Default
+        If FailErr IsNot Nothing Then
+            On Error GoTo 0
+            Throw FailErr
+        End If
+        Exit Sub
+
+MoveAC_Err:
+        ' The first error is kept and the remaining steps still run, so the temp database is
+        ' closed before it is reported to the caller.
+        If FailErr Is Nothing Then FailErr = Err.GetException()
+        Resume Next
     End Sub
 
     Private Sub Add_List1()
@@ -409,7 +421,14 @@ Public Class FrmBAE46
         Dim FrmBNE46 As New FrmBNE46
         ' The temp tables are filled before the report form opens. The values below reach it
         ' through shared variables.
-        MoveAC() : Me.Text = "Warehouse Statement ..."
+        Try
+            MoveAC()
+        Catch ex As Exception
+            Me.Text = "Warehouse Statement ..."
+            MsgBox(ex.Message)
+            Exit Sub
+        End Try
+        Me.Text = "Warehouse Statement ..."
 
         tColor = SCode.Text & " - " & SName.Text
         tCodeR = SMoney.Text : tGroup = SStock.Text : F_Date = FDate.Value : T_Date = TDate.Value
