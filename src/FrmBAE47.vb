@@ -191,6 +191,7 @@ Public Class FrmBAE47
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
 
         If Not Users_Check(11) Then
             STable = Replace(STable, "Type, ", "Max(Type) AS Type , ")
@@ -241,9 +242,11 @@ Public Class FrmBAE47
             S1 = Replace(S1, "[Pay], ", "")
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -251,6 +254,7 @@ Public Class FrmBAE47
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -261,6 +265,7 @@ Public Class FrmBAE47
 
             MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
