@@ -224,14 +224,17 @@ Public Class FrmBAE48
         If Label5.Checked = False Then
             S1 = Replace(S1, "Pay, ", "")
             S1 = Replace(S1, "[Pay], ", "")
+            S1 = Replace(S1, "[SGroup], [Pay]", "[SGroup]")
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
@@ -239,6 +242,7 @@ Public Class FrmBAE48
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 2 Then
             S1 = Replace_MySql(S1)
@@ -248,6 +252,7 @@ Public Class FrmBAE48
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         End If
 
