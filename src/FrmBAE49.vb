@@ -191,6 +191,7 @@ Public Class FrmBAE49
         If Label5.Checked = False Then
             S1 = Replace(S1, "Pay, ", "")
             S1 = Replace(S1, "[Pay], ", "")
+            S1 = Replace(S1, " Group By [Stock], [Pay]", " Group By [Stock]")
         End If
 
         If DatabaseType = 0 Then
