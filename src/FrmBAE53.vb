@@ -81,7 +81,7 @@ Public Class FrmBAE53
         P08.Enabled = Users_CheckL(0) : SumRet.Visible = Users_CheckL(0)
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Ref_Err
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere) : DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
         If DatabaseType = 0 Then
@@ -118,6 +118,13 @@ Public Class FrmBAE53
             End If
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Ref_Err:
+        Me.Cursor = Cursors.Default
+        If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightGreen : DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
