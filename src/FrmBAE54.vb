@@ -215,13 +215,12 @@ Public Class FrmBAE54
         End If
         Cursor = Cursors.WaitCursor
         Call Reading_Record(SWhere)
-        ' The grid is detached before DT is cleared and reloaded. DT is reused across refreshes
-        ' and is not replaced.
+        ' The grid is detached before DT is replaced by an empty table and reloaded.
         DG.DataBindings.Clear()
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT = New DataTable
         '------------------------------------------------------
         If DatabaseType = 0 Then
             ' TSFilter is appended straight after SWhere, so it has to continue an existing WHERE
