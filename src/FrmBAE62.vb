@@ -217,6 +217,7 @@ Public Class FrmBAE62
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
 
         ' When a column is not grouped on, it is wrapped in Max(). The alias is written "Type , "
         ' with a space so the later removal of "Type, " from S1 strips it only from GROUP BY, not
@@ -269,6 +270,7 @@ Public Class FrmBAE62
             S1 = Replace(S1, "Pay, ", "") : S1 = Replace(S1, "[Pay], ", "")
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             Load_Params(GSQLCmd)
@@ -278,6 +280,7 @@ Public Class FrmBAE62
             ' The reader is closed before the totals query runs on the same connection and
             ' command.
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -287,6 +290,7 @@ Public Class FrmBAE62
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -298,6 +302,7 @@ Public Class FrmBAE62
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
@@ -344,7 +349,7 @@ Public Class FrmBAE62
                 MyDR.Close()
             End If
         End If
-        ' Runs even if a query failed, since errors above are skipped.
+        ' Runs even if a query failed, since execution resumes after errors above.
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
