@@ -258,6 +258,7 @@ Public Class FrmBAE63
         ' column and P11 reads 1/2 or 2/3, so any added column must be matched in those places and
         ' in both header and width blocks.
         STable = "[G_NumCode]" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & " , Stock_F_G.Code, Stock_F_G.Name, [NameE], NumCode"
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.SGroup, [G_Code], Stock_F_G.Code", GSQLConnection)
             If Option1.Checked = True Then
@@ -276,6 +277,7 @@ Public Class FrmBAE63
             ' The reader must be closed before the totals query reuses the same command and
             ' connection, since SqlClient allows one open reader per connection unless MARS is on.
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.SGroup, [G_Code], Stock_F_G.Code", AccessConnection)
@@ -293,6 +295,7 @@ Public Class FrmBAE63
                 DG.DataSource = DT3
             End If
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 2 Then
             STable = Replace_MySql(STable)
@@ -314,6 +317,7 @@ Public Class FrmBAE63
                 DG.DataSource = DT3
             End If
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         End If
         ' YY starts at 0, the hidden G_NumCode, and steps through the columns in STable order.
