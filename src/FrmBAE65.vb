@@ -306,6 +306,7 @@ Public Class FrmBAE65
         STable = S1 & "Stock_F_G.SGroup" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & _
                  SumOut & SumIn2 & SolRet & " , Stock_F_G.Code, Stock_F_G.Name, NumCode"
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
                                      SWhere & SGroupBy & " Order By Stock_F_G.SGroup, Stock_F_G.Code", GSQLConnection)
@@ -326,6 +327,7 @@ Public Class FrmBAE65
             ' same connection.
             GDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
@@ -345,6 +347,7 @@ Public Class FrmBAE65
             End If
             AccessDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             ' STable and SGroupBy stay converted after this point, so P10 reuses the MySQL form.
@@ -368,6 +371,7 @@ Public Class FrmBAE65
             End If
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
@@ -430,6 +434,7 @@ Public Class FrmBAE65
 
         ' The totals re-run the same grouped query as a derived table and sum its rows. SQL Server
         ' and MySQL need the STable alias on it; the Access form has none.
+        Err.Clear()
         If DG.RowCount > 0 Then
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
@@ -477,6 +482,11 @@ Public Class FrmBAE65
 
                 MyDR.Close()
             End If
+        End If
+
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Err.Clear()
         End If
 
         Me.Cursor = Cursors.Default
@@ -700,6 +710,7 @@ Public Class FrmBAE65
             If RESULT = DialogResult.OK Or RESULT = DialogResult.Yes Then
                 F_Code.Text = FrmALE6.DG(1, FrmALE6.DG.CurrentRow.Index).Value
             End If
+            FrmALE6.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Flex_Ref()
         End If
@@ -717,6 +728,7 @@ Public Class FrmBAE65
             If RESULT = DialogResult.OK Or RESULT = DialogResult.Yes Then
                 T_Code.Text = FrmALE6.DG(1, FrmALE6.DG.CurrentRow.Index).Value
             End If
+            FrmALE6.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Flex_Ref()
         End If
