@@ -290,6 +290,7 @@ Public Class FrmBAE66
         ' SSumIn2, SSolRet. Reordering this string means redoing both header and width blocks.
         STable = "NumCode , Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet
 
+        Err.Clear()
         If DatabaseType = 0 Then
 
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup", GSQLConnection)
@@ -309,6 +310,7 @@ Public Class FrmBAE66
             ' The reader must be closed before the command is reused for the totals. A connection
             ' here allows only one open reader at a time.
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -328,6 +330,7 @@ Public Class FrmBAE66
                 DG.DataSource = DT3
             End If
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -350,6 +353,7 @@ Public Class FrmBAE66
                 DG.DataSource = DT3
             End If
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         End If
