@@ -152,6 +152,7 @@ Public Class FrmBAE7
         Me.DG.DataSource = Nothing
         DT.Clear()
         '=========================================================================================
+        Err.Clear()
         If DatabaseType = 0 Then
             ' TSFilter is appended straight after SWhere, so it must be empty or a clause that
             ' continues the Where. Column 0 of the result is ACC_K.Number.
@@ -162,6 +163,7 @@ Public Class FrmBAE7
             ' The reader is closed before the Sum below, which runs on the same command and
             ' connection.
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", AccessConnection)
@@ -169,6 +171,7 @@ Public Class FrmBAE7
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Call S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", MySQLConnection)
@@ -176,6 +179,7 @@ Public Class FrmBAE7
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Call S_Enabled()
         End If
         '
@@ -192,19 +196,19 @@ Public Class FrmBAE7
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 ' Rounds to the user's digit count, e.g. 1234.5678 with 2 digits shows 1234.57.
-                Me.STotal.Text = "Total Amount : " & Math.Round(GDR.Item("SAmount"), Users_Digits)
+                Me.STotal.Text = "Total Amount : " & Math.Round(If(IsDBNull(GDR.Item("SAmount")), 0, GDR.Item("SAmount")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
-                Me.STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("SAmount"), Users_Digits)
+                Me.STotal.Text = "Total Amount : " & Math.Round(If(IsDBNull(AccessDR.Item("SAmount")), 0, AccessDR.Item("SAmount")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
-                Me.STotal.Text = "Total Amount : " & Math.Round(MyDR.Item("SAmount"), Users_Digits)
+                Me.STotal.Text = "Total Amount : " & Math.Round(If(IsDBNull(MyDR.Item("SAmount")), 0, MyDR.Item("SAmount")), Users_Digits)
                 MyDR.Close()
             End If
         Else
@@ -270,8 +274,8 @@ Public Class FrmBAE7
         If T_NumRec = 6 Then
             Me.Cursor = Cursors.WaitCursor
             Call Open_Net()
-            ' Deletes by the Number in column 0 of each selected row. The grid is not reloaded, so
-            ' the count below comes from the rows still shown while the total is queried again.
+            ' Deletes by the Number in column 0 of each selected row. The grid is reloaded after the
+            ' loop, so the count and the total below both come from the remaining rows.
             For Each Row As DataGridViewRow In DG.SelectedRows
                 Call Data_Delete("ACC_K", " Where [Number] = " & DG.Item(0, Row.Index).Value)
                 ' Keeps the window painting during a long delete.
@@ -280,6 +284,7 @@ Public Class FrmBAE7
             Me.Cursor = Cursors.Default
             Call S_Enabled()
             Call Close_Net()
+            Call Flex_Ref()
             If Me.DG.RowCount > 0 Then
                 Me.SQty.Text = "Visits Total : " & DG.Rows.Count
                 ' Reuses the command object from the last Flex_Ref. P03 is only enabled after a
@@ -326,13 +331,16 @@ Public Class FrmBAE7
         Is_Save(2) = False
         ' Key of the current row, taken from column 0.
         T_NumRec = Val(Me.DG.Item(0, Me.DG.CurrentRow.Index).Value)
-        ' With Show, the next line runs at once. So the refresh after a save only follows when the
-        ' dialog is modal.
+        ' With Show, the next line runs at once, so a modeless edit refreshes when it closes.
         If Users_Check(10) = True Then
+            AddHandler FFF.FormClosed, AddressOf FFF_FormClosed
             FFF.Show(Me)
         Else
             FFF.ShowDialog(Me)
         End If
+        If Is_Save(2) = True Then Call Flex_Ref()
+    End Sub
+    Private Sub FFF_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(2) = True Then Call Flex_Ref()
     End Sub
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
@@ -344,6 +352,7 @@ Public Class FrmBAE7
         ' No row key is passed here: T_NumRec is 0 and New_Edit(2) is True.
         T_NumRec = 0
         If Users_Check(10) = True Then
+            AddHandler FFF.FormClosed, AddressOf FFF_FormClosed
             FFF.Show(Me)
         Else
             FFF.ShowDialog(Me)
@@ -405,7 +414,7 @@ Public Class FrmBAE7
         E_NameE.Text = ""
         '
         If E_UserName.Text = "" Then
-            Call Read_Text(SalesMan, "Stock_F", "SalesMan")
+            Call Read_Text(SalesMan, "ACC_K", "UserName")
             Call Read_Text_Where(E_NameA, "Employee", "NameA", " Where Mos = 0")
             Call Read_Text_Where(E_NameE, "Employee", "NameE", " Where Mos = 0")
         Else
@@ -444,7 +453,7 @@ Public Class FrmBAE7
         SalesMan.Text = ""
         E_NameA.Text = ""
         If E_UserName.Text = "" And E_NameE.Text = "" Then
-            Call Read_Text(SalesMan, "Stock_F", "SalesMan")
+            Call Read_Text(SalesMan, "ACC_K", "UserName")
             Call Read_Text_Where(E_NameA, "Employee", "NameA", " Where Mos = 0")
         Else
             Dim DS As New DataSet
@@ -485,7 +494,7 @@ Public Class FrmBAE7
         SalesMan.Text = ""
         SalesMan.Items.Clear()
         If E_UserName.Text = "" And E_NameE.Text = "" And E_NameA.Text = "" Then
-            Call Read_Text(SalesMan, "Stock_F", "SalesMan")
+            Call Read_Text(SalesMan, "ACC_K", "UserName")
         Else
             Dim DS As New DataSet
             Dim i As Integer
