@@ -60,7 +60,7 @@ Public Class FrmBNA7
         If SPay <> "" And SPayE <> "" Then CmdLoc.Visible = True Else CmdLoc.Visible = False
     End Sub
     ''' <summary>
-    ''' Sets Ok to False only when validation fails. Callers set it to True beforehand and read it
+    ''' Sets Ok to False when validation or the update fails. Callers set it to True beforehand and read it
     ''' after the call.
     ''' </summary>
     Private Sub S_Save()
@@ -80,7 +80,11 @@ Public Class FrmBNA7
                    "', [TDate] = '" & Format(FDate.Value, S_Date) & "', [PDate] = '" & PDate2 & "', [RDate] = '" & RDate2 & "', [Amount] = " & Val(Amount.Text) & _
                    ", [NumCode1] = " & NumCode1 & ", [Code1] = '" & SqlText(Code1.Text) & "', [Name1] = '" & SqlText(Name1.Text) & "', [Note] = '" & SqlText(Note.Text) & "', [SPay] = '" & SqlText(SPay) & "', [SPayE] = '" & SqlText(SPayE) & "', [UserName] = '" & SqlText(UserName.Text) & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
             ' Majed runs again so the button states follow the saved state.
-            Is_Save(2) = True : Majed()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
+            Else
+                Is_Save(2) = True : Majed()
+            End If
         End If
         Close_Net()
     End Sub
@@ -191,6 +195,7 @@ Public Class FrmBNA7
             ' Column 1 of the chosen row holds the code. Setting Code1 fires the lookup that fills
             ' the name.
             If i = vbOK Or i = vbYes Then Code1.Text = FEL.DG.Item(1, FEL.DG.CurrentRow.Index).Value
+            FEL.Dispose()
         End If
     End Sub
     Private Sub Name1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Name1.KeyDown
@@ -199,6 +204,7 @@ Public Class FrmBNA7
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim FEL As New FrmALA2 : tCode = Code1.Text : tName = Name1.Text : i = FEL.ShowDialog(Me)
             If i = vbOK Or i = vbYes Then Code1.Text = FEL.DG.Item(1, FEL.DG.CurrentRow.Index).Value
+            FEL.Dispose()
         End If
     End Sub
     Private Sub Note_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NumDoc.KeyDown, UserName.KeyDown, NoInv.KeyDown, RDate.KeyDown, PDate.KeyDown, FDate.KeyDown, STime.KeyDown, Amount.KeyDown
