@@ -80,8 +80,8 @@ Public Class FrmBNE7
 
             Data_UpDate("ACC_K", _
                         "[NumDoc] = '" & NumDoc.Text.Replace("'", "''") & _
-                        "', [NoInvE] = '" & NoInv.Text & _
-                        "', [NoInv] = '" & To_Arabic(NoInv.Text) & _
+                        "', [NoInvE] = '" & NoInv.Text.Replace("'", "''") & _
+                        "', [NoInv] = '" & To_Arabic(NoInv.Text).Replace("'", "''") & _
                         "', [FDate] = '" & Format(FDate.Value, S_Date) & _
                         "', [TDate] = '" & Format(FDate.Value, S_Date) & _
                         "', [PDate] = '" & PDate1 & _
@@ -96,8 +96,12 @@ Public Class FrmBNE7
                         "', [UserName] = '" & UserName.Text.Replace("'", "''") & _
                         "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", _
                         " Where [Number] = " & NumRec)
-            Is_Save(2) = True
-            Majed()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, 16, STitle) : Ok = False
+            Else
+                Is_Save(2) = True
+                Majed()
+            End If
         End If
         Close_Net()
     End Sub
@@ -215,6 +219,7 @@ Public Class FrmBNE7
             ' A dialog result of 1 or 6 takes column 1 of the selected row as the code, and the
             ' change to Code1 then triggers the customer lookup.
             If i = 1 Or i = 6 Then Code1.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         End If
     End Sub
 
@@ -226,6 +231,7 @@ Public Class FrmBNE7
             Dim Frm As New FrmALA2 : tCode = Code1.Text : tName = Name1.Text
             i = Frm.ShowDialog(Me)
             If i = 1 Or i = 6 Then Code1.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         End If
     End Sub
 
