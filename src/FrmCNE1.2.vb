@@ -16,8 +16,10 @@ Partial Public Class FrmCNE1
         ' 0 is SQL Server, 1 is Access and 2 is MySQL; any other value leaves both lists empty.
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
+            Err.Clear()
             GDR = GSQLCmd.ExecuteReader
             Do While GDR.Read
+                If Err.Number <> 0 Then Exit Do
                 List_Id.Items.Add(GDR("Number"))
                 Users_List.Items.Add(GDR("UserName"))
             Loop
@@ -25,16 +27,20 @@ Partial Public Class FrmCNE1
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "SELECT * FROM Users"
+            Err.Clear()
             AccessDR = AccessCmd.ExecuteReader
             Do While AccessDR.Read
+                If Err.Number <> 0 Then Exit Do
                 List_Id.Items.Add(AccessDR("Number"))
                 Users_List.Items.Add(AccessDR("UserName"))
             Loop
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
+            Err.Clear()
             MyDR = MySQLCmd.ExecuteReader
             Do While MyDR.Read
+                If Err.Number <> 0 Then Exit Do
                 List_Id.Items.Add(MyDR("Number"))
                 Users_List.Items.Add(MyDR("UserName"))
             Loop
