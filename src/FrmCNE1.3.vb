@@ -16,10 +16,9 @@ Partial Public Class FrmCNE1
     ''' Read_Constants and copies the permission boxes into Users_EmpChk.
     ''' </summary>
     Private Sub S_Save()
-        ' With On Error Resume Next, a failing update does not stop the ones after it. Close_Net,
-        ' Read_Constants and the Users_EmpChk copy still run, so a partial save gives no sign
-        ' here.
-        On Error Resume Next
+        ' A failing step stops the ones after it. The user is shown the error and the connection
+        ' is closed. Read_Constants and the Users_EmpChk copy are skipped.
+        On Error GoTo S_Save_Failed
         Call Open_Net()
         ' Check-list items map to columns by index, not in order. For example, List1 item 6 goes
         ' to Check6 but item 3 goes to Check7, and List3 items 7 and 8 go to Check27 and Check35.
@@ -204,7 +203,7 @@ Partial Public Class FrmCNE1
         Call Close_Net()
         Call Read_Constants()
         ' These in-memory flags are set from the same list items that were just written to
-        ' Emp_Users. They hold the on-screen choices even if that update failed.
+        ' Emp_Users. They are set only after every update has run without error.
         Users_EmpChk(81) = List3.GetItemChecked(10)
         Users_EmpChk(82) = List3.GetItemChecked(11)
         Users_EmpChk(83) = List3.GetItemChecked(12)
@@ -224,6 +223,10 @@ Partial Public Class FrmCNE1
         Users_EmpChk(98) = List3.GetItemChecked(1)
         Users_EmpChk(99) = List2.GetItemChecked(5)
         Users_EmpChk(100) = List3.GetItemChecked(2)
+        Exit Sub
+S_Save_Failed:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Call Close_Net()
     End Sub
 
 End Class
