@@ -7,8 +7,8 @@ Partial Public Class FrmCNE1
         ' stopping the load.
         On Error Resume Next
 
-        ' ListNum and the Code and Name boxes are cleared first, so a field the database fails to
-        ' fill shows empty rather than the previous value. Text01 to Text04 are not cleared here.
+        ' ListNum, the Code and Name boxes and the other loaded fields are cleared first, so a
+        ' field the database fails to fill shows empty rather than the previous value.
         ListNum(1) = 0
         ListNum(2) = 0
         ListNum(10) = 0
@@ -62,6 +62,23 @@ Partial Public Class FrmCNE1
 
         Text05.Text = ""
         Text06.Text = ""
+        Text01.Text = ""
+        Text02.Text = ""
+        Text03.Text = ""
+        Text04.Text = ""
+
+        Kind.Text = ""
+        SGroup.Text = ""
+        Stock.Text = ""
+        Digits.Text = ""
+        Money.Text = ""
+        Money1.Text = ""
+        SalePriceE.Text = ""
+        PurPriceE.Text = ""
+        Title1.Text = ""
+        Title2.Text = ""
+        Title3.Text = ""
+        SDataBase.Text = ""
 
         ' DatabaseType selects the provider. Branches 0 and 1 use bracketed names, and branch 2
         ' uses plain names because MySQL does not accept square brackets. Any other value runs no
@@ -76,6 +93,7 @@ Partial Public Class FrmCNE1
             ' fails and is skipped.
             GDR.Read()
 
+            Array.Clear(Users_Check, 0, Users_Check.Length)
             Dim l As Integer
             For l = 0 To 39
                 ' Str puts a leading space before a positive number, so Trim is needed. For
@@ -148,6 +166,7 @@ Partial Public Class FrmCNE1
             GSQLCmd.CommandText = "SELECT * FROM [Emp_Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
+            Array.Clear(Users_EmpChk, 0, Users_EmpChk.Length)
             Dim h As Integer
             For h = 1 To 100
                 ' Convert.ToString adds no leading space, so the columns U1 to U100 need no Trim.
@@ -160,6 +179,7 @@ Partial Public Class FrmCNE1
             AccessCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
+            Array.Clear(Users_Check, 0, Users_Check.Length)
             Dim j As Integer
             For j = 0 To 39
                 Users_Check(j) = AccessDR("Check" & Trim(Str(j)))
@@ -223,6 +243,7 @@ Partial Public Class FrmCNE1
             AccessCmd.CommandText = "SELECT * FROM [Emp_Users] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
+            Array.Clear(Users_EmpChk, 0, Users_EmpChk.Length)
             Dim z4 As Integer
             For z4 = 1 To 100
                 Users_EmpChk(z4) = AccessDR("U" & Convert.ToString(z4))
@@ -236,6 +257,7 @@ Partial Public Class FrmCNE1
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
 
+            Array.Clear(Users_Check, 0, Users_Check.Length)
             Dim l As Integer
             For l = 0 To 39
                 Users_Check(l) = MyDR("Check" & Trim(Str(l)))
@@ -300,6 +322,7 @@ Partial Public Class FrmCNE1
             MySQLCmd.CommandText = "SELECT * FROM Emp_Users Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
+            Array.Clear(Users_EmpChk, 0, Users_EmpChk.Length)
             Dim z1 As Integer
             For z1 = 1 To 100
                 Users_EmpChk(z1) = MyDR("U" & Convert.ToString(z1))
