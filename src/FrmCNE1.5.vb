@@ -61,6 +61,7 @@ Partial Public Class FrmCNE1
             Read_Card() 'Go to procedure Read_card
             NumRec = T_NumRec
         End If
+        MyUsers.Dispose()
     End Sub
 
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
