@@ -21,7 +21,7 @@ Public Class FrmCServer
                 FrmCLServer.tSrvrConnectionString = "Data Source=" & TxtServerIPAddess.Text & ";Network Library=DBMSSOCN;User Id=" & txtServerUserName.Text & ";Password=" & txtServerUserPassword.Text & ";"
             ElseIf RdoServerName.Checked Then
                 ' Server-name mode connects to the SQLExpress named instance on that host.
-                FrmCLServer.tSrvrConnectionString = "Data Source=" & TxtServerName.Text & "\SQLExpress;Integrated Security=SSPI;User Id=" & txtServerUserName.Text & ";Password=" & txtServerUserPassword.Text & ";"
+                FrmCLServer.tSrvrConnectionString = "Data Source=" & TxtServerName.Text & "\SQLExpress;User Id=" & txtServerUserName.Text & ";Password=" & txtServerUserPassword.Text & ";"
             End If
 
             ' FrmCLServer needs SType and the server connection string set before it is shown; its
@@ -85,7 +85,7 @@ Public Class FrmCServer
                 ElseIf RdoServerIPAddress.Checked Then
                     ConnString = "Data Source=" & TxtServerIPAddess.Text & ";Network Library=DBMSSOCN;User Id=" & txtServerUserName.Text & ";Password=" & txtServerUserPassword.Text & ";"
                 ElseIf RdoServerName.Checked Then
-                    ConnString = "Data Source=" & TxtServerName.Text & "\SQLExpress;Integrated Security=SSPI;User Id=" & txtServerUserName.Text & ";Password=" & txtServerUserPassword.Text & ";"
+                    ConnString = "Data Source=" & TxtServerName.Text & "\SQLExpress;User Id=" & txtServerUserName.Text & ";Password=" & txtServerUserPassword.Text & ";"
                 End If
                 ' FileName holds the database name chosen through FrmCLServer, used here as the
                 ' catalog.
@@ -152,7 +152,7 @@ Public Class FrmCServer
 
             Cmd.CommandText = Sql
             Cmd.Parameters.Clear()
-            Cmd.Parameters.AddWithValue("@ServerIPAddress", TxtServerIPAddess.Text)
+            Cmd.Parameters.AddWithValue("@ServerIPAddress", If(RdoServerName.Checked, TxtServerName.Text, TxtServerIPAddess.Text))
             Cmd.Parameters.AddWithValue("@ServerName", FileName.Text)
             Cmd.Parameters.AddWithValue("@UserName", txtServerUserName.Text)
             Cmd.Parameters.AddWithValue("@UserPassword", txtServerUserPassword.Text)
@@ -160,13 +160,13 @@ Public Class FrmCServer
             Cmd.Parameters.AddWithValue("@SType", CInt(Value))
             Cmd.ExecuteNonQuery()
             Cmd.Parameters.Clear()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
 
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
             Cn.Close()
-            ' The dialog closes with OK even when the update raised an error.
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            ' The dialog closes with OK only when the update succeeded.
             Me.Close()
         End Try
 
