@@ -204,6 +204,8 @@ Public Class FrmChangeA
         ' Text.
         Types_List.SelectedIndex = List1.SelectedIndex
         Field_List.SelectedIndex = List1.SelectedIndex
+        ' No formula is active while Read_List2 resets the input box.
+        ComboBox1.SelectedIndex = -1
         Call Read_List2()
         ' The formulas offered depend on the field's kind. Arithmetic is offered only for "N"
         ' fields. Appending text is offered only for "S" fields typed freely, not ones chosen from
