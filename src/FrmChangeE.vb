@@ -445,8 +445,8 @@ Public Class FrmChangeE
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Any failing step is skipped, and the remaining updates and the close with Yes still run.
-        On Error Resume Next
+        ' A failing step stops the remaining updates, reports the error and leaves the dialog open.
+        On Error GoTo UpdateFailed
         ' Only Yes applies the change. No and Cancel both leave the dialog open with nothing
         ' written.
         If MsgBox("Attention ! You will changing, you can't go back, are you sure of change ?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
@@ -504,6 +504,19 @@ Public Class FrmChangeE
             ' Yes tells the caller that rows were changed, which differs from Cancel.
             DialogResult = System.Windows.Forms.DialogResult.Yes
             Me.Close()
+        End If
+        Exit Sub
+UpdateFailed:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        If DatabaseType = 0 Then
+            If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+            GSQLCmd.Parameters.Clear()
+        ElseIf DatabaseType = 1 Then
+            If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+            AccessCmd.Parameters.Clear()
+        ElseIf DatabaseType = 2 Then
+            If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+            MySQLCmd.Parameters.Clear()
         End If
     End Sub
 
