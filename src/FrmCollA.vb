@@ -24,7 +24,7 @@ Public Class FrmCollA
     Private Function Collecting(ByVal i As Integer) As Boolean
         On Error Resume Next
         Collecting = False
-        Dim WPlus As String = " Where [CodeInv] = " & CodeInv & " And [Number] <> " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Money] = '" & DS.Tables("Stock_F").Rows(i).Item("Money").ToString & "' And [SolM] = " & DS.Tables("Stock_F").Rows(i).Item("SolM").ToString & " And [Code] = '" & DS.Tables("Stock_F").Rows(i).Item("Code").ToString & "' And [CCode] = '" & DS.Tables("Stock_F").Rows(i).Item("CCode").ToString & "' And [TPay] = '" & DS.Tables("Stock_F").Rows(i).Item("TPay").ToString & "' And [SalesMan] = '" & DS.Tables("Stock_F").Rows(i).Item("SalesMan").ToString & "' And [PayE] ='" & DS.Tables("Stock_F").Rows(i).Item("PayE").ToString & "'"
+        Dim WPlus As String = " Where [CodeInv] = " & CodeInv & " And [Number] <> " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Money] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("Money").ToString) & "' And [SolM] = " & DS.Tables("Stock_F").Rows(i).Item("SolM").ToString & " And [Code] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("Code").ToString) & "' And [CCode] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("CCode").ToString) & "' And [TPay] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("TPay").ToString) & "' And [SalesMan] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("SalesMan").ToString) & "' And [PayE] ='" & SqlText(DS.Tables("Stock_F").Rows(i).Item("PayE").ToString) & "'"
         If DatabaseType = 0 Then
             Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F]" & WPlus & " And [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i).Item("Date").ToString), R_Date) & "' And [SP] = '" & CBool(DS.Tables("Stock_F").Rows(i).Item("SP").ToString) & "' And [Send] = '" & CBool(DS.Tables("Stock_F").Rows(i).Item("Send").ToString) & "' Order By [Date], [NumB]", GSQLConnection)
             Adapt.Fill(DS1, "Stock_F")
@@ -63,9 +63,9 @@ Public Class FrmCollA
             For J1 = 0 To DS1.Tables("Stock_G").Rows.Count - 1
                 Dim WCodeStock_G As String
                 If Users_Check(11) Then
-                    WCodeStock_G = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Stock] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Stock").ToString & "' And [Code] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString & "' And [Serial] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Serial").ToString & "' And [BarCode] = '" & DS1.Tables("Stock_G").Rows(J1).Item("BarCode").ToString & "' And [Mensure] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Mensure").ToString & "' And [Color] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Color").ToString & "' And [Type] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString & "' And [TypeE] = '" & DS1.Tables("Stock_G").Rows(J1).Item("TypeE").ToString & "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(J1).Item("UPrice").ToString
+                    WCodeStock_G = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Stock] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Stock").ToString) & "' And [Code] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString) & "' And [Serial] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Serial").ToString) & "' And [BarCode] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("BarCode").ToString) & "' And [Mensure] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Mensure").ToString) & "' And [Color] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Color").ToString) & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString) & "' And [TypeE] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("TypeE").ToString) & "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(J1).Item("UPrice").ToString
                 Else
-                    WCodeStock_G = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Stock] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Stock").ToString & "' And [Code] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString & "' And [BarCode] = '" & DS1.Tables("Stock_G").Rows(J1).Item("BarCode").ToString & "' And [Mensure] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Mensure").ToString & "' And [Color] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Color").ToString & "' And [Type] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString & "' And [TypeE] = '" & DS1.Tables("Stock_G").Rows(J1).Item("TypeE").ToString & "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(J1).Item("UPrice").ToString
+                    WCodeStock_G = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Stock] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Stock").ToString) & "' And [Code] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString) & "' And [BarCode] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("BarCode").ToString) & "' And [Mensure] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Mensure").ToString) & "' And [Color] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Color").ToString) & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString) & "' And [TypeE] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("TypeE").ToString) & "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(J1).Item("UPrice").ToString
                 End If
                 If DatabaseType = 0 Then
                     WCodeStock_G &= " And Gather = '" & CBool(DS1.Tables("Stock_G").Rows(J1).Item("Gather").ToString) & "'"
@@ -93,7 +93,7 @@ Public Class FrmCollA
                     End If
                 Else
                     Data_UpDate("Stock_G", "[Number] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & ", [Num] = " & NumP, " Where [Number] = " & DS1.Tables("Stock_G").Rows(J1).Item("Number").ToString & " And [Num] = " & DS1.Tables("Stock_G").Rows(J1).Item("Num").ToString)
-                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString, " Where [Number] = " & DS1.Tables("Stock_G").Rows(J1).Item("Number").ToString & " And CodeB = '" & DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString & "' And [Type] = '" & DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString & "'")
+                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString, " Where [Number] = " & DS1.Tables("Stock_G").Rows(J1).Item("Number").ToString & " And CodeB = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString) & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString) & "'")
                     NumP += 1
                 End If
                 DS.Tables("Stock_G").Clear()
@@ -101,7 +101,7 @@ Public Class FrmCollA
             DS1.Tables("Stock_G").Clear()
             '****************************** **************************************************
             For K1 = 0 To DS1.Tables("ACC_E").Rows.Count - 1
-                Dim WCodeExp_E As String = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("NumRec").ToString & " And [Code] = '" & DS1.Tables("ACC_E").Rows(K1).Item("Code").ToString & "' And [Num] = " & DS1.Tables("ACC_E").Rows(K1).Item("Num").ToString
+                Dim WCodeExp_E As String = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("NumRec").ToString & " And [Code] = '" & SqlText(DS1.Tables("ACC_E").Rows(K1).Item("Code").ToString) & "' And [Num] = " & DS1.Tables("ACC_E").Rows(K1).Item("Num").ToString
                 If DatabaseType = 0 Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_E]" & WCodeExp_E, GSQLConnection)
                     Adapt.Fill(DS, "ACC_E")
@@ -128,6 +128,7 @@ Public Class FrmCollA
             D_Daen = Math.Round(D_Daen, Users_Digits)
             D_Maden += Val(DS1.Tables("ACC_D").Rows(0).Item("Maden").ToString)
             D_Maden = Math.Round(D_Maden, Users_Digits)
+            DS1.Tables("ACC_D").Clear()
             F_PayTime += 1
             '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@
             F_SolH = Math.Round(F_SolH + Val(DS1.Tables("Stock_F").Rows(I1).Item("SolH").ToString), Users_Digits)
@@ -247,6 +248,11 @@ Public Class FrmCollA
             Me.Close()
         End If
     End Sub
+
+    Private Function SqlText(ByVal s As String) As String
+        If DatabaseType = 2 Then s = s.Replace("\", "\\")
+        Return s.Replace("'", "''")
+    End Function
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
         Me.Close()
