@@ -40,7 +40,7 @@ Public Class FrmCollE
     ''' only when at least one invoice was merged.
     ''' </summary>
     Private Function Collecting(ByVal i As Integer) As Boolean
-        On Error Resume Next
+        On Error GoTo CollectFail
         Dim gg1, t As Integer, t3 As String, Collect As Boolean = False
         ' Number <> excludes invoice i itself. Date, SP and Send are added per database below
         ' because literal syntax differs: SQL Server compares quoted True/False and quoted dates,
@@ -80,7 +80,6 @@ Public Class FrmCollE
 
         ' Each row here is one invoice to be folded into invoice i.
         For gg1 = 0 To DS1.Tables("Stock_F").Rows.Count - 1
-            Collect = True
 
             If DatabaseType = 0 Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & _
@@ -209,10 +208,13 @@ Public Class FrmCollE
                         DS1.Tables("Stock_G").Rows(t)("Number").ToString & " And [Num] = " & _
                         DS1.Tables("Stock_G").Rows(t)("Num").ToString)
                     ' Stock_D rows tied to the moved line are pointed at invoice i through NumInv.
+                    ' The stored Stock_D has no [Number] column, so this update fails and is skipped.
+                    On Error Resume Next
                     Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, _
                         " Where [Number] = " & DS1.Tables("Stock_G").Rows(t)("Number").ToString & _
                         " And CodeB = '" & SqlText(DS1.Tables("Stock_G").Rows(t)("Code").ToString) & _
                         "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(t)("Type").ToString) & "'")
+                    On Error GoTo CollectFail
                     NumP = NumP + 1
                 End If
                 ' Cleared so the next lookup's Rows(0) is not a row from this one.
@@ -253,6 +255,8 @@ Public Class FrmCollE
 
             D_Daen = Math.Round(D_Daen + Val(DS1.Tables("ACC_D").Rows(0)("Daen").ToString), Users_Digits)
             D_Maden = Math.Round(D_Maden + Val(DS1.Tables("ACC_D").Rows(0)("Maden").ToString), Users_Digits)
+            ' Cleared so the next merged invoice's header is Rows(0).
+            DS1.Tables("ACC_D").Clear()
             ' PayTime counts the invoices folded in. For example, starting at 1 with two merged
             ' invoices gives 3.
             F_PayTime = F_PayTime + 1
@@ -278,6 +282,7 @@ Public Class FrmCollE
             Data_Delete("Stock_G", " Where [Number] = " & DS1.Tables("Stock_F").Rows(gg1)("Number").ToString)
             ' The invoice header is deleted last, after its dependent rows.
             Data_Delete("Stock_F", " Where [Number] = " & DS1.Tables("Stock_F").Rows(gg1)("Number").ToString)
+            Collect = True
 
             Bar1.Value = Bar1.Value + 1
             ' Lets the dialog repaint and the bar advance during the run.
@@ -285,6 +290,13 @@ Public Class FrmCollE
         Next
         ' Empties every DS1 table so the next call starts fresh.
         DS1.Clear()
+        Return Collect
+CollectFail:
+        ' A failed step stops the run before that invoice is deleted; completed merges still count.
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        DS1.Clear()
+        DS.Tables("Stock_G").Clear()
+        If DS.Tables.Contains("ACC_E") Then DS.Tables("ACC_E").Clear()
         Return Collect
     End Function
 
