@@ -28,7 +28,7 @@ Partial Public Class FrmDORLEZO1
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader
-            Do While GDR.Read
+            Do While GDR IsNot Nothing AndAlso Not GDR.IsClosed AndAlso GDR.Read
                 ' Number must be added before UserName in every branch to keep the two lists the
                 ' same length and order.
                 List_Id.Items.Add(GDR.Item("Number"))
@@ -40,7 +40,7 @@ Partial Public Class FrmDORLEZO1
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
-            Do While AccessDR.Read
+            Do While AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed AndAlso AccessDR.Read
                 List_Id.Items.Add(AccessDR.Item("Number"))
                 Users_List.Items.Add(AccessDR.Item("UserName"))
             Loop
@@ -48,7 +48,7 @@ Partial Public Class FrmDORLEZO1
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
-            Do While MyDR.Read
+            Do While MyDR IsNot Nothing AndAlso Not MyDR.IsClosed AndAlso MyDR.Read
                 List_Id.Items.Add(MyDR.Item("Number"))
                 Users_List.Items.Add(MyDR.Item("UserName"))
             Loop
