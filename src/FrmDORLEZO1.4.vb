@@ -26,11 +26,12 @@ Partial Public Class FrmDORLEZO1
         ListNum(13) = 0
         ListNum(9) = 0
         ListNum(14) = 0
+        Array.Clear(Users_Check, 0, Users_Check.Length)
+        Array.Clear(Users_EmpChk, 0, Users_EmpChk.Length)
 #End Region
 #Region "Setting Stock Header"
-        ' Codes, names, Text05 and Text06 are cleared first, so a failed read leaves them empty
-        ' instead of showing the previously loaded record. Kind, the price labels, titles and
-        ' Text01 to Text04 are not cleared and keep their earlier values when their read fails.
+        ' Every loaded field is cleared first, so a failed read leaves it empty instead of showing
+        ' the previously loaded record.
         Code1.Text = ""
         Code2.Text = ""
         Code10.Text = ""
@@ -60,6 +61,22 @@ Partial Public Class FrmDORLEZO1
 
         Text05.Text = ""
         Text06.Text = ""
+        Text01.Text = ""
+        Text02.Text = ""
+        Text03.Text = ""
+        Text04.Text = ""
+        Kind.Text = ""
+        SGroup.Text = ""
+        Stock.Text = ""
+        Digits.Text = ""
+        Money.Text = ""
+        Money1.Text = ""
+        SalePrice.Text = ""
+        PurPrice.Text = ""
+        Title1.Text = ""
+        Title2.Text = ""
+        Title3.Text = ""
+        SDataBase.Text = ""
 
 #End Region
 #Region "Read Stock Table"
