@@ -17,8 +17,8 @@ Partial Public Class FrmExpA1
                 If RadioButton1.Checked = True Then
                     Data_UpDate("ACC_A", _
                               "[Mos] = " & Mos _
-                            & ", [Code] = '" & tDS.Tables("ACC_A").Rows(Y)("Code").ToString _
-                            & "', [Name] = '" & tDS.Tables("ACC_A").Rows(Y)("Name").ToString _
+                            & ", [Code] = '" & tDS.Tables("ACC_A").Rows(Y)("Code").ToString.Replace("'", "''") _
+                            & "', [Name] = '" & tDS.Tables("ACC_A").Rows(Y)("Name").ToString.Replace("'", "''") _
                             & "', [CodeR] = '" & Users_Code13 _
                             & "', [NameR] = '" & Users_Name13 _
                             & "', [Sol] = " & tDS.Tables("ACC_A").Rows(Y)("Sol").ToString _
@@ -100,7 +100,7 @@ Partial Public Class FrmExpA1
                             & "'", " Where [Number] = " & NumRec)
                 End If
             Case "ACC_D"
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_D").Rows(Y)("CodeD").ToString & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_D").Rows(Y)("CodeD").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count > 0 Then FoFo = DS.Tables("ACC_A").Rows(0).Item("Number").ToString Else FoFo = 0
                 DS.Tables("ACC_A").Clear()
                 Data_UpDate("ACC_D", _
@@ -280,7 +280,7 @@ Partial Public Class FrmExpA1
                        & ", [SolH] = " & tDS.Tables("Stock_F").Rows(Y)("SolH").ToString _
                        & ", [SolOther] = " & tDS.Tables("Stock_F").Rows(Y)("SolOther").ToString _
                        & ", [SolD] = " & tDS.Tables("Stock_F").Rows(Y)("SolD").ToString _
-                       & ", [SolPay] = " & tDS.Tables("Stock_F").Rows(Y)("SolD").ToString _
+                       & ", [SolPay] = " & tDS.Tables("Stock_F").Rows(Y)("SolPay").ToString _
                        & ", [SolRet] = " & tDS.Tables("Stock_F").Rows(Y)("SolRet").ToString _
                        & ", [MVAT] = " & tDS.Tables("Stock_F").Rows(Y)("MVAT").ToString _
                        & ", [Discount] = " & tDS.Tables("Stock_F").Rows(Y)("Discount").ToString _
