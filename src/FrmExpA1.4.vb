@@ -13,6 +13,7 @@ Partial Public Class FrmExpA1
         ' The bar advances once per source invoice, whether that invoice is copied or skipped.
         Bar1.Maximum = tDS.Tables("Stock_F").Rows.Count : Bar1.Value = 0
         For F As Integer = 0 To tDS.Tables("Stock_F").Rows.Count - 1
+            Err.Clear()
             ' Transfers (CodeInv 7) are matched on NumInv and CodeInv only. Further down, the
             ' export overwrites NoInv on target transfers with a fixed label, so the source NoInv
             ' would not match.
@@ -223,16 +224,17 @@ Partial Public Class FrmExpA1
                     Next : tDS.Tables("ACC_E").Clear()
                 End If
             End If
-            ' The source invoice is marked as transferred in Payment or in CPay, depending on
-            ' RadioButton3. The value -1 is the integer form of True.
-            If RadioButton3.Checked = True Then
+            ' When no error was raised for this invoice, the source invoice is marked as
+            ' transferred in Payment or in CPay, depending on RadioButton3. The value -1 is the
+            ' integer form of True.
+            If Err.Number = 0 AndAlso RadioButton3.Checked = True Then
                 tData_UpDate("Stock_F", "[Payment] = -1", " Where [Number] = " & tDS.Tables("Stock_F").Rows(F).Item("Number").ToString)
-            Else
+            ElseIf Err.Number = 0 Then
                 tData_UpDate("Stock_F", "[CPay] = -1", " Where [Number] = " & tDS.Tables("Stock_F").Rows(F).Item("Number").ToString)
             End If
-            ' The source journal header is flagged as audited. This happens even when the invoice
-            ' was skipped for being older.
-            If IsACC_D Then tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("Stock_F").Rows(F).Item("NumRec").ToString)
+            ' When no error was raised, the source journal header is flagged as audited. This
+            ' happens even when the invoice was skipped for being older.
+            If IsACC_D AndAlso Err.Number = 0 Then tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("Stock_F").Rows(F).Item("NumRec").ToString)
             ' Lets the form repaint the progress bar between invoices.
             System.Windows.Forms.Application.DoEvents()
         Next
