@@ -14,6 +14,7 @@ Partial Public Class FrmExpA1
         Bar1.Maximum = tDS.Tables("ACC_D").Rows.Count
         Bar1.Value = 0
         For I = 0 To tDS.Tables("ACC_D").Rows.Count - 1
+            Err.Clear() : T_NumRec = 0
             ' Quotes are doubled so that values containing apostrophes stay inside the SQL string
             ' literals.
             Read_To_DataSet("SELECT * FROM [ACC_D] Where [NumRec] = '" & tDS.Tables("ACC_D").Rows(I).Item("NumRec").ToString.Replace("'", "''") & "' And [NoInv] = '" & tDS.Tables("ACC_D").Rows(I).Item("NoInv").ToString.Replace("'", "''") & "'", "ACC_D", DS)
@@ -22,12 +23,16 @@ Partial Public Class FrmExpA1
             Else
                 ' Equal LastDate values also replace the existing voucher, so re-sending the same
                 ' voucher rebuilds it.
-                If CDate(tDS.Tables("ACC_D").Rows(I).Item("LastDate").ToString) >= _
-                    CDate(DS.Tables("ACC_D").Rows(0).Item("LastDate").ToString) Then
+                Dim tNewer As Boolean = False
+                tNewer = CDate(tDS.Tables("ACC_D").Rows(I).Item("LastDate").ToString) >= _
+                    CDate(DS.Tables("ACC_D").Rows(0).Item("LastDate").ToString)
+                If tNewer Then
                     T_NumRec = DS.Tables("ACC_D").Rows(0).Item("Number").ToString
                     ' Posted entries are reversed only when the existing voucher's Send flag is
                     ' set. Its lines are deleted either way.
-                    If DS.Tables("ACC_D").Rows(0).Item("Send").ToString Then
+                    Dim tSent As Boolean = False
+                    tSent = DS.Tables("ACC_D").Rows(0).Item("Send").ToString
+                    If tSent Then
                         Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & T_NumRec & " Order By [Num]", "ACC_E", DS)
                         For J = 0 To DS.Tables("ACC_E").Rows.Count - 1
                             ' A line with a nonzero Maden is treated as a debit, and only
@@ -127,9 +132,9 @@ Partial Public Class FrmExpA1
                 Next
                 tDS.Tables("ACC_E").Clear()
             End If
-            ' This runs for every source voucher, including ones skipped as older, so they are not
-            ' offered again.
-            tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("ACC_D").Rows(I).Item("Number").ToString)
+            ' This runs for every source voucher without an error, including ones skipped as older,
+            ' so they are not offered again.
+            If Err.Number = 0 Then tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("ACC_D").Rows(I).Item("Number").ToString)
             ' Lets the form repaint the progress bar during a long run.
             Application.DoEvents()
         Next
