@@ -474,6 +474,7 @@ Partial Public Class FrmExpA1
             CheckBox9.CheckedChanged
         ' Saving needs at least one table box ticked; CheckBox10 is not in the list and cannot
         ' enable it alone. OK also needs a chosen database in FileName.
+        If Exporter Then Exit Sub
         CmdSave.Enabled = CheckBox1.Checked Or CheckBox2.Checked Or CheckBox3.Checked Or CheckBox4.Checked Or CheckBox5.Checked Or CheckBox6.Checked Or CheckBox7.Checked Or CheckBox8.Checked Or CheckBox9.Checked
         CmdOk.Enabled = CmdSave.Enabled
         If CmdOk.Enabled Then
