@@ -12,8 +12,8 @@ Partial Public Class FrmExpE1
 
                     Data_UpDate("ACC_A",
                                  "[Mos] = " & Mos &
-                                ", [Code] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString &
-                                   "', [Name] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString &
+                                ", [Code] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString.Replace("'", "''") &
+                                   "', [Name] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString.Replace("'", "''") &
                                    "', [CodeR] = '" & Users_Code13 &
                                    "', [NameR] = '" & Users_Name13 &
                                     "', [Sol] = " & tDS.Tables("ACC_A").Rows(Y).Item("Sol").ToString &
@@ -101,7 +101,7 @@ Partial Public Class FrmExpE1
             Case "ACC_D"
 
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" &
-                          tDS.Tables("ACC_D").Rows(Y).Item("CodeD").ToString & "'", "ACC_A", DS)
+                          tDS.Tables("ACC_D").Rows(Y).Item("CodeD").ToString.Replace("'", "''") & "'", "ACC_A", DS)
 
                 If DS.Tables("ACC_A").Rows.Count > 0 Then
                     FoFo = CInt(DS.Tables("ACC_A").Rows(0).Item("Number").ToString)
@@ -293,7 +293,7 @@ Partial Public Class FrmExpE1
                                ", [SolH] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolH").ToString &
                                 ", [SolOther] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolOther").ToString &
                                 ", [SolD] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolD").ToString &
-                                ", [SolPay] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolD").ToString &
+                                ", [SolPay] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolPay").ToString &
                                 ", [SolRet] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolRet").ToString &
                                 ", [MVAT] = " & tDS.Tables("Stock_F").Rows(Y).Item("MVAT").ToString &
                                 ", [Discount] = " & tDS.Tables("Stock_F").Rows(Y).Item("Discount").ToString &
