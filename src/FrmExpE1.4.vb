@@ -6,6 +6,7 @@ Partial Public Class FrmExpE1
         Bar1.Maximum = tDS.Tables("Stock_F").Rows.Count
         Bar1.Value = 0
         For I As Integer = 0 To tDS.Tables("Stock_F").Rows.Count - 1
+            Err.Clear()
             If tDS.Tables("Stock_F").Rows(I)("CodeInv").ToString = 7 Then
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" & tDS.Tables("Stock_F").Rows(I)("NumInv").ToString.Replace("'", "''") & "' And [CodeInv] = 7", "Stock_F", DS)
             Else
@@ -176,12 +177,12 @@ Partial Public Class FrmExpE1
                     tDS.Tables("ACC_E").Clear()
                 End If
             End If
-            If RadioButton3.Checked Then
+            If Err.Number = 0 AndAlso RadioButton3.Checked Then
                 tData_UpDate("Stock_F", "[Payment] = -1", " Where [Number] = " & Val(tDS.Tables("Stock_F").Rows(I)("Number").ToString))
-            Else
+            ElseIf Err.Number = 0 Then
                 tData_UpDate("Stock_F", "[CPay] = -1", " Where [Number] = " & Val(tDS.Tables("Stock_F").Rows(I)("Number").ToString))
             End If
-            If IsACC_D Then tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & Val(tDS.Tables("Stock_F").Rows(I)("NumRec").ToString))
+            If IsACC_D AndAlso Err.Number = 0 Then tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & Val(tDS.Tables("Stock_F").Rows(I)("NumRec").ToString))
             Application.DoEvents()
         Next
     End Sub
