@@ -14,6 +14,7 @@ Partial Public Class FrmExpE1
         Bar1.Maximum = tDS.Tables("ACC_D").Rows.Count
         Bar1.Value = 0
         For r = 0 To tDS.Tables("ACC_D").Rows.Count - 1
+            Err.Clear() : T_NumRec = 0
             ' A main voucher matches a source voucher by NumRec and NoInv. Single quotes are
             ' doubled so they stay inside the SQL string literals.
             Call Read_To_DataSet("SELECT * FROM [ACC_D] Where [NumRec] = '" & Replace(tDS.Tables("ACC_D").Rows(r).Item("NumRec").ToString, "'", "''") & "' And [NoInv] = '" & Replace(tDS.Tables("ACC_D").Rows(r).Item("NoInv").ToString, "'", "''") & "'", "ACC_D", DS)
@@ -25,11 +26,15 @@ Partial Public Class FrmExpE1
             Else
                 ' The main voucher is replaced only when the source copy is as new or newer. An
                 ' older source copy sets T_NumRec to 0, and then no entries are posted.
-                If CDate(tDS.Tables("ACC_D").Rows(r).Item("LastDate").ToString) >= CDate(DS.Tables("ACC_D").Rows(0).Item("LastDate").ToString) Then
+                Dim tNewer As Boolean = False
+                tNewer = CDate(tDS.Tables("ACC_D").Rows(r).Item("LastDate").ToString) >= CDate(DS.Tables("ACC_D").Rows(0).Item("LastDate").ToString)
+                If tNewer Then
                     T_NumRec = DS.Tables("ACC_D").Rows(0).Item("Number").ToString
                     ' The old postings are reversed only when the main voucher was sent. Its entry
                     ' lines are deleted in either case.
-                    If CBool(DS.Tables("ACC_D").Rows(0).Item("Send").ToString) Then
+                    Dim tSent As Boolean = False
+                    tSent = CBool(DS.Tables("ACC_D").Rows(0).Item("Send").ToString)
+                    If tSent Then
                         Call Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & T_NumRec & " Order By [Num]", "ACC_E", DS)
                         For i = 0 To DS.Tables("ACC_E").Rows.Count - 1
                             If Val(DS.Tables("ACC_E").Rows(i).Item("Maden").ToString) <> 0 Then
@@ -106,8 +111,9 @@ Partial Public Class FrmExpE1
                 Next
                 tDS.Tables("ACC_E").Clear()
             End If
-            ' The source voucher is marked audited whether it was reposted or skipped as older.
-            Call tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & CLng(tDS.Tables("ACC_D").Rows(r).Item("Number").ToString))
+            ' The source voucher is marked audited, unless an error was raised for it, whether it was
+            ' reposted or skipped as older.
+            If Err.Number = 0 Then Call tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & CLng(tDS.Tables("ACC_D").Rows(r).Item("Number").ToString))
             ' Lets the form repaint the progress bar during the long loop.
             Application.DoEvents()
         Next
