@@ -244,7 +244,7 @@ Partial Public Class FrmExpE1
                 ' single receipts export.
                 If CheckBox8.Checked Or CheckBox9.Checked Then
                     Label1.Text = "Export Receipts Table ..."
-                    If DatabaseType = 0 Then
+                    If tDatabaseType = 0 Then
                         tRead_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And [Audit] = 'False'", "ACC_D", tDS)
                     Else
                         tRead_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And [Audit] = False", "ACC_D", tDS)
@@ -423,6 +423,7 @@ Partial Public Class FrmExpE1
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox3.CheckedChanged, CheckBox2.CheckedChanged, CheckBox1.CheckedChanged, CheckBox8.CheckedChanged, CheckBox7.CheckedChanged, CheckBox6.CheckedChanged, CheckBox5.CheckedChanged, CheckBox4.CheckedChanged, CheckBox9.CheckedChanged
         ' Save needs at least one table ticked. OK also needs a target in FileName.
+        If Exporter Then Exit Sub
         CmdSave.Enabled = CheckBox1.Checked Or CheckBox2.Checked Or CheckBox3.Checked Or CheckBox4.Checked Or CheckBox5.Checked Or CheckBox6.Checked Or CheckBox7.Checked Or CheckBox8.Checked Or CheckBox9.Checked
         CmdOk.Enabled = CmdSave.Enabled
         If CmdOk.Enabled Then
