@@ -22,6 +22,7 @@ Public Class FrmIAA1
     Dim NumCode, CN, LastInv As Integer
     Dim S1, S2, S3, S4, S5, S6, S7 As String
     Dim IsView, IsLast, IsInvoice As Boolean
+    Dim IsBuilding As Boolean
     ''' <summary>
     ''' Hidden lists kept parallel to SMoney by index.
     ''' </summary>
@@ -310,7 +311,7 @@ Public Class FrmIAA1
                         ' Only Sam 3 reaches this with Check03 unchecked. When the invoice has no
                         ' lines in S6, a single summary row is written instead, so the entry's
                         ' amount still reaches Rased and the statement.
-                        If DS.Tables(S6).Rows.Count = 0 And Not Check03.Checked Then
+                        If (Not DS.Tables.Contains(S6) OrElse DS.Tables(S6).Rows.Count = 0) And Not Check03.Checked Then
                             .AddNew()
                             CN = CN + 1
                             .Fields("Number").Value = CN
@@ -754,8 +755,8 @@ Public Class FrmIAA1
         ' The opening row is written only when the carried balance is nonzero.
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
 
-        ' Codes up to 3 and from 11 upward always give one row per entry. Codes 4 to 10 give one
-        ' row unless Check02 is ticked. With Check02 and Check03 both ticked, each invoice gets a
+        ' Codes up to 3, code 9 and from 11 upward always give one row per entry. Codes 4 to 8 and
+        ' 10 give one row unless Check02 is ticked. With Check02 and Check03 both ticked, each invoice gets a
         ' summary row followed by its line rows. With Check02 ticked and Check03 clear, the line
         ' rows replace the summary row.
         For R = 0 To DT2.Rows.Count - 1
@@ -763,7 +764,7 @@ Public Class FrmIAA1
                 IsInvoice = False
                 Add_To_Ti(1, R, False)
             Else
-                If CDbl(DT2.Rows(R).Item("ACC_D_E.Code").ToString()) >= 11 Then
+                If CDbl(DT2.Rows(R).Item("ACC_D_E.Code").ToString()) >= 11 Or CDbl(DT2.Rows(R).Item("ACC_D_E.Code").ToString()) = 9 Then
                     IsInvoice = False
                     Add_To_Ti(1, R, False)
                 Else
@@ -866,7 +867,7 @@ Public Class FrmIAA1
                             IsInvoice = False
                             Add_To_Ti(1, R, True)
                         Else
-                            If CDbl(DT2.Rows(R).Item("ACC_D_E.Code").ToString()) >= 11 Then
+                            If CDbl(DT2.Rows(R).Item("ACC_D_E.Code").ToString()) >= 11 Or CDbl(DT2.Rows(R).Item("ACC_D_E.Code").ToString()) = 9 Then
                                 IsInvoice = False
                                 Add_To_Ti(1, R, True)
                             Else
@@ -915,6 +916,7 @@ Public Class FrmIAA1
 
                     TDataRc.Close()
                     I = I + 1
+                    TDB = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -1015,8 +1017,9 @@ Public Class FrmIAA1
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         ' MoveAC must finish first, because the report form reads the temp tables and the globals
         ' set below.
+        If IsBuilding Then Exit Sub
         Dim FrmIAA12 As New FrmINA1
-        MoveAC()
+        IsBuilding = True : MoveAC() : IsBuilding = False
         Me.Text = "حركة مورد محدد ..."
         tCode = SCode.Text : tName = SName.Text : tCodeR = SMoney.Text : T_NumRec = NumCode
         F_Date = FDate.Value : T_Date = TDate.Value
@@ -1041,7 +1044,7 @@ Public Class FrmIAA1
         If Users_Check(10) Then
             FrmIAA12.Show(Me)
         Else
-            FrmIAA12.ShowDialog(Me)
+            FrmIAA12.ShowDialog(Me) : FrmIAA12.Dispose()
         End If
     End Sub
     '==========================================================
@@ -1084,6 +1087,7 @@ Public Class FrmIAA1
                 Case 1, 6
                     SCode.Text = FrmALA1.DG.Item(1, FrmALA1.DG.CurrentRow.Index).Value
             End Select
+            FrmALA1.Dispose()
         End If
     End Sub
     '==========================================================
