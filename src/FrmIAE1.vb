@@ -16,6 +16,7 @@ Public Class FrmIAE1
     Dim NumCode, CN, LastInv As Integer
     Dim S1, S2, S3, S4, S5, S6, S7 As String
     Dim IsView, IsLast, IsInvoice As Boolean
+    Dim IsBuilding As Boolean
     ''' <summary>
     ''' Writes rows to the temporary statement table through TDataRc. Sam 0 adds the opening balance
     ''' row. Sam 1 and 5 add one ledger row and move the running balance Rased. Sam 2 and 3 add one
@@ -283,7 +284,7 @@ Public Class FrmIAE1
                 ' If the invoice has no lines and Check03 is off, one summary row is written in
                 ' their place so the amount still reaches the balance. When Check03 is on, the
                 ' caller has already written that summary row with Sam 1.
-                If DS.Tables(S6).Rows.Count = 0 And Check03.Checked = False Then
+                If (Not DS.Tables.Contains(S6) OrElse DS.Tables(S6).Rows.Count = 0) And Check03.Checked = False Then
                     .AddNew()
                     CN += 1
                     .Fields("Number").Value = CN
@@ -703,13 +704,13 @@ Public Class FrmIAE1
             Add_To_Ti(0, 0, False)
         End If
 
-        ' Codes up to 3 and from 11 up are always single ledger rows. Codes 4 to 10 are invoices,
-        ' and their layout depends on Check02 and Check03.
+        ' Codes up to 3, code 9 and from 11 up are always single ledger rows. Codes 4 to 8 and 10
+        ' are invoices, and their layout depends on Check02 and Check03.
         For I As Integer = 0 To DT2.Rows.Count - 1
             If DT2.Rows(I).Item("ACC_D_E.Code").ToString <= 3 Then
                 IsInvoice = False
                 Add_To_Ti(1, I, False)
-            ElseIf DT2.Rows(I).Item("ACC_D_E.Code").ToString >= 11 Then
+            ElseIf DT2.Rows(I).Item("ACC_D_E.Code").ToString >= 11 Or DT2.Rows(I).Item("ACC_D_E.Code").ToString = 9 Then
                 IsInvoice = False
                 Add_To_Ti(1, I, False)
             Else
@@ -818,7 +819,7 @@ Public Class FrmIAE1
                         If DT2.Rows(I).Item("ACC_D_E.Code").ToString <= 3 Then
                             IsInvoice = False
                             Add_To_Ti(1, I, True)
-                        ElseIf DT2.Rows(I).Item("ACC_D_E.Code").ToString >= 11 Then
+                        ElseIf DT2.Rows(I).Item("ACC_D_E.Code").ToString >= 11 Or DT2.Rows(I).Item("ACC_D_E.Code").ToString = 9 Then
                             IsInvoice = False
                             Add_To_Ti(1, I, True)
                         Else
@@ -867,7 +868,7 @@ Public Class FrmIAE1
                     TDataRc.Close()
 
                     X += 1
-
+                    Vv$ = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -972,7 +973,10 @@ Public Class FrmIAE1
         Dim FrmNewStatement As New FrmINE1
 
         ' MoveAC must finish before the values below are copied and FrmINE1 is opened.
+        If IsBuilding Then Exit Sub
+        IsBuilding = True
         MoveAC()
+        IsBuilding = False
         Me.Text = "Supplier Statement ..."
 
         tCode = SCode.Text
@@ -1001,6 +1005,7 @@ Public Class FrmIAE1
             FrmNewStatement.Show(Me)
         Else
             FrmNewStatement.ShowDialog(Me)
+            FrmNewStatement.Dispose()
         End If
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
@@ -1050,6 +1055,7 @@ Public Class FrmIAE1
             If F = DialogResult.Yes Or F = DialogResult.OK Then
                 SCode.Text = FrmKhalah.DG(1, FrmKhalah.DG.CurrentRow.Index).Value
             End If
+            FrmKhalah.Dispose()
         End If
     End Sub
 
