@@ -292,7 +292,7 @@ Public Class FrmIAE2
                 ' none, this single summary row carries the entry's amounts so the balance still
                 ' moves. With Check03 ticked, Sam 1 has already written the header row, so this is
                 ' skipped.
-                If DS.Tables(S6).Rows.Count = 0 And Not Check03.Checked Then
+                If (Not DS.Tables.Contains(S6) OrElse DS.Tables(S6).Rows.Count = 0) And Not Check03.Checked Then
                     .AddNew()
                     CN += 1
                     .Fields("Number").Value = CN
@@ -724,12 +724,12 @@ Public Class FrmIAE2
         ' A zero balance writes no opening row. When written, the row is dated FDate.
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         For I = 0 To DT2.Rows.Count - 1
-            ' Codes up to 3 and from 11 upward always give one row each. Codes 4 to 10 are
-            ' expanded according to Check02 and Check03.
+            ' Codes up to 3, code 9 and from 11 upward always give one row each. Codes 4 to 8 and
+            ' 10 are expanded according to Check02 and Check03.
             If DT2.Rows(I)("ACC_D_E.Code").ToString <= 3 Then
                 IsInvoice = False
                 Add_To_Ti(1, I, False)
-            ElseIf DT2.Rows(I)("ACC_D_E.Code").ToString >= 11 Then
+            ElseIf DT2.Rows(I)("ACC_D_E.Code").ToString >= 11 Or DT2.Rows(I)("ACC_D_E.Code").ToString = 9 Then
                 IsInvoice = False
                 Add_To_Ti(1, I, False)
             Else
@@ -825,7 +825,7 @@ Public Class FrmIAE2
                         If DT2.Rows(I)("ACC_D_E.Code").ToString <= 3 Then
                             IsInvoice = False
                             Add_To_Ti(1, I, True)
-                        ElseIf DT2.Rows(I)("ACC_D_E.Code").ToString >= 11 Then
+                        ElseIf DT2.Rows(I)("ACC_D_E.Code").ToString >= 11 Or DT2.Rows(I)("ACC_D_E.Code").ToString = 9 Then
                             IsInvoice = False
                             Add_To_Ti(1, I, True)
                         Else
@@ -874,6 +874,7 @@ Public Class FrmIAE2
                     J += 1
 
                     ' The next archive name is read here, before the connections are closed below.
+                    M = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
