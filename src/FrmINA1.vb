@@ -624,7 +624,7 @@ Public Class FrmINA1
 
     Private Sub Open_Form()
         On Error Resume Next
-        If Checks(3) Then
+        If Checks(2) And Checks(3) Then
             tNumInv = (DG.Item(DG.ColumnCount - 2, DG.CurrentRow.Index).Value)
             T_NumRec = (DG.Item(DG.ColumnCount - 3, DG.CurrentRow.Index).Value)
         Else
@@ -685,7 +685,7 @@ Public Class FrmINA1
 
         Index = 0
         NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If DG.Item(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Ucell = DG.CurrentCell
                 RCell = DG.GetCellDisplayRectangle(Ucell.ColumnIndex, Ucell.RowIndex, True)
@@ -705,7 +705,7 @@ Public Class FrmINA1
 
         Index = 1
         NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If OldDG.Item(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Ucell = OldDG.CurrentCell
                 RCell = OldDG.GetCellDisplayRectangle(Ucell.ColumnIndex, Ucell.RowIndex, True)
