@@ -153,7 +153,10 @@ Public Class FrmINA2
             ", [NumInv], [Code] FROM [" & TableName & "] Where [Number] > 0" _
             & TSFilter & " Order By [Number]", TempCon)
         End If
-        DataRc.Fill(DataSet1, TableName) : DG.DataSource = DataSet1
+        Err.Clear()
+        DataRc.Fill(DataSet1, TableName)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        DG.DataSource = DataSet1
         DG.DataMember = TableName : S_Enabled() : Flex_Size_Caption(DG, Field_List, _
         Caption2_List, Width_List)
         If Users_Check(11) = False Then
@@ -362,7 +365,7 @@ Public Class FrmINA2
     End Sub
     Private Sub P10_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles P10.Click
-        On Error Resume Next
+        On Error GoTo P10_Err
         If MsgBox("مطابقة رصيد " & SName.Text & " بتاريخ : " & T_Date _
         & vbCr & "فهل أنت متأكد من المطابقة ؟", 36, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor : Open_Net()
@@ -383,6 +386,14 @@ Public Class FrmINA2
             End If
             Me.Cursor = Cursors.Default : Close_Net()
         End If
+        Exit Sub
+P10_Err:
+        Dim ErrText As String = Err.Description
+        Resume P10_Fail
+P10_Fail:
+        On Error Resume Next
+        Me.Cursor = Cursors.Default : Close_Net()
+        MsgBox(ErrText, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub P12_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles P12.Click
@@ -481,7 +492,7 @@ Public Class FrmINA2
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
-        If Checks(3) Then
+        If Checks(2) And Checks(3) Then
             tNumInv = DG(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             T_NumRec = DG(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
@@ -547,7 +558,7 @@ Public Class FrmINA2
     Private Sub DG_CellClick(ByVal sender As System.Object, _
     ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0 : NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) And e.RowIndex >= 0 Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim msG As DataGridViewCell = DG.CurrentCell
                 Dim r As System.Drawing.Rectangle = _
@@ -564,7 +575,7 @@ Public Class FrmINA2
     Private Sub OldDG_CellClick(ByVal sender As System.Object, _
     ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1 : NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) And e.RowIndex >= 0 Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim msG As DataGridViewCell = OldDG.CurrentCell
                 Dim r As System.Drawing.Rectangle = _
