@@ -565,7 +565,7 @@ Public Class FrmINE1
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
-        If Checks(3) Then
+        If Checks(2) And Checks(3) Then
             tNumInv = DG(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             T_NumRec = DG(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
@@ -611,7 +611,7 @@ Public Class FrmINE1
     Private Sub DG_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0
         NewDG.Visible() = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) Then
+        If e.RowIndex >= 0 And e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim dgrCurr As DataGridViewCell = DG.CurrentCell
                 Dim RCell As System.Drawing.Rectangle = DG.GetCellDisplayRectangle(dgrCurr.ColumnIndex, dgrCurr.RowIndex, True)
@@ -629,7 +629,7 @@ Public Class FrmINE1
     Private Sub OldDG_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1
         NewDG.Visible() = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) Then
+        If e.RowIndex >= 0 And e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim dgrCurr As DataGridViewCell = OldDG.CurrentCell
                 Dim RCell As System.Drawing.Rectangle = OldDG.GetCellDisplayRectangle(dgrCurr.ColumnIndex, dgrCurr.RowIndex, True)
