@@ -234,7 +234,9 @@ Public Class FrmINE2
                                           TSFilter & " Order By [Number]", TempCon)
         End If
 
+        Err.Clear()
         DataRc.Fill(DataSet1, TableName)
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, STitle)
         DG.DataSource = DataSet1
         DG.DataMember = TableName
         S_Enabled()
@@ -611,7 +613,7 @@ Public Class FrmINE2
     End Sub
 
     Private Sub P10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P10.Click
-        On Error Resume Next
+        On Error GoTo P10_Err
 
         If MsgBox("Balance conformity for " & SName.Text & " in : " & T_Date & vbCr & _
                       "Are you sure for conformity ?", vbQuestion + vbYesNo, STitle) = vbNo Then Exit Sub
@@ -644,6 +646,16 @@ Public Class FrmINE2
 
         Me.Cursor = Cursors.Default
         Close_Net()
+        Exit Sub
+
+P10_Err:
+        Dim ErrText As String = Err.Description
+        Resume P10_Fail
+P10_Fail:
+        On Error Resume Next
+        Me.Cursor = Cursors.Default
+        Close_Net()
+        MsgBox(ErrText, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub P12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P12.Click
@@ -767,7 +779,7 @@ Public Class FrmINE2
     Private Sub Open_Form()
         On Error Resume Next
 
-        If Checks(3) = True Then
+        If Checks(2) And Checks(3) Then
             tNumInv = DG(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             T_NumRec = DG(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
@@ -864,7 +876,7 @@ Public Class FrmINE2
     Private Sub DG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0 : NewDG.Visible = False
 
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) = True Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And e.RowIndex >= 0 And Checks(2) And Checks(3) = True Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim Cell As DataGridViewCell, rect As Rectangle
                 Cell = DG.CurrentCell
@@ -882,7 +894,7 @@ Public Class FrmINE2
     Private Sub OldDG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1 : NewDG.Visible = False
 
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) = True Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And e.RowIndex >= 0 And Checks(2) And Checks(3) = True Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim Cell As DataGridViewCell, rect As Rectangle
                 Cell = OldDG.CurrentCell
