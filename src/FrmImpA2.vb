@@ -25,8 +25,8 @@ Public Class FrmImpA2
             Cmd.Connection = Cn
             DR = Cmd.ExecuteReader
             DR.Read()
-            tDatabaseType = DR("SType")
             Try
+                tDatabaseType = DR("SType")
                 If tDatabaseType = 0 Then
                     If DR("OnLocalComputer") Then
                         tSrvrConnectionString = "Data Source=" & My.Computer.Name & ";Integrated Security=SSPI;"
@@ -35,8 +35,8 @@ Public Class FrmImpA2
                             tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + ";Network Library=" & _
                                 "DBMSSOCN;User Id=" & DR("UserName") & ";Password=" & DR("UserPassword") & ";"
                         Else
-                            tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + "\SQLExpress;Integrated " & _
-                                "Security=SSPI;User Id=" & DR("UserName") & ";Password=" & DR("UserPassword") & ";"
+                            tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + "\SQLExpress;" & _
+                                "User Id=" & DR("UserName") & ";Password=" & DR("UserPassword") & ";"
                         End If
                     End If
                     tGSQLConnection.ConnectionString = tSrvrConnectionString + "Initial Catalog=" & DR("ServerName") & ";"
@@ -102,48 +102,48 @@ Public Class FrmImpA2
         If NumRec = 0 Then Exit Sub
         Select Case S
             Case "ACC_A"
-                Data_UpDate("ACC_A", "[Code] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString & "', " & _
-                                     "[Name] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString & "', " & _
-                                     "[CodeR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("CodeR").ToString & "', " & _
-                                     "[NameR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameR").ToString & "', " & _
+                Data_UpDate("ACC_A", "[Code] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString.Replace("'", "''") & "', " & _
+                                     "[Name] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString.Replace("'", "''") & "', " & _
+                                     "[CodeR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("CodeR").ToString.Replace("'", "''") & "', " & _
+                                     "[NameR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameR").ToString.Replace("'", "''") & "', " & _
                                      "[Mos] = " & tDS.Tables("ACC_A").Rows(Y).Item("Mos").ToString & ", " & _
                                      "[NoName] = " & Change_To_String(tDS.Tables("ACC_A").Rows(Y).Item("NoName").ToString) & ", " & _
-                                     "[SNoName] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoName").ToString & "', " & _
-                                     "[SNoNameE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoNameE").ToString & "', " & _
-                                     "[NameKh] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKh").ToString & "', " & _
-                                     "[NameKhE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKhE").ToString & "', " & _
+                                     "[SNoName] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoName").ToString.Replace("'", "''") & "', " & _
+                                     "[SNoNameE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoNameE").ToString.Replace("'", "''") & "', " & _
+                                     "[NameKh] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKh").ToString.Replace("'", "''") & "', " & _
+                                     "[NameKhE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKhE").ToString.Replace("'", "''") & "', " & _
                                      "[Sol] = " & tDS.Tables("ACC_A").Rows(Y).Item("Sol").ToString & ", " & _
-                                     "[Money] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Money").ToString & "', " & _
-                                     "[RMoney] = '" & tDS.Tables("ACC_A").Rows(Y).Item("RMoney").ToString & "', " & _
-                                     "[Kind] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Kind").ToString & "', " & _
-                                     "[KindE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindE").ToString & "', " & _
-                                     "[KindR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindR").ToString & "', " & _
-                                     "[Note] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Note").ToString & "', " & _
-                                     "[Nationality] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Nationality").ToString & "', " & _
-                                     "[Phone1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone1").ToString & "', " & _
-                                     "[Phone2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone2").ToString & "', " & _
-                                     "[Phone3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone3").ToString & "', " & _
-                                     "[Fax] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Fax").ToString & "', " & _
-                                     "[Identity] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Identity").ToString & "', " & _
-                                     "[EMail] = '" & tDS.Tables("ACC_A").Rows(Y).Item("EMail").ToString & "', " & _
-                                     "[Web] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Web").ToString & "', " & _
-                                     "[Addr1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr1").ToString & "', " & _
-                                     "[Addr2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr2").ToString & "', " & _
-                                     "[Addr3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr3").ToString & "', " & _
-                                     "[Addr4] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr4").ToString & "', " & _
-                                     "[Addr5] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr5").ToString & "', " & _
-                                     "[Addr6] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr6").ToString & "', " & _
-                                     "[TSale] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSale").ToString & "', " & _
-                                     "[TSaleE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSaleE").ToString & "', " & _
+                                     "[Money] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Money").ToString.Replace("'", "''") & "', " & _
+                                     "[RMoney] = '" & tDS.Tables("ACC_A").Rows(Y).Item("RMoney").ToString.Replace("'", "''") & "', " & _
+                                     "[Kind] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Kind").ToString.Replace("'", "''") & "', " & _
+                                     "[KindE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindE").ToString.Replace("'", "''") & "', " & _
+                                     "[KindR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindR").ToString.Replace("'", "''") & "', " & _
+                                     "[Note] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
+                                     "[Nationality] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Nationality").ToString.Replace("'", "''") & "', " & _
+                                     "[Phone1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone1").ToString.Replace("'", "''") & "', " & _
+                                     "[Phone2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone2").ToString.Replace("'", "''") & "', " & _
+                                     "[Phone3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone3").ToString.Replace("'", "''") & "', " & _
+                                     "[Fax] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Fax").ToString.Replace("'", "''") & "', " & _
+                                     "[Identity] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Identity").ToString.Replace("'", "''") & "', " & _
+                                     "[EMail] = '" & tDS.Tables("ACC_A").Rows(Y).Item("EMail").ToString.Replace("'", "''") & "', " & _
+                                     "[Web] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Web").ToString.Replace("'", "''") & "', " & _
+                                     "[Addr1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr1").ToString.Replace("'", "''") & "', " & _
+                                     "[Addr2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr2").ToString.Replace("'", "''") & "', " & _
+                                     "[Addr3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr3").ToString.Replace("'", "''") & "', " & _
+                                     "[Addr4] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr4").ToString.Replace("'", "''") & "', " & _
+                                     "[Addr5] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr5").ToString.Replace("'", "''") & "', " & _
+                                     "[Addr6] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr6").ToString.Replace("'", "''") & "', " & _
+                                     "[TSale] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSale").ToString.Replace("'", "''") & "', " & _
+                                     "[TSaleE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSaleE").ToString.Replace("'", "''") & "', " & _
                                      "[Discount] = " & tDS.Tables("ACC_A").Rows(Y).Item("Discount").ToString & ", " & _
                                      "[Gift] = " & Change_To_String(tDS.Tables("ACC_A").Rows(Y).Item("Gift").ToString) & ", " & _
-                                     "[TPay] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPay").ToString & "', " & _
-                                     "[TPayE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPayE").ToString & "', " & _
-                                     "[Day] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Day").ToString & "', " & _
+                                     "[TPay] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPay").ToString.Replace("'", "''") & "', " & _
+                                     "[TPayE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPayE").ToString.Replace("'", "''") & "', " & _
+                                     "[Day] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Day").ToString.Replace("'", "''") & "', " & _
                                      "[PayPer] = " & tDS.Tables("ACC_A").Rows(Y).Item("PayPer").ToString & ", " & _
                                      "[SP] = " & Change_To_String(tDS.Tables("ACC_A").Rows(Y).Item("SP").ToString()) & ", " & _
                                      "[Tools] = " & Change_To_String(True) & ", " & _
-                                     "[UserName] = '" & tDS.Tables("ACC_A").Rows(Y)("UserName").ToString & "', " & _
+                                     "[UserName] = '" & tDS.Tables("ACC_A").Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                                      "[LastDate] = '" & Format(CDate(tDS.Tables("ACC_A").Rows(Y)("LastDate").ToString), S_Date) & "'", _
                                      " Where [Number] = " & NumRec)
             Case "ACC_D"
@@ -475,7 +475,7 @@ Public Class FrmImpA2
         Bar1.Maximum = tDS.Tables("ACC_A").Rows.Count
         Bar1.Value = 0
         For A = 0 To tDS.Tables("ACC_A").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(A).Item("Code").ToString & "'", "ACC_A", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(A).Item("Code").ToString.Replace("'", "''") & "'", "ACC_A", DS)
             If DS.Tables("ACC_A").Rows.Count = 0 Then
                 T_NumRec = CInt(Add_Rec_Empty(10, "ACC_A"))
             Else
@@ -1099,7 +1099,7 @@ Public Class FrmImpA2
         If tDatabaseType = 0 Or tDatabaseType = 3 Then
             tRead_To_DataSet("SELECT * FROM [ACC_K] Where [Audit] = 'False' Or [Audit] = 'false'", "ACC_K", tDS)
         Else
-            tRead_To_DataSet("SELECT * FROM [ACC_K] Where [Code] = 2 And [Audit] = False", "ACC_K", tDS)
+            tRead_To_DataSet("SELECT * FROM [ACC_K] Where [Audit] = False", "ACC_K", tDS)
         End If
         Bar1.Maximum = tDS.Tables("ACC_K").Rows.Count
         Bar1.Value = 0
@@ -1118,7 +1118,7 @@ Public Class FrmImpA2
     End Sub
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo ImportFailed
         Dim A, B, D, F As Integer
 
         If MsgBox(LMessage(16), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
@@ -1262,6 +1262,7 @@ Public Class FrmImpA2
                         tSQLiteConnection.Open()
                         If tSQLiteConnection.State = ConnectionState.Open Then
                             Import_From_SalesMan()
+                            File.Delete(Filename1)
                         End If
                         tSQLiteConnection.Close()
                     ElseIf Path.GetExtension(Filename1).ToUpper = ".MDB" Then
@@ -1273,10 +1274,10 @@ Public Class FrmImpA2
                         tAccessConnection.Open()
                         If tAccessConnection.State = ConnectionState.Open Then
                             Import_From_SalesMan()
+                            File.Delete(Filename1)
                         End If
                         tAccessConnection.Close()
                     End If
-                    File.Delete(Filename1)
                 Next Filename1
             End If
             Cursor = Cursors.Default
@@ -1286,6 +1287,17 @@ Public Class FrmImpA2
             CmdServer.Enabled = True
             Me.Close()
         End If
+        Exit Sub
+ImportFailed:
+        Cursor = Cursors.Default
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        tGSQLConnection.Close()
+        tAccessConnection.Close()
+        tMySQLConnection.Close()
+        tSQLiteConnection.Close()
+        CmdOk.Enabled = True
+        CmdCancel.Enabled = True
+        CmdServer.Enabled = True
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
