@@ -27,8 +27,8 @@ Public Class FrmImpE2
             DR = Cmd.ExecuteReader()
             DR.Read()
 
-            tDatabaseType = DR("SType")
             Try
+                tDatabaseType = DR("SType")
                 If tDatabaseType = 0 Then
                     If DR("OnLocalComputer") Then
                         tSrvrConnectionString = "Data Source=" + My.Computer.Name + ";" +
@@ -38,8 +38,8 @@ Public Class FrmImpE2
                                                 "DBMSSOCN;User Id=" & DR("UserName") &
                                                 ";Password=" & DR("UserPassword") & ";"
                     Else
-                        tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + "\SQLExpress;Integrated " &
-                                                "Security=SSPI;User Id=" & DR("UserName") &
+                        tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + "\SQLExpress;" &
+                                                "User Id=" & DR("UserName") &
                                                 ";Password=" & DR("UserPassword") & ";"
                     End If
                     tGSQLConnection.ConnectionString = tSrvrConnectionString + "Initial Catalog=" & DR("ServerName") & ";"
@@ -110,48 +110,48 @@ Public Class FrmImpE2
         End If
         Select Case S
             Case "ACC_A"
-                Data_UpDate("ACC_A", "[Code] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString +
-                                     "', [Name] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString +
-                                     "', [CodeR] = '" + tDS.Tables("ACC_A").Rows(Y).Item("CodeR").ToString +
-                                     "', [NameR] = '" + tDS.Tables("ACC_A").Rows(Y).Item("NameR").ToString +
+                Data_UpDate("ACC_A", "[Code] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                                     "', [Name] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString.Replace("'", "''") +
+                                     "', [CodeR] = '" + tDS.Tables("ACC_A").Rows(Y).Item("CodeR").ToString.Replace("'", "''") +
+                                     "', [NameR] = '" + tDS.Tables("ACC_A").Rows(Y).Item("NameR").ToString.Replace("'", "''") +
                                      "', [Mos] = " + tDS.Tables("ACC_A").Rows(Y).Item("Mos").ToString +
                                      ", [NoName] = " + Change_To_String(CBool(tDS.Tables("ACC_A").Rows(Y).Item("NoName").ToString)) +
-                                     ", [SNoName] = '" + tDS.Tables("ACC_A").Rows(Y).Item("SNoName").ToString +
-                                     "', [SNoNameE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("SNoNameE").ToString +
-                                     "', [NameKh] = '" + tDS.Tables("ACC_A").Rows(Y).Item("NameKh").ToString +
-                                     "', [NameKhE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("NameKhE").ToString +
+                                     ", [SNoName] = '" + tDS.Tables("ACC_A").Rows(Y).Item("SNoName").ToString.Replace("'", "''") +
+                                     "', [SNoNameE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("SNoNameE").ToString.Replace("'", "''") +
+                                     "', [NameKh] = '" + tDS.Tables("ACC_A").Rows(Y).Item("NameKh").ToString.Replace("'", "''") +
+                                     "', [NameKhE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("NameKhE").ToString.Replace("'", "''") +
                                      "', [Sol] = " + tDS.Tables("ACC_A").Rows(Y).Item("Sol").ToString +
-                                     ", [Money] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Money").ToString +
-                                     "', [RMoney] = '" + tDS.Tables("ACC_A").Rows(Y).Item("RMoney").ToString +
-                                     "', [Kind] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Kind").ToString +
-                                     "', [KindE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("KindE").ToString +
-                                     "', [KindR] = '" + tDS.Tables("ACC_A").Rows(Y).Item("KindR").ToString +
-                                     "', [Note] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Note").ToString +
-                                     "', [Nationality] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Nationality").ToString +
-                                     "', [Phone1] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Phone1").ToString +
-                                     "', [Phone2] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Phone2").ToString +
-                                     "', [Phone3] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Phone3").ToString +
-                                     "', [Fax] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Fax").ToString +
-                                     "', [Identity] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Identity").ToString +
-                                     "', [EMail] = '" + tDS.Tables("ACC_A").Rows(Y).Item("EMail").ToString +
-                                     "', [Web] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Web").ToString +
-                                     "', [Addr1] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr1").ToString +
-                                     "', [Addr2] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr2").ToString +
-                                     "', [Addr3] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr3").ToString +
-                                     "', [Addr4] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr4").ToString +
-                                     "', [Addr5] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr5").ToString +
-                                     "', [Addr6] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr6").ToString +
-                                     "', [TSale] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TSale").ToString +
-                                     "', [TSaleE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TSaleE").ToString +
+                                     ", [Money] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Money").ToString.Replace("'", "''") +
+                                     "', [RMoney] = '" + tDS.Tables("ACC_A").Rows(Y).Item("RMoney").ToString.Replace("'", "''") +
+                                     "', [Kind] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Kind").ToString.Replace("'", "''") +
+                                     "', [KindE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("KindE").ToString.Replace("'", "''") +
+                                     "', [KindR] = '" + tDS.Tables("ACC_A").Rows(Y).Item("KindR").ToString.Replace("'", "''") +
+                                     "', [Note] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Note").ToString.Replace("'", "''") +
+                                     "', [Nationality] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Nationality").ToString.Replace("'", "''") +
+                                     "', [Phone1] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Phone1").ToString.Replace("'", "''") +
+                                     "', [Phone2] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Phone2").ToString.Replace("'", "''") +
+                                     "', [Phone3] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Phone3").ToString.Replace("'", "''") +
+                                     "', [Fax] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Fax").ToString.Replace("'", "''") +
+                                     "', [Identity] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Identity").ToString.Replace("'", "''") +
+                                     "', [EMail] = '" + tDS.Tables("ACC_A").Rows(Y).Item("EMail").ToString.Replace("'", "''") +
+                                     "', [Web] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Web").ToString.Replace("'", "''") +
+                                     "', [Addr1] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr1").ToString.Replace("'", "''") +
+                                     "', [Addr2] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr2").ToString.Replace("'", "''") +
+                                     "', [Addr3] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr3").ToString.Replace("'", "''") +
+                                     "', [Addr4] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr4").ToString.Replace("'", "''") +
+                                     "', [Addr5] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr5").ToString.Replace("'", "''") +
+                                     "', [Addr6] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Addr6").ToString.Replace("'", "''") +
+                                     "', [TSale] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TSale").ToString.Replace("'", "''") +
+                                     "', [TSaleE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TSaleE").ToString.Replace("'", "''") +
                                      "', [Discount] = " + tDS.Tables("ACC_A").Rows(Y).Item("Discount").ToString +
                                      ", [Gift] = " + Change_To_String(CBool(tDS.Tables("ACC_A").Rows(Y).Item("Gift").ToString)) +
-                                     ", [TPay] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TPay").ToString +
-                                     "', [TPayE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TPayE").ToString +
-                                     "', [Day] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Day").ToString +
+                                     ", [TPay] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TPay").ToString.Replace("'", "''") +
+                                     "', [TPayE] = '" + tDS.Tables("ACC_A").Rows(Y).Item("TPayE").ToString.Replace("'", "''") +
+                                     "', [Day] = '" + tDS.Tables("ACC_A").Rows(Y).Item("Day").ToString.Replace("'", "''") +
                                      "', [PayPer] = " + tDS.Tables("ACC_A").Rows(Y).Item("PayPer").ToString +
                                      ", [SP] = " + Change_To_String(CBool(tDS.Tables("ACC_A").Rows(Y).Item("SP").ToString)) +
                                      ", [Tools] = " + Change_To_String(True) +
-                                     ", [UserName] = '" + tDS.Tables("ACC_A").Rows(Y).Item("UserName").ToString +
+                                     ", [UserName] = '" + tDS.Tables("ACC_A").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                      "', [LastDate] = '" + Format(CDate(tDS.Tables("ACC_A").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                      " Where [Number] = " + CStr(NumRec))
 
@@ -502,7 +502,7 @@ Public Class FrmImpE2
         Me.Bar1.Maximum = tDS.Tables("ACC_A").Rows.Count
         Me.Bar1.Value = 0
         For I As Integer = 0 To tDS.Tables("ACC_A").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("ACC_A").Rows(I).Item("Code").ToString + "'", "ACC_A", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("ACC_A").Rows(I).Item("Code").ToString.Replace("'", "''") + "'", "ACC_A", DS)
             If DS.Tables("ACC_A").Rows.Count = 0 Then
                 T_NumRec = Add_Rec_Empty(10, "ACC_A")
             Else
@@ -988,7 +988,7 @@ Public Class FrmImpE2
         If tDatabaseType = 0 Or tDatabaseType = 3 Then
             tRead_To_DataSet("SELECT * FROM [ACC_K] Where [Audit] = 'False' Or [Audit] = 'false'", "ACC_K", tDS)
         Else
-            tRead_To_DataSet("SELECT * FROM [ACC_K] Where [Code] = 2 And [Audit] = False", "ACC_K", tDS)
+            tRead_To_DataSet("SELECT * FROM [ACC_K] Where [Audit] = False", "ACC_K", tDS)
         End If
         Me.Bar1.Maximum = tDS.Tables("ACC_K").Rows.Count
         Me.Bar1.Value = 0
@@ -1009,7 +1009,7 @@ Public Class FrmImpE2
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
 
-        On Error Resume Next
+        On Error GoTo ImportFailed
 
         If MsgBox(LMessage(16), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, STitle) <> vbYes Then
             Exit Sub
@@ -1144,6 +1144,7 @@ Public Class FrmImpE2
             Dim I As String
             Dim F As String
             For Each I In Directory.EnumerateFiles("C:\InBox")
+                Dim Imported As Boolean = False
                 F = Temp_Dest_FileName()
                 If File.Exists(F) Then
                     File.Delete(F)
@@ -1156,6 +1157,7 @@ Public Class FrmImpE2
                     tSQLiteConnection.Open()
                     If tSQLiteConnection.State = ConnectionState.Open Then
                         Import_From_SalesMan()
+                        Imported = True
                     End If
                     tSQLiteConnection.Close()
                 ElseIf Path.GetExtension(I).ToUpper = ".MDB" Then
@@ -1167,10 +1169,13 @@ Public Class FrmImpE2
                     tAccessConnection.Open()
                     If tAccessConnection.State = ConnectionState.Open Then
                         Import_From_SalesMan()
+                        Imported = True
                     End If
                     tAccessConnection.Close()
                 End If
-                File.Delete(I)
+                If Imported Then
+                    File.Delete(I)
+                End If
             Next
         End If
 
@@ -1180,6 +1185,18 @@ Public Class FrmImpE2
         Me.CmdCancel.Enabled = True
         Me.CmdServer.Enabled = True
         Me.Close()
+        Exit Sub
+
+ImportFailed:
+        Me.Cursor = Cursors.Default
+        tGSQLConnection.Close()
+        tAccessConnection.Close()
+        tMySQLConnection.Close()
+        tSQLiteConnection.Close()
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Me.CmdOk.Enabled = True
+        Me.CmdCancel.Enabled = True
+        Me.CmdServer.Enabled = True
 
     End Sub
 
