@@ -408,11 +408,12 @@ Public Class FrmKey
 
                 ' The list is reloaded so the note just saved can be picked.
                 Call Read_Text_Where(ComboBox1, "ACC_T", "Note", " Where Number = 0 And Num = 0")
+                Special = ""
             Else
                 ' Focus must be on Text1 before SendKeys, or the keystroke goes to the clicked
                 ' button.
                 Text1.Focus()
-                SendKeys.Send(Key)
+                SendKeys.Send(If(Special = "^" Or Special = "%", Special & Key, Key))
 
                 ' Modifiers last for one key only. After a normal key, Special is cleared and the
                 ' labels go back to the Caps state.
@@ -434,6 +435,7 @@ Public Class FrmKey
             Special = CStr(Sender.Tag)
         Else
             Special = ""
+            Change_Kays_Text(CapsLock.Checked)
         End If
 
         If Special = "+" Then
