@@ -169,7 +169,7 @@ Partial Public Class FrmMain
         ToolI11.Enabled = Users_CheckL(61)
         ToolI12.Enabled = Users_CheckL(61)
         ToolI13.Enabled = Users_CheckL(71)
-        ToolI14.Enabled = Users_CheckL(71)
+        ToolI14.Enabled = Users_CheckL(51)
         ToolI15.Enabled = Users_EmpChk(31)
         ToolI2.Enabled = Users_CheckL(101)
         ToolI5.Enabled = Users_CheckL(111)
