@@ -24,6 +24,7 @@ Partial Public Class FrmMain
         Cmd.Connection = Cn
         ' While DR is open, Cn can run no other command.
         DR = Cmd.ExecuteReader
+        Try
 
         Do While DR.Read
 
@@ -324,10 +325,12 @@ Partial Public Class FrmMain
 
             End Select
         Loop
+        Finally
         ' The reader is closed before the connection it reads from.
         DR.Close()
 
         Cn.Close()
+        End Try
         ' This runs only after the loop has set every listed button's final visibility and the
         ' connection is closed.
         ToolsSeparatorVisible()
