@@ -95,8 +95,11 @@ Partial Public Class FrmMain
             Cmd.CommandText = "Update [ConnectionToServer] Set [Lang] = 0"
         End If
         Cmd.Connection = Cn
-        Cmd.ExecuteNonQuery()
-        Cn.Close()
+        Try
+            Cmd.ExecuteNonQuery()
+        Finally
+            Cn.Close()
+        End Try
 
         View_By_Lang()
         Read_Tools()
