@@ -313,7 +313,7 @@ Partial Class FrmMain
         '
         Me.MenuF3.Image = CType(resources.GetObject("MenuF3.Image"), System.Drawing.Image)
         Me.MenuF3.Name = "MenuF3"
-        Me.MenuF3.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.C), System.Windows.Forms.Keys)
+        Me.MenuF3.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.W), System.Windows.Forms.Keys)
         Me.MenuF3.Size = New System.Drawing.Size(238, 22)
         Me.MenuF3.Text = "إغلاق ملف قاعدة البيانات"
         '
@@ -383,7 +383,7 @@ Partial Class FrmMain
         '
         Me.MenuExit.Image = CType(resources.GetObject("MenuExit.Image"), System.Drawing.Image)
         Me.MenuExit.Name = "MenuExit"
-        Me.MenuExit.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.X), System.Windows.Forms.Keys)
+        Me.MenuExit.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.F4), System.Windows.Forms.Keys)
         Me.MenuExit.Size = New System.Drawing.Size(238, 22)
         Me.MenuExit.Text = "خروج من البرنامج"
         '
