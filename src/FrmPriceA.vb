@@ -73,13 +73,13 @@ Public Class FrmPriceA
                 ' of Rows(0) from picking up old rows.
                 DS.Tables("ACC_Y").Clear()
             End If
-            ' The factor itself is rounded before any price is multiplied by it. With Users_Digits
-            ' = 2, item SolM 1500 and tSolM 1, the True branch gives 1500, while the False branch
-            ' gives 1/1500, which rounds to 0.
+            ' The factor is kept unrounded; only each converted price is rounded to Users_Digits.
+            ' With item SolM 1500 and tSolM 1, the True branch gives 1500 and the False branch
+            ' gives 1/1500.
             If Users_Check(33) = True Then
-                MSolM = Math.Round(MSolM / tSolM, Users_Digits)
+                MSolM = MSolM / tSolM
             Else
-                MSolM = Math.Round(tSolM / MSolM, Users_Digits)
+                MSolM = tSolM / MSolM
             End If
             Dim N As String
             ' N selects the column set: "0" reads Sale01..Sale06, Pur01..Pur06 and LSale1, and "1"
