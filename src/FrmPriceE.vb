@@ -74,12 +74,11 @@ Public Class FrmPriceE
             End If
             ' Users_Check(33) sets the direction of the conversion. With an item rate of 1500 and
             ' a document rate of 1, it gives 1500 / 1 = 1500, otherwise 1 / 1500. The factor
-            ' itself is rounded to Users_Digits before any price uses it, so with 2 digits 1 / 3
-            ' becomes 0.33.
+            ' itself is kept unrounded; only each converted price is rounded to Users_Digits.
             If Users_Check(33) = True Then
-                MSolM = Math.Round(MSolM / tSolM, Users_Digits)
+                MSolM = MSolM / tSolM
             Else
-                MSolM = Math.Round(tSolM / MSolM, Users_Digits)
+                MSolM = tSolM / MSolM
             End If
             ' N picks which of the two unit column sets is read, e.g. Sale01..Sale06 or
             ' Sale11..Sale16.
