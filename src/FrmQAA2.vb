@@ -247,6 +247,7 @@ Public Class FrmQAA2
                     MsgBox("لا تستطيع حذف الإيصال لأنه مصدّر", MsgBoxStyle.Exclamation, STitle)
                     DS.Clear()
                 Else
+                    Err.Clear()
                     If DS.Tables("ACC_D").Rows(0).Item("SSend").ToString = "مرحل" Then
                         Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & DG.Item(0, K.Index).Value, "ACC_E", DS)
                         For I As Integer = 0 To DS.Tables("ACC_E").Rows.Count - 1
@@ -261,6 +262,11 @@ Public Class FrmQAA2
                             End If
                             Application.DoEvents()
                         Next
+                    End If
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        DS.Clear()
+                        Exit For
                     End If
                     Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, K.Index).Value)
                     Data_Delete("ACC_E", " Where [Number] = " & DG.Item(0, K.Index).Value)
