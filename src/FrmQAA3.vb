@@ -325,7 +325,7 @@ Public Class FrmQAA3
             FDate.Value = DS.Tables("ACC_E").Rows(0).Item("SDate").ToString
             TDate.Value = DS.Tables("ACC_E").Rows(DS.Tables("ACC_E").Rows.Count - 1).Item("SDate").ToString
         Else
-            TDate.Value = Now().Date
+            FDate.Value = Now().Date
             TDate.Value = Now().Date
         End If
         '================================
@@ -371,7 +371,7 @@ Public Class FrmQAA3
             FDate.Value = DS.Tables("ACC_E").Rows(0).Item("SDate").ToString
             TDate.Value = DS.Tables("ACC_E").Rows(DS.Tables("ACC_E").Rows.Count - 1).Item("SDate").ToString
         Else
-            TDate.Value = Now().Date
+            FDate.Value = Now().Date
             TDate.Value = Now().Date
         End If
         '================================
