@@ -10,7 +10,7 @@ Public Class FrmQAA4
     End Sub
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim str As String = ""
         If DatabaseType = 0 Then
             str = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
@@ -43,6 +43,10 @@ Public Class FrmQAA4
         ' DS lives as long as the form, so clearing it stops the next print from repeating these
         ' rows.
         DS.Clear()
+        Exit Sub
+ErrHandler:
+        DS.Clear()
+        MessageBox.Show(Err.Description)
 
     End Sub
 
