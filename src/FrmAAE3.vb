@@ -185,7 +185,7 @@ Public Class FrmAAE3
     ''' every change.
     ''' </summary>
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Err_Ref
         If Is_SP = False Then
             Exit Sub
         End If
@@ -197,7 +197,7 @@ Public Class FrmAAE3
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT = New DataTable
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT ACC_B.Number, " & _
@@ -248,6 +248,12 @@ Public Class FrmAAE3
             TQty.Text = "Salesmen Total : 0"
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Err_Ref:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        TQty.Text = "Salesmen Total : 0"
+        Call S_Enabled()
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -310,16 +316,22 @@ Public Class FrmAAE3
         If T_NumRec = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             Call Open_Net()
+            Err.Clear()
             For Each R As DataGridViewRow In DG.SelectedRows
                 ' Columns 0, 1 and 2 give Number, Code and Ras for the three tables, so the column
                 ' order must stay as loaded.
                 Call Data_Delete("ACC_B", " Where [Number] = " & DG.Item(0, R.Index).Value)
+                If Err.Number <> 0 Then Exit For
                 Call Data_Delete("Employee", " Where [Code] = '" & Sql_Text(Convert.ToString(DG.Item(1, R.Index).Value)) & "'")
+                If Err.Number <> 0 Then Exit For
                 Call Data_Delete("ACC_Z", " Where [Ras] = '" & Sql_Text(Convert.ToString(DG.Item(2, R.Index).Value)) & "'")
+                If Err.Number <> 0 Then Exit For
 
                 DG.Rows.RemoveAt(R.Index)
                 Application.DoEvents()
+                Err.Clear()
             Next
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Me.Cursor = Cursors.Default
             Call S_Enabled()
             Call Close_Net()
@@ -344,6 +356,7 @@ Public Class FrmAAE3
         tCodeR = E_UserName.Text
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
+            AddHandler _FrmANE.FormClosed, AddressOf Edit_Closed
             _FrmANE.Show(Me)
         Else
             _FrmANE.ShowDialog(Me)
@@ -364,6 +377,7 @@ Public Class FrmAAE3
         Is_Save(23) = False
         New_Edit(23) = True
         If Users_Check(10) = True Then
+            AddHandler _FrmANE.FormClosed, AddressOf Edit_Closed
             _FrmANE.Show(Me)
         Else
             _FrmANE.ShowDialog(Me)
@@ -372,6 +386,10 @@ Public Class FrmAAE3
         If Is_Save(23) = True Then
             Call Flex_Ref()
         End If
+    End Sub
+
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(23) = True Then Call Flex_Ref()
     End Sub
 
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
@@ -442,6 +460,7 @@ Public Class FrmAAE3
             tCodeR = E_UserName.Text
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) = True Then
+                AddHandler _FrmANE.FormClosed, AddressOf Edit_Closed
                 _FrmANE.Show(Me)
             Else
                 _FrmANE.ShowDialog(Me)
