@@ -12,7 +12,13 @@ Public Class FrmAAE7
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        S1 = " Where [CCode] Like @CCode And [Customer] Like @Customer And [UserName] Like @UserName And [Note] Like @Note And [Shift] Like @Shift"
+        ' An empty box adds no condition, so rows with NULL in that column are still listed.
+        S1 = " Where 1 = 1"
+        If CCode.Text <> "" Then S1 = S1 & " And [CCode] Like @CCode"
+        If Customer.Text <> "" Then S1 = S1 & " And [Customer] Like @Customer"
+        If UserName.Text <> "" Then S1 = S1 & " And [UserName] Like @UserName"
+        If Note.Text <> "" Then S1 = S1 & " And [Note] Like @Note"
+        If Shift.Text <> "" Then S1 = S1 & " And [Shift] Like @Shift"
 
         ' While Is_SP is False, only rows whose Number is 0 are returned.
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
@@ -20,11 +26,11 @@ Public Class FrmAAE7
     End Sub
 
     ''' <summary>
-    ''' Each value is wrapped in % on both sides, so an empty box matches any non-null value and a
-    ''' typed % or _ acts as a wildcard. Rows with NULL in a filtered column never match, because
-    ''' LIKE on NULL is not true.
+    ''' Each value is wrapped in % on both sides, so a typed % or _ acts as a wildcard. An empty
+    ''' box adds no parameter, as Reading_Record adds no placeholder for it.
     ''' </summary>
     Private Sub Add_Filter(ByVal Cmd As IDbCommand, ByVal PName As String, ByVal PValue As String)
+        If PValue = "" Then Exit Sub
         Dim P As IDbDataParameter = Cmd.CreateParameter()
         P.ParameterName = PName
         P.Value = "%" & PValue & "%"
@@ -119,12 +125,12 @@ Public Class FrmAAE7
 
         Reading_Record(SWhere)
 
-        ' The grid is unbound before DT.Clear so it does not react to rows vanishing under it.
+        ' The grid is unbound before DT is replaced, so it does not react to rows vanishing under it.
         DG.DataBindings.Clear()
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT = New DataTable
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & " Order By [CCode]", GSQLConnection)
@@ -219,9 +225,10 @@ Public Class FrmAAE7
 
             For Each Mrow As DataGridViewRow In DG.SelectedRows
                 ' Column 0 is Number, the key of the row.
+                Err.Clear()
                 Data_Delete("Emp_A", " Where [Number] = " & DG.Item(0, Mrow.Index).Value)
 
-                DG.Rows.RemoveAt(Mrow.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(Mrow.Index)
                 System.Windows.Forms.Application.DoEvents()
             Next
 
@@ -250,8 +257,9 @@ Public Class FrmAAE7
         New_Edit(24) = P04.Enabled
         Is_Save(24) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-        ' With ShowDialog, Is_Save is read after the form closes. With Show, it is read at once.
+        ' With Show, the grid is refreshed when the form closes.
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf Edit_Closed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
@@ -268,11 +276,16 @@ Public Class FrmAAE7
         T_NumRec = 0
         Is_Save(24) = False
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf Edit_Closed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
         End If
 
+        If Is_Save(24) = True Then Flex_Ref()
+    End Sub
+
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(24) = True Then Flex_Ref()
     End Sub
 
@@ -324,6 +337,7 @@ Public Class FrmAAE7
             Is_Save(24) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler F.FormClosed, AddressOf Edit_Closed
                 F.Show(Me)
             Else
                 F.ShowDialog(Me)
