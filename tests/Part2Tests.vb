@@ -233,6 +233,20 @@ Public Class Part2Tests
     End Sub
 
     <Fact>
+    Public Sub CustomerList_ASideWithNoBalance_TotalsZero()
+        Open("p2_tot")
+        Customer("C1", "Ann") : Customer("C2", "Bob")
+        Data_Execute("UPDATE [ACC_A] SET [Rased] = 100, [SRased] = 'مدين' WHERE [Code] = 'C1'")
+        Dim L As New FrmAAE2
+        L.Show()
+        Assert.Equal("Debits Balance : 100", L.Maden.Text)
+        L.SName.Text = "Bob"
+        L.P07.PerformClick()
+        Assert.Equal("Debits Balance : 0", L.Maden.Text)
+        L.Close()
+    End Sub
+
+    <Fact>
     Public Sub ReportFromList_SentByMail_InEnglish()
         Open("p2_mail")
         Customer("C1", "Ann")

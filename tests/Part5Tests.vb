@@ -314,6 +314,21 @@ Public Class Part5Tests
     End Sub
 
     <Fact>
+    Public Sub Calculator_KeepsANumberAlone_AndAPointAfterAnOperator()
+        Dim C As New Calculator
+        C.Show()
+        For Each B In {C.Bttn5, C.Bttn05}
+            B.PerformClick()
+        Next
+        Assert.Equal("5", C.LBlDisplay.Text)
+        For Each B In {C.Bttn01, C.Bttn08, C.Bttn5, C.Bttn05}
+            B.PerformClick()
+        Next
+        Assert.Equal("5.5", C.LBlDisplay.Text)
+        C.Close()
+    End Sub
+
+    <Fact>
     Public Sub About_ShowsTheProgramAndTheUser()
         Setup("p5_z3")
         Dim F As New FrmAbout
