@@ -79,7 +79,7 @@ Public Class FrmALA7
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         ' Is_SP stays False while Load fills the combos and sets the filter boxes, so the
         ' TextChanged and SelectedIndexChanged events raised then return here without querying.
         ' The only load-time query is the explicit call once everything is set.
@@ -149,6 +149,8 @@ Public Class FrmALA7
             S_Enabled()
 
         End If
+Flex_End:
+        On Error Resume Next
 
         DG.Columns(1).HeaderText = "رمز المسار"
         DG.Columns(2).HeaderText = "إسم المسار"
@@ -180,6 +182,14 @@ Public Class FrmALA7
             TQty.Text = "عدد المسارات : 0"
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        Call S_Enabled()
+        Resume Flex_End
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
