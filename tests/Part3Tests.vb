@@ -179,11 +179,42 @@ Public Class Part3Tests
         F.Close()
     End Sub
 
+    ''' <summary>A salesman card moved to one without an Employee row saves without touching another's.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub Salesmen_CardWithoutEmployeeRow_LeavesTheOthers(ByVal Lang As Byte)
+        Dim F = Start("p3_a3_emp_" & Lang, Lang)
+        Data_Insert("ACC_B", "[Code], [Name], [Allow], [NoName]", "'3001', 'Sam', 1, False")
+        Data_Insert("ACC_B", "[Code], [Name], [Allow], [NoName]", "'3002', 'Tom', 1, False")
+        Data_Insert("Employee", "[Code], [Mos], [JobType], [UserName]", "'3001', 0, 'فريق الجملة', 'Wholesale Team'")
+        tCodeR = If(Lang = 0, "فريق الجملة", "Wholesale Team") : GSearch(4) = ""
+        T_NumRec = CInt(Scalar("SELECT [Number] FROM [ACC_B] WHERE [Code] = '3001'")) : New_Edit(23) = True
+        Dim C As Form = If(Lang = 0, New FrmANA3, New FrmANE3)
+        C.Show()
+        Click(C, "MoveNext") : Click(C, "CmdSave") : C.Close()
+        Assert.Equal("3001", Scalar("SELECT [Code] FROM [Employee]"))
+        F.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub Routes(ByVal Lang As Byte)
         Dim F = Start("p3_a7_" & Lang, Lang)
         F.MenuA7.PerformClick()
         List_And_Card(Last(), "Customer", Sub(C, N) CType(M(C, "Customer"), Control).Text = N, "[Emp_A]")
+        F.Close()
+    End Sub
+
+    ''' <summary>A new route card opened from a route does not keep its shift.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub Routes_NewCardStartsWithoutTheShown(ByVal Lang As Byte)
+        Dim F = Start("p3_a7_new_" & Lang, Lang)
+        Data_Insert("Emp_A", "[CCode], [Customer], [Shift]", "'1', 'North', 'Morning'")
+        T_NumRec = CInt(Scalar("SELECT [Number] FROM [Emp_A]")) : New_Edit(24) = True
+        Dim C As Form = If(Lang = 0, New FrmANA7, New FrmANE7)
+        C.Show()
+        Answer("No")
+        Click(C, "CmdNew")
+        CType(M(C, "Customer"), Control).Text = "South" : Click(C, "CmdSave") : C.Close()
+        Assert.Equal("", Scalar("SELECT [Shift] FROM [Emp_A] WHERE [Customer] = 'South'"))
         F.Close()
     End Sub
 
@@ -202,6 +233,8 @@ Public Class Part3Tests
                       L.P07.PerformClick()
                       L.DG.CurrentCell = L.DG(1, 0) : L.P04.PerformClick()
                       C = Last()
+                      C.SName.Text = "Food" : C.CmdSave.PerformClick()                          ' another group's name
+                      Assert.Equal(1L, Count("[Stock_W] WHERE [Name] = 'Food'"))
                       C.SName.Text = "Drinks" : C.CmdSave.PerformClick() : C.Close()
                       L.SName.Text = "Drink"
                       Assert.Equal(1, L.DG.RowCount)
