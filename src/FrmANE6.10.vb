@@ -101,11 +101,10 @@ Partial Public Class FrmANE6
                         End If
                     End While
 
-                    ' The loop also leaves i at the last index when the last column itself was
-                    ' just selected, so focus then moves straight on to the first cell of the next
-                    ' row. On the last row that row index is out of range, On Error Resume Next
-                    ' passes over the error, and the cell stays where it is.
-                    If i = (DG2.ColumnCount - 1) Then
+                    ' When no later visible column was found, focus moves on to the first cell of
+                    ' the next row. On the last row that row index is out of range, On Error Resume
+                    ' Next passes over the error, and the cell stays where it is.
+                    If i = (DG2.ColumnCount - 1) And Not DG2.Columns.Item(i).Visible Then
                         DG2.CurrentCell = DG2.Rows(DG2.CurrentRow.Index + 1).Cells(0)
                     End If
                 Else
