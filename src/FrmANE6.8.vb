@@ -11,6 +11,7 @@ Partial Public Class FrmANE6
         T_NumRec = NumRec
         FRM.Tag = 0
         FRM.ShowDialog(Me)
+        FRM.Dispose()
     End Sub
 
     Private Sub CmdBar2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdBar2.Click
@@ -21,6 +22,7 @@ Partial Public Class FrmANE6
         T_NumRec = NumRec
         FRM.Tag = 1
         FRM.ShowDialog(Me)
+        FRM.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
