@@ -92,7 +92,8 @@ Partial Public Class FrmANA6
     Private Sub Is_Older()
         ' Sets Ok for the item code, Oky1 for Serial1 and Oky2 for Serial2. Each is True when no
         ' other item uses that value. All three start True, so an unknown DatabaseType, a blank
-        ' serial, a skipped check or a query that throws under Resume Next leaves its flag True.
+        ' serial or a skipped check leaves its flag True; a query that throws under Resume Next
+        ' sets all three False at the end.
         On Error Resume Next
 
         Ok = True : Oky1 = True : Oky2 = True
@@ -215,6 +216,7 @@ Partial Public Class FrmANA6
                 MySQLCmd.Parameters.Clear()
             End If
         End If
+        If Err.Number <> 0 Then Ok = False : Oky1 = False : Oky2 = False
     End Sub
 
 End Class
