@@ -164,12 +164,16 @@ Partial Public Class FrmANA6
                     Next
                 End With
                 If LCode <> "" And IsChanged Then
+                    ' First-type rows are parked under a placeholder so a swap of the two types
+                    ' keeps them apart.
+                    Dim Temp_Type As String = Chr(1)
                     Data_UpDate("Stock_A", "[CodeG] = '" & SCode.Text & "'", " Where [CodeG] = '" & LCode & "'")
 
                     'Type1 Stock_A
-                    Data_UpDate("Stock_A", "[TypeG1] = '" & Type1.Text & "'", " Where [CodeG] = '" & SCode.Text & "' And [TypeG1] = '" & LType1 & "'")
+                    Data_UpDate("Stock_A", "[TypeG1] = '" & Temp_Type & "'", " Where [CodeG] = '" & SCode.Text & "' And [TypeG1] = '" & LType1 & "'")
                     'Type2 Stock_A
                     Data_UpDate("Stock_A", "[TypeG1] = '" & Type2.Text & "'", " Where [CodeG] = '" & SCode.Text & "' And [TypeG1] = '" & LType2 & "'")
+                    Data_UpDate("Stock_A", "[TypeG1] = '" & Type1.Text & "'", " Where [CodeG] = '" & SCode.Text & "' And [TypeG1] = '" & Temp_Type & "'")
 
                     Data_UpDate("Stock_B", "[Code] = '" & SCode.Text & "'", " Where [Code] = '" & LCode & "'")
 
@@ -179,15 +183,17 @@ Partial Public Class FrmANA6
                     Data_UpDate("Stock_C", "[Code] = '" & SCode.Text & _
                                 "', [Name] = '" & NameA.Text & "'", " Where [NumCode] = 0 And [Number] = " & NumRec)
                     'Type1 Stock_C
-                    Data_UpDate("Stock_C", "[Type] = '" & Type1.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType1 & "'")
+                    Data_UpDate("Stock_C", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType1 & "'")
                     'Type2 Stock_C
                     Data_UpDate("Stock_C", "[Type] = '" & Type2.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType2 & "'")
+                    Data_UpDate("Stock_C", "[Type] = '" & Type1.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'")
 
                     Data_UpDate("Stock_D", "[CodeB] = '" & SCode.Text & "'", " Where [CodeB] = '" & LCode & "'")
                     'Type1 Stock_D
-                    Data_UpDate("Stock_D", "[Type] = '" & Type1.Text & "'", " Where [CodeB] = '" & SCode.Text & "' And [Type] = '" & LType1 & "'")
+                    Data_UpDate("Stock_D", "[Type] = '" & Temp_Type & "'", " Where [CodeB] = '" & SCode.Text & "' And [Type] = '" & LType1 & "'")
                     'Type2 Stock_D
                     Data_UpDate("Stock_D", "[Type] = '" & Type2.Text & "'", " Where [CodeB] = '" & SCode.Text & "' And [Type] = '" & LType2 & "'")
+                    Data_UpDate("Stock_D", "[Type] = '" & Type1.Text & "'", " Where [CodeB] = '" & SCode.Text & "' And [Type] = '" & Temp_Type & "'")
 
                     If SGroup.Text <> "*" Then _
                     Data_UpDate("Stock_G", "[Code] = '" & SCode.Text & _
@@ -195,9 +201,10 @@ Partial Public Class FrmANA6
                                 "', [SGroup] = '" & SGroup.Text & "'", _
                                 " Where [Code] <> '' And [NumCode] = " & NumRec)
                     'Type1 Stock_G
-                    Data_UpDate("Stock_G", "[Type] = '" & Type1.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType1 & "'")
+                    Data_UpDate("Stock_G", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType1 & "'")
                     'Type2 Stock_G
                     Data_UpDate("Stock_G", "[Type] = '" & Type2.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType2 & "'")
+                    Data_UpDate("Stock_G", "[Type] = '" & Type1.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'")
 
                 End If
                 Is_Save(3) = True
