@@ -296,12 +296,18 @@ Public Class Part3Tests
         Assert.Equal(1L, Count("[Stock_A]"))                                           ' a barcode already used
         CType(M(C, "Serial1"), Control).Text = "222" : Click(C, "CmdSave") : C.Close()
         Assert.Equal("Box|Can|5", Scalar("SELECT CONCAT([Type1], '|', [Type2], '|', [Sale01]) FROM [Stock_A] WHERE [Code] = '1002'"))
+        Data_Insert("Stock_B", "[Code], [Stock], [NumNow1]", "'1002', 'A', 0")          ' a store with nothing in it
+        Data_Insert("Stock_B", "[Code], [Stock], [NumNow1]", "'1002', 'B', 5")
+        Data_Insert("Stock_D", "[CodeB], [Type]", "'1002', 'Box'")
         L.SName.Text = "Juice"
         Assert.Equal(1, L.DG.RowCount)
         L.P04.PerformClick()
         C = Last()
+        Assert.Equal("B|5", CType(M(C, "DG1"), DataGridView)(0, 0).Value & "|" & CType(M(C, "DG1"), DataGridView)(7, 0).Value)
+        CType(M(C, "Type1"), Control).Text = "Can" : CType(M(C, "Type2"), Control).Text = "Box"   ' the units swap names
         CType(M(C, "Sale01"), Control).Text = "7" : Click(C, "CmdSave") : C.Close()
         Assert.Equal(7.0, CDbl(Scalar("SELECT [Sale01] FROM [Stock_A] WHERE [Code] = '1002'")))
+        Assert.Equal("Can", Scalar("SELECT [Type] FROM [Stock_D] WHERE [CodeB] = '1002'"))
         L.SName.Text = ""
         Data_Insert("Stock_G", "[Number], [Code], [Qty]", "1, '1001', 2")           ' Cola has a movement
         L.DG.SelectAll() : L.P03.PerformClick()
