@@ -145,8 +145,8 @@ Public Class FrmBAE33
     ''' </summary>
     Private Sub Flex_Ref()
         ' With On Error Resume Next a failing statement is skipped and the next one runs. A failed
-        ' query leaves the grid empty while the header, width and totals steps still run, and the
-        ' cursor is reset either way.
+        ' query is reported and leaves the grid empty while the header, width and totals steps
+        ' still run, and the cursor is reset either way.
         On Error Resume Next
         Me.Cursor = Cursors.WaitCursor
         Call Reading_Record(SWhere)
@@ -163,6 +163,7 @@ Public Class FrmBAE33
         DT1.Clear()
         DT2.Clear()
         YY = -1
+        Sales = 0 : Paid = 0
 
         S3 = "" : S5 = ""
         If Option2.Checked = True Then
@@ -284,6 +285,7 @@ Public Class FrmBAE33
             & QtyOut2 & QtyROut2 & QtyEOut2 & Type2 _
             & SumOut & S2 & IsPaid & SumPaid & " , Max(Employee.Salary) AS E_Salary, Max(ACC_B.FRased) AS B_FRased, Max(ACC_B.Mos) AS B_Mos"
 
+        Err.Clear()
         If DatabaseType = 0 Then
             ' Salesmen are linked by name, so Stock_F_G.SalesMan must equal ACC_B.Name. The inner
             ' joins drop lines with no matching ACC_B, Employee or Stock_A row. The nested
@@ -343,6 +345,11 @@ Public Class FrmBAE33
             End If
             MyDR.Close()
             Call S_Enabled()
+        End If
+
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Err.Clear()
         End If
 
         ' Headers follow STable's column order exactly: director, supervisor, salesman, date, four
