@@ -238,7 +238,7 @@ Public Class FrmBAE2
     DG.DataMember = ""
     DG.ClearSelection()
     DG.DataSource = Nothing
-    DT.Clear()
+    DT = New DataTable
     '-------------------------------------------------------------------------------------
     If DatabaseType = 0 Then
       If Option5.Checked Then
