@@ -213,13 +213,13 @@ Public Class FrmBAE42
         On Error Resume Next
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
-        ' The grid is unbound before DT is cleared, so it is not bound to the table while its rows
-        ' are removed.
+        ' The grid is unbound before DT is replaced, so a changed column choice leaves no old
+        ' columns behind.
         DG.DataBindings.Clear()
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT = New DataTable
         If DatabaseType = 0 Then
             ' SVAT is VAT for CodeInv 6 rows and 0 otherwise. The same expression must also appear
             ' in GROUP BY, and TSFilter has to follow GROUP BY because it holds a HAVING clause.
