@@ -729,12 +729,12 @@ Public Class FrmIAA2
         ' The carried-balance row is written only when the balance is not zero.
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         For X As Integer = 0 To DT2.Rows.Count - 1
-            ' Codes up to 3, and from 11 up, always give one full row. Codes 4 to 10 are expanded
-            ' only when Check02 is set.
+            ' Codes up to 3, code 9, and from 11 up, always give one full row. Codes 4 to 8 and 10
+            ' are expanded only when Check02 is set.
             If DT2.Rows(X).Item("ACC_D_E.Code").ToString <= 3 Then
                 IsInvoice = False
                 Add_To_Ti(1, X, False)
-            ElseIf DT2.Rows(X).Item("ACC_D_E.Code").ToString >= 11 Then
+            ElseIf DT2.Rows(X).Item("ACC_D_E.Code").ToString >= 11 Or DT2.Rows(X).Item("ACC_D_E.Code").ToString = 9 Then
                 IsInvoice = False
                 Add_To_Ti(1, X, False)
             Else
@@ -830,7 +830,7 @@ Public Class FrmIAA2
                         If DT2.Rows(X).Item("ACC_D_E.Code").ToString <= 3 Then
                             IsInvoice = False
                             Add_To_Ti(1, X, True)
-                        ElseIf DT2.Rows(X).Item("ACC_D_E.Code").ToString >= 11 Then
+                        ElseIf DT2.Rows(X).Item("ACC_D_E.Code").ToString >= 11 Or DT2.Rows(X).Item("ACC_D_E.Code").ToString = 9 Then
                             IsInvoice = False
                             Add_To_Ti(1, X, True)
                         Else
