@@ -878,6 +878,7 @@ Public Class FrmIAA2
                     DT2.Clear()
                     TDataRc.Close()
                     Y += 1
+                    SDataBase = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
