@@ -290,7 +290,7 @@ Public Class FrmIAA2
                         S5 = "UPrice"
                         ' For Sam 3 the voucher gets no other row. When no lines are found, this
                         ' one summary row keeps the entry and its amount on the statement.
-                        If DS.Tables(S6).Rows.Count = 0 And Check03.Checked = False Then
+                        If (Not DS.Tables.Contains(S6) OrElse DS.Tables(S6).Rows.Count = 0) And Check03.Checked = False Then
                             .AddNew()
                             CN += 1
                             .Fields("Number").Value = CN
