@@ -229,6 +229,18 @@ Public Class Part6Tests
         Next
     End Sub
 
+    ''' <summary>With no credit balance in view, the customers list shows credits of 0, not an earlier figure.</summary>
+    <Fact>
+    Public Sub CustomersList_NoCreditBalance_ShowsZeroCredits()
+        For Lang As Byte = 0 To 1
+            Dim F = Open("MenuB1", Lang)
+            Dim Daen As ToolStripItem = F.GetType().GetProperty("Daen", Flags).GetValue(F)
+            Daen.Text = "9" : Refresh(F)
+            Assert.EndsWith(": 0", Daen.Text)
+            F.Close()
+        Next
+    End Sub
+
     ''' <summary>A new database's item statement: the quantities in and out under In and Out, and their sums in the footer.</summary>
     <Fact>
     Public Sub ItemStatement_NewDatabase_QuantitiesUnderInAndOut()
