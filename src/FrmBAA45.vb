@@ -4,6 +4,7 @@ Imports ADODB
 Public Class FrmBAA45
     Dim R1 As Double, S1 As String
     Dim CN As Integer
+    Dim MoveFailed As Boolean
     Dim DS As New DataSet, DT1 As New DataTable
     Dim Adapt As New SqlDataAdapter, TDataRc As New Recordset
     Dim AAdapt As New OleDbDataAdapter
@@ -134,6 +135,7 @@ Public Class FrmBAA45
 
         S1 = ""
         CN = 0
+        MoveFailed = False : Err.Clear()
         ' dbTemp is closed first if it is already open, so that Open does not fail on a second
         ' run.
         If dbTemp.State = ADODB.ObjectStateEnum.adStateOpen Then dbTemp.Close()
@@ -255,6 +257,7 @@ Public Class FrmBAA45
             DT1.Load(MyDR)
             MyDR.Close()
         End If
+        If Err.Number <> 0 Or TDataRc.State <> 1 Then MoveFailed = True
 
         For J = 0 To DT1.Rows.Count - 1
             Add_To_Ti(1, J)
@@ -285,6 +288,7 @@ Public Class FrmBAA45
                         Create_Tables(TTi1, 1)
                     End If
 
+                    Err.Clear()
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
                     If DatabaseType = 0 Then
                         ' Older databases get no date-range filter. "[Number] > 0" is there so
@@ -349,7 +353,7 @@ Public Class FrmBAA45
                         DT1.Load(OldMyDR)
                         OldMyDR.Close()
                     End If
-
+                    If Err.Number <> 0 Or TDataRc.State <> 1 Then MoveFailed = True
 
                     For J = 0 To DT1.Rows.Count - 1
                         Add_To_Ti(1, J)
@@ -522,6 +526,11 @@ Public Class FrmBAA45
         MoveAC()
         CmdOk.Enabled = True
         Me.Text = "حركة مجموعة محددة ..."
+        If MoveFailed Then
+            MsgBox("تعذر تحميل بيانات الكشف.", MsgBoxStyle.Critical)
+            Me.DialogResult = Windows.Forms.DialogResult.None
+            Exit Sub
+        End If
 
         ' Selections are stored in shared variables before the results window opens.
         tColor = Me.SCode.Text & " - " & Me.SName.Text
