@@ -405,7 +405,9 @@ Public Class FrmBAE45
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         Dim F As New FrmBNE45
         ' The temp tables must be filled before the report opens.
+        CmdOk.Enabled = False
         MoveAC()
+        CmdOk.Enabled = True
         Text = "Group Statement ..."
         If MoveFailed Then
             MsgBox("The statement data could not be loaded.", MsgBoxStyle.Critical)
@@ -422,6 +424,7 @@ Public Class FrmBAE45
             F.Show(Me)
         Else
             F.ShowDialog(Me)
+            F.Dispose()
         End If
     End Sub
 
