@@ -240,6 +240,7 @@ Public Class FrmBAA46
                     DT1.Clear()
                     TDataRc.Close()
                     TRecords = TRecords + 1
+                    DataBaseName = ""
                     If DatabaseType = 0 Then
                         ' This reuses the command and open connection from the query above, so it
                         ' has to run before the connections are closed further down.
@@ -376,7 +377,9 @@ Public Class FrmBAA46
         ' through shared variables: tColor holds the account code and name, tCodeR the currency
         ' and tMensure the salesperson.
         Dim FrmView As New FrmBNA46
+        CmdOk.Enabled = False
         Call MoveAC()
+        CmdOk.Enabled = True
         Me.Text = "حركة مستودع محدد ..."
         If MoveFailed Then FrmView.Dispose() : Exit Sub
         tColor = SCode.Text & " - " & SName.Text : tCodeR = SMoney.Text : tGroup = SStock.Text
