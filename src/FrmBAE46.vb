@@ -259,6 +259,8 @@ Public Class FrmBAE46
                     TDataRc.Close()
 
                     BB += 1
+                    ' A missing or empty next name only ends the walk; it fails no statement.
+                    OldDataBase = "" : Dim Kept As Exception = FailErr
                     ' Reuses the command of the current DatabaseType against the archive
                     ' connection just queried.
                     If DatabaseType = 0 Then
@@ -280,6 +282,7 @@ Public Class FrmBAE46
                         OldDataBase = OldMyDR.Item("SDataBase")
                         OldMyDR.Close()
                     End If
+                    FailErr = Kept
 
                 Else
                     ' BB counts successful passes. A failure on the first pass leaves it at -1, so
@@ -421,12 +424,15 @@ MoveAC_Err:
         Dim FrmBNE46 As New FrmBNE46
         ' The temp tables are filled before the report form opens. The values below reach it
         ' through shared variables.
+        CmdOk.Enabled = False
         Try
             MoveAC()
         Catch ex As Exception
             Me.Text = "Warehouse Statement ..."
             MsgBox(ex.Message)
             Exit Sub
+        Finally
+            CmdOk.Enabled = True
         End Try
         Me.Text = "Warehouse Statement ..."
 
