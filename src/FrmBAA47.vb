@@ -246,6 +246,7 @@ Public Class FrmBAA47
         ' The grid is detached before the shared DataTable is cleared and refilled, so each
         ' refresh replaces the previous result.
         DT.Clear()
+        DT.Columns.Clear()
         '---------------------------------------------
         If Users_Check(11) = False Then
             STable = Replace(STable, "Type, ", "Max(Type) AS Type , ")
@@ -306,9 +307,11 @@ Public Class FrmBAA47
             S1 = Replace(S1, "[Pay], ", "")
         End If
         '---------------------------------------------
+        Err.Clear()
         If DatabaseType = 0 Then '------------------ÊÍãíá ÇáÈíÇäÇÊ ÝíSQL ÓÜÑÝÑ-----------------------
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -317,6 +320,7 @@ Public Class FrmBAA47
             If DatabaseType = 1 Then
                 AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
                 DT.Load(AccessDR)
                 DG.DataSource = DT
                 AccessDR.Close()
@@ -327,6 +331,7 @@ Public Class FrmBAA47
                     S2 = Replace_MySql(S2)
                     MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader
+                    If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
                     DT.Load(MyDR)
                     DG.DataSource = DT
                     MyDR.Close()
