@@ -194,6 +194,7 @@ Public Class FrmBAE49
             S1 = Replace(S1, " Group By [Stock], [Pay]", " Group By [Stock]")
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand(S1 & S2, GSQLConnection)
             Call Add_Params(GSQLCmd)
@@ -224,6 +225,7 @@ Public Class FrmBAE49
 
             Call S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
         SumIn1.Text = "Purchases Value : 0"
         SumIn2.Text = "Sales Cost : 0"
         SumOut.Text = "Sales Value : 0"
