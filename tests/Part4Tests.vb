@@ -445,6 +445,34 @@ Public Class Part4Tests
         Assert.Equal(20.0, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F]")))
     End Sub
 
+    ''' <summary>
+    ''' The price list (F4 on a line's price) of an item in a currency whose rate is 1500 times the
+    ''' document's, either way round of option 33, shows its consumer price 3000 converted: 2, not 0.
+    ''' </summary>
+    <Fact>
+    Public Sub PriceList_ConvertsAFarRate()
+        Fixture("i26_price")
+        Row("ACC_Y", "[Money] = 'دولار', [RMoney] = 'USD', [SolM] = 1")
+        Data_UpDate("Stock_A", "[Money] = 'دولار', [Sale06] = 3000", " Where [Code] = 'I1'")
+        gStr = "I1" : gStr1 = "قطعة" : tCode = "" : tMoney = "ليرة"
+        Dim Keep As Boolean = Users_Check(33)
+        Try
+            For Each Case_ As Double() In {New Double() {0, 1500, 1}, New Double() {1, 1, 1500}}
+                Users_Check(33) = (Case_(0) = 1) : tSolM = Case_(2)
+                Data_UpDate("ACC_Y", "[SolM] = " & Case_(1), " Where [Money] = 'دولار'")
+                For Lang As Byte = 0 To 1
+                    Dim F As Form = If(Lang = 0, New FrmPriceA, CType(New FrmPriceE, Form))
+                    F.Show()
+                    Dim L As ListBox = Member(F, "List1")
+                    Assert.Contains(If(Lang = 0, "المستهلك = 2", "Consumer Price = 2"), L.Items.Cast(Of Object).Select(Function(I) I.ToString))
+                    F.Close()
+                Next
+            Next
+        Finally
+            Users_Check(33) = Keep
+        End Try
+    End Sub
+
     '''
     ''' <summary>
     ''' The cash point reads the store's count of a scanned item (its card has a colour, so its stock
