@@ -131,6 +131,24 @@ Public Class Part6Tests
         Next
     End Sub
 
+    ''' <summary>Total movement of groups and of stores open with Pay off: a sale of the other Pay joins its group's, and its store's, one row.</summary>
+    <Fact>
+    Public Sub GroupAndStoreTotals_PayOff_OneRowAGroup()
+        Seed()
+        Data_UpDate("Stock_F", "[Pay] = 'تالفة', [PayE] = 'InValid'", " Where [NumInv] = '2' And [CodeInv] = 0")
+        Try
+            For Lang As Byte = 0 To 1
+                For Each Menu As String In {"MenuB48", "MenuB49"}
+                    Dim F = Open(Menu, Lang)
+                    Assert.Equal(If(Menu = "MenuB48", 2, 1), CType(Find(F, "DG"), DataGridView).RowCount)
+                    F.Close()
+                Next
+            Next
+        Finally
+            Data_UpDate("Stock_F", "[Pay] = 'صالحة', [PayE] = 'Valid'", " Where [NumInv] = '2' And [CodeInv] = 0")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ProfitsByCustomer_FilterByCodeDatesAndFilterDialog()
         Dim F = Open("MenuB52", 0)
