@@ -149,6 +149,22 @@ Public Class Part6Tests
         End Try
     End Sub
 
+    ''' <summary>Total movement of items, a field added to its layout while open: the record number, which opens the item, stays the last column.</summary>
+    <Fact>
+    Public Sub ItemTotals_FieldAdded_RecordNumberStaysLast()
+        Seed()
+        For Lang As Byte = 0 To 1
+            Dim N As Integer = If(Lang = 0, 32, 132)
+            Data_UpDate("List", "[Table_Number] = " & -N, " Where [Table_Number] = " & N & " And [Field_Name] = 'SG_SolRet'")
+            Dim F = Open("MenuB47", Lang)
+            Data_UpDate("List", "[Table_Number] = " & N, " Where [Table_Number] = " & -N)
+            F.GetType().GetMethod("Get_Fields", Flags).Invoke(F, Nothing) : Refresh(F)
+            Dim DG As DataGridView = Find(F, "DG")
+            Assert.Equal("G_NumCode", DG.Columns(DG.ColumnCount - 1).Name)
+            F.Close()
+        Next
+    End Sub
+
     <Fact>
     Public Sub ProfitsByCustomer_FilterByCodeDatesAndFilterDialog()
         Dim F = Open("MenuB52", 0)
