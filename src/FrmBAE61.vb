@@ -233,6 +233,7 @@ Public Class FrmBAE61
         DG.DataSource = Nothing
 
         DT.Clear()
+        DT.Columns.Clear()
 
         ' When a column's checkbox is off, it is wrapped in Max() in the select list and later
         ' removed from Group By, so rows differing only in that column merge. The wrapper ends in
@@ -303,6 +304,7 @@ Public Class FrmBAE61
             S1 = Replace(S1, "[Pay], ", "", , , CompareMethod.Binary)
         End If
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand(S1 & S2, GSQLConnection)
             Add_Params(GSQLCmd)
@@ -311,6 +313,7 @@ Public Class FrmBAE61
             DG.DataSource = DT
             GDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -321,6 +324,7 @@ Public Class FrmBAE61
             DG.DataSource = DT
             AccessDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -334,6 +338,7 @@ Public Class FrmBAE61
             DG.DataSource = DT
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         End If
