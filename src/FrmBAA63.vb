@@ -328,6 +328,7 @@ Public Class FrmBAA63
         STable = "[G_NumCode]" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & " , Stock_F_G.Code, Stock_F_G.Name, [NameE], NumCode"
 
 
+        Err.Clear()
         If DatabaseType = 0 Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & _
@@ -346,6 +347,7 @@ Public Class FrmBAA63
                 DG.DataSource = DT3
             End If
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
 
@@ -367,6 +369,7 @@ Public Class FrmBAA63
                 DG.DataSource = DT3
             End If
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
 
@@ -396,6 +399,7 @@ Public Class FrmBAA63
                 DG.DataSource = DT3
             End If
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
