@@ -268,6 +268,7 @@ Public Class FrmBAA65
         ' loop and the width loop, and NumCode must stay last.
         STable = S1 & "Stock_F_G.SGroup" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & _
         " , Stock_F_G.Code, Stock_F_G.Name, NumCode"
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
             SWhere & SGroupBy & " Order By Stock_F_G.SGroup, Stock_F_G.Code", GSQLConnection)
@@ -281,6 +282,7 @@ Public Class FrmBAA65
                 GDR = GSQLCmd.ExecuteReader
                 DT3.Load(GDR) : DG.DataSource = DT3
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             GDR.Close() : S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
@@ -295,6 +297,7 @@ Public Class FrmBAA65
                 AccessDR = AccessCmd.ExecuteReader
                 DT3.Load(AccessDR) : DG.DataSource = DT3
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             AccessDR.Close() : S_Enabled()
         ElseIf DatabaseType = 2 Then
             ' SWhere was already passed through Replace_MySql in Reading_Record. Only STable and
@@ -314,6 +317,7 @@ Public Class FrmBAA65
                 MyDR = MySQLCmd.ExecuteReader
                 DT3.Load(MyDR) : DG.DataSource = DT3
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             MyDR.Close() : S_Enabled()
         End If
         If S1 <> "" Then
@@ -365,6 +369,7 @@ Public Class FrmBAA65
         ' Totals reset to 0 here and are overwritten only when the grid has rows.
         SQtyOut.Text = "كمية المبيع : 0" : SSumOut.Text = "قيمة المبيع : 0"
         SSumCost.Text = "كلفة المبيع : 0" : SSolRet.Text = "قيمة الربح : 0"
+        Err.Clear()
         If DG.RowCount > 0 Then
             If DatabaseType = 0 Then
                 ' This sums the grouped rows by running the same grouped query as a derived table.
@@ -418,6 +423,7 @@ Public Class FrmBAA65
                 MyDR.Close()
             End If
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -585,6 +591,7 @@ Public Class FrmBAA65
                 Case DialogResult.OK, DialogResult.Yes
                     F_Code.Text = Frm.DG(1, Frm.DG.CurrentRow.Index).Value
             End Select
+            Frm.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Flex_Ref()
         End If
@@ -599,6 +606,7 @@ Public Class FrmBAA65
                 Case DialogResult.OK, DialogResult.Yes
                     T_Code.Text = Frm.DG(1, Frm.DG.CurrentRow.Index).Value
             End Select
+            Frm.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Flex_Ref()
         End If
