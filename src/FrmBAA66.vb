@@ -286,6 +286,7 @@ Public Class FrmBAA66
         ' after it.
         STable = "NumCode , Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup" & S3 & S2 & _
                  QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
                                       SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup", GSQLConnection)
@@ -306,6 +307,7 @@ Public Class FrmBAA66
                 DG.DataSource = DT3
             End If
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
@@ -324,6 +326,7 @@ Public Class FrmBAA66
                 DG.DataSource = DT3
             End If
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             STable = Replace_MySql(STable)
@@ -345,6 +348,7 @@ Public Class FrmBAA66
                 DG.DataSource = DT3
             End If
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
