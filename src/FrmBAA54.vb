@@ -214,7 +214,7 @@ Public Class FrmBAA54
         DG.ClearSelection()
         DG.DataSource = Nothing
 
-        DT.Clear()
+        DT = New DataTable
 
         If DatabaseType = 0 Then
 
