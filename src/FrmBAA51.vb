@@ -77,6 +77,7 @@ Public Class FrmBAA51
         Reading_Record(SWhere)
         DG.DataSource = Nothing : DS = New DataSet
         Read_To_DataSet("SELECT 0, " & STable & " FROM " & FTable & SWhere & " Group By " & SGroupBy & TSFilter & " Order By " & SGroupBy, "Profits", DS)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
         DG.DataSource = DS.Tables("Profits")
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         P06.Enabled = DG.RowCount > 0 And Users_CheckL(164) : P09.Enabled = P06.Enabled
