@@ -165,6 +165,24 @@ Public Class Part6Tests
         Next
     End Sub
 
+    ''' <summary>A refresh on a lost connection says so, not an empty report as if nothing matched.</summary>
+    <Theory>
+    <InlineData("MenuB61")>
+    <InlineData("MenuB62")>
+    <InlineData("MenuB63")>
+    <InlineData("MenuB65")>
+    <InlineData("MenuB66")>
+    <InlineData("MenuB7")>
+    Public Sub Report_LostConnection_ShowsTheError(ByVal Menu As String)
+        For Lang As Byte = 0 To 1
+            Dim F As Form = Open(Menu, Lang)
+            MySQLConnection.Close() : Answer()
+            Refresh(F) : Open_Net()
+            Assert.NotEqual("", Unexpected)
+            F.Close()
+        Next
+    End Sub
+
     <Fact>
     Public Sub ProfitsByCustomer_FilterByCodeDatesAndFilterDialog()
         Dim F = Open("MenuB52", 0)
