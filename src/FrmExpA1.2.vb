@@ -54,7 +54,7 @@ Partial Public Class FrmExpA1
                 ElseIf CBool(DR.Item("OnComputerServer")) Then
                     tSrvrConnectionString = "Data Source=" + DR.Item("ServerIPAddress") + ";Network Library=" & "DBMSSOCN;User Id=" & DR.Item("UserName") & ";Password=" & DR.Item("UserPassword") & ";"
                 Else
-                    tSrvrConnectionString = "Data Source=" + DR.Item("ServerIPAddress") + "\SQLExpress;Integrated " & "Security=SSPI;User Id=" & DR.Item("UserName") & ";Password=" & DR.Item("UserPassword") & ";"
+                    tSrvrConnectionString = "Data Source=" + DR.Item("ServerIPAddress") + "\SQLExpress;User Id=" & DR.Item("UserName") & ";Password=" & DR.Item("UserPassword") & ";"
                 End If
                 ' Each prefix ends in ";", so the catalog is added as its own key, e.g.
                 ' "...Password=p;Initial Catalog=Shop;".
