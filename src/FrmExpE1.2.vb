@@ -57,7 +57,7 @@ Partial Public Class FrmExpE1
                 ElseIf DR("OnComputerServer") Then
                     tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + ";Network Library=" & "DBMSSOCN;User Id=" & DR("UserName") & ";Password=" & DR("UserPassword") & ";"
                 Else
-                    tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + "\SQLExpress;Integrated " & "Security=SSPI;User Id=" & DR("UserName") & ";Password=" & DR("UserPassword") & ";"
+                    tSrvrConnectionString = "Data Source=" + DR("ServerIPAddress") + "\SQLExpress;User Id=" & DR("UserName") & ";Password=" & DR("UserPassword") & ";"
                 End If
 
                 ' The server part ends with ";", so the catalog can be appended directly.
