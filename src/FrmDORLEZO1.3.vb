@@ -2,7 +2,7 @@ Partial Public Class FrmDORLEZO1
     Inherits System.Windows.Forms.Form
 
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo S_Save_Failed
         Open_Net()
         Data_UpDate("Constants", "[Check0] = " & Change_To_String(Check0.Checked) _
         & ", [Check1] = " & Change_To_String(Check1.Checked) _
@@ -187,5 +187,9 @@ Partial Public Class FrmDORLEZO1
         Users_EmpChk(98) = List3.GetItemChecked(1)
         Users_EmpChk(99) = List2.GetItemChecked(5)
         Users_EmpChk(100) = List3.GetItemChecked(2)
+        Exit Sub
+S_Save_Failed:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Close_Net()
     End Sub
 End Class
