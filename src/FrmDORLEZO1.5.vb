@@ -50,6 +50,7 @@ Partial Public Class FrmDORLEZO1
             Read_Card()
             NumRec = T_NumRec
         End If
+        UserForm.Dispose()
     End Sub
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
         'עדכון נתוני המשתמש בגיליון ובמסד הנתונים
