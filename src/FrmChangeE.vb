@@ -276,6 +276,8 @@ Public Class FrmChangeE
         ' pick the value editor and the default value.
         Types_List.SelectedIndex = List1.SelectedIndex
         Field_List.SelectedIndex = List1.SelectedIndex
+        ' No formula is active while Read_List2 resets the input box.
+        ComboBox1.SelectedIndex = -1
         Read_List2()
         ComboBox1.Items.Clear()
         ComboBox1.Items.Add("= Fixed Value")
