@@ -409,9 +409,8 @@ Public Class FrmChangeA
         End Select
     End Sub
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' With Resume Next, an update that fails does not stop the ones after it. DialogResult.Yes
-        ' is still set and the form still closes.
-        On Error Resume Next
+        ' A failing step stops the remaining updates, reports the error and leaves the dialog open.
+        On Error GoTo UpdateFailed
 
         ' Only Yes applies the change. No and Cancel both leave the dialog open and the table
         ' untouched.
@@ -430,9 +429,8 @@ Public Class FrmChangeA
                     Dim RMoney As String = ""
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(List2.Text, "'", "''") & "'"
-                        ' If no ACC_Y row matches, Read returns False and reading Item fails. The
-                        ' assignment is skipped, Close still runs, and RMoney stays "" before it
-                        ' is written.
+                        ' If no ACC_Y row matches, Read returns False and reading Item fails,
+                        ' which stops the change before RMoney is written.
                         GDR = GSQLCmd.ExecuteReader() : GDR.Read() : RMoney = GDR.Item("RMoney") : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(List2.Text, "'", "''") & "'"
@@ -451,6 +449,10 @@ Public Class FrmChangeA
 
             Me.DialogResult = Windows.Forms.DialogResult.Yes : Me.Close()
         End If
+        Exit Sub
+UpdateFailed:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        Close_Net()
     End Sub
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel : Me.Close()
