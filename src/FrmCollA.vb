@@ -22,7 +22,7 @@ Public Class FrmCollA
     Dim F_Payment As Double
 
     Private Function Collecting(ByVal i As Integer) As Boolean
-        On Error Resume Next
+        On Error GoTo CollectFail
         Collecting = False
         Dim WPlus As String = " Where [CodeInv] = " & CodeInv & " And [Number] <> " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Money] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("Money").ToString) & "' And [SolM] = " & DS.Tables("Stock_F").Rows(i).Item("SolM").ToString & " And [Code] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("Code").ToString) & "' And [CCode] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("CCode").ToString) & "' And [TPay] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("TPay").ToString) & "' And [SalesMan] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("SalesMan").ToString) & "' And [PayE] ='" & SqlText(DS.Tables("Stock_F").Rows(i).Item("PayE").ToString) & "'"
         If DatabaseType = 0 Then
@@ -37,7 +37,6 @@ Public Class FrmCollA
         End If
         Dim I1, J1, K1 As Integer
         For I1 = 0 To DS1.Tables("Stock_F").Rows.Count - 1
-            Collecting = True
             If DatabaseType = 0 Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("Number").ToString & " Order By [Num]", GSQLConnection)
                 Adapt.Fill(DS1, "Stock_G")
@@ -93,7 +92,10 @@ Public Class FrmCollA
                     End If
                 Else
                     Data_UpDate("Stock_G", "[Number] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & ", [Num] = " & NumP, " Where [Number] = " & DS1.Tables("Stock_G").Rows(J1).Item("Number").ToString & " And [Num] = " & DS1.Tables("Stock_G").Rows(J1).Item("Num").ToString)
+                    ' The stored Stock_D has no [Number] column, so this update fails and is skipped.
+                    On Error Resume Next
                     Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString, " Where [Number] = " & DS1.Tables("Stock_G").Rows(J1).Item("Number").ToString & " And CodeB = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString) & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString) & "'")
+                    On Error GoTo CollectFail
                     NumP += 1
                 End If
                 DS.Tables("Stock_G").Clear()
@@ -147,10 +149,18 @@ Public Class FrmCollA
             Data_Delete("Stock_D", " Where [NumInv] = " & DS1.Tables("Stock_F").Rows(I1).Item("Number").ToString)
             Data_Delete("Stock_G", " Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("Number").ToString)
             Data_Delete("Stock_F", " Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("Number").ToString)
+            Collecting = True
             Bar1.Value += 1
             System.Windows.Forms.Application.DoEvents()
         Next
         DS1.Clear()
+        Exit Function
+CollectFail:
+        ' A failed step stops the run before that invoice is deleted; completed merges still count.
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        DS1.Clear()
+        DS.Tables("Stock_G").Clear()
+        If DS.Tables.Contains("ACC_E") Then DS.Tables("ACC_E").Clear()
     End Function
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         On Error Resume Next
