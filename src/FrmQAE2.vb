@@ -332,6 +332,7 @@ Public Class FrmQAE2
                     MsgBox("You can't delete, because it was exported", MsgBoxStyle.Exclamation, STitle)
                     DS.Clear()
                 Else
+                    Err.Clear()
                     ' Only entries whose SSend equals this marker string have balances to reverse.
                     If DS.Tables("ACC_D").Rows(0)("SSend").ToString = "مرحل" Then
                         Call Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & DG.Item(0, RT.Index).Value, "ACC_E", DS)
@@ -350,6 +351,11 @@ Public Class FrmQAE2
                             End If
                             Application.DoEvents()
                         Next
+                    End If
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        DS.Clear()
+                        Exit For
                     End If
                     ' The deletes come after the reversal loop because that loop reads the ACC_E
                     ' rows being removed here.
