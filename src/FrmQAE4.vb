@@ -6,8 +6,8 @@ Public Class FrmQAE4
     End Sub
 
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdOk.Click
-        ' A failing read or print does not stop later steps, so DS.Clear still runs.
-        On Error Resume Next
+        ' A failing read or print stops the report and is shown; DS is still cleared.
+        On Error GoTo ErrHandler
         Dim W1 As String = ""
         If DatabaseType = 0 Then
             W1 = " Where E_Date Between '" & Format(FDate.Value, "M/d/yyyy") & "' And '" & Format(TDate.Value, "M/d/yyyy") & "'"
@@ -35,6 +35,10 @@ Public Class FrmQAE4
         Call ClassReportE.Print_Crystal(DS, 107, True)
         ' Empties the form-level DataSet so the next click starts without these rows.
         DS.Clear()
+        Exit Sub
+ErrHandler:
+        DS.Clear()
+        MessageBox.Show(Err.Description)
     End Sub
     Private Sub FrmQAE4_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         FDate.Value = Now.Date
