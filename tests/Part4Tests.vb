@@ -258,6 +258,31 @@ Public Class Part4Tests
         L.Close()
     End Sub
 
+    ''' <summary>Three cash sales of one day collected into one: the voucher takes each sale's amount once.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub PointOfSale_CollectedIntoOneInvoice(ByVal Lang As Byte)
+        Fixture("p4_i2c_" & Lang) : xLang = Lang
+        Data_UpDate("Emp_Users", "[U88] = False, [U100] = False", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As Form = If(Lang = 0, New FrmSAA2, CType(New FrmSAE2, Form))
+        L.Show()
+        For Each Code As String In {"I1", "I2", "I1"}
+            List(L, 0)
+            Dim F As Form = Opened()
+            Ctl(F, "BBarCode").Text = Code
+            Click(F, "CmdCash", "Yes", If(Lang = 0, "طباعة", "Print"))
+            F.Close()
+        Next
+        F_Date = Now.Date.AddDays(-7) : T_Date = Now.Date.AddDays(7) : FoFo = 8       ' as the list's P10 sets them
+        Dim C As Form = If(Lang = 0, New FrmCollA, CType(New FrmCollE, Form))
+        C.Show()
+        Click(C, "CmdOk", "Yes")
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM [Stock_F]")))
+        Assert.Equal(45.0, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F]")))
+        Assert.Equal(90.0, CDbl(Scalar("SELECT [Maden] FROM [ACC_D]")))      ' the sales and the payments of 45
+        L.Close()
+    End Sub
+
     ''' <summary>Each statement command of menu I opens its list or, without the list right, the statement itself.</summary>
     <Theory, InlineData(0), InlineData(1)>
     Public Sub MenuI_OpensListOrStatementByRight(ByVal Lang As Byte)
