@@ -202,7 +202,7 @@ Public Class Part2Tests
         Customer("", "Head")
         Point("ConnectionExport", "p2_dst")
         Dim F As FrmMain = Open("p2_exp")
-        Customer("C9", "Ann")
+        Customer("C9", "Ann") : Customer("C8", "O'Neil")
         xLang = 1
         Try
             Reply("Ok")
@@ -215,6 +215,7 @@ Public Class Part2Tests
         NewDatabase("p2_dst2")
         GeneralConnection("p2_dst", False)
         Assert.Equal("Ann", Scalar("SELECT [Name] FROM [ACC_A] WHERE [Code] = 'C9'"))
+        Assert.Equal("O'Neil", Scalar("SELECT [Name] FROM [ACC_A] WHERE [Code] = 'C8'"))
     End Sub
 
     <Fact>
@@ -428,7 +429,7 @@ Public Class Part2Tests
         NewDatabase("i22_dst")
         Customer("", "Head")
         Dim F As FrmMain = Open("i22_exp")
-        Customer("C9", "Ann")
+        Customer("C9", "Ann") : Customer("C8", "O'Neil")
         Data_Execute("UPDATE [Stock_A] SET [Code] = 'I1', [NameA] = 'Tea' WHERE [Number] = @P0", Add_Rec_Empty(1, "Stock_A"))
         SALES.My.MyProject.Forms.FrmExpA1.CheckBox2.Checked = True
         ' OnForms closes what its act leaves open: a name the server can't find fails here, not hangs.
@@ -447,6 +448,21 @@ Public Class Part2Tests
         F.MenuF9.PerformClick()
         Assert.Equal("Ann", Scalar("SELECT [Name] FROM [i22_dst].[ACC_A] WHERE [Code] = 'C9'"))
         Assert.Equal("Tea", Scalar("SELECT [NameA] FROM [i22_dst].[Stock_A] WHERE [Code] = 'I1'"))
+        Assert.Equal("O'Neil", Scalar("SELECT [Name] FROM [i22_dst].[ACC_A] WHERE [Code] = 'C8'"))
+    End Sub
+
+    <Fact>
+    Public Sub ExportSalesInvoices_KeepsThePaidAmount_MarksThemSent()
+        NewDatabase("i26_dst")
+        Point("ConnectionExport", "i26_dst")
+        Dim F As FrmMain = Open("i26_exp")
+        Dim N As Integer = Add_Rec_Empty(5, "Stock_F"), Q As Integer = Add_Rec_Empty(12, "ACC_D")
+        Data_UpDate("Stock_F", "[NumInv] = '1', [CodeInv] = 0, [NoInv] = 'مبيعات', [NoInvE] = 'Sales', [SolNet] = 300, [SolPay] = 100, [SolD] = 20, [Money] = 'دينار', [SolM] = 1, [NumRec] = " & Q, " Where [Number] = " & N)
+        SALES.My.MyProject.Forms.FrmExpA1.CheckBox3.Checked = True
+        Reply("موافق")
+        F.MenuF9.PerformClick()
+        Assert.Equal(100.0, CDbl(Scalar("SELECT [SolPay] FROM [i26_dst].[Stock_F] WHERE [NumInv] = '1'")))
+        Assert.Equal(-1L, CLng(Scalar("SELECT [CPay] FROM [Stock_F]")))
     End Sub
 
     <Fact>
