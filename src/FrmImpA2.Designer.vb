@@ -48,7 +48,7 @@ Partial Class FrmImpA2
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
         Me.TableLayoutPanel1.Controls.Add(Me.CmdServer, 0, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.CmdOk, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CmdOk, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.CmdCancel, 2, 0)
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(235, 240)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
