@@ -249,7 +249,7 @@ Public Class FrmBAA41
         DT1.Clear()
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear() : DT.Reset()
+        DT = New DataTable
 
         If IsSerial = True Then
             If DatabaseType = DBType.SqlServer Then

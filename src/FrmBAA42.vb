@@ -235,7 +235,7 @@ Public Class FrmBAA42
         ' The binding, DataSource and DT are cleared before loading so the grid never shows rows
         ' from the previous query.
         DG.DataBindings.Clear()
-        DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear() : DT = New DataTable
+        DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT = New DataTable
         If DatabaseType = 0 Then
             ' TSFilter is a HAVING clause, so it must come after GROUP BY and before ORDER BY.
             ' SVAT carries VAT only for CodeInv 6 and is 0 for all other rows.

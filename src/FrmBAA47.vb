@@ -243,10 +243,9 @@ Public Class FrmBAA47
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        ' The grid is detached before the shared DataTable is cleared and refilled, so each
-        ' refresh replaces the previous result.
-        DT.Clear()
-        DT.Columns.Clear()
+        ' The grid is detached before the DataTable is replaced by an empty one and refilled, so
+        ' each refresh replaces the previous result, columns too.
+        DT = New DataTable
         '---------------------------------------------
         If Users_Check(11) = False Then
             STable = Replace(STable, "Type, ", "Max(Type) AS Type , ")

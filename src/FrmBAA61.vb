@@ -194,8 +194,7 @@ Public Class FrmBAA61
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
-        DT.Columns.Clear()
+        DT = New DataTable
         If Not Users_Check(11) Then
             STable = Replace(STable, "Type, ", "Max(Type) AS Type , ")
             STable = Replace(STable, "[Type], ", "Max([Type]) AS [Type] , ")

@@ -227,7 +227,7 @@ Public Class FrmBAE41
         DG.DataMember = ""
 
         DT1.Clear() : DG.ClearSelection() : DG.DataSource = Nothing
-        DT.Clear() : DT.Reset()
+        DT = New DataTable
         Err.Clear()
 
         ' The serial view lists only rows with a non-empty Serial, grouped per product, warehouse,

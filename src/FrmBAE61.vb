@@ -232,8 +232,7 @@ Public Class FrmBAE61
         DG.ClearSelection()
         DG.DataSource = Nothing
 
-        DT.Clear()
-        DT.Columns.Clear()
+        DT = New DataTable
 
         ' When a column's checkbox is off, it is wrapped in Max() in the select list and later
         ' removed from Group By, so rows differing only in that column merge. The wrapper ends in

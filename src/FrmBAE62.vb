@@ -216,8 +216,7 @@ Public Class FrmBAE62
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
-        DT.Columns.Clear()
+        DT = New DataTable
 
         ' When a column is not grouped on, it is wrapped in Max(). The alias is written "Type , "
         ' with a space so the later removal of "Type, " from S1 strips it only from GROUP BY, not
