@@ -144,6 +144,7 @@ Public Class FrmQAE2
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             ' The column order of this SELECT fixes the grid indexes used below and by edit and
             ' delete. Column 0 must stay ACC_D_E.Number.
@@ -179,6 +180,11 @@ Public Class FrmQAE2
             DG.DataSource = DT
             MyDR.Close()
             Call S_Enabled()
+        End If
+        If Err.Number <> 0 Then
+            Me.Cursor = Windows.Forms.Cursors.Default
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+            Exit Sub
         End If
         ' Headers and widths are set by index. Adding or moving a selected column shifts every
         ' line here.
@@ -365,6 +371,10 @@ Public Class FrmQAE2
                     ' empty CodeA.
                     Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, RT.Index).Value)
                     DS.Clear()
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        Exit For
+                    End If
                     DG.Rows.RemoveAt(RT.Index)
                     Application.DoEvents()
                 End If
