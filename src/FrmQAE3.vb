@@ -37,7 +37,7 @@ Public Class FrmQAE3
             S1 = S1 & " And convert(date, CCode, 103) >= '" & Format(FDate.Value, R_Date) & "' And convert(date, CCode, 103) <= '" & Format(TDate.Value, R_Date) & "'"
         Else
             If DatabaseType = 1 Then
-                S1 = S1 & " And CDate([CCode]) >= #" & Format(FDate.Value, "dd/MM/yyyy") & "# And CDate([CCode]) <= #" & Format(TDate.Value, "dd/MM/yyyy") & "#"
+                S1 = S1 & " And CDate([CCode]) >= #" & Format(FDate.Value, "yyyy-MM-dd") & "# And CDate([CCode]) <= #" & Format(TDate.Value, "yyyy-MM-dd") & "#"
             ElseIf DatabaseType = 2 Then
                 S1 = S1 & " And STR_TO_DATE(CCode, '%d/%m/%Y') >= '" & Format(FDate.Value, R_Date) & "' And STR_TO_DATE(CCode, '%d/%m/%Y') <= '" & Format(TDate.Value, R_Date) & "'"
             End If
