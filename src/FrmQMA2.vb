@@ -317,7 +317,7 @@ Public Class FrmQMA2
     ''' <summary>
     ''' Opens the account picker, seeded through the shared tCode and tName, when Users_EmpChk(11)
     ''' allows. A result of 6 (Yes) or 1 (OK) copies code, name and the picker's column 0 into
-    ''' columns 1, 2 and 14 of the current row.
+    ''' columns 1, 2 and 14 of the given row.
     ''' </summary>
     Private Sub Activation_FrmAL2(ByVal ttCode As String, ByVal ttName As String, ByVal Row As Integer)
         On Error Resume Next
@@ -326,15 +326,15 @@ Public Class FrmQMA2
         tCode = ttCode : tName = ttName
         i = Frm.ShowDialog(Me)
         If i = 6 Or i = 1 Then
-            DG.Item(1, DG.CurrentRow.Index).Value = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
-            DG.Item(2, DG.CurrentRow.Index).Value = Frm.DG.Item(2, Frm.DG.CurrentRow.Index).Value
-            DG.Item(14, DG.CurrentRow.Index).Value = Frm.DG.Item(0, Frm.DG.CurrentRow.Index).Value
+            DG.Item(1, Row).Value = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            DG.Item(2, Row).Value = Frm.DG.Item(2, Frm.DG.CurrentRow.Index).Value
+            DG.Item(14, Row).Value = Frm.DG.Item(0, Frm.DG.CurrentRow.Index).Value
         End If
     End Sub
 
     ''' <summary>
     ''' Opens the invoice picker, seeded through tCode, tName and gStr. On Yes or OK the chosen
-    ''' invoice is reloaded from Stock_F by its Number and fills the current row the same way
+    ''' invoice is reloaded from Stock_F by its Number and fills the given row the same way
     ''' Check_Wafa does.
     ''' </summary>
     Private Sub Activation_FrmSL1(ByVal ttCode As String, ByVal ttName As String, ByVal ttNumInv As String, ByVal Row As Integer)
@@ -342,7 +342,6 @@ Public Class FrmQMA2
         Dim Frm As New FrmSLA1
         tCode = ttCode : tName = ttName : gStr = ttNumInv
         i = Frm.ShowDialog(Me)
-        Row = DG.CurrentRow.Index
         If i = 6 Or i = 1 Then
             With DG
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & Frm.DG.Item(0, Frm.DG.CurrentRow.Index).Value, "Stock_F", DS)
@@ -371,6 +370,7 @@ Public Class FrmQMA2
                 DG.CurrentCell = DG.Rows(DG.CurrentRow.Index).Cells(DG.CurrentCell.ColumnIndex + 2)
             End With
         End If
+        Frm.Dispose()
     End Sub
     ''' <summary>
     ''' Opens the cheque dialog (Tag 4), seeded through the shared tMoney, tCode, tName and F_Date
@@ -398,7 +398,7 @@ Public Class FrmQMA2
 
     ''' <summary>
     ''' Starts editing from a key. Columns 4 and 10 are never editable, and Enter (13) and Escape
-    ''' (27) do nothing here. Code 113 is F2 as passed by DG_KeyDown and opens the editor with the
+    ''' (27) do nothing here. Code 0 is F2 as passed by DG_KeyDown and opens the editor with the
     ''' current value. Any other character opens an empty editor and replays the key with SendKeys,
     ''' so it becomes the first typed character.
     ''' </summary>
@@ -406,7 +406,7 @@ Public Class FrmQMA2
         On Error Resume Next
         If Col = 4 Or Col = 10 Then Exit Sub
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Activation_Item(3)
                     If DG(Col, Row).Value = "" Then
@@ -438,12 +438,12 @@ Public Class FrmQMA2
                     End If
                 ElseIf Col = 6 Then
                     Read_SMoney(ACombo1)
-                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeysText(KeyCode))
                 ElseIf Col = 8 Then
                     Read_MOfPay(ACombo1)
-                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeysText(KeyCode))
                 Else
-                    Activation_Item(2) : Text1.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
+                    Activation_Item(2) : Text1.Text = "" : SendKeys.Send(SendKeysText(KeyCode)) : SendKeys.Send("{End}")
                 End If
 
             End If
@@ -467,6 +467,14 @@ Public Class FrmQMA2
     End Function
 
     ''' <summary>
+    ''' Wraps a character that SendKeys treats as a control code in braces so it is sent as typed.
+    ''' </summary>
+    Private Function SendKeysText(ByVal C As Char) As String
+        If "+^%~(){}[]".IndexOf(C) >= 0 Then Return "{" & C & "}"
+        Return C.ToString
+    End Function
+
+    ''' <summary>
     ''' Writes one grid row as a receipt or payment voucher (ACC_D header plus one ACC_E line),
     ''' first undoing whatever the row's previous save wrote. On Error Resume Next means a failing
     ''' step does not stop the steps after it.
@@ -485,6 +493,7 @@ Public Class FrmQMA2
             ' row has never been written.
             If NumRec <> 0 Then
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & NumRec, "ACC_D", DS)
+                NumB = Val(DS.Tables("ACC_D").Rows(0).Item("NumB").ToString)
                 ' Only a voucher marked "مرحل" has ledger effects to undo; an unposted one just
                 ' has its lines replaced. NumRD keeps the voucher's existing NumRec so the rewrite
                 ' reuses it.
@@ -610,15 +619,16 @@ Public Class FrmQMA2
     Private Sub S_Save()
         On Error Resume Next
         Dim To_D As String, Pass As String, Key1 As String, NumRD As String = "", SendP As String
-        ' Key1, Pass and NumRD are set once here, not once per row.
+        ' Key1 and Pass are set once here, not once per row; NumRD is reset for each row.
         Send = Users_Check(12) : Key1 = "" : Pass = ""
         Me.Cursor = Cursors.WaitCursor
         Open_Net()
         With DG
             For K As Integer = 0 To .RowCount - 1
-                NumRec = Val(.Item(13, K).Value)
+                NumRec = Val(.Item(13, K).Value) : NumRD = ""
                 If NumRec <> 0 Then
                     Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & NumRec, "ACC_D", DS)
+                    NumB = Val(DS.Tables("ACC_D").Rows(0).Item("NumB").ToString)
                     If DS.Tables("ACC_D").Rows(0).Item("SSend").ToString = "مرحل" Then
                         NumRD = DS.Tables("ACC_D").Rows(0).Item("NumRec").ToString
                         Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & NumRec, "ACC_E", DS)
@@ -830,12 +840,13 @@ Public Class FrmQMA2
             Case Keys.Enter
                 PSetCellValue(LastCol, LastRow)
                 DG.Focus()
-                ' Moves to the next visible column. Columns 12 to 21 are hidden, so from column 11
+                ' Moves to the next visible column, unless the invoice picker already moved the
+                ' cursor. Columns 12 to 21 are hidden, so from column 11
                 ' the search runs out at index 21; the row is then saved and the cursor drops to
                 ' the next row.
                 If LastCol < DG.ColumnCount - 1 Then
                     i = DG.CurrentCell.ColumnIndex
-                    Do While i < DG.ColumnCount - 1
+                    Do While i < DG.ColumnCount - 1 And DG.CurrentCell.ColumnIndex = LastCol
                         i = i + 1
                         If DG.Columns(i).Visible = True Then
                             DG.CurrentCell = DG.Rows(DG.CurrentRow.Index).Cells(i)
@@ -959,7 +970,7 @@ Public Class FrmQMA2
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then
@@ -970,11 +981,11 @@ Public Class FrmQMA2
                     TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
                 End If
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-                Activation_FrmAL2(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                Activation_FrmAL2(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-                Activation_FrmAL2("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmAL2("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-                Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
                 Read_SMoney(ACombo1)
                 Activation_Item(1)
@@ -1041,11 +1052,11 @@ Public Class FrmQMA2
                 TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL2(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL2(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL2("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL2("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
             Activation_Item(1)
