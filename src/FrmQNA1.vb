@@ -499,6 +499,10 @@ Public Class FrmQNA1
     End Sub
 
     Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
+        If Val(SolM.Text) = 0 And Not SolM.Focused Then SolM.Text = 1
+    End Sub
+
+    Private Sub SolM_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 
@@ -561,6 +565,7 @@ Public Class FrmQNA1
             If i = System.Windows.Forms.DialogResult.OK Or i = System.Windows.Forms.DialogResult.Yes Then
                 SCode.Text = FrmI.DG(1, FrmI.DG.CurrentRow.Index).Value
             End If
+            FrmI.Dispose()
         End If
     End Sub
 
