@@ -297,6 +297,7 @@ ExitFor1:
             ' Column 1 of the picker grid holds the code. Assigning it fires SCode_TextChanged,
             ' which fills the rest.
             If i = DialogResult.OK Or i = DialogResult.Yes Then SCode.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+            F.Dispose()
         End If
     End Sub
     Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown
