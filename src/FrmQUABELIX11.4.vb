@@ -14,10 +14,10 @@ Partial Public Class FrmQUABELIX11
                 If (Col = 8 Or (Col >= 10 And Col <= 14)) And Users_Check(11) = True Then
                     If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(0) = False Then
                         ' Column 18 holds the stock balance, which Activation_FrmAL6 fills only
-                        ' when Users_CheckL(16) is on. When the request is too large, Text1 is
-                        ' reset to the cell's old value so the Val assignment below writes back
-                        ' the previous quantity.
-                        If Val(Text1.Text) > .Item(18, Row).Value Then
+                        ' when Users_CheckL(16) is on; without it the balance is read here. When
+                        ' the request is too large, Text1 is reset to the cell's old value so the
+                        ' Val assignment below writes back the previous quantity.
+                        If Val(Text1.Text) > If(Users_CheckL(16), .Item(18, Row).Value, Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(6, Row).Value, .Item(7, Row).Value, .Item(9, Row).Value, Pay.Text)) Then
                             MsgBox("الكمية المطلوبة أكثر من الكمية المتوفرة في المستودع", MsgBoxStyle.Exclamation, STitle)
                             Text1.Text = .Item(Col, Row).Value
                         End If
@@ -51,7 +51,7 @@ Partial Public Class FrmQUABELIX11
                     End If
                 ElseIf (Col >= 7 And Col <= 14) And Users_Check(11) = False Then
                     If Users_EmpChk(94) = True And Col = 7 And Users_CheckL(0) = False Then
-                        If Val(Text1.Text) > .Item(18, Row).Value Then
+                        If Val(Text1.Text) > If(Users_CheckL(16), .Item(18, Row).Value, Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(5, Row).Value, .Item(6, Row).Value, "", Pay.Text)) Then
                             MsgBox("الكمية المطلوبة أكثر من الكمية المتوفرة في المستودع", MsgBoxStyle.Exclamation, STitle)
                             Text1.Text = .Item(Col, Row).Value
                         End If
@@ -317,6 +317,7 @@ Partial Public Class FrmQUABELIX11
                     DS.Clear()
                 Next
             End If
+            FrmAL6.Dispose()
         End If
     End Sub
     '///////////////////////////////////////////////////////////////////////////////////
