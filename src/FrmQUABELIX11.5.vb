@@ -404,9 +404,8 @@ Partial Public Class FrmQUABELIX11
     ''' compared.
     ''' </summary>
     Private Sub Is_Older()
-        On Error Resume Next
-        ' Ok is not reset here. If the query fails under On Error Resume Next, Ok keeps the result
-        ' of the previous check.
+        On Error GoTo Is_Older_Err
+        ' If the query fails, Ok is set False and the number does not pass the check.
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0" & _
             " Or [CodeInv] = 8) And [NumInv] = @NumInv"
@@ -458,6 +457,9 @@ Partial Public Class FrmQUABELIX11
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        Exit Sub
+Is_Older_Err:
+        Ok = False
     End Sub
 #End Region
 
