@@ -278,8 +278,8 @@ Partial Public Class FrmQUABELIX11
                 If Users_Check(11) = True Then : DG.Item(13, i).Value = Math.Round(Val(DG.Item(8, i).Value) * Val(DG.Item(12, i).Value), Users_Digits)
                 Else : DG.Item(13, i).Value = Math.Round(Val(DG.Item(9, i).Value) * Val(DG.Item(12, i).Value), Users_Digits) 'سيولي
                 End If
-                ' The line discount is applied here even when column 10 is hidden.
-                DG.Item(13, i).Value = Math.Round(Val(DG.Item(13, i).Value) - Val(DG.Item(13, i).Value) * Val(DG.Item(10, i).Value) / 100, Users_Digits)
+                ' The line discount is applied here only while column 10 is shown.
+                If DG.Item(10, i).Visible = True Then DG.Item(13, i).Value = Math.Round(Val(DG.Item(13, i).Value) - Val(DG.Item(13, i).Value) * Val(DG.Item(10, i).Value) / 100, Users_Digits)
                 ' Column 14 is rewritten by SumNumbers below according to Audit.
                 DG.Item(14, i).Value = Math.Round(Val(DG.Item(13, i).Value) * Val(DG.Item(11, i).Value) / 100, Users_Digits) 'القيمة المضافة
             Next : Me.MSolM = Val(SolM.Text) : Me.SumNumbers(1, 0) : Me.SumNumbers(2, 0) : End If
