@@ -80,7 +80,7 @@ Partial Public Class FrmQUABELIX11
                         .Item(13, R).Value = Math.Round(Val(.Item(9, R).Value) * Val(.Item(12, R).Value), Users_Digits)
                     End If
                     .Item(13, R).Value = Math.Round(Val(.Item(13, R).Value) - ((Val(.Item(13, R).Value) * Val(.Item(10, R).Value)) / 100), Users_Digits)
-                    .Item(14, R).Value = Math.Round(Val(.Item(13, R).Value) * Val(.Item(11, R).Value / 100), Users_Digits)
+                    .Item(14, R).Value = Math.Round(Val(.Item(13, R).Value) * Val(.Item(11, R).Value) / 100, Users_Digits)
                 Next
                 ' Clearing the discount means a second click does not take it off again.
                 Discount.Text = 0
@@ -107,7 +107,7 @@ Partial Public Class FrmQUABELIX11
                 Me.i = DG.CurrentRow.Index
             End If
 
-            For R = 0 To FRM.DG.RowCount
+            For R = 0 To FRM.DG.RowCount - 1
 
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
@@ -133,6 +133,7 @@ Partial Public Class FrmQUABELIX11
             Call SumNumbers(2, False)
             Me.Cursor = Cursors.Default
         End If
+        FRM.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdXls1.Click
