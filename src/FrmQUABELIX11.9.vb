@@ -47,7 +47,9 @@ Partial Public Class FrmQUABELIX11
         ' The logo is drawn at a fixed 135 by 100 size at y = 5, so text starts at 110 when a logo
         ' is present and at 10 when it is not.
         If File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100)
+            End Using
             Y1 = 110
         Else
             Y1 = 10
@@ -366,6 +368,12 @@ Partial Public Class FrmQUABELIX11
 
         ' Everything is drawn on one page, so a long item list is not continued onto another page.
         e.HasMorePages = False
+
+        Prn1Font.Dispose()
+        Prn1FontB.Dispose()
+        Prn8FontB.Dispose()
+        Prn3FontB.Dispose()
+        objFormat.Dispose()
     End Sub
 
 
