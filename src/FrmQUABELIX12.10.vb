@@ -41,7 +41,7 @@ Partial Public Class FrmQUABELIX12
                     ' it.
                     Ok = InStr(DG.Rows(r).Cells(j).FormattedValue, SFind)
                     If Ok Then
-                        DG.Rows(r).Cells(j).Selected = True
+                        DG.CurrentCell = DG.Rows(r).Cells(j)
                         DG.Focus()
                         Exit Sub
                     End If
@@ -73,8 +73,7 @@ Partial Public Class FrmQUABELIX12
     End Sub
 
     Private Sub Audit_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Audit.CheckedChanged
-        ' Toggling Audit only reruns SumNumbers; SolNet is recomputed only when SolH or SolOther
-        ' change.
+        ' Toggling Audit reruns SumNumbers, whose first pass recomputes MVAT and SolNet.
         If Not dano Then Exit Sub
         Call SumNumbers(1, False)
         Call SumNumbers(2, False)
