@@ -231,6 +231,10 @@ Partial Public Class FrmQUABELIX12
         On Error Resume Next
 
         If DG.RowCount = 0 Then Exit Sub
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG.CurrentCell = DG(hit.ColumnIndex, hit.RowIndex)
+        End If
         ' The menu is offered only for rows that have an item code.
         If DG(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
 
