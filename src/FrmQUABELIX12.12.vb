@@ -2,6 +2,7 @@ Partial Public Class FrmQUABELIX12
     Inherits System.Windows.Forms.Form
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Text now holds the newly selected item and converts implicitly, so a non-numeric item
