@@ -9,9 +9,9 @@ Partial Public Class FrmQUABELIX12
     ''' 7 and 8.
     ''' </summary>
     Private Sub Check_Wafa(TextValue As String, Col As Integer, Row As Integer)
-        ' With this in force, a failing statement is skipped and execution goes on with the next
-        ' one, so later cells are still written even when an earlier lookup or conversion fails.
-        On Error Resume Next
+        ' With this in force, a failing statement stops the filling of the line, the error is
+        ' shown and the lookup rows are cleared.
+        On Error GoTo Check_Wafa_Err
         ' Single quotes are doubled so the text can sit inside the quoted SQL literals; O'Neil
         ' becomes O''Neil.
         Dim SqlText As String = Replace(TextValue, "'", "''")
@@ -335,5 +335,9 @@ Partial Public Class FrmQUABELIX12
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description)
     End Sub
 End Class
