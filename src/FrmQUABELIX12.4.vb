@@ -273,6 +273,7 @@ Partial Public Class FrmQUABELIX12
                     DS.Clear()
                 Next
             End If
+            A3.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -401,7 +402,11 @@ Partial Public Class FrmQUABELIX12
                         ' Any other column below 18 uses the plain text box.
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then
+                            SendKeys.Send("{" & KeyCode & "}")
+                        Else
+                            SendKeys.Send(KeyCode)
+                        End If
                         SendKeys.Send("{End}")
                     End If
                 End If
