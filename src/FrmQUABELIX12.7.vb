@@ -87,6 +87,7 @@ Partial Public Class FrmQUABELIX12
         Exit Sub
 ERR1:
         MsgBox(Err_Pos & "/" & Err.Number & " : " & Err.Description, vbExclamation, STitle)
+        Call Close_Net()
     End Sub
 #End Region
 
@@ -295,6 +296,7 @@ ERR1:
                             DG2.Item(8, R).Value = RMoney.Text
                         Else
                             TSol2 = Val(DG2.Item(7, R).Value)
+                            If TSol2 = 0 Then TSol2 = Val(SolM.Text)
                         End If
                         'التعديل
                         If Users_Check(33) Then
@@ -423,7 +425,7 @@ next1:
                     Else
                         .Item(13, j).Value = Math.Round(Val(.Item(9, j).Value) * Val(.Item(12, j).Value), Users_Digits)
                     End If
-                    .Item(13, j).Value = Math.Round(Val(.Item(13, j).Value) - ((Val(.Item(13, j).Value) * Val(.Item(10, j).Value)) / 100), Users_Digits)
+                    If .Item(10, j).Visible Then .Item(13, j).Value = Math.Round(Val(.Item(13, j).Value) - ((Val(.Item(13, j).Value) * Val(.Item(10, j).Value)) / 100), Users_Digits)
                     .Item(14, j).Value = Math.Round((Val(.Item(13, j).Value) * Val(.Item(11, j).Value)) / 100, Users_Digits)
 
                 Next
