@@ -63,7 +63,7 @@ Partial Public Class FrmQUABELIX12
                         .Item(13, n).Value = Math.Round(Val(.Item(9, n).Value) * Val(.Item(12, n).Value), Users_Digits)
                     End If
                     .Item(13, n).Value = Math.Round(Val(.Item(13, n).Value) - Val(.Item(13, n).Value) * Val(.Item(10, n).Value) / 100, Users_Digits)
-                    .Item(14, n).Value = Math.Round(Val(.Item(13, n).Value) * Val(.Item(11, n).Value / 100), Users_Digits)
+                    .Item(14, n).Value = Math.Round(Val(.Item(13, n).Value) * Val(.Item(11, n).Value) / 100, Users_Digits)
                 Next
                 ' Resetting to 0 means a second click applies 0% rather than repeating the same
                 ' discount.
@@ -87,7 +87,7 @@ Partial Public Class FrmQUABELIX12
                 ' order is kept.
                 i = DG.CurrentRow.Index
             End If
-            For n As Integer = 0 To FrmX.DG.RowCount
+            For n As Integer = 0 To FrmX.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
@@ -110,6 +110,7 @@ Partial Public Class FrmQUABELIX12
             SumNumbers(2, False)
             Me.Cursor = Cursors.Default
         End If
+        FrmX.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
