@@ -22,7 +22,9 @@ Partial Public Class FrmQUABELIX12
         Dim IsLogo As Boolean
         IsLogo = System.IO.File.Exists(Application.StartupPath & "\Logo.Png")
         If IsLogo = True Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100)
+            End Using
             ' The logo occupies y 5 to 105, so text starts just below it.
             i = 110
         Else
@@ -327,6 +329,11 @@ Partial Public Class FrmQUABELIX12
         Next
         ' The whole receipt is drawn on one page, and nothing continues onto a further page.
         e.HasMorePages = False
+        f8.Dispose()
+        f8B.Dispose()
+        f14B.Dispose()
+        f10B.Dispose()
+        Format.Dispose()
     End Sub
 
 End Class
