@@ -50,7 +50,7 @@ Partial Public Class FrmQUABELIX13
                         ' Ok is the same field CmdExit_Click relies on.
                         Ok = InStr(CStr(DG.Rows(RowSt).Cells(ColEn).FormattedValue), SFind)
                         If Ok Then
-                            DG.Rows(RowSt).Cells(ColEn).Selected = True
+                            DG.CurrentCell = DG.Rows(RowSt).Cells(ColEn)
                             DG.Focus()
                             Exit Sub
                         End If
@@ -95,7 +95,7 @@ Partial Public Class FrmQUABELIX13
             ' Only accounts with Mos = 1 are matched, and quotes are doubled inside the literal.
             ' When no row is found, NumCode 0 and an empty CodeR mark the account as unresolved.
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [Mos] = 1", "ACC_A", MDataSet)
-            If MDataSet.Tables("ACC_A").Rows.Count > 0 Then
+            If MDataSet.Tables.Contains("ACC_A") AndAlso MDataSet.Tables("ACC_A").Rows.Count > 0 Then
                 CodeR = MDataSet.Tables("ACC_A").Rows(0)("CodeR").ToString
                 NumCode = MDataSet.Tables("ACC_A").Rows(0)("Number").ToString
                 SName.Text = MDataSet.Tables("ACC_A").Rows(0)("Name").ToString
@@ -296,6 +296,7 @@ Partial Public Class FrmQUABELIX13
             ' A result of 1 (OK) or 6 (Yes) takes the code from column 1 of the picker's current
             ' row. Any other result leaves the field unchanged.
             If i = 1 Or i = 6 Then SCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            TFrm.Dispose()
         End If
     End Sub
 
