@@ -126,8 +126,9 @@ Partial Public Class FrmQUABELIX13
     '============================================================================================DoubleClick Grid
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) _
     Handles DG.CellDoubleClick
-        ' This uses the same column map and branch order as the F4 keys in DG_KeyDown, but there
-        ' is no empty-grid check and errors are not suppressed.
+        ' This uses the same column map and branch order as the F4 keys in DG_KeyDown, but it
+        ' only returns when there is no current cell and errors are not suppressed.
+        If DG.CurrentCell Is Nothing Then Return
         If DG.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
             Activation_Item(1)
@@ -217,11 +218,12 @@ Partial Public Class FrmQUABELIX13
             ' The menu does not block, so the lookup below runs before any menu item can be
             ' clicked. That means T_NumRec, tCode and tGroup are ready for the click handlers.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no stock row matches, T_NumRec keeps whatever value it held before. If
+                ' If no stock row matches, T_NumRec stays 0. If
                 ' several rows match, the first one is used.
                 If GDR.HasRows Then
                     T_NumRec = GDR("Number")
