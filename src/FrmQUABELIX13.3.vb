@@ -18,7 +18,7 @@ Partial Public Class FrmQUABELIX13
                 Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_V", DS)
                 ' Only a warehouse name found in Stock_V is written back, and the balance is then
                 ' re-read for that warehouse.
-                If DS.Tables("Stock_V").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_V") AndAlso DS.Tables("Stock_V").Rows.Count > 0 Then
                     .Item(0, Row).Value = TextValue
                     If Users_Check(11) Then
                         If Users_CheckL(16) Then
@@ -38,7 +38,7 @@ Partial Public Class FrmQUABELIX13
             ElseIf Col = 1 And TextValue <> "" And .Item(2, Row).Value = "" Then
                 ' Without a code, a group name is kept only if it exists in Stock_W.
                 Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_W", DS)
-                If DS.Tables("Stock_W").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_W") AndAlso DS.Tables("Stock_W").Rows.Count > 0 Then
                     .Item(1, Row).Value = TextValue
                 End If
                 DS.Clear()
@@ -46,7 +46,7 @@ Partial Public Class FrmQUABELIX13
                 ' When a code is already set, the group is taken from that item and the typed text
                 ' is ignored.
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                 End If
                 DS.Clear()
@@ -56,7 +56,7 @@ Partial Public Class FrmQUABELIX13
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] like '%" & Replace(TextValue, "'", "''") & "%'" & SSP(1), "Stock_A", DS)
                 ' Only a single match fills the row. Zero or several matches empty DS and open the
                 ' picker with the typed code.
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     ' A new row defaults to the user's warehouse; a warehouse already chosen is
                     ' kept.
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
@@ -132,7 +132,7 @@ Partial Public Class FrmQUABELIX13
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where ([NameA] like '%" & Replace(TextValue, "'", "''") & "%' Or [NameE] like '%" & Replace(TextValue, "'", "''") & "%')" & SSP(1), "Stock_A", DS)
                 ' The text is matched against both NameA and NameE. Only a unique match fills the
                 ' row; otherwise the picker opens with the text as the name.
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
@@ -197,7 +197,7 @@ Partial Public Class FrmQUABELIX13
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where ([Serial1] = '" & Replace(TextValue, "'", "''") & "' Or [Serial2] = '" & Replace(TextValue, "'", "''") & "')" & SSP(1), "Stock_A", DS)
                 If DS.Tables("Stock_A").Rows.Count = 0 Then
                     Call Read_To_DataSet("SELECT * FROM [Stock_C] Where [Color] = '" & Replace(TextValue, "'", "''") & "'", "Stock_C", DS)
-                    If DS.Tables("Stock_C").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_C") AndAlso DS.Tables("Stock_C").Rows.Count > 0 Then
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DS.Tables("Stock_C").Rows(0).Item("Code").ToString, "'", "''") & "'" & SSP(1), "Stock_A", DS)
                         ' A Stock_C type of "1" makes the row use Type2 instead of Type1.
                         If DS.Tables("Stock_C").Rows(0).Item("Type").ToString = "1" Then THAL_H = False
@@ -205,7 +205,7 @@ Partial Public Class FrmQUABELIX13
                 End If
                 ' Here more than one match is accepted and the first row is used. With no match
                 ' the picker opens with no search text.
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
@@ -275,7 +275,7 @@ Partial Public Class FrmQUABELIX13
                 DS.Clear()
             ElseIf Col = 5 And TextValue <> "" And .Item(2, Row).Value = "" And Users_Check(11) Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_G] Where [Serial] like '%" & Replace(TextValue, "'", "''") & "%'", "Stock_G", DS)
-                If DS.Tables("Stock_G").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_G") AndAlso DS.Tables("Stock_G").Rows.Count = 1 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                     .Item(1, Row).Value = DS.Tables("Stock_G").Rows(0).Item("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_G").Rows(0).Item("Code").ToString
@@ -294,7 +294,7 @@ Partial Public Class FrmQUABELIX13
                     ' set. If the code is not there, those cells keep their old values while price
                     ' and balance are still computed.
                     Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                    If DS.Tables("Stock_A").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                         .Item(10, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NH").ToString
                         If Users_ACC_T_VAT <> 0 Then
                             .Item(11, Row).Value = Users_ACC_T_VAT
@@ -313,7 +313,7 @@ Partial Public Class FrmQUABELIX13
                 DS.Clear()
             ElseIf Col = 9 And TextValue <> "" And .Item(2, Row).Value <> "" And Users_Check(11) Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     If TextValue = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                         .Item(9, Row).Value = TextValue
                     Else
