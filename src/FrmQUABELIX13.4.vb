@@ -320,6 +320,7 @@ Partial Public Class FrmQUABELIX13
                     DS.Clear()
                 Next
             End If
+            F6.Dispose()
         End If
     End Sub
 End Class
