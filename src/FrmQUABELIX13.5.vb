@@ -335,8 +335,8 @@ Partial Public Class FrmQUABELIX13
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        ' DatabaseType 0 is SQL Server, 1 is Access and 2 is MySQL. For any other value, or if the
-        ' query fails, Ok keeps whatever value it had before.
+        ' DatabaseType 0 is SQL Server, 1 is Access and 2 is MySQL. For any other value Ok keeps
+        ' whatever value it had before; if the query fails, Ok is False.
         Select Case DatabaseType
             Case 0
                 With GSQLCmd
@@ -346,12 +346,12 @@ Partial Public Class FrmQUABELIX13
                     .Parameters.AddWithValue("@NoInv", If(NoInv, ""))
                     .Parameters.AddWithValue("@NumInv", If(NumInv.Text, ""))
                     ' Only the first matching row is read; a second duplicate is not examined.
-                    GDR = GSQLCmd.ExecuteReader : GDR.Read()
+                    Ok = False : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     If Not GDR.HasRows Then
-                        Ok = True
+                        Ok = Not GDR.HasRows
                     Else
                         If GDR("Number") = NumRec Then
-                            Ok = True
+                            Ok = GDR("Number") = NumRec
                         ElseIf GDR("Number") <> NumRec Then
                             Ok = False
                         End If
@@ -367,12 +367,12 @@ Partial Public Class FrmQUABELIX13
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@NoInv", If(NoInv, ""))
                     .Parameters.AddWithValue("@NumInv", If(NumInv.Text, ""))
-                    AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+                    Ok = False : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     If Not AccessDR.HasRows Then
-                        Ok = True
+                        Ok = Not AccessDR.HasRows
                     Else
                         If AccessDR("Number") = NumRec Then
-                            Ok = True
+                            Ok = AccessDR("Number") = NumRec
                         ElseIf AccessDR("Number") <> NumRec Then
                             Ok = False
                         End If
@@ -386,12 +386,12 @@ Partial Public Class FrmQUABELIX13
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@NoInv", If(NoInv, ""))
                     .Parameters.AddWithValue("@NumInv", If(NumInv.Text, ""))
-                    MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+                    Ok = False : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                     If Not MyDR.HasRows Then
-                        Ok = True
+                        Ok = Not MyDR.HasRows
                     Else
                         If MyDR("Number") = NumRec Then
-                            Ok = True
+                            Ok = MyDR("Number") = NumRec
                         ElseIf MyDR("Number") <> NumRec Then
                             Ok = False
                         End If
