@@ -38,25 +38,25 @@ Partial Public Class FrmQUABELIX13
         With DG
             For y = 0 To .RowCount - 1
                 If .Item(2, y).Value <> "" Then
-                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, y).Value & "'", "Stock_A", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "'", "Stock_A", DS)
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, y).Value & "'", "Stock_V", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(CStr(.Item(0, y).Value), "'", "''") & "'", "Stock_V", DS)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             Code1 = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
                             Data_UpDate("Stock_V", "[Code] = '" & Code1 & "', " &
-                            "[Name] = '" & .Item(0, y).Value & "'", " Where [Number] = " & T_NumRec)
+                            "[Name] = '" & Replace(CStr(.Item(0, y).Value), "'", "''") & "'", " Where [Number] = " & T_NumRec)
                         End If
 
                         DS.Tables("Stock_V").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, y).Value & "'", "Stock_W", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "'", "Stock_W", DS)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             Code1 = Read_SCode_Stock("Stock_W")
 
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
                             Data_UpDate("Stock_W", "[Code] = '" & Code1 & "', " &
-                            "[Name] = '" & .Item(1, y).Value & "'", " Where [Number] = " & T_NumRec)
+                            "[Name] = '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "'", " Where [Number] = " & T_NumRec)
                         Else
                             Code1 = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                             T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
@@ -69,27 +69,27 @@ Partial Public Class FrmQUABELIX13
 
 
                             Data_UpDate("Stock_A", _
-                            "[Code] = '" & .Item(2, y).Value & "', " & _
-                            "[NameA] = '" & .Item(3, y).Value & "', " & _
-                            "[SGroup] = '" & .Item(1, y).Value & "', " & _
-                            "[Mensure] = '" & .Item(6, y).Value & "', " & _
-                            "[Color] = '" & .Item(7, y).Value & "', " & _
+                            "[Code] = '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', " & _
+                            "[NameA] = '" & Replace(CStr(.Item(3, y).Value), "'", "''") & "', " & _
+                            "[SGroup] = '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "', " & _
+                            "[Mensure] = '" & Replace(CStr(.Item(6, y).Value), "'", "''") & "', " & _
+                            "[Color] = '" & Replace(CStr(.Item(7, y).Value), "'", "''") & "', " & _
                             "[Money] = '" & SMoney.Text & "', " & _
                             "[RMoney] = '" & RMoney.Text & "', " & _
-                            "[Type1] = '" & .Item(9, y).Value & "', " & _
-                            "[Serial1] = '" & .Item(4, y).Value & "'", " Where [Number] = " & tNumInv)
+                            "[Type1] = '" & Replace(CStr(.Item(9, y).Value), "'", "''") & "', " & _
+                            "[Serial1] = '" & Replace(CStr(.Item(4, y).Value), "'", "''") & "'", " Where [Number] = " & tNumInv)
                         Else
                             Data_UpDate("Stock_A", _
-                            "[Code] = '" & .Item(2, y).Value & "', " & _
-                            "[NameA] = '" & .Item(3, y).Value & "', " & _
-                            "[SGroup] = '" & .Item(1, y).Value & "', " & _
-                            "[Mensure] = '" & .Item(5, y).Value & "', " & _
-                            "[Color] = '" & .Item(6, y).Value & "', " & _
+                            "[Code] = '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', " & _
+                            "[NameA] = '" & Replace(CStr(.Item(3, y).Value), "'", "''") & "', " & _
+                            "[SGroup] = '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "', " & _
+                            "[Mensure] = '" & Replace(CStr(.Item(5, y).Value), "'", "''") & "', " & _
+                            "[Color] = '" & Replace(CStr(.Item(6, y).Value), "'", "''") & "', " & _
                             "[Money] = '" & SMoney.Text & "', " & _
                             "[RMoney] = '" & RMoney.Text & "', " & _
-                            "[Serial1] = '" & .Item(4, y).Value & "'", " Where [Number] = " & tNumInv)
+                            "[Serial1] = '" & Replace(CStr(.Item(4, y).Value), "'", "''") & "'", " Where [Number] = " & tNumInv)
                         End If
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, y).Value & "'", "Stock_A", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "'", "Stock_A", DS)
                     End If
 
                     If .Item(16, y).Value = "" Then
@@ -129,9 +129,9 @@ Partial Public Class FrmQUABELIX13
                             "[Qty], [UPrice], " &
                             "[Total], [TVAT], " &
                             "[SolRet], [Gather]", _
-                                          NumRec & ", " & NumP & ", '" & .Item(0, y).Value & "', '" & .Item(1, y).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
-                                          "'" & .Item(2, y).Value & "', '" & .Item(3, y).Value & "', '" & .Item(5, y).Value & "', '" & .Item(4, y).Value & "', '" & .Item(15, y).Value & "', " &
-                                          "'" & .Item(6, y).Value & "'" & ", " & "'" & .Item(7, y).Value & "', '" & Date1 & "', '" & Date2 & "', '" & .Item(9, y).Value & "', 'X', " &
+                                          NumRec & ", " & NumP & ", '" & Replace(CStr(.Item(0, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
+                                          "'" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(5, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(4, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(15, y).Value), "'", "''") & "', " &
+                                          "'" & Replace(CStr(.Item(6, y).Value), "'", "''") & "'" & ", " & "'" & Replace(CStr(.Item(7, y).Value), "'", "''") & "', '" & Date1 & "', '" & Date2 & "', '" & Replace(CStr(.Item(9, y).Value), "'", "''") & "', 'X', " &
                                           "0, 0, " & Val(.Item(8, y).Value) & ", " & xx & ", " & Math.Round(Val(.Item(8, y).Value) * xx, Users_Digits) & ", " &
                                           "0, 0, " & Change_To_String(True)
                             )
@@ -146,9 +146,9 @@ Partial Public Class FrmQUABELIX13
                                             "[Qty], [UPrice], " &
                                             "[Total], [TVAT], " &
                                             "[SolRet], [Gather]", _
-                                                          NumRec & ", " & NumP & ", '" & .Item(0, y).Value & "', '" & .Item(1, y).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
-                                                          "'" & .Item(2, y).Value & "', '" & .Item(3, y).Value & "', '" & Val(.Item(7, y).Value) & "'," & " '" & .Item(4, y).Value & "', '" & .Item(15, y).Value & "', " &
-                                                          "'" & .Item(5, y).Value & "', " & "'" & .Item(6, y).Value & "', '" & Date1 & "', '" & Date2 & "', '" & Val(.Item(8, y).Value) & "', 'X', " &
+                                                          NumRec & ", " & NumP & ", '" & Replace(CStr(.Item(0, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
+                                                          "'" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, y).Value), "'", "''") & "', '" & Val(.Item(7, y).Value) & "'," & " '" & Replace(CStr(.Item(4, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(15, y).Value), "'", "''") & "', " &
+                                                          "'" & Replace(CStr(.Item(5, y).Value), "'", "''") & "', " & "'" & Replace(CStr(.Item(6, y).Value), "'", "''") & "', '" & Date1 & "', '" & Date2 & "', '" & Val(.Item(8, y).Value) & "', 'X', " &
                                                           "0, 0, " & Val(.Item(9, y).Value) & ", " & xx & ", " & Math.Round(Val(.Item(9, y).Value) * xx, Users_Digits) & ", " &
                                                           "0, 0, " & Change_To_String(True)
                             )
@@ -175,10 +175,10 @@ Partial Public Class FrmQUABELIX13
                         "[Qty], [UPrice], " &
                         "[Total], [TVAT], " &
                         "[SolRet], [Gather]", _
-                         NumRec & ", " & NumP & ", '" & .Item(0, y).Value & "', '" & .Item(1, y).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
-                         "'" & .Item(2, y).Value & "', '" & .Item(3, y).Value & "', '" & .Item(5, y).Value & "', '" & .Item(4, y).Value & "', '" & .Item(15, y).Value & "', " &
-                         "'" & .Item(6, y).Value & "'" & ", " &
-                         "'" & .Item(7, y).Value & "', '" & Date1 & "', '" & Date2 & "', '" & .Item(9, y).Value & "', " &
+                         NumRec & ", " & NumP & ", '" & Replace(CStr(.Item(0, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
+                         "'" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(5, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(4, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(15, y).Value), "'", "''") & "', " &
+                         "'" & Replace(CStr(.Item(6, y).Value), "'", "''") & "'" & ", " &
+                         "'" & Replace(CStr(.Item(7, y).Value), "'", "''") & "', '" & Date1 & "', '" & Date2 & "', '" & Replace(CStr(.Item(9, y).Value), "'", "''") & "', " &
                          "'', " & Val(.Item(10, y).Value) & ", " & Val(.Item(11, y).Value) & "," & " " & Val(.Item(8, y).Value) & ", " & Val(.Item(12, y).Value) & ", " &
                          Val(.Item(13, y).Value) & ", " & Val(.Item(14, y).Value) & ", " & xx & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString)
                         )
@@ -188,8 +188,8 @@ Partial Public Class FrmQUABELIX13
                             "[UPrice], " &
                             "[Money], [SolM], " &
                             "[Type]", _
-                                  NumRec & ", '" & SCode.Text & "', '" & .Item(2, y).Value & "', '" & Format(SDate.Value, S_Date) & "', " &
-                                  Val(.Item(12, y).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, y).Value & "'"
+                                  NumRec & ", '" & SCode.Text & "', '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " &
+                                  Val(.Item(12, y).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & Replace(CStr(.Item(9, y).Value), "'", "''") & "'"
                             )
                         End If
                     Else
@@ -206,9 +206,9 @@ Partial Public Class FrmQUABELIX13
                         "[Qty], [UPrice], " &
                         "[Total], [TVAT], " &
                         "[SolRet], [Gather]", _
-                         NumRec & ", " & NumP & ", '" & .Item(0, y).Value & "', '" & .Item(1, y).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
-                         "'" & .Item(2, y).Value & "', '" & .Item(3, y).Value & "', '" & Val(.Item(7, y).Value) & "'," & " '" & .Item(4, y).Value & "', '" & .Item(15, y).Value & "', " &
-                         "'" & .Item(5, y).Value & "', " & "'" & .Item(6, y).Value & "', '" & Date1 & "', '" & Date2 & "', '" & Val(.Item(8, y).Value) & "', " &
+                         NumRec & ", " & NumP & ", '" & Replace(CStr(.Item(0, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(1, y).Value), "'", "''") & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " &
+                         "'" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, y).Value), "'", "''") & "', '" & Val(.Item(7, y).Value) & "'," & " '" & Replace(CStr(.Item(4, y).Value), "'", "''") & "', '" & Replace(CStr(.Item(15, y).Value), "'", "''") & "', " &
+                         "'" & Replace(CStr(.Item(5, y).Value), "'", "''") & "', " & "'" & Replace(CStr(.Item(6, y).Value), "'", "''") & "', '" & Date1 & "', '" & Date2 & "', '" & Val(.Item(8, y).Value) & "', " &
                          "'', " & Val(.Item(10, y).Value) & ", " & Val(.Item(11, y).Value) & ", " & Val(.Item(9, y).Value) & ", " & Val(.Item(12, y).Value) & ", " &
                          Val(.Item(13, y).Value) & ", " & Val(.Item(14, y).Value) & ", " & xx & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString)
                         )
@@ -218,7 +218,7 @@ Partial Public Class FrmQUABELIX13
                             "[UPrice], " &
                             "[Money], [SolM], " &
                             "[Type]", _
-                                  NumRec & ", '" & SCode.Text & "', '" & .Item(2, y).Value & "', '" & Format(SDate.Value, S_Date) & "', " &
+                                  NumRec & ", '" & SCode.Text & "', '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " &
                                   Val(.Item(12, y).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0).Item("Type1").ToString & "'"
                             )
                         End If
@@ -237,7 +237,7 @@ Partial Public Class FrmQUABELIX13
             For z = 0 To .RowCount - 1
                 If .Item(2, z).Value <> "" Then
 
-                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, z).Value & "'", "ACC_A", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CStr(.Item(2, z).Value), "'", "''") & "'", "ACC_A", DS)
 
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
                         .Item(11, z).Value = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
@@ -273,9 +273,9 @@ Partial Public Class FrmQUABELIX13
                     "[NumDoc], [Type], " &
                     "[NCustomer], [CCode], " &
                     "[Customer], [Date]", _
-                  NumQ & ", " & j & ", '" & ZMoney & "', '" & ZRMoney & "', " & xx & ", " & Val(.Item(11, z).Value) & ", '" & .Item(2, z).Value & "', " &
-                  "'" & .Item(3, z).Value & "', " & Val(.Item(0, z).Value) & ", " & Val(.Item(1, z).Value) & ", '" & .Item(4, z).Value & "', " &
-                  Change_To_String(False) & ", 'فواتير مواد', " & Val(.Item(10, z).Value) & ", '" & .Item(5, z).Value & "', " &
+                  NumQ & ", " & j & ", '" & ZMoney & "', '" & ZRMoney & "', " & xx & ", " & Val(.Item(11, z).Value) & ", '" & Replace(CStr(.Item(2, z).Value), "'", "''") & "', " &
+                  "'" & Replace(CStr(.Item(3, z).Value), "'", "''") & "', " & Val(.Item(0, z).Value) & ", " & Val(.Item(1, z).Value) & ", '" & Replace(CStr(.Item(4, z).Value), "'", "''") & "', " &
+                  Change_To_String(False) & ", 'فواتير مواد', " & Val(.Item(10, z).Value) & ", '" & Replace(CStr(.Item(5, z).Value), "'", "''") & "', " &
                   Val(.Item(9, z).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'"
                     )
                     If Send = True Then
@@ -350,18 +350,18 @@ Partial Public Class FrmQUABELIX13
         "[SolM] = " & Val(SolM.Text) & ", " &
         "[NumCode] = " & NumCode & ", " &
         "[Code] = '" & SCode.Text & "', " &
-        "[Name] = '" & SName.Text & "', " &
+        "[Name] = '" & Replace(SName.Text, "'", "''") & "', " &
          "[NCustomer] = " & NCustomer & ", " &
-        "[CCode] = '" & CCode.Text & "', " &
-        "[Customer] = '" & Customer.Text & "', " &
-        "[TSale] = '" & TSale.Text & "', " &
-        "[TSaleE] = '" & To_English(TSale.Text) & "', " &
-        "[Pay] = '" & Pay.Text & "', " &
-        "[TPay] = '" & TPay.Text & "', " &
-        "[TPayE] = '" & To_English(TPay.Text) & "', " &
+        "[CCode] = '" & Replace(CCode.Text, "'", "''") & "', " &
+        "[Customer] = '" & Replace(Customer.Text, "'", "''") & "', " &
+        "[TSale] = '" & Replace(TSale.Text, "'", "''") & "', " &
+        "[TSaleE] = '" & Replace(To_English(TSale.Text), "'", "''") & "', " &
+        "[Pay] = '" & Replace(Pay.Text, "'", "''") & "', " &
+        "[TPay] = '" & Replace(TPay.Text, "'", "''") & "', " &
+        "[TPayE] = '" & Replace(To_English(TPay.Text), "'", "''") & "', " &
         "[PayTime] = " & Val(PayTime.Text) & ", " &
-        "[Note] = '" & Note.Text & "', " &
-        "[SalesMan] = '" & SalesMan.Text & "', " &
+        "[Note] = '" & Replace(Note.Text, "'", "''") & "', " &
+        "[SalesMan] = '" & Replace(SalesMan.Text, "'", "''") & "', " &
         "[Audit] = " & Change_To_String(Audit.Checked) & ", " &
         "[SP] = " & Change_To_String(SP.Checked) & ", " &
         "[Send] = " & Change_To_String(Send) & ", " &
@@ -374,7 +374,7 @@ Partial Public Class FrmQUABELIX13
 
         Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", " &
         "[Code] = '" & SCode.Text & "', " &
-        "[Name] = '" & SName.Text & "', " &
+        "[Name] = '" & Replace(SName.Text, "'", "''") & "', " &
         "[SNumDoc] = '" & NumInv.Text & "'", " Where [NumDoc] = " & NumRec)
 
         Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)
