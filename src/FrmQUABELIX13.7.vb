@@ -206,6 +206,7 @@ CPax:
                                 Maden += Val(.Item(0, R).Value) * SumCash
                                 Daen += Val(.Item(1, R).Value) * SumCash
                             Else
+                                If SumCash = 0 Then SumCash = 1
                                 Maden += Val(.Item(0, R).Value) / SumCash
                                 Daen += Val(.Item(1, R).Value) / SumCash
                             End If
