@@ -78,7 +78,7 @@ Partial Public Class FrmQUABELIX13
                         .Item(13, i).Value = Math.Round(Val(.Item(9, i).Value) * Val(.Item(12, i).Value), Users_Digits)
                     End If
                     .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100, Users_Digits)
-                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100), Users_Digits)
+                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100, Users_Digits)
                 Next
             End With
             ' Clearing the percentage keeps a second click from cutting the prices again.
@@ -99,7 +99,7 @@ Partial Public Class FrmQUABELIX13
             ' Imported rows go below the current row, or start at the top of an empty grid.
             If DG.RowCount = 0 Then i = 0 Else i = DG.CurrentRow.Index
             With XDG
-                For r = 0 To .DG.RowCount
+                For r = 0 To .DG.RowCount - 1
                     If DG.RowCount = 0 Then
                         DG.Rows.Insert(0)
                     Else
