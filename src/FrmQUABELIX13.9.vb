@@ -29,7 +29,9 @@ Partial Public Class FrmQUABELIX13
         _sf.FormatFlags = StringFormatFlags.DirectionRightToLeft
         Dim i As Integer, j As Integer
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100)
+            End Using
             ' The logo covers y 5 to 105, so the text starts just below it.
             Y = 110
         Else
@@ -341,5 +343,10 @@ Partial Public Class FrmQUABELIX13
         Next
 
         e.HasMorePages = False
+        Printfont9.Dispose()
+        Printfont9B.Dispose()
+        PrintfontTitle.Dispose()
+        PrintfontName.Dispose()
+        _sf.Dispose()
     End Sub
 End Class
