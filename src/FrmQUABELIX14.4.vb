@@ -208,12 +208,14 @@ Partial Public Class FrmQUABELIX14
                 ' processed selections.
                 i = 0
                 Row = DG.CurrentRow.Index
+                Dim bRowPending As Boolean = False
                 Dim itm As System.Windows.Forms.DataGridViewRow
                 For Each itm In FrmSTT.DG.SelectedRows
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & Val(FrmSTT.DG.Item(0, itm.Index).Value), "Stock_A", DS)
                     i += 1
                     If DS.Tables("Stock_A").Rows.Count > 0 Then
                         With DG
+                            bRowPending = False
                             If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                             .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                             .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
@@ -267,6 +269,7 @@ Partial Public Class FrmQUABELIX14
                                 Row += 1
                                 .Rows.Insert(Row)
                                 .CurrentCell = .Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
+                                bRowPending = True
                             End If
                             System.Windows.Forms.Application.DoEvents()
                         End With
@@ -274,7 +277,10 @@ Partial Public Class FrmQUABELIX14
                     ' Each lookup's rows are dropped before the next Number is read.
                     DS.Clear()
                 Next
+                ' A row inserted ahead of selections that had no record is removed again.
+                If bRowPending Then DG.Rows.RemoveAt(Row)
             End If
+            FrmSTT.Dispose()
         End If
     End Sub
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
@@ -341,12 +347,12 @@ Partial Public Class FrmQUABELIX14
                 ' old value. SendKeys reaches the combo because Activation_Item has just focused
                 ' it.
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf Col = 1 Then
                 Read_SGroup(ACombo1)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                 Activation_Item(2)
                 Text1.Text = ""
@@ -362,32 +368,32 @@ Partial Public Class FrmQUABELIX14
                 Read_Serial(ACombo1, DG.Item(2, Row).Value)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf Col = 6 And Users_Check(11) Then
                 Read_Text(ACombo1, "Stock_B", "Mensure")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf Col = 7 And Users_Check(11) Then
                 Read_Text(ACombo1, "Stock_B", "Color")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf Col = 5 And Users_Check(11) = False Then
                 Read_Text(ACombo1, "Stock_B", "Mensure")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf Col = 6 And Users_Check(11) = False Then
                 Read_Text(ACombo1, "Stock_B", "Color")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf Col = 9 And Users_Check(11) Then
                 Read_Type(ACombo1, DG.Item(2, Row).Value)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
             ElseIf (Col = 16 Or Col = 17) Then
                 Activation_Item(3)
                 If DG.Item(Col, Row).Value = "" Then
@@ -398,9 +404,14 @@ Partial Public Class FrmQUABELIX14
             Else
                 Activation_Item(2)
                 Text1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(PKeyText(KeyCode))
                 SendKeys.Send("{End}")
             End If
         End If
     End Sub
+    Private Function PKeyText(ByVal KeyCode As Char) As String
+        ' SendKeys reads these characters as key syntax, so they are wrapped in braces to be sent as text.
+        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
+        Return KeyCode
+    End Function
 End Class
