@@ -308,6 +308,8 @@ Partial Public Class FrmQUABELIX14
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        ' A failed query cannot confirm the number is free.
+        If Err.Number <> 0 Then Ok = False
     End Sub
 #End Region
 
