@@ -155,11 +155,13 @@ Partial Public Class FrmQUABELIX14
                 End If
 
                 If Col = 13 And Val(.Item(8, Row).Value) <> 0 And Users_Check(11) = True Then
-                    ' Editing the amount derives the unit price directly, without removing the
-                    ' line discount.
+                    ' Editing the amount derives the unit price, taking out the line discount
+                    ' when it is shown.
                     .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                    If .Item(10, Row).Visible = True And Val(.Item(10, Row).Value) < 100 Then .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value) / (1 - Val(.Item(10, Row).Value) / 100), Users_Digits)
                 ElseIf Col = 13 And Val(.Item(9, Row).Value) <> 0 And Users_Check(11) = False Then
                     .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(9, Row).Value), Users_Digits)
+                    If .Item(10, Row).Visible = True And Val(.Item(10, Row).Value) < 100 Then .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(9, Row).Value) / (1 - Val(.Item(10, Row).Value) / 100), Users_Digits)
                 Else
                     If Users_Check(11) = True Then
                         .Item(13, Row).Value = Math.Round(Val(.Item(8, Row).Value) * Val(.Item(12, Row).Value), Users_Digits)
@@ -389,6 +391,7 @@ Partial Public Class FrmQUABELIX14
                     Else
                         Ok = InStr(DG.Rows(i).Cells(c).FormattedValue, SFind) <> 0
                         If Ok Then
+                            DG.CurrentCell = DG.Rows(i).Cells(c)
                             DG.Rows(i).Cells(c).Selected = True
                             DG.Focus()
                             Exit Sub
