@@ -90,7 +90,7 @@ Partial Public Class FrmQUABELIX14
             Else
                 i = DG.CurrentRow.Index
             End If
-            For Isave = 0 To C01.DG.RowCount
+            For Isave = 0 To C01.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
@@ -398,7 +398,7 @@ Partial Public Class FrmQUABELIX14
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("... أدخل رقم المذكرة", STitle, SFind)
-            If SFind = 0 Then Exit Sub
+            If SFind = "" Then Exit Sub
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
                 GDR = GSQLCmd.ExecuteReader
