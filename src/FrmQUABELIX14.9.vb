@@ -207,6 +207,7 @@ Partial Public Class FrmQUABELIX14
     ''' are not skipped.
     ''' </summary>
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If Me.DG.CurrentCell Is Nothing Then Exit Sub
         If Me.DG.CurrentCell.ColumnIndex = 0 Then      'Tim hang hoa
             Read_Stock(Me.ACombo1)
             Activation_Item(1)
