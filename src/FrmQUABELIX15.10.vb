@@ -37,7 +37,7 @@ Partial Public Class FrmQUABELIX15
                     ' InStr returns the match position, so any nonzero result becomes True. Ok is
                     ' the same flag CmdExit_Click reads, and this search overwrites it.
                     Ok = InStr(DG.Rows(i).Cells(j).FormattedValue, SFind)
-                    If Ok = True Then DG.Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
+                    If Ok = True Then DG.CurrentCell = DG.Rows(i).Cells(j) : DG.Focus() : Exit Sub
                 Next j
                 ' After the first row, each later row is scanned from column 0.
                 j = 0
@@ -198,6 +198,7 @@ Partial Public Class FrmQUABELIX15
             ' ShowDialog results 1 and 6 are OK and Yes. Column 1 of the picker grid holds the
             ' account code.
             If i = 1 Or i = 6 Then SCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         End If
     End Sub
     Private Sub SName_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown
@@ -209,6 +210,7 @@ Partial Public Class FrmQUABELIX15
                 Dim Frm As New FrmALA2 : tCode = SCode.Text : Frm.Tag = "CodeR"
                 i = Frm.ShowDialog(Me)
                 If i = 1 Or i = 6 Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+                Frm.Dispose()
             End If
             SendKeys.Send("{TAB}") : Exit Sub : End If
         ' And binds tighter than Or, so this runs on F4, or on Enter only when no account is
@@ -216,6 +218,7 @@ Partial Public Class FrmQUABELIX15
         If (e.KeyCode = Keys.F4 Or e.KeyCode = Keys.Enter And NumCode = 0) And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = SCode.Text : tName = SName.Text : i = Frm.ShowDialog(Me)
             If i = 1 Or i = 6 Then SCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         End If
     End Sub
     Private Sub CCode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles CCode.KeyDown
@@ -224,6 +227,7 @@ Partial Public Class FrmQUABELIX15
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = CCode.Text : tName = Customer.Text : i = Frm.ShowDialog(Me)
             If i = 1 Or i = 6 Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         End If : End Sub
     Private Sub Customer_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Customer.KeyDown
         On Error Resume Next
@@ -231,6 +235,7 @@ Partial Public Class FrmQUABELIX15
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = CCode.Text : tName = Customer.Text : i = Frm.ShowDialog(Me)
             If i = 1 Or i = 6 Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         End If : End Sub
     Private Sub PayTime_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles PayTime.KeyDown
         On Error Resume Next
