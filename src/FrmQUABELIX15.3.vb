@@ -10,9 +10,9 @@ Partial Public Class FrmQUABELIX15
     ''' Any edit whose branch condition fails falls through and stores the text as typed.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any failing statement is skipped and the next one runs. A failed lookup or conversion
-        ' therefore leaves its cell unchanged and does not stop the rest of the fill.
-        On Error Resume Next
+        ' Any failing statement ends the edit. A failed lookup or conversion therefore stops
+        ' the rest of the fill, and DS is emptied before leaving.
+        On Error GoTo Check_Wafa_Error
         With DG
             If Col = 0 And TextValue <> "" Then
                 ' Single quotes are doubled so the typed text stays inside the SQL string literal.
@@ -240,8 +240,8 @@ Partial Public Class FrmQUABELIX15
                     .Item(9, Row).Value = DS.Tables("Stock_G").Rows(0).Item("Type").ToString
 
                     .Item(15, Row).Value = DS.Tables("Stock_G").Rows(0).Item("Note").ToString
-                    ' Dates are shown as yyyy/MM/dd. A value CDate cannot convert leaves the cell
-                    ' unchanged.
+                    ' Dates are shown as yyyy/MM/dd. A value CDate cannot convert ends the
+                    ' edit.
                     .Item(16, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date1").ToString), "yyyy/MM/dd")
                     .Item(17, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date2").ToString), "yyyy/MM/dd")
 
@@ -284,6 +284,9 @@ Partial Public Class FrmQUABELIX15
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
     End Sub
 
 End Class
