@@ -275,6 +275,7 @@ Partial Public Class FrmQUABELIX15
                         DS.Clear()
                     Next
                 End If
+                .Dispose()
             End With
         End If
     End Sub
@@ -348,12 +349,12 @@ Partial Public Class FrmQUABELIX15
                         ACombo1.Text = ""
                         ' The typed key is replayed into the newly focused editor so the first
                         ' keystroke is not lost.
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 1 Then
                         Read_SGroup(ACombo1)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 And (Asc(KeyCode) = 22) Then
                         Activation_Item(2)
                         Text1.Text = ""
@@ -367,32 +368,32 @@ Partial Public Class FrmQUABELIX15
                         Read_Serial(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 9 And Users_Check(11) = True Then
                         Read_Type(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 16 Or Col = 17 Then
                         Activation_Item(3)
                         If DG.Item(Col, Row).Value = "" Then
@@ -403,12 +404,20 @@ Partial Public Class FrmQUABELIX15
                     Else
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
             End If
         End With
     End Sub
+
+    ''' <summary>
+    ''' Returns the key as SendKeys text, wrapping characters that SendKeys treats as syntax in braces.
+    ''' </summary>
+    Private Function SendKeyText(ByVal K As Char) As String
+        If "+^%~(){}[]".IndexOf(K) >= 0 Then Return "{" & K & "}"
+        Return K.ToString
+    End Function
 
 End Class
