@@ -226,7 +226,7 @@ Partial Public Class FrmQUABELIX15
     ''' this record (NumRec). Otherwise it sets Ok False.
     ''' </summary>
     Private Sub Is_Older()
-        ' If the query throws, Ok keeps whatever value it had before the call.
+        ' If the query throws, Ok is left False.
         On Error Resume Next
         If DatabaseType = 0 Then
 
@@ -291,6 +291,7 @@ Partial Public Class FrmQUABELIX15
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
