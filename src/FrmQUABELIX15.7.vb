@@ -236,7 +236,7 @@ L:      End With
                     For j = Al To .ColumnCount - 1
                         If .Columns(j).Visible = False Then GoTo L
                         ' InStr gives a position, so any match converts to True.
-                        Ok = InStr(.Rows(i).Cells(j).FormattedValue, SFind) : If Ok = True Then .Rows(i).Cells(j).Selected = True : .Focus() : Exit Sub
+                        Ok = InStr(.Rows(i).Cells(j).FormattedValue, SFind) : If Ok = True Then .CurrentCell = .Rows(i).Cells(j) : .Rows(i).Cells(j).Selected = True : .Focus() : Exit Sub
 L:                  Next
                     Al = 0 : System.Windows.Forms.Application.DoEvents()
                 Next
