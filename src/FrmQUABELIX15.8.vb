@@ -114,7 +114,7 @@ Partial Public Class FrmQUABELIX15
                 i = DG.CurrentRow.Index
             End If
 
-            For l As Integer = 0 To CExcel.DG.RowCount
+            For l As Integer = 0 To CExcel.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
