@@ -28,7 +28,9 @@ Partial Public Class FrmQUABELIX15
         If IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
             ' The logo is scaled into a fixed 135×100 box, and Y = 110 starts the text just below
             ' it.
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100)
+            End Using
             Y = 110
         Else
             Y = 10
@@ -325,5 +327,6 @@ Partial Public Class FrmQUABELIX15
         Next
         ' The note is always printed on one page, and rows are never carried to a following page.
         e.HasMorePages = False
+        Font8.Dispose() : Font8b.Dispose() : Font14.Dispose() : Font10.Dispose() : sf.Dispose()
     End Sub
 End Class
