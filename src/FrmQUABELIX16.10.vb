@@ -5,9 +5,8 @@ Partial Public Class FrmQUABELIX16
     Inherits System.Windows.Forms.Form
 
     Private Sub CmdInv_Click(sender As Object, e As EventArgs) Handles CmdInv.Click
-        ' Every failing statement is skipped and execution moves on, so a failed read, insert or
-        ' update does not stop the posting.
-        On Error Resume Next
+        ' A failed read, insert or update stops the posting before the document is marked posted.
+        On Error GoTo CmdInv_Err
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
 
         If DS.Tables("Stock_F").Rows(0)("CodeInv").ToString = 4 Then
@@ -193,6 +192,11 @@ Partial Public Class FrmQUABELIX16
             New_Edit(4) = False
             Exit Sub
         End If
+        Exit Sub
+CmdInv_Err:
+        Me.Cursor = Cursors.Default
+        CmdInv.Enabled = True : CmdSave.Enabled = True
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
 End Class
