@@ -207,6 +207,7 @@ X:              Next
             SFind = Microsoft.VisualBasic.InputBox("... أدخل رقم الطلب", STitle, SFind)
             ' DatabaseType picks the provider: 0 SqlClient, 1 OleDb, 2 MySQL. Each branch runs the
             ' same query.
+            If SFind = "" Then Exit Sub
             If SFind = 0 Then Exit Sub
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInv] = @NoInv"
@@ -277,6 +278,7 @@ X:              Next
             If i = 1 Or i = 6 Then
                 SCode.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
             End If
+            F.Dispose()
         End If
     End Sub
 
@@ -294,6 +296,7 @@ X:              Next
             If i = 1 Or i = 6 Then
                 SCode.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
             End If
+            F.Dispose()
         End If
     End Sub
 
