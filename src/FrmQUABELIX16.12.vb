@@ -83,7 +83,7 @@ Partial Public Class FrmQUABELIX16
             If i = -1 Then
                 gStr = DG.Item(0, DG.CurrentRow.Index).Value
                 gStr1 = DG.Item(1, DG.CurrentRow.Index).Value
-                DG.CurrentCell = DG.Rows(DG.CurrentRow.Index + 1).Cells(CCell(DG, -1))
+                If DG.CurrentRow.Index + 1 < DG.RowCount Then DG.CurrentCell = DG.Rows(DG.CurrentRow.Index + 1).Cells(CCell(DG, -1))
                 If DG.Item(0, DG.CurrentRow.Index).Value = "" Then DG.Item(0, DG.CurrentRow.Index).Value = gStr
                 ' Column 1 is only carried down when Users_Group is not empty.
                 If DG.Item(1, DG.CurrentRow.Index).Value = "" And Users_Group <> "" Then DG.Item(1, DG.CurrentRow.Index).Value = gStr1
@@ -163,6 +163,8 @@ Partial Public Class FrmQUABELIX16
     Private Sub DG_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         ' On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        Dim Hti As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hti.RowIndex >= 0 AndAlso Hti.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(Hti.ColumnIndex, Hti.RowIndex)
         ' Rows without an item code get no context menu.
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
