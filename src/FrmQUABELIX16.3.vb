@@ -113,7 +113,7 @@ Partial Public Class FrmQUABELIX16
                 Else
                     If Users_CheckL(16) = True Then .Item(18, x).Value = Read_Balance(.Item(2, x).Value, .Item(0, x).Value, .Item(5, x).Value, .Item(6, x).Value, "", Pay.Text)
                 End If
-                .Item(19, x).Value = Read_NameE(.Item(2, x).Value, .Item(9, x).Value)
+                .Item(19, x).Value = Read_NameE(.Item(2, x).Value, If(Users_Check(11) = True, .Item(9, x).Value, .Item(8, x).Value))
                 .Item(20, x).Value = tKg
             Next
             ' Fifty blank rows are left after the loaded lines.
