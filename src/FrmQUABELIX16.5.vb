@@ -261,6 +261,7 @@ Partial Public Class FrmQUABELIX16
                     DS.Clear()
                 Next
             End If
+            frmNew.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -404,7 +405,11 @@ Partial Public Class FrmQUABELIX16
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    If InStr("+^%~(){}[]", KeyCode) > 0 Then
+                        SendKeys.Send("{" & KeyCode & "}")
+                    Else
+                        SendKeys.Send(KeyCode)
+                    End If
                     SendKeys.Send("{End}")
                 End If
             End If
