@@ -49,7 +49,7 @@ Partial Public Class FrmQUABELIX16
                 ' they keep the spreadsheet's order.
                 i = DG.CurrentRow.Index
             End If
-            For k As Integer = 0 To tDG.DG.RowCount
+            For k As Integer = 0 To tDG.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
@@ -73,6 +73,7 @@ Partial Public Class FrmQUABELIX16
             Me.Cursor = Cursors.Default
 
         End If
+        tDG.Dispose()
     End Sub
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
         ExpExcelA.DG = DG
