@@ -22,10 +22,11 @@ Partial Public Class FrmQUABELIX21
         MyFormat.FormatFlags = StringFormatFlags.DirectionRightToLeft
 
         If IO.File.Exists((Application.StartupPath & "\Logo.Png")) Then
-            Dim LogoImage As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
-            ' The logo is 135 wide at x = 70. Its centre is 137.5, which is also the centre of the
-            ' 5 to 270 print width.
-            e.Graphics.DrawImage(LogoImage, 70, 5, 135, 100)
+            Using LogoImage As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                ' The logo is 135 wide at x = 70. Its centre is 137.5, which is also the centre of the
+                ' 5 to 270 print width.
+                e.Graphics.DrawImage(LogoImage, 70, 5, 135, 100)
+            End Using
             ' MY1 is the running vertical position for the whole page. It is reset here, so every
             ' later block is placed relative to the logo or the top margin.
             MY1 = 110
@@ -522,5 +523,10 @@ Partial Public Class FrmQUABELIX21
         ' Everything is drawn on one page, so a long item list runs past the page end instead of
         ' continuing.
         e.HasMorePages = False
+        FontText.Dispose()
+        FontTextB.Dispose()
+        FontTextB12.Dispose()
+        FontTextT.Dispose()
+        MyFormat.Dispose()
     End Sub
 End Class
