@@ -382,7 +382,7 @@ Partial Public Class FrmQUABELIX21
                                 .Item(13, i).Value = Val(BarCode_Price)
                                 If Users_Check(11) = False Then
                                     .Item(8, i).Value = 1
-                                    .Item(9, i).Value = 1
+                                    .Item(9, i).Value = Math.Round(Val(.Item(7, i).Value) * Val(.Item(8, i).Value), Users_Digits)
                                 End If
                             Else
                                 If Users_Check(11) = True Then
@@ -410,9 +410,12 @@ Partial Public Class FrmQUABELIX21
     ''' </summary>
     Private Sub BBarCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BBarCode.TextChanged
         On Error Resume Next
+        ' Busy keeps the TextChanged that the rewritten text raises from adding the item itself.
+        Static Busy As Boolean
+        If Busy Then Exit Sub
         If Users_Check(23) = True Then Exit Sub
         If BBarCode.Text = "" Then Exit Sub
-        BBarCode.Text = Check_Scale_BarCode(BBarCode.Text)
+        Busy = True : BBarCode.Text = Check_Scale_BarCode(BBarCode.Text) : Busy = False
         ' Single quotes are doubled so a code containing an apostrophe stays inside the SQL
         ' literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Serial2] = '" & Replace(BBarCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
