@@ -66,6 +66,7 @@ Partial Public Class FrmQUABELIX21
                 SCode = frm.DG(1, frm.DG.CurrentRow.Index).Value
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode, "'", "''") & "' And [Mos] = 1", "ACC_A", DS1)
                 If DS1.Tables("ACC_A").Rows.Count > 0 Then
+                    NumCode = 0 : Discount = 0
                     NumCode = CInt(DS1.Tables("ACC_A").Rows(0).Item("Number").ToString)
                     SName.Text = DS1.Tables("ACC_A").Rows(0).Item("Name").ToString
                     Discount = CDbl(DS1.Tables("ACC_A").Rows(0).Item("Discount").ToString)
