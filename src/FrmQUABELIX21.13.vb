@@ -79,6 +79,7 @@ Partial Public Class FrmQUABELIX21
                     DG1.Item(12, DG1.CurrentRow.Index).Value = Val(CutS(FPriceA.List1.Text))
                     Call Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
                 End If
+                FPriceA.Dispose()
             ElseIf e.KeyCode = Keys.F5 Then
                 ' F5 copies the whole row, columns 0 to 18, into the CardG_ fields, which act as a
                 ' one-row clipboard. Columns 8, 10 to 14 and 17 pass through Val, so a blank cell
@@ -254,6 +255,7 @@ Partial Public Class FrmQUABELIX21
                 DG1.Item(12, DG1.CurrentRow.Index).Value = Val(CutS(FPriceA.List1.Text))
                 Call Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
             End If
+            FPriceA.Dispose()
         End If
     End Sub
 
@@ -267,6 +269,7 @@ Partial Public Class FrmQUABELIX21
 
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
         ' Every typed character reaches pEditGrid along with the current cell position.
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
 
