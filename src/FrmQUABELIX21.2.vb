@@ -238,7 +238,7 @@ Partial Public Class FrmQUABELIX21
                     .Item(13, N).Value = DS.Tables("Stock_G").Rows(N).Item("Total").ToString
                     .Item(14, N).Value = DS.Tables("Stock_G").Rows(N).Item("TVAT").ToString
                     .Item(15, N).Value = DS.Tables("Stock_G").Rows(N).Item("Note").ToString
-                    .Item(16, N).Value = Read_NameE(.Item(2, N).Value, .Item(9, N).Value)
+                    .Item(16, N).Value = Read_NameE(.Item(2, N).Value, .Item(If(Users_Check(11) = True, 9, 8), N).Value)
                     If Users_Check(11) = True Then
                         ' Both branches pass Mensure and Color to Read_Balance. Only the column
                         ' indexes differ between the layouts, and the second layout passes an
