@@ -10,9 +10,9 @@ Partial Public Class FrmQUABELIX21
     ''' NumType and column 9 holds their product.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any failing statement is skipped and the next one runs. A failed lookup can therefore
-        ' leave a row partly filled rather than stopping.
-        On Error Resume Next
+        ' A failing statement stops the lookup and its error is shown, rather than the next
+        ' statement running on a partly filled row.
+        On Error GoTo Check_Wafa_Error
         ' Quotes are doubled so the typed text stays inside the SQL string literals below.
         Dim SqlText As String = Replace(TextValue, "'", "''")
         With DG1
@@ -335,5 +335,9 @@ Partial Public Class FrmQUABELIX21
                 .Item(Col, Row).Value = TextValue
             End If
         End With 'DG1
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 End Class
