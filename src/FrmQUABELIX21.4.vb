@@ -17,6 +17,7 @@ Partial Public Class FrmQUABELIX21
         ' Any runtime error skips to the next statement, so a failed lookup or conversion leaves
         ' the cell partly updated without a message.
         On Error Resume Next
+        Dim bOk As Boolean, bLow1 As Boolean, bLow2 As Boolean
         With DG1
             If Text1.Visible = True Then
                 ' When Users_Check(11) is set, the columns shift by one. Quantity is in column 8
@@ -41,16 +42,19 @@ Partial Public Class FrmQUABELIX21
                     ' compares against column 12 even when another column was edited.
                     If Users_Check(18) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(0) = False Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, Row).Value), "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
                             ' The floor is picked by matching the row's unit in column 9 to Type1
                             ' or Type2. If neither matches, no floor applies.
-                            If DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", vbExclamation, STitle)
                                 ' Raising the price means the row totals must be recomputed, so
                                 ' Sum_Qty runs again.
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                 Sum_Qty(Col, Row)
-                            ElseIf DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", vbExclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                 Sum_Qty(Col, Row)
@@ -71,14 +75,17 @@ Partial Public Class FrmQUABELIX21
                     Sum_Qty(Col, Row)
                     If Users_Check(18) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(0) = False Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, Row).Value), "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
                             ' In this layout there is no unit column, so DefType alone chooses
                             ' Sale01 or Sale11 as the floor.
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = True And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = True And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = False And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", vbExclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                 Sum_Qty(Col, Row)
-                            ElseIf DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = False And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", vbExclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                 Sum_Qty(Col, Row)
@@ -291,5 +298,6 @@ Partial Public Class FrmQUABELIX21
                 DS.Clear()
             Next
         End If
+        FrmAL6.Dispose()
     End Sub
 End Class
