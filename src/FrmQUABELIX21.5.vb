@@ -73,16 +73,16 @@ Partial Public Class FrmQUABELIX21
                     ACombo1.Text = ""
                     ' SendKeys replays the key after the editor has focus, so the first keystroke
                     ' lands in the new control and is not lost.
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 ElseIf Col = 1 Then
                     Call Read_SGroup(ACombo1)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                     SendKeys.Send("{End}")
                 ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                     Call Activation_Item(2)
@@ -94,36 +94,36 @@ Partial Public Class FrmQUABELIX21
                     Call Read_Serial(ACombo1, DG1.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = True Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 ElseIf Col = 7 And Users_Check(11) = True Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 ElseIf Col = 9 And Users_Check(11) = True Then
                     Call Read_Type(ACombo1, DG1.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 Else
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
@@ -438,7 +438,7 @@ Partial Public Class FrmQUABELIX21
     ''' <summary>
     ''' Sets Ok to True when NumInv is unused, or used only by invoice NumRec itself. "وردية 4"
     ''' numbers are checked against 'إخراج' records; others are checked against CodeInv 0 or 8. If a
-    ''' query throws, Ok keeps its previous value.
+    ''' query throws, Ok stays False, so the number is treated as taken.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
@@ -454,11 +454,12 @@ Partial Public Class FrmQUABELIX21
             ' Only the first returned row is compared with NumRec. HasRows answers regardless of
             ' whether Read found a row.
             GDR.Read()
+            Ok = False
             If GDR.HasRows = False Then
-                Ok = True
+                Ok = Not GDR.HasRows
             Else
                 If GDR("Number") = NumRec Then
-                    Ok = True
+                    Ok = (GDR("Number") = NumRec)
                 ElseIf GDR("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -479,11 +480,12 @@ Partial Public Class FrmQUABELIX21
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
+            Ok = False
             If AccessDR.HasRows = False Then
-                Ok = True
+                Ok = Not AccessDR.HasRows
             Else
                 If AccessDR("Number") = NumRec Then
-                    Ok = True
+                    Ok = (AccessDR("Number") = NumRec)
                 ElseIf AccessDR("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -500,11 +502,12 @@ Partial Public Class FrmQUABELIX21
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
+            Ok = False
             If MyDR.HasRows = False Then
-                Ok = True
+                Ok = Not MyDR.HasRows
             Else
                 If MyDR("Number") = NumRec Then
-                    Ok = True
+                    Ok = (MyDR("Number") = NumRec)
                 ElseIf MyDR("Number") <> NumRec Then
                     Ok = False
                 End If
