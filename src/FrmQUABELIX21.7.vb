@@ -301,9 +301,11 @@ Partial Public Class FrmQUABELIX21
 
                     ' With 60 cash, 50 credit and 10 change, tColor becomes 110 and SolD and
                     ' SolPay become 100. S_Save still recomputes SolD and SolPay from PCash +
-                    ' PCredit, because PayE is still "Debit" here.
+                    ' PCredit, because PayE is still "Debit" here, so PCash is first reduced by
+                    ' the change.
                     SolD = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
                     SolPay = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
+                    PCash = Math.Round(PCash - Val(tMensure), Users_Digits)
 
                     Call Ins_To_Flex2()
                     Call S_Save(False)
