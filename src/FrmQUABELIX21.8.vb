@@ -101,7 +101,7 @@ Partial Public Class FrmQUABELIX21
                         If Users_Check(33) = True Then
                             Maden = Maden + Val(DG2.Item(0, H2).Value) * Rate
                             Daen = Daen + Val(DG2.Item(1, H2).Value) * Rate
-                        Else
+                        ElseIf Rate <> 0 Then
                             Maden = Maden + Val(DG2.Item(0, H2).Value) / Rate
                             Daen = Daen + Val(DG2.Item(1, H2).Value) / Rate
                         End If
@@ -262,7 +262,7 @@ Partial Public Class FrmQUABELIX21
     Private Sub CmdFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdFind.Click
         Dim R, w, X1 As Integer
         If DG1.RowCount = 0 Then Exit Sub
-        Dim fom As New FrmKey
+        Using fom As New FrmKey
         fom.Text1.Text = SFind
         If fom.ShowDialog(Me) = DialogResult.OK Then
             SFind = fom.Text1.Text
@@ -277,6 +277,7 @@ Partial Public Class FrmQUABELIX21
                         ' InStr returns a position. Any non-zero position converts to True.
                         Ok = InStr(DG1.Rows(R).Cells(w).FormattedValue, SFind)
                         If Ok = True Then
+                            DG1.CurrentCell = DG1.Rows(R).Cells(w)
                             DG1.Rows(R).Cells(w).Selected = True
                             DG1.Focus()
                             Exit Sub
@@ -288,6 +289,7 @@ Partial Public Class FrmQUABELIX21
                 Next
             End If
         End If
+        End Using
     End Sub
 
     Private Sub CmdFields_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdFields.Click
@@ -356,6 +358,7 @@ Partial Public Class FrmQUABELIX21
             NumRec = T_NumRec
             Fill_Card(True)
         End If
+        FrmI.Dispose()
     End Sub
     Private Sub CmdInvList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdInvList.Click
         Dim FrmI As New FrmSMA2
@@ -366,6 +369,7 @@ Partial Public Class FrmQUABELIX21
             NumRec = T_NumRec
             Fill_Card(True)
         End If
+        FrmI.Dispose()
     End Sub
 
 End Class
