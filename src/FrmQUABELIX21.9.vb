@@ -218,6 +218,9 @@ Partial Public Class FrmQUABELIX21
         End If
         e.Graphics.DrawString(gStr, F5, Brushes.Black, New RectangleF(5, 70, 265, 60), sf)
         '-------------------------------------------------------------------------------------
+        F2.Dispose()
+        F5.Dispose()
+        sf.Dispose()
         e.HasMorePages = False
     End Sub
 
