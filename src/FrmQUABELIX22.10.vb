@@ -27,7 +27,9 @@ Partial Public Class FrmQUABELIX22
         ' Far at the left. Every later Near/Far choice depends on this.
         MyForm.FormatFlags = StringFormatFlags.DirectionRightToLeft
         If File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100)
+            End Using
             iTop = 110
         Else
             iTop = 10
@@ -402,5 +404,10 @@ Partial Public Class FrmQUABELIX22
         ' Anything drawn below the bottom of the paper is cut off, because no second page is ever
         ' requested.
         e.HasMorePages = False
+        MyFont.Dispose()
+        MyFont1.Dispose()
+        MyFont2.Dispose()
+        MyFont3.Dispose()
+        MyForm.Dispose()
     End Sub
 End Class
