@@ -27,6 +27,7 @@ Partial Public Class FrmQUABELIX22
                 End If
             End If
         End If
+        OBJECT1.Dispose()
         ' Focus returns to the barcode box so that scanning can resume.
         BBarCode.Focus()
     End Sub
@@ -44,6 +45,7 @@ Partial Public Class FrmQUABELIX22
                 SolOther.Text = -Val(OBJECT1.Text1.Text)
             End If
         End If
+        OBJECT1.Dispose()
         BBarCode.Focus()
     End Sub
 
@@ -75,12 +77,14 @@ Partial Public Class FrmQUABELIX22
                 DSNT.Clear()
             End If
         End If
+        OBJECT1.Dispose()
         BBarCode.Focus()
     End Sub
 
     Private Sub GroupBox1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GroupBox1.MouseDoubleClick
         Dim F As New FrmZNA1
         F.ShowDialog(Me)
+        F.Dispose()
         ' Disposing removes each old button from the form, so rebuilding the groups does not leave
         ' duplicates.
         For x As Integer = 0 To GroupList.Count - 1
