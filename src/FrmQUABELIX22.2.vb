@@ -161,7 +161,11 @@ Partial Public Class FrmQUABELIX22
 
         ' Disposing removes the old buttons from Panel1 before the new group's buttons are built.
         For i = 0 To ItemsList.Count - 1 'to clear any previous buttons
+            Dim OldImage As Image = ItemsList.Item(i).BackgroundImage
+            Dim OldFont As Font = ItemsList.Item(i).Font
             ItemsList.Item(i).Dispose()
+            If OldImage IsNot Nothing Then OldImage.Dispose()
+            If OldFont IsNot Nothing AndAlso OldFont IsNot Panel1.Font Then OldFont.Dispose()
         Next
         ItemsList.Clear()
         Kk = 2
