@@ -143,6 +143,7 @@ Partial Public Class FrmQUABELIX22
                     DS.Clear()
                 Next
             End If
+            Qry_Frm.Dispose()
         End If
     End Sub
 
@@ -177,11 +178,11 @@ Partial Public Class FrmQUABELIX22
                     Read_Type(ACombo1, DG1(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then SendKeys.Send("{" & KeyCode & "}") Else SendKeys.Send(KeyCode)
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then SendKeys.Send("{" & KeyCode & "}") Else SendKeys.Send(KeyCode)
                     SendKeys.Send("{End}")
                 End If
             End If
@@ -218,9 +219,9 @@ Partial Public Class FrmQUABELIX22
             .Item(0, 1).Value = ""
             If TPay.Text = "وردية 4" Then
                 If Audit.Checked = False Then
-                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text) - Val(MVAT.Text), Users_Digits)
                 Else
-                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(MVAT.Text) + Val(SolOther.Text), Users_Digits)
+                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
                 End If
                 .Item(2, 1).Value = Users_Code10
                 .Item(3, 1).Value = Users_Name10
