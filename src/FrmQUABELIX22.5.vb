@@ -151,8 +151,8 @@ Partial Public Class FrmQUABELIX22
     End Sub
 
     ''' <summary>
-    ''' Sets Ok True when NumInv is free or belongs only to record NumRec; Ok is not reset first, so
-    ''' if a statement fails it keeps its earlier value.
+    ''' Sets Ok True when NumInv is free or belongs only to record NumRec; Ok is set False before the
+    ''' check, so if a statement fails the number is treated as taken.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
@@ -171,13 +171,14 @@ Partial Public Class FrmQUABELIX22
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
+            Ok = False
 
             If GDR.HasRows = False Then
-                Ok = True
+                Ok = Not GDR.HasRows
             Else
                 ' Only the first returned row is compared with NumRec.
                 If GDR.Item("Number") = NumRec Then
-                    Ok = True
+                    Ok = (GDR.Item("Number") = NumRec)
                 ElseIf GDR.Item("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -200,12 +201,13 @@ Partial Public Class FrmQUABELIX22
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
+            Ok = False
 
             If AccessDR.HasRows = False Then
-                Ok = True
+                Ok = Not AccessDR.HasRows
             Else
                 If AccessDR.Item("Number") = NumRec Then
-                    Ok = True
+                    Ok = (AccessDR.Item("Number") = NumRec)
                 ElseIf AccessDR.Item("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -226,12 +228,13 @@ Partial Public Class FrmQUABELIX22
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
+            Ok = False
 
             If MyDR.HasRows = False Then
-                Ok = True
+                Ok = Not MyDR.HasRows
             Else
                 If MyDR.Item("Number") = NumRec Then
-                    Ok = True
+                    Ok = (MyDR.Item("Number") = NumRec)
                 ElseIf MyDR.Item("Number") <> NumRec Then
                     Ok = False
                 End If
