@@ -9,7 +9,7 @@ Partial Public Class FrmQUABELIX22
     Inherits System.Windows.Forms.Form
 
     Private Sub S_Save(ByVal IsRef As Boolean)
-        On Error Resume Next
+        On Error GoTo S_Save_Err
         Open_Net()
         ' The sale needs an account and a non-zero total. On either failure Ok is False, nothing
         ' is saved, and focus goes back to the barcode box.
@@ -83,6 +83,13 @@ Partial Public Class FrmQUABELIX22
             If IsRef = True Then Ref(1) : Ref(2)
         End If
         ' The connection is closed on both the rejected and the saved path.
+        Close_Net() : BBarCode.Focus()
+        Exit Sub
+S_Save_Err:
+        Ok = False
+        Resume S_Save_End
+S_Save_End:
+        On Error Resume Next
         Close_Net() : BBarCode.Focus()
     End Sub
     Private Sub Save(ByVal IsRef As Boolean)
