@@ -180,7 +180,7 @@ Partial Public Class FrmQUABELIX22
                         If Not DG1.Columns(Column).Visible Then Continue For
                         Ok = InStr(DG1.Rows(Row).Cells(Column).FormattedValue, SFind)
                         If Ok Then
-                            DG1.Rows(Row).Cells(Column).Selected = True
+                            DG1.CurrentCell = DG1.Rows(Row).Cells(Column)
                             DG1.Focus()
                             Return
                         End If
@@ -408,7 +408,7 @@ Partial Public Class FrmQUABELIX22
         If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' Only columns 8 and above accept a calculator result; it goes through Text1 into the
             ' cell.
-            If DG1.Rows.Count > 0 And DG1.CurrentCell.ColumnIndex >= 8 Then
+            If DG1.Rows.Count > 0 AndAlso DG1.CurrentCell IsNot Nothing AndAlso DG1.CurrentCell.ColumnIndex >= 8 Then
                 Text1.Text = frm.LBlDisplay.Text
                 Text1.Visible = True
                 PSetCellValue(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
