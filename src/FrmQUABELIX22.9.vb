@@ -63,5 +63,6 @@ Partial Public Class FrmQUABELIX22
         CRec = New RectangleF(5, 70, 265, 60) : e.Graphics.DrawString(gStr, ArBFont, Brushes.Black, CRec, ArForma)
         ' The receipt always fits on one page.
         e.HasMorePages = False
+        ArFont.Dispose() : ArBFont.Dispose() : ArForma.Dispose()
     End Sub
 End Class
