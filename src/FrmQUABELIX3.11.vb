@@ -27,6 +27,7 @@ Partial Public Class FrmQUABELIX3
                 ' converts to False.
                 Ok = InStr(DG2.Rows(iRow).Cells(iCol).FormattedValue, SFind)
                 If Ok = True Then
+                    DG2.CurrentCell = DG2.Rows(iRow).Cells(iCol)
                     DG2.Rows(iRow).Cells(iCol).Selected = True
                     DG2.Focus()
                     Exit Sub
@@ -60,6 +61,7 @@ Partial Public Class FrmQUABELIX3
                 If DG3.Columns(iCol).Visible = False Then Continue For
                 Ok = InStr(DG3.Rows(iRow).Cells(iCol).FormattedValue, SFind)
                 If Ok = True Then
+                    DG3.CurrentCell = DG3.Rows(iRow).Cells(iCol)
                     DG3.Rows(iRow).Cells(iCol).Selected = True
                     DG3.Focus()
                     Exit Sub
@@ -238,7 +240,7 @@ Partial Public Class FrmQUABELIX3
             ' In an empty grid the first row goes at index 0. After that the grid has rows, so i
             ' advances to 1, 2, and so on.
             If DG1.RowCount = 0 Then i = 0 Else i = DG1.CurrentRow.Index
-            For Rows = 0 To Frm.DG.RowCount
+            For Rows = 0 To Frm.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else
@@ -265,6 +267,7 @@ Partial Public Class FrmQUABELIX3
             SumNumbers(1)
             Me.Cursor = Cursors.Default
         End If
+        Frm.Dispose()
     End Sub
     ''' <summary>
     ''' Same import as CmdXls1_Click, targeting DG2.
@@ -276,7 +279,7 @@ Partial Public Class FrmQUABELIX3
         If Frm.ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             If DG2.RowCount = 0 Then i = 0 Else i = DG2.CurrentRow.Index
-            For Rows = 0 To Frm.DG.RowCount
+            For Rows = 0 To Frm.DG.RowCount - 1
                 If DG2.RowCount = 0 Then
                     DG2.Rows.Insert(0)
                 Else
@@ -295,6 +298,7 @@ Partial Public Class FrmQUABELIX3
             SumNumbers(2)
             Me.Cursor = Cursors.Default
         End If
+        Frm.Dispose()
     End Sub
     ''' <summary>
     ''' Same import as CmdXls1_Click, targeting DG3.
@@ -306,7 +310,7 @@ Partial Public Class FrmQUABELIX3
         If Frm.ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             If DG3.RowCount = 0 Then i = 0 Else i = DG3.CurrentRow.Index
-            For Rows = 0 To Frm.DG.RowCount
+            For Rows = 0 To Frm.DG.RowCount - 1
                 If DG3.RowCount = 0 Then
                     DG3.Rows.Insert(0)
                 Else
@@ -325,6 +329,7 @@ Partial Public Class FrmQUABELIX3
             SumNumbers(3)
             Me.Cursor = Cursors.Default
         End If
+        Frm.Dispose()
     End Sub
     Private Sub CmdXls1_1_Click(sender As System.Object, e As System.EventArgs) Handles CmdXls1_1.Click
         ' The grid is assigned to the shared ExpExcelA instance before it is shown, so it exports
