@@ -163,7 +163,7 @@ Partial Public Class FrmQUABELIX3
     End Sub
 
     Private Sub DG2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG2.MouseDown
-        On Error Resume Next
+        On Error GoTo PopMnuErr
         If DG2.RowCount = 0 Then Exit Sub
         ' Rows with an empty code in column 2 get no menu and no lookup.
         If DG2.Item(2, DG2.CurrentRow.Index).Value = "" Then Exit Sub
@@ -219,6 +219,20 @@ Partial Public Class FrmQUABELIX3
             End If
             tCode = DG2.Item(2, DG2.CurrentRow.Index).Value
             tGroup = DG2.Item(1, DG2.CurrentRow.Index).Value
+        End If
+        Exit Sub
+PopMnuErr:
+        ' A failed lookup leaves no usable record number, so the menu is not left open.
+        PopMnu.Close()
+        If DatabaseType = 0 Then
+            If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+            GSQLCmd.Parameters.Clear()
+        ElseIf DatabaseType = 1 Then
+            If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+            AccessCmd.Parameters.Clear()
+        ElseIf DatabaseType = 2 Then
+            If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+            MySQLCmd.Parameters.Clear()
         End If
     End Sub
 
