@@ -8,10 +8,10 @@ Partial Public Class FrmQUABELIX3
     ''' tables. TextValue is written to the cell only where a branch does so.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any runtime error is skipped and the next statement still runs. This covers a failed
-        ' lookup, a missing column and a failed conversion, so a row can end up with only some of
-        ' its cells filled.
-        On Error Resume Next
+        ' Any runtime error stops the check, empties DS and is shown to the user. This covers a
+        ' failed lookup, a missing column and a failed conversion. Cells written before the error
+        ' keep their values.
+        On Error GoTo Check_Wafa_Error
         ' The grid is found by its name, "DG" followed by Index, anywhere among the form's child
         ' controls. Only Index 1 to 3 is handled; any other Index does nothing.
         With CType(Me.Controls.Find("DG" & Index, True)(0), DataGridView)
@@ -597,6 +597,10 @@ Partial Public Class FrmQUABELIX3
                 End If
             End If
         End With
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
     End Sub
 
