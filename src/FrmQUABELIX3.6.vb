@@ -189,6 +189,7 @@ Partial Public Class FrmQUABELIX3
                 Else
                     Row = DG3.CurrentRow.Index
                 End If
+                Dim FirstRow As Int32 = Row
                 ' Items follow the order of SelectedRows, which need not match the order they
                 ' appear on screen.
                 For Each ObjGrid As DataGridViewRow In MyFrmList.DG.SelectedRows
@@ -320,7 +321,11 @@ Partial Public Class FrmQUABELIX3
                     ' this item's row.
                     DS.Clear()
                 Next
+                If Index = 1 AndAlso Row > FirstRow AndAlso DG1(2, Row).Value = "" Then DG1.Rows.RemoveAt(Row)
+                If Index = 2 AndAlso Row > FirstRow AndAlso DG2(2, Row).Value = "" Then DG2.Rows.RemoveAt(Row)
+                If Index = 3 AndAlso Row > FirstRow AndAlso DG3(2, Row).Value = "" Then DG3.Rows.RemoveAt(Row)
             End If
+            MyFrmList.Dispose()
         End If
     End Sub
 End Class
