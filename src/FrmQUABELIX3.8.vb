@@ -77,7 +77,8 @@ Partial Public Class FrmQUABELIX3
     End Sub
 
     ''' <summary>
-    ''' Sets Ok to False only when another record already has the same NoInv and NumInv. Any other
+    ''' Sets Ok to False when another record already has the same NoInv and NumInv, or when the
+    ''' check itself fails. Any other
     ''' DatabaseType leaves Ok unchanged.
     ''' </summary>
     Private Sub Is_Older()
@@ -144,6 +145,7 @@ Partial Public Class FrmQUABELIX3
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
