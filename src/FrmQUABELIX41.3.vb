@@ -9,7 +9,7 @@ Partial Public Class FrmQUABELIX41
     ''' the total and 16 the weight.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Err
         Dim Code_S As Boolean
         ' Single quotes are doubled so the value can sit inside a quoted SQL literal.
         Dim SqlValue As String = Replace(TextValue, "'", "''")
@@ -227,6 +227,10 @@ Partial Public Class FrmQUABELIX41
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     ''' <summary>
