@@ -148,6 +148,8 @@ Partial Public Class FrmQUABELIX41
                 Next
             End If
 
+            Frm.Dispose()
+
         End If
 
     End Sub
@@ -437,7 +439,11 @@ Partial Public Class FrmQUABELIX41
             ' Ok is True when no transfer (CodeInv 7) uses this NumInv, or when the first one
             ' found is the record being edited (NumRec). Any other match marks the number as
             ' taken. Only the first returned row is compared.
-            If GDR.HasRows = False Then
+            If Err.Number <> 0 Then
+
+                Ok = False
+
+            ElseIf GDR.HasRows = False Then
 
                 Ok = True
 
@@ -469,7 +475,11 @@ Partial Public Class FrmQUABELIX41
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
 
-            If AccessDR.HasRows = False Then
+            If Err.Number <> 0 Then
+
+                Ok = False
+
+            ElseIf AccessDR.HasRows = False Then
 
                 Ok = True
 
@@ -499,7 +509,11 @@ Partial Public Class FrmQUABELIX41
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
 
-            If MyDR.HasRows = False Then
+            If Err.Number <> 0 Then
+
+                Ok = False
+
+            ElseIf MyDR.HasRows = False Then
 
                 Ok = True
 
