@@ -240,7 +240,7 @@ Partial Public Class FrmQUABELIX41
 
             ' Imported column j fills the j-th visible grid column, left to right. Rows are
             ' inserted after the current row.
-            For R = 0 To FrmExcelA1.DG.RowCount
+            For R = 0 To FrmExcelA1.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
