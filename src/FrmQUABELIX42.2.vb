@@ -113,7 +113,7 @@ Partial Public Class FrmQUABELIX42
             ' Widths follow the swapped layout, so each column takes the width of the field it now
             ' shows.
             DG.Columns(4).Width = Width_List.Items(5)
-            DG.Columns(5).Width = Width_List.Items(4)
+            DG.Columns(5).Width = Width_List.Items(6)
             DG.Columns(6).Width = Width_List.Items(4)
             DG.Columns(7).Width = Width_List.Items(8)
             DG.Columns(8).Width = Width_List.Items(7)
