@@ -133,6 +133,7 @@ Partial Public Class FrmQUABELIX42
                     DS.Clear()
                 Next SelRow
             End If
+            FrmALA6_V.Dispose()
         End If
     End Sub
 
@@ -195,7 +196,7 @@ Partial Public Class FrmQUABELIX42
                     ACombo1.Text = ""
                     ' SendKeys types into whichever control has focus, so the editor must already
                     ' be focused when this runs.
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send("{" & KeyCode & "}")
                 ElseIf Col = 3 And Asc(KeyCode) = 22 Then
                     Activation_Item(2)
                     Text1.Text = ""
@@ -352,6 +353,7 @@ Partial Public Class FrmQUABELIX42
             End If
             ' The reader is closed and the parameters cleared so the shared command and its
             ' connection can run the next query without stale state.
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -369,6 +371,7 @@ Partial Public Class FrmQUABELIX42
             ElseIf AccessDR("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -384,6 +387,7 @@ Partial Public Class FrmQUABELIX42
             ElseIf MyDR("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
