@@ -324,7 +324,7 @@ Partial Public Class FrmQUABELIX42
                 ' InStr gives the match position, so any position above 0 counts as found.
                 Ok = InStr(DG.Rows.Item(R).Cells(C).FormattedValue, SFind)
                 If Ok Then
-                    DG.Rows.Item(R).Cells(C).Selected = True
+                    DG.CurrentCell = DG.Rows.Item(R).Cells(C)
                     DG.Focus()
                     Exit Sub
                 End If
@@ -371,7 +371,7 @@ Partial Public Class FrmQUABELIX42
             Else
                 i = DG.CurrentRow.Index
             End If
-            For Row As Integer = 0 To FrmExcelA.DG.RowCount
+            For Row As Integer = 0 To FrmExcelA.DG.RowCount - 1
                 ' On an empty grid the first row goes at index 0; later rows are inserted one
                 ' after another below the current row.
                 If DG.RowCount = 0 Then
