@@ -56,6 +56,10 @@ Partial Public Class FrmQUABELIX42
         dbTemp.Execute("Delete * From [Stock_F]")
         dbTemp.Execute("Delete * From [Stock_G]")
         dbTemp.Execute("Delete * From [Constants]")
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Exit Sub
+        End If
         Open_Rec(dbTemp, Rs, "Select * From [Stock_F]")
         Rs.AddNew()
         Rs.Fields("Number").Value = NumRec
@@ -82,8 +86,8 @@ Partial Public Class FrmQUABELIX42
                     Rs.Fields("SGroup").Value = .Item(0, n).Value
                     Rs.Fields("Code").Value = .Item(1, n).Value
                     Rs.Fields("Name").Value = .Item(2, n).Value
-                    ' This branch must match the captions set in CmdFields_Click. Serial goes
-                    ' through Val only in the second branch.
+                    ' This branch must match the captions set in CmdFields_Click. Serial is
+                    ' stored as entered in both branches.
                     If Users_Check(11) = True Then
                         Rs.Fields("Serial").Value = .Item(4, n).Value
                         Rs.Fields("Mensure").Value = .Item(5, n).Value
@@ -93,7 +97,7 @@ Partial Public Class FrmQUABELIX42
                     Else
                         Rs.Fields("Mensure").Value = .Item(4, n).Value
                         Rs.Fields("Color").Value = .Item(5, n).Value
-                        Rs.Fields("Serial").Value = Val(.Item(6, n).Value)
+                        Rs.Fields("Serial").Value = .Item(6, n).Value
                         Rs.Fields("Type").Value = .Item(7, n).Value
                         Rs.Fields("Qty").Value = Val(.Item(8, n).Value)
                     End If
