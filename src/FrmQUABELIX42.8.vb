@@ -36,7 +36,7 @@ Partial Public Class FrmQUABELIX42
                 '-------------------------------------------------------------
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 4 And Users_Check(11) = True Then
                 '-------------------------------------------------------------
-                Read_Serial(ACombo1, DG(0, DG.CurrentRow.Index).Value)
+                Read_Serial(ACombo1, DG(1, DG.CurrentRow.Index).Value)
                 ' In this layout, column 4 is the serial when Users_Check(11) is True. When it is
                 ' False, columns 4 and 5 hold unit and colour instead.
                 Activation_Item(1)
@@ -201,7 +201,7 @@ Partial Public Class FrmQUABELIX42
 
     ''' <summary>
     ''' Mirrors the F4 branches, but has no row-count check and no error trap, so a failure here is
-    ''' raised. Read_Serial gets column 1 here, while F4 passes column 0.
+    ''' raised. Read_Serial gets column 1 here, as F4 does.
     ''' </summary>
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
         If DG.CurrentCell.ColumnIndex = 0 Then
