@@ -90,7 +90,7 @@ Partial Public Class FrmQUABELIX5
             Dim DsAll As New DataSet, R As DataRow
             ' Only accounts with Mos = 1 are matched. The first row found is used.
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [Mos] = 1", "ACC_A", DsAll)
-            If DsAll.Tables("ACC_A").Rows.Count > 0 Then
+            If DsAll.Tables.Contains("ACC_A") AndAlso DsAll.Tables("ACC_A").Rows.Count > 0 Then
                 R = DsAll.Tables("ACC_A").Rows(0)
                 CodeR = R.Item("CodeR").ToString
                 ' Number comes back as text and is converted to Integer when assigned.
