@@ -110,6 +110,7 @@ Partial Public Class FrmQUABELIX5
     ''' Double-click opens the same lists as F4 in DG_KeyDown and must stay in step with it.
     ''' </summary>
     Private Sub DG_CellDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
             Activation_Item(1)
@@ -169,6 +170,7 @@ Partial Public Class FrmQUABELIX5
     End Sub
 
     Private Sub DG_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
