@@ -10,10 +10,8 @@ Partial Public Class FrmQUABELIX5
     ''' row.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Under On Error Resume Next, a failed query, a missing column or a bad conversion does
-        ' not stop the routine. The failing statement is skipped and the next one runs, so a row
-        ' can end up only partly filled.
-        On Error Resume Next
+        ' A failed query, a missing column or a bad conversion stops the routine and the error
+        ' reaches the caller. Only the two date cells below skip a value that cannot be converted.
         Dim XSerial As Boolean
         With DG
             ' A warehouse name is kept only if Stock_V has it, and an unknown name is not written.
@@ -266,8 +264,14 @@ Partial Public Class FrmQUABELIX5
                     .Item(15, Row).Value = DS.Tables("Stock_G").Rows(0).Item("Note").ToString
                     ' If CDate cannot convert Date1 or Date2, the assignment is skipped and the
                     ' cell keeps its previous value.
-                    .Item(16, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date1").ToString), "yyyy/MM/dd")
-                    .Item(17, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date2").ToString), "yyyy/MM/dd")
+                    Try
+                        .Item(16, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date1").ToString), "yyyy/MM/dd")
+                    Catch ex As InvalidCastException
+                    End Try
+                    Try
+                        .Item(17, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date2").ToString), "yyyy/MM/dd")
+                    Catch ex As InvalidCastException
+                    End Try
                     ' Tax, English name and weight come from Stock_A. If the code is not found
                     ' there, those cells stay as they were, but price and balance are still
                     ' computed.
