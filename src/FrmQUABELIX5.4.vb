@@ -310,6 +310,7 @@ Partial Public Class FrmQUABELIX5
                     DS.Clear()
                 Next rw
             End If
+            FRM.Dispose()
         End If
     End Sub
 End Class
