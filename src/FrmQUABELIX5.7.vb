@@ -153,7 +153,7 @@ Partial Public Class FrmQUABELIX5
                     ' InStr returns a position, and any non-zero position converts to True.
                     Ok = InStr(DG.Item(Col, Row).FormattedValue, SFind)
                     If Ok Then
-                        DG.Item(Col, Row).Selected = True : DG.Focus()
+                        DG.CurrentCell = DG.Item(Col, Row) : DG.Focus()
                         Exit Sub
                     End If
 1010:           Next Col
@@ -250,10 +250,9 @@ Partial Public Class FrmQUABELIX5
                     .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100, Users_Digits)
                     .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100), Users_Digits)
                 Next
-                ' Both header discounts are cleared after the discount is folded into the prices,
-                ' so the totals do not take it off a second time.
-                Discount.Text = 0
-                SolH.Text = 0
+                ' The header discounts are cleared after a percentage discount is folded into the
+                ' prices, so the totals do not take it off a second time.
+                If Val(Discount.Text) <> 0 Then Discount.Text = 0 : SolH.Text = 0
                 SumNumbers()
             End With
         End If
@@ -275,7 +274,7 @@ Partial Public Class FrmQUABELIX5
 
         Dim Y, z As Integer
 
-        For Y = 0 To FrmXlsA.DG.RowCount
+        For Y = 0 To FrmXlsA.DG.RowCount - 1
             If DG.RowCount = 0 Then
                 DG.Rows.Insert(0)
             Else
