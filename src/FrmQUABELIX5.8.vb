@@ -40,7 +40,7 @@ Partial Public Class FrmQUABELIX5
     End Sub
 
     Private Sub CmdPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdPrint.Click
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim BD As String = ""
         Dim Bu1 As String = ""
         Dim Bu2 As String = ""
@@ -65,6 +65,10 @@ Partial Public Class FrmQUABELIX5
         Call ClassReportA.Print_Crystal(DS, 65, True)
         ' Clear DS
         DS.Clear()
+        Exit Sub
+ErrHandler:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub CmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdNew.Click
