@@ -176,6 +176,7 @@ Public Class FrmSAA12
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        On Error GoTo Query_Err
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
@@ -207,6 +208,7 @@ Public Class FrmSAA12
             MyDR.Close()
             S_Enabled()
         End If
+        On Error Resume Next
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
@@ -247,6 +249,14 @@ Public Class FrmSAA12
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+Query_Err:
+        TQty.Text = "عدد الفواتير : 0"
+        STotal.Text = "إجمالي الفواتير : 0"
+        SPaid.Text = "إجمالي المسدد : 0"
+        SBalance.Text = "إجمالي المتبقي : 0"
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
