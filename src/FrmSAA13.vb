@@ -112,6 +112,7 @@ Public Class FrmSAA13
         Call Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing
         DT.Clear()
+        On Error GoTo Query_Err
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
@@ -125,6 +126,7 @@ Public Class FrmSAA13
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
+        On Error Resume Next
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد المذكرات : " & DG.Rows.Count
@@ -155,6 +157,10 @@ Public Class FrmSAA13
             SPaid.Text = "إجمالي المسدد : 0" : SBalance.Text = "إجمالي المتبقي : 0"
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Query_Err:
+        Me.Cursor = Cursors.Default : S_Enabled()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     ' = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Sub DG_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -299,7 +305,7 @@ Public Class FrmSAA13
     End Sub
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Sub P11_Click(sender As Object, e As EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
         Dim NumDoc As String = "", N As Integer, T As Integer, Y As Integer
         If MsgBox(LMessage(19), vbYesNo + vbQuestion, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor() : Call Open_Net() : N = 1
@@ -342,6 +348,10 @@ Public Class FrmSAA13
             Next
             DS.Clear() : Call Flex_Ref() : Call Close_Net() : Me.Cursor = Cursors.Default
         End If
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Call Close_Net() : Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Sub SalesMan_SelectedIndexChanged(sender As Object, e As EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
