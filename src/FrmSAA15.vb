@@ -149,7 +149,7 @@ Public Class FrmSAA15
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         If Not Is_SP Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
@@ -236,6 +236,19 @@ Public Class FrmSAA15
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+
+Flex_Err:
+        If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        TQty.Text = "عدد المذكرات : " & DG.Rows.Count
+        STotal.Text = "إجمالي المذكرات : 0"
+        SPaid.Text = "إجمالي المسدد : 0"
+        SBalance.Text = "إجمالي المتبقي : 0"
+        Call S_Enabled()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
