@@ -157,7 +157,7 @@ Public Class FrmSAA42
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Ref_Error
 
         If Not Is_SP Then Exit Sub
 
@@ -226,6 +226,12 @@ Public Class FrmSAA42
         End If
 
         Cursor = Cursors.Default
+
+        Exit Sub
+
+Flex_Ref_Error:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
     End Sub
 
