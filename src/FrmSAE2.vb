@@ -199,24 +199,25 @@ Public Class FrmSAE2
             Me.Cursor = Cursors.WaitCursor : Call Open_Net()
             Dim GRows As DataGridViewRow
             For Each GRows In DG.SelectedRows
-                T_NumRec = DG.Item(0, GRows.Index).Value
+                Err.Clear() : T_NumRec = DG.Item(0, GRows.Index).Value
                 Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS)
-                tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString
+                tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString : If Err.Number <> 0 Then Exit For
                 If Val(DS.Tables("Stock_F").Rows(0).Item("CPay").ToString) = True And Users_CheckL(110) = False Then
                     MsgBox("You can't delete, because it was exported", vbExclamation, STitle)
                     DS.Clear()
                 Else
-                    Call RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
-                    Call Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
-                    Call Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
-                    Call Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
-                    Call Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec)
-                    Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
-                    Call RemoveVouchersBalance(T_NumRec)
+                    Call RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0) : If Err.Number <> 0 Then Exit For
+                    Call Data_Delete("ACC_D", " Where [Number] = " & tNumInv) : If Err.Number <> 0 Then Exit For
+                    Call Data_Delete("Stock_F", " Where [Number] = " & T_NumRec) : If Err.Number <> 0 Then Exit For
+                    Call Data_Delete("Stock_I", " Where [Number] = " & T_NumRec) : If Err.Number <> 0 Then Exit For
+                    Call Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec) : If Err.Number <> 0 Then Exit For
+                    Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv) : If Err.Number <> 0 Then Exit For
+                    Call RemoveVouchersBalance(T_NumRec) : If Err.Number <> 0 Then Exit For
                     DS.Clear()
                     Application.DoEvents() : DT.DefaultView.Delete(GRows.Index)
                 End If
             Next
+            If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, STitle) : DS.Clear()
             Me.Cursor = Cursors.Default : Call S_Enabled() : Call Close_Net()
             '-------------------------------------------
             If DG.RowCount > 0 Then
@@ -312,6 +313,7 @@ Public Class FrmSAE2
         Me.Cursor = Cursors.WaitCursor : Call Open_Net()
         T = 1 : Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [CodeInv] = 0 Or [CodeInv] = 8 Order By [Date], [NumB]", "Stock_F", DS)
         For i = 0 To DS.Tables("Stock_F").Rows.Count - 1
+            Err.Clear()
             If Users_Check(4) Then
                 If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
                     AAA = Users_ACC_T_Year & Users_ACC_T_Part & T.ToString(tUsers_ACC_T_InvDigit)
@@ -326,8 +328,10 @@ Public Class FrmSAE2
                 AAA = DS.Tables("Stock_F").Rows(i).Item("NumInv").ToString
             End If
             Call Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("NumRec").ToString, "ACC_D", DS)
+            If Err.Number <> 0 Then Exit For
             If DS.Tables("ACC_D").Rows.Count = 0 Then
                 Call Read_NumB_ACC_D(DS.Tables("Stock_F").Rows(i).Item("NoInv").ToString, NB, TTi)
+                If Err.Number <> 0 Then Exit For
                 tNumInv = Add_Rec_Empty(12, "ACC_D")
                 Call Data_UpDate("ACC_D", _
                      "[NumB] = " & NB & ", [NumRec] = '" & SqlText(AAA) & "', [Date] = '" & _
@@ -352,11 +356,13 @@ Public Class FrmSAE2
                 '-------------------------------------------
                 Call Data_UpDate("ACC_E", "[SNumDoc] = '" & SqlText(AAA) & "'", " Where [NumDoc] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString)
             End If
+            If Err.Number <> 0 Then Exit For
             T_NumRec = DS.Tables("Stock_F").Rows(i).Item("Number").ToString
             Call Data_UpDate("Stock_F", "[NumB] = " & T & ", [NumInv] = '" & SqlText(AAA) & "', [NumRec] = " & tNumInv, _
                             " Where [Number] = " & T_NumRec)
             DS.Tables("ACC_D").Clear() : Application.DoEvents() : T = T + 1
         Next
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, STitle)
         DS.Clear() : Call Flex_Ref() : Call Close_Net() : Me.Cursor = Cursors.Default
     End Sub
     Private Sub P13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P13.Click
