@@ -84,6 +84,8 @@ Public Class FrmSEA6
                 Credit.Focus()
                 Credit.Text = Val(Credit.Text) + 1000
                 Exit Sub
+            Else
+                Exit Sub
             End If
         ElseIf Key = "{500}" Then
             If FF = 0 Then
@@ -93,6 +95,8 @@ Public Class FrmSEA6
             ElseIf FF = 1 Then
                 Credit.Focus()
                 Credit.Text = Val(Credit.Text) + 500
+                Exit Sub
+            Else
                 Exit Sub
             End If
         ElseIf Key = "{100}" Then
@@ -104,6 +108,8 @@ Public Class FrmSEA6
                 Credit.Focus()
                 Credit.Text = Val(Credit.Text) + 100
                 Exit Sub
+            Else
+                Exit Sub
             End If
         ElseIf Key = "{50}" Then
             If FF = 0 Then
@@ -113,6 +119,8 @@ Public Class FrmSEA6
             ElseIf FF = 1 Then
                 Credit.Focus()
                 Credit.Text = Val(Credit.Text) + 50
+                Exit Sub
+            Else
                 Exit Sub
             End If
 
@@ -170,10 +178,10 @@ Public Class FrmSEA6
         CmdCash.Enabled = Users_EmpChk(92)
         CmdCard.Enabled = Users_EmpChk(92)
         CmdCashDrawer.Enabled = Users_EmpChk(92)
-        Open_Pole()
         CPrint.Text = Val(Users_Text02)
         Ok = False
         SolNet.Text = Format(Val(tColor), "0.00")
+        Open_Pole()
 
         KeyboardButton(126, 75, 195 + x, 12, "9", "9")
         KeyboardButton(126, 75, 195 + x, 142, "8", "8")
