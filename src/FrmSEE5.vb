@@ -117,6 +117,9 @@ Public Class FrmSEE5
             MsgBox("Please enter total required Value ", MsgBoxStyle.Exclamation, STitle)
         Else
             OpenCashdrawer()
+            If Val(SolD.Text) = 0 Then
+                SolD.Text = SolNet.Text
+            End If
             Ok = True
             ' Yes means paid, OK means print, and Cancel means neither.
             Me.DialogResult = Windows.Forms.DialogResult.Yes
