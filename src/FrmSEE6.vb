@@ -127,6 +127,7 @@ Public Class FrmSEE6
             SendKeys.Send(Key)
         Else
             CPrint.Focus()
+            If Key = "{50}" Or Key = "{20}" Or Key = "{10}" Then Exit Sub
             SendKeys.Send(Key)
         End If
     End Sub
@@ -318,5 +319,6 @@ Public Class FrmSEE6
                 If Customer = "" Then Customer = F11.DG.Item(2, F11.DG.CurrentRow.Index).Value
                 CmdAccount.BackColor = Color.Yellow
         End Select
+        F11.Dispose()
     End Sub
 End Class
