@@ -115,6 +115,9 @@ Public Class FrmSMA1
             Next
             ' The rows are not kept; each tile holds all it needs.
             DT.Clear()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical)
+            End If
         End If
     End Sub
     Public Sub ButtonHandler(ByVal sender As Object, ByVal e As System.EventArgs)
