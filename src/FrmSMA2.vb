@@ -7,9 +7,10 @@ Public Class FrmSMA2
     Dim DT As New DataTable
     Public CodeInv As Byte
     Dim ItemsList As New List(Of Button)
+    Dim BtnFont As New System.Drawing.Font("Tahoma", 10, FontStyle.Bold)
 
     Private Sub Ref()
-        On Error Resume Next
+        On Error GoTo ErrRef
         If Dano = True Then
             Dim Y As Integer
             For Y = 0 To ItemsList.Count - 1
@@ -87,7 +88,7 @@ Public Class FrmSMA2
                 ItemsList.Item(X).BackColor = Color.White
                 ItemsList.Item(X).Cursor = Cursors.Hand
                 ItemsList.Item(X).TextAlign = ContentAlignment.MiddleCenter
-                ItemsList.Item(X).Font = New System.Drawing.Font("Tahoma", 10, FontStyle.Bold)
+                ItemsList.Item(X).Font = BtnFont
                 ' Start a new row after every IW buttons.
                 If (X + 1) Mod IW = 0 Then
                     LWB = 0
@@ -98,6 +99,9 @@ Public Class FrmSMA2
             Next
             DT.Clear()
         End If
+        Exit Sub
+ErrRef:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Public Sub ButtonHandler(ByVal sender As Object, ByVal e As EventArgs)
