@@ -8,13 +8,14 @@ Public Class FrmSME1
     Public CodeInv As Byte
     Public tFoFo As Integer
     Private Sub Ref()
-        On Error Resume Next
+        On Error GoTo RefErr
         Dim V1 As Integer
         ' Load clears Dano while Get_Dates sets both pickers, so their ValueChanged events do not
         ' run a query until the range is complete.
         If Dano = False Then Exit Sub
         ' Old tiles are disposed before each reload so that date changes do not stack buttons.
         For i = 0 To ItemsList.Count - 1
+            If ItemsList(i).Font IsNot Panel1.Font Then ItemsList(i).Font.Dispose()
             ItemsList(i).Dispose()
         Next
         ItemsList.Clear()
@@ -87,6 +88,13 @@ Public Class FrmSME1
             End If
         Next
         DT.Clear()
+        Exit Sub
+RefErr:
+        If GDR IsNot Nothing Then GDR.Close()
+        If AccessDR IsNot Nothing Then AccessDR.Close()
+        If MyDR IsNot Nothing Then MyDR.Close()
+        DT.Clear()
+        MsgBox(Err.Description)
     End Sub
     Private ItemsList As New List(Of Button)
     Sub ButtonHandler(ByVal sender As Object, ByVal e As System.EventArgs)
