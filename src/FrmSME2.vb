@@ -3,10 +3,11 @@ Public Class FrmSME2
     Dim DT As New DataTable
     Public CodeInv As Byte
     Dim ItemsList As New List(Of Button)
+    Dim ItemFont As New Font("Tahoma", 10, FontStyle.Bold)
 
 
     Private Sub Ref()
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim GGW, Ik, GGH, Iwid, gb, jx, T As Integer
         Dim xy As Button
         ' Setting both pickers in Load fires ValueChanged twice, and Dano stays False until then,
@@ -92,7 +93,7 @@ Public Class FrmSME2
                 ItemsList(T).BackColor = Color.White
                 ItemsList(T).Cursor = Cursors.Hand
                 ItemsList(T).TextAlign = ContentAlignment.MiddleCenter
-                ItemsList(T).Font = New Font("Tahoma", 10, FontStyle.Bold)
+                ItemsList(T).Font = ItemFont
                 ' After every Iwid buttons, wrap to column 0 one button height lower.
                 If (T + 1) Mod Iwid = 0 Then
                     jx = 0
@@ -103,6 +104,9 @@ Public Class FrmSME2
             Next
             DT.Clear()
         End If
+        Exit Sub
+ErrHandler:
+        MsgBox(Err.Description)
     End Sub
     ''' <summary>
     ''' DialogResult OK tells the caller that T_NumRec holds the picked receipt.
@@ -132,5 +136,9 @@ Public Class FrmSME2
 
     Private Sub FDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FDate.ValueChanged, TDate.ValueChanged
         Call Ref()
+    End Sub
+
+    Private Sub FrmSME2_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        ItemFont.Dispose()
     End Sub
 End Class
