@@ -12,9 +12,9 @@ Public Class FrmStrA
     ''' the progress bar to its own row count.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' Any failing statement is skipped and execution moves to the next one. A failed update,
-        ' or a failed read into DT1 or DT2, does not stop the remaining steps.
-        On Error Resume Next
+        ' Any failing statement stops the remaining steps. The error is shown, the controls are
+        ' re-enabled and the form stays open.
+        On Error GoTo ErrHandler
         Cursor = Cursors.WaitCursor
         Call Open_Net()
         CmdOk.Enabled = False
@@ -266,7 +266,7 @@ Public Class FrmStrA
             Next
             DT2.Clear()
         End If
-        ' Controls are re-enabled before the form closes, whether or not any step failed.
+        ' Controls are re-enabled before the form closes.
         Cursor = Cursors.Default
         Call Close_Net()
         Check1.Enabled = True
@@ -276,6 +276,20 @@ Public Class FrmStrA
         CmdOk.Enabled = True
         CmdCancel.Enabled = True
         Me.Close()
+        Exit Sub
+ErrHandler:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        DS.Clear()
+        DT1.Clear()
+        DT2.Clear()
+        Call Close_Net()
+        Check1.Enabled = True
+        Check2.Enabled = True
+        Check3.Enabled = True
+        Check4.Enabled = True
+        CmdOk.Enabled = True
+        CmdCancel.Enabled = True
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
