@@ -10,9 +10,9 @@ Public Class FrmStrE
     Dim Number As Integer = 0
     Dim Rased1, Rased2, R, SumRate, SolRet As Double
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' A failing statement is skipped and execution continues. The controls are therefore
-        ' re-enabled and the form closes even if some updates fail.
-        On Error Resume Next
+        ' A failing statement stops the run. The error is shown, the controls are re-enabled
+        ' and the form stays open.
+        On Error GoTo ErrHandler
         Dim I, J, K, Y As Integer
         Dim CodeText As String
         Cursor = Cursors.WaitCursor
@@ -256,6 +256,21 @@ Public Class FrmStrE
         CmdCancel.Enabled = True
         ' The dialog closes itself once all selected passes finish.
         Close()
+        Exit Sub
+ErrHandler:
+        Dim ErrText As String = Err.Description
+        DS.Clear()
+        DT1.Clear()
+        DT2.Clear()
+        Cursor = Cursors.Default
+        Close_Net()
+        Check1.Enabled = True
+        Check2.Enabled = True
+        Check3.Enabled = True
+        Check4.Enabled = True
+        CmdOk.Enabled = True
+        CmdCancel.Enabled = True
+        MessageBox.Show(ErrText)
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
         Close()
