@@ -276,6 +276,7 @@ Partial Public Class FrmVELLANO11
             ' Result 1 or 6 (OK or Yes) is taken as a choice. Column 1 of the picked row is the
             ' code, and setting SCode fires the account lookup.
             If i = 1 Or i = 6 Then SCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
+            U.Dispose()
         End If
     End Sub
     Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown
