@@ -50,6 +50,7 @@ Partial Public Class FrmVELLANO11
                     DG.Item(12, DG.CurrentRow.Index).Value = Val(CutS(FrmP.List1.Text))
                     Sum_Qty(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index)
                 End If
+                FrmP.Dispose()
             ElseIf e.KeyCode = Keys.F5 Then
                 Cmd_Copy(DG, SDate)
             ElseIf e.KeyCode = Keys.F6 Then
@@ -147,6 +148,10 @@ Partial Public Class FrmVELLANO11
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim Hit As DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If Hit.RowIndex >= 0 And Hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(Hit.ColumnIndex, Hit.RowIndex)
+        End If
         ' The item menu is offered only on rows that carry an item code in column 2.
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If (e.Button = Windows.Forms.MouseButtons.Right) Then
@@ -306,6 +311,7 @@ Partial Public Class FrmVELLANO11
         ' Journal lines for this invoice whose two amounts sum to zero are left out. For example,
         ' 0 and 0, or 50 and -50.
         Call Read_To_DataSet("SELECT * FROM ACC_D_E Where [Type] = 0 And [NumDoc] = " & NumRec & " And (E_Maden + E_Daen) <> 0 Order By E_Date, [Number]", "ACC_D_E", DS)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : DS.Clear() : Exit Sub
 
         ClassReportE.Print_Crystal(DS, 155, True)
         ' Emptying the shared DataSet keeps these tables from mixing into the next fill.
