@@ -7,9 +7,7 @@ Partial Public Class FrmVELLANO41
     ''' switches between two column layouts further along the row.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any runtime error skips to the next statement, so a failed lookup can leave a row half
-        ' filled without any message.
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Err
         Dim WillMens As Boolean
         With Me.DG
             ' A store name is kept only if it exists in Stock_V; otherwise the cell keeps its old
@@ -237,6 +235,10 @@ Partial Public Class FrmVELLANO41
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
     ''' <summary>
     ''' Writes the value of whichever editor is visible into cell (Col, Row). Only one editor is
