@@ -133,6 +133,7 @@ Partial Public Class FrmVELLANO41
                 DS.Clear()
             Next
         End If
+        FrmAL6.Dispose()
     End Sub
 
     ''' <summary>
@@ -325,7 +326,9 @@ Partial Public Class FrmVELLANO41
             ' Read moves to the first row so Number can be read. HasRows reports whether any row
             ' came back at all.
             GDR.Read()
-            If GDR.HasRows = False Then
+            If Err.Number <> 0 Then
+                Ok = False
+            ElseIf GDR.HasRows = False Then
                 Ok = True
             ElseIf GDR("Number") = NumRec Then
                 Ok = True
@@ -337,7 +340,9 @@ Partial Public Class FrmVELLANO41
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 7 And [NumInv] = '" & Replace(NumInv.Text, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
-            If AccessDR.HasRows = False Then
+            If Err.Number <> 0 Then
+                Ok = False
+            ElseIf AccessDR.HasRows = False Then
                 Ok = True
             ElseIf AccessDR("Number") = NumRec Then
                 Ok = True
@@ -351,7 +356,9 @@ Partial Public Class FrmVELLANO41
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 7 And NumInv = '" & Replace(Replace(NumInv.Text, "\", "\\"), "'", "''") & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
-            If MyDR.HasRows = False Then
+            If Err.Number <> 0 Then
+                Ok = False
+            ElseIf MyDR.HasRows = False Then
                 Ok = True
             ElseIf MyDR("Number") = NumRec Then
                 Ok = True
