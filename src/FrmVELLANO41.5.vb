@@ -8,9 +8,7 @@ Partial Public Class FrmVELLANO41
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        ' Errors never stop this routine: a failing statement is skipped and the next one runs, so
-        ' the cursor is still reset at the end.
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Cursor = Cursors.WaitCursor
 
         ' NumP numbers the voucher's lines. Each saved row uses two numbers, the outgoing line at
@@ -180,7 +178,10 @@ Partial Public Class FrmVELLANO41
         Cursor = Cursors.Default
         ' The title shows the current user and voucher number.
         Text = "Transfer Of Products / " & Users_UserName & " - " & NumB
-
+        Exit Sub
+SS_Save_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description)
     End Sub
 
     ''' <summary>
