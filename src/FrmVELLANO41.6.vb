@@ -247,7 +247,7 @@ Partial Public Class FrmVELLANO41
                 Else
                     i = DG.CurrentRow.Index
                 End If
-                For Z As Integer = 0 To .DG.RowCount
+                For Z As Integer = 0 To .DG.RowCount - 1
                     If DG.RowCount = 0 Then
                         ' The first row goes at the top of an empty grid. Otherwise each row is
                         ' placed below the one before, starting under the current row.
