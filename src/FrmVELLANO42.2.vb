@@ -98,7 +98,7 @@ Partial Public Class FrmVELLANO42
                 If Users_Check(26) = False Then .Columns(6).Visible = False
             Else
                 .Columns(4).Width = Width_List.Items(5)
-                .Columns(5).Width = Width_List.Items(4)
+                .Columns(5).Width = Width_List.Items(6)
                 .Columns(6).Width = Width_List.Items(4)
                 .Columns(7).Width = Width_List.Items(8)
                 .Columns(8).Width = Width_List.Items(7)
