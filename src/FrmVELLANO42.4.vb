@@ -126,6 +126,7 @@ Partial Public Class FrmVELLANO42
             Next
 
         End If
+        FrmAL6.Dispose()
     End Sub
 #End Region
 
@@ -322,6 +323,7 @@ Partial Public Class FrmVELLANO42
             ElseIf GDR("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             ' Parameters are cleared again because the command object is shared and must not carry
             ' this value into the next query.
@@ -341,6 +343,7 @@ Partial Public Class FrmVELLANO42
             ElseIf AccessDR("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -356,6 +359,7 @@ Partial Public Class FrmVELLANO42
             ElseIf MyDR("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
