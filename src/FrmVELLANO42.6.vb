@@ -272,7 +272,7 @@ Partial Public Class FrmVELLANO42
                     ' InStr returns a position, and any non-zero value converts to True. This
                     ' overwrites the form-level Ok flag that saving also reads.
                     Ok = InStr(DG.Rows(i).Cells(j).FormattedValue, SFind)
-                    If Ok Then DG.Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
+                    If Ok Then DG.CurrentCell = DG.Rows(i).Cells(j) : DG.Focus() : Exit Sub
                 Next j
                 StartTD = 0
                 Application.DoEvents()
@@ -318,7 +318,7 @@ Partial Public Class FrmVELLANO42
             Else
                 i = DG.CurrentRow.Index
             End If
-            For i1 As Integer = 0 To DG1.DG.RowCount
+            For i1 As Integer = 0 To DG1.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
