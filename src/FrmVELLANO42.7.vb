@@ -45,6 +45,10 @@ Partial Public Class FrmVELLANO42
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Report\Report.mdb")
         ' The three report tables are emptied first, so the report holds only this document.
         dbTemp.Execute("Delete * From [Stock_F]") : dbTemp.Execute("Delete * From [Stock_G]") : dbTemp.Execute("Delete * From [Constants]")
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Exit Sub
+        End If
         '--------------------------------------------------------------------------------------------------------------------------------
         Open_Rec(dbTemp, rsP, "Select * From [Stock_F]")
         With rsP
@@ -87,7 +91,7 @@ Partial Public Class FrmVELLANO42
                     Else
                         rsP.Fields("Mensure").Value = .Item(4, i).Value
                         rsP.Fields("Color").Value = .Item(5, i).Value
-                        rsP.Fields("Serial").Value = Val(.Item(6, i).Value)
+                        rsP.Fields("Serial").Value = .Item(6, i).Value
                         rsP.Fields("Type").Value = .Item(7, i).Value
                         rsP.Fields("Qty").Value = Val(.Item(8, i).Value)
                     End If
