@@ -40,7 +40,7 @@ Partial Public Class FrmVELLANO42
                 ' Column 3 opens the search with only the group.
                 Call Activation_FrmAL6("", "", DG.Item(0, DG.CurrentRow.Index).Value, 0)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 4 And Users_Check(11) Then 'Serial
-                Call Read_Serial(ACombo1, DG.Item(0, DG.CurrentRow.Index).Value)
+                Call Read_Serial(ACombo1, DG.Item(1, DG.CurrentRow.Index).Value)
                 Call Activation_Item(1)
                 ACombo1.Text = DG.Item(4, DG.CurrentRow.Index).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 5 And Users_Check(11) Then
