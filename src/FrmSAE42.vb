@@ -254,7 +254,7 @@ Public Class FrmSAE42
 
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Ref_Error
 
         ' Blocks queries during Load. Every refresh path goes through this check.
         If Not Is_SP Then Exit Sub
@@ -338,6 +338,12 @@ Public Class FrmSAE42
         End If
 
         Cursor = Windows.Forms.Cursors.Default
+
+        Exit Sub
+
+Flex_Ref_Error:
+        Cursor = Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
     End Sub
     Private Sub DG_CellFormatting(sender As Object, _
