@@ -192,6 +192,23 @@ Public Class Part4Tests
         Flow(If(Lang = 0, New FrmSAA42, CType(New FrmSAE42, Form)), "SELECT [NumNow1] FROM [Stock_B] WHERE [Code] = 'I1' AND [Stock] = 'الفرع'", 1, "المستودع", "الفرع", 1)
     End Sub
 
+    ''' <summary>A transfer or loading note whose note holds a quote is saved with it.</summary>
+    <Theory, InlineData(41), InlineData(42)>
+    Public Sub Statement_NoteWithAQuote_IsSaved(ByVal Kind As Integer)
+        Fixture("p4_quote" & Kind) : xLang = 0
+        Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSAA" & Kind))
+        L.Show()
+        List(L, 0)
+        Dim F As Form = Opened(), C As Integer = If(Kind = 42, 1, 2)
+        If Kind = 42 Then Ctl(F, "SName").Text = "المستودع" : Ctl(F, "Customer").Text = "الفرع"
+        Type(F, C, 0, "I1") : Type(F, C + 5, 0, "2")
+        If Kind = 41 Then Type(F, 10, 0, "الفرع")
+        Ctl(F, "Note").Text = "Ali's"
+        Click(F, "CmdSave")
+        Assert.Equal("Ali's", Scalar("SELECT [Note] FROM [Stock_F]"))
+        F.Close() : L.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub AssemblyVoucher(ByVal Lang As Byte)
         Fixture("p4_i3_" & Lang) : xLang = Lang
