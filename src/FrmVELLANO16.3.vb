@@ -114,7 +114,7 @@ Partial Public Class FrmVELLANO16
                 Else
                     If Users_CheckL(16) = True Then .Item(18, Y).Value = Read_Balance(.Item(2, Y).Value, .Item(0, Y).Value, .Item(5, Y).Value, .Item(6, Y).Value, "", Pay.Text) 'ยอดคงเหลือ
                 End If
-                .Item(19, Y).Value = Read_NameE(.Item(2, Y).Value, .Item(9, Y).Value) 'รายละเอียด
+                .Item(19, Y).Value = Read_NameE(.Item(2, Y).Value, If(Users_Check(11) = True, .Item(9, Y).Value, .Item(8, Y).Value)) 'รายละเอียด
                 .Item(20, Y).Value = tKg
             Next
             ' Adds 50 blank rows after the loaded lines.
