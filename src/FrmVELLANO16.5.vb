@@ -307,6 +307,7 @@ Partial Public Class FrmVELLANO16
                 End If
 
             End If
+            ThisForm.Dispose()
         End If
     End Sub
 
@@ -440,7 +441,11 @@ Partial Public Class FrmVELLANO16
                     Else
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        If InStr("+^%~(){}[]", KeyCode) > 0 Then
+                            SendKeys.Send("{" & KeyCode & "}")
+                        Else
+                            SendKeys.Send(KeyCode)
+                        End If
                         SendKeys.Send("{End}")
                     End If
                 End If
