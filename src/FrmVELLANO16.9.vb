@@ -53,7 +53,7 @@ Partial Public Class FrmVELLANO16
             Else
                 i = DG.CurrentRow.Index
             End If
-            For x As Integer = 0 To Frm.DG.RowCount
+            For x As Integer = 0 To Frm.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
@@ -76,6 +76,7 @@ Partial Public Class FrmVELLANO16
             SumNumbers()
             Cursor = Cursors.Default
         End If
+        Frm.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
