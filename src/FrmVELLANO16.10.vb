@@ -8,7 +8,8 @@ Partial Public Class FrmVELLANO16
     Inherits System.Windows.Forms.Form
 
     Private Sub CmdInv_Click(sender As System.Object, e As System.EventArgs) Handles CmdInv.Click
-        On Error Resume Next
+        ' A failed read, insert or update stops the posting before the document is marked posted.
+        On Error GoTo CmdInv_Err
         Dim i As Integer
         Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
         If DS.Tables("Stock_F").Rows(0)("CodeInv").ToString = 4 Then
@@ -132,6 +133,11 @@ Partial Public Class FrmVELLANO16
             New_Edit(4) = False
             Exit Sub
         End If
+        Exit Sub
+CmdInv_Err:
+        Cursor = Cursors.Default
+        CmdInv.Enabled = True : CmdSave.Enabled = True
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
 End Class
