@@ -174,6 +174,7 @@ Partial Public Class FrmVELLANO16
         ElseIf e.KeyCode = Keys.F4 Then
             ' SFind is also the text F11 looks for in the grid.
             SFind = InputBox("Enter order no. ...", STitle, SFind)
+            If SFind = "" Then Exit Sub
             If SFind = 0 Then Exit Sub
             If DatabaseType = 0 Then
                 ' Quotes are doubled so the order number cannot end the SQL string. Matches are
@@ -226,6 +227,7 @@ Partial Public Class FrmVELLANO16
             ' Results 1 (OK) and 6 (Yes) copy column 1 of the chosen row into SCode, which fires
             ' the account lookup.
             If i = 1 Or i = 6 Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            F.Dispose()
         End If
     End Sub
     Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown
@@ -237,6 +239,7 @@ Partial Public Class FrmVELLANO16
             tCode = SCode.Text : tName = SName.Text
             i = F.ShowDialog(Me)
             If i = 1 Or i = 6 Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            F.Dispose()
         End If
     End Sub
     Private Sub PayTime_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PayTime.KeyDown
