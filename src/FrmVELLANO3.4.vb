@@ -3,7 +3,7 @@ Partial Public Class FrmVELLANO3
     Inherits System.Windows.Forms.Form
 
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Error
         Dim SqlText As String = Replace(TextValue, "'", "''")
         If Index = 1 Then
             With DG1
@@ -555,5 +555,9 @@ Partial Public Class FrmVELLANO3
                 End If
             End With
         End If
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 End Class
