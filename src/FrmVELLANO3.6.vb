@@ -200,13 +200,14 @@ Partial Public Class FrmVELLANO3
                 ElseIf Index = 3 Then
                     Row = DG3.CurrentRow.Index
                 End If
+                Dim FirstRow As Integer = Row
                 For Each DgvR As DataGridViewRow In ff.DG.SelectedRows
                     ' Column 0 of the picker grid holds the stock Number used to find the row.
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & ff.DG.Item(0, DgvR.Index).Value, "Stock_A", DS)
                     i += 1
                     ' A Number with no stock row writes nothing but is still counted by i. If it
-                    ' is the last selection, the row inserted for it after the previous item stays
-                    ' blank. If it is in the middle, the next item fills that same row.
+                    ' is the last selection, the row inserted for it after the previous item is
+                    ' removed below. If it is in the middle, the next item fills that same row.
                     If DS.Tables("Stock_A").Rows.Count > 0 Then
                         If Index = 1 Then
                             If DG1.Item(0, Row).Value = "" Then
@@ -347,7 +348,11 @@ Partial Public Class FrmVELLANO3
                     ' read and never one left from an earlier read.
                     DS.Clear()
                 Next
+                If Index = 1 AndAlso Row > FirstRow AndAlso DG1.Item(2, Row).Value = "" Then DG1.Rows.RemoveAt(Row)
+                If Index = 2 AndAlso Row > FirstRow AndAlso DG2.Item(2, Row).Value = "" Then DG2.Rows.RemoveAt(Row)
+                If Index = 3 AndAlso Row > FirstRow AndAlso DG3.Item(2, Row).Value = "" Then DG3.Rows.RemoveAt(Row)
             End If
+            ff.Dispose()
         End If
     End Sub
 End Class
