@@ -72,7 +72,7 @@ Partial Public Class FrmVELLANO3
     End Sub
 
     Private Sub Is_Older()
-        ' If a query or read fails, Ok keeps whatever value it had before this call.
+        ' If a query or read fails, Ok is set to False.
         On Error Resume Next
 
         If DatabaseType = 0 Then
@@ -139,6 +139,6 @@ Partial Public Class FrmVELLANO3
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
-
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class
