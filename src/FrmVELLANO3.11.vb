@@ -22,6 +22,7 @@ Partial Public Class FrmVELLANO3
                         ' InStr gives the 1-based position or 0, so any match converts to True.
                         Ok = InStr(DG2.Rows.Item(r).Cells(C).FormattedValue, SFind)
                         If Ok Then
+                            DG2.CurrentCell = DG2.Rows.Item(r).Cells(C)
                             DG2.Rows.Item(r).Cells(C).Selected = True
                             DG2.Focus()
                             Exit Sub
@@ -53,6 +54,7 @@ Partial Public Class FrmVELLANO3
                     Else
                         Ok = InStr(DG3.Rows.Item(r).Cells(C).FormattedValue, SFind)
                         If Ok Then
+                            DG3.CurrentCell = DG3.Rows.Item(r).Cells(C)
                             DG3.Rows.Item(r).Cells(C).Selected = True
                             DG3.Focus()
                             Exit Sub
@@ -219,7 +221,7 @@ Partial Public Class FrmVELLANO3
         Dim j As Integer
         DLG = New FrmExcelE
         ' Only a Yes result imports; any other close leaves the grid untouched.
-        If DLG.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then Exit Sub
+        If DLG.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then DLG.Dispose() : Exit Sub
         Me.Cursor = Cursors.WaitCursor
         If DG1.RowCount = 0 Then
             Me.i = 0
@@ -228,7 +230,7 @@ Partial Public Class FrmVELLANO3
             ' directly below the current row and keep the dialog's row order.
             Me.i = DG1.CurrentRow.Index
         End If
-        For i = 0 To DLG.DG.RowCount
+        For i = 0 To DLG.DG.RowCount - 1
             ' An empty grid takes its first row at index 0. From then on RowCount is nonzero, so
             ' later rows are inserted after it.
             If DG1.RowCount = 0 Then
@@ -254,6 +256,7 @@ Partial Public Class FrmVELLANO3
         Next i
         Call SumNumbers(1)
         Me.Cursor = Cursors.Default
+        DLG.Dispose()
     End Sub
 
     Private Sub CmdXls2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdXls2.Click
@@ -262,14 +265,14 @@ Partial Public Class FrmVELLANO3
         Dim i As Integer
         Dim j As Integer
         DLG = New FrmExcelE
-        If DLG.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then Exit Sub
+        If DLG.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then DLG.Dispose() : Exit Sub
         Me.Cursor = Cursors.WaitCursor
         If DG2.RowCount = 0 Then
             Me.i = 0
         Else
             Me.i = DG2.CurrentRow.Index
         End If
-        For i = 0 To DLG.DG.RowCount
+        For i = 0 To DLG.DG.RowCount - 1
             If DG2.RowCount = 0 Then
                 DG2.Rows.Insert(0)
             Else
@@ -288,6 +291,7 @@ Partial Public Class FrmVELLANO3
         Next i
         Call SumNumbers(2)
         Me.Cursor = Cursors.Default
+        DLG.Dispose()
     End Sub
 
     Private Sub CmdXls3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdXls3.Click
@@ -296,14 +300,14 @@ Partial Public Class FrmVELLANO3
         Dim i As Integer
         Dim j As Integer
         DLG = New FrmExcelE
-        If DLG.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then Exit Sub
+        If DLG.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then DLG.Dispose() : Exit Sub
         Me.Cursor = Cursors.WaitCursor
         If DG3.RowCount = 0 Then
             Me.i = 0
         Else
             Me.i = DG3.CurrentRow.Index
         End If
-        For i = 0 To DLG.DG.RowCount
+        For i = 0 To DLG.DG.RowCount - 1
             If DG3.RowCount = 0 Then
                 DG3.Rows.Insert(0)
             Else
@@ -322,6 +326,7 @@ Partial Public Class FrmVELLANO3
         Next i
         Call SumNumbers(3)
         Me.Cursor = Cursors.Default
+        DLG.Dispose()
     End Sub
 
     Private Sub CmdXls1_1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdXls1_1.Click
