@@ -435,6 +435,7 @@ Partial Public Class FrmQUABELIX3
                         ' True.
                         Ok = InStr(DG1.Rows(i).Cells(X).FormattedValue, SFind)
                         If Ok = True Then
+                            DG1.CurrentCell = DG1.Rows(i).Cells(X)
                             DG1.Rows(i).Cells(X).Selected = True
                             DG1.Focus()
                             Exit Sub
