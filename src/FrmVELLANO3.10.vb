@@ -439,6 +439,7 @@ Partial Public Class FrmVELLANO3
                 Ok = InStr(DG1.Rows(i).Cells(j).FormattedValue, SFind) <> 0
 
                 If Ok = True Then
+                    DG1.CurrentCell = DG1.Rows(i).Cells(j)
                     DG1.Rows(i).Cells(j).Selected = True
                     DG1.Focus()
                     Exit Sub
