@@ -266,6 +266,7 @@ Partial Public Class FrmQUABELIX16
                     ' InStr returns a position, so any non-zero result counts as a match.
                     Ok = InStr(DG.Rows(ii).Cells(i).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(ii).Cells(i)
                         DG.Rows(ii).Cells(i).Selected = True
                         DG.Focus()
                         Exit Sub
