@@ -49,6 +49,7 @@ Partial Public Class FrmQUABELIX16
                     ' the exit button uses.
                     Ok = InStr(DG.Rows(n).Cells(j).FormattedValue, SFind)
                     If Ok = True Then
+                        DG.CurrentCell = DG.Rows(n).Cells(j)
                         DG.Rows(n).Cells(j).Selected = True
                         DG.Focus()
                         Exit Sub
