@@ -264,6 +264,7 @@ Partial Public Class FrmVELLANO16
 
                     Ok = (InStr(DG.Rows(i).Cells(C).FormattedValue, SFind) <> 0)
                     If Ok = True Then
+                        DG.CurrentCell = DG.Rows(i).Cells(C)
                         DG.Rows(i).Cells(C).Selected = True
                         DG.Focus()
                         Exit Sub
