@@ -48,6 +48,7 @@ Partial Public Class FrmVELLANO16
                     If DG.Columns(e21).Visible = False Then GoTo 100
                     Ok = (InStr(DG.Rows(e2).Cells(e21).FormattedValue, SFind) <> 0)
                     If Ok = True Then
+                        DG.CurrentCell = DG.Rows(e2).Cells(e21)
                         DG.Rows(e2).Cells(e21).Selected = True
                         Me.DG.Focus()
                         Exit Sub
