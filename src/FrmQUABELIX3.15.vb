@@ -126,6 +126,7 @@ Partial Public Class FrmQUABELIX3
         If bDoNotEdit = True Then Call PSetCellValue(3, LastCol, LastRow)
     End Sub
     Private Sub DG3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG3.KeyPress
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         Call pEditGrid(3, e.KeyChar, DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
     End Sub
 
