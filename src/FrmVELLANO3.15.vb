@@ -98,6 +98,7 @@ Partial Public Class FrmVELLANO3
 
 
     Private Sub DG3_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles DG3.KeyPress
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(3, e.KeyChar, DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
     End Sub
 
