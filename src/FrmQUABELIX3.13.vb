@@ -264,6 +264,7 @@ Partial Public Class FrmQUABELIX3
             End If
             tCode = DG1.Item(2, DG1.CurrentRow.Index).Value
             tGroup = DG1.Item(1, DG1.CurrentRow.Index).Value
+            If Err.Number <> 0 Then PopMnu.Close()
         End If
     End Sub
     ''' <summary>
