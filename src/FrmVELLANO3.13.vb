@@ -295,6 +295,7 @@ Partial Public Class FrmVELLANO3
             ' tCode and tGroup are set even when the lookup found no row.
             tCode = DG1.Item(2, DG1.CurrentRow.Index).Value
             tGroup = DG1.Item(1, DG1.CurrentRow.Index).Value
+            If Err.Number <> 0 Then PopMnu.Close()
         End If
 
 
