@@ -218,6 +218,7 @@ Partial Public Class FrmVELLANO3
 
             tCode = DG2.Item(2, DG2.CurrentRow.Index).Value
             tGroup = DG2.Item(1, DG2.CurrentRow.Index).Value
+            If Err.Number <> 0 Then PopMnu.Close()
 
         End If
     End Sub
