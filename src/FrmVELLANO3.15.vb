@@ -147,6 +147,7 @@ Partial Public Class FrmVELLANO3
             End If
             tCode = DG3.Item(2, DG3.CurrentRow.Index).Value
             tGroup = DG3.Item(1, DG3.CurrentRow.Index).Value
+            If Err.Number <> 0 Then PopMnu.Close()
         End If
     End Sub
 
