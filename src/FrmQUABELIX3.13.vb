@@ -214,10 +214,12 @@ Partial Public Class FrmQUABELIX3
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
         On Error Resume Next
         If DG1.RowCount = 0 Then Exit Sub
+        Dim Hti As System.Windows.Forms.DataGridView.HitTestInfo = DG1.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hti.RowIndex >= 0 AndAlso Hti.ColumnIndex >= 0 Then DG1.CurrentCell = DG1.Item(Hti.ColumnIndex, Hti.RowIndex)
         ' Without a code in column 2 there is nothing to look up, so no menu opens.
         If DG1.Item(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
-        ' A right-click does not move the current cell, so the lookup uses the row that is already
-        ' current, not the one under the pointer.
+        ' A right-click first moves the current cell to the cell under the pointer, so the lookup
+        ' uses that row.
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' Show does not wait for a menu choice. T_NumRec, tCode and tGroup are set below
             ' before any menu item can be clicked.
