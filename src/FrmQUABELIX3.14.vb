@@ -166,6 +166,8 @@ Partial Public Class FrmQUABELIX3
     Private Sub DG2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG2.MouseDown
         On Error GoTo PopMnuErr
         If DG2.RowCount = 0 Then Exit Sub
+        Dim Hti As System.Windows.Forms.DataGridView.HitTestInfo = DG2.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hti.RowIndex >= 0 AndAlso Hti.ColumnIndex >= 0 Then DG2.CurrentCell = DG2.Item(Hti.ColumnIndex, Hti.RowIndex)
         ' Rows with an empty code in column 2 get no menu and no lookup.
         If DG2.Item(2, DG2.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
@@ -180,8 +182,8 @@ Partial Public Class FrmQUABELIX3
                 ' after.
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
-                ' The code comes from the current row. A right-click does not move the grid's
-                ' current cell, so this is the row selected before the click.
+                ' The code comes from the current row, which the right-click moved to the row
+                ' under the pointer.
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
