@@ -138,6 +138,8 @@ Partial Public Class FrmQUABELIX3
     Private Sub DG3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG3.MouseDown
         On Error Resume Next
         If DG3.RowCount = 0 Then Exit Sub
+        Dim Hti As System.Windows.Forms.DataGridView.HitTestInfo = DG3.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hti.RowIndex >= 0 AndAlso Hti.ColumnIndex >= 0 Then DG3.CurrentCell = DG3.Item(Hti.ColumnIndex, Hti.RowIndex)
         ' A row with no code in column 2 gets no menu and no lookup.
         If DG3.Item(2, DG3.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
