@@ -243,7 +243,9 @@ Partial Public Class FrmVELLANO3
         On Error Resume Next
         ' An empty grid or a blank code in column 2 gives no menu and no lookup.
         If Me.DG1.RowCount = 0 Then Exit Sub
-        ' The check uses the current row, not the row under the pointer.
+        Dim Hti As System.Windows.Forms.DataGridView.HitTestInfo = DG1.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hti.RowIndex >= 0 AndAlso Hti.ColumnIndex >= 0 Then DG1.CurrentCell = DG1.Item(Hti.ColumnIndex, Hti.RowIndex)
+        ' The check uses the current row, which a right-click has moved to the row under the pointer.
         If DG1.Item(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' The menu opens before the lookup. Show does not wait for a choice, so T_NumRec
