@@ -157,6 +157,8 @@ Partial Public Class FrmVELLANO3
         On Error Resume Next
 
         If DG2.RowCount = 0 Then Exit Sub
+        Dim Hti As System.Windows.Forms.DataGridView.HitTestInfo = DG2.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hti.RowIndex >= 0 AndAlso Hti.ColumnIndex >= 0 Then DG2.CurrentCell = DG2.Item(Hti.ColumnIndex, Hti.RowIndex)
 
         ' The lookup uses the current row, and only when that row has a code in column 2.
         If DG2.Item(2, DG2.CurrentRow.Index).Value = "" Then Exit Sub
