@@ -109,9 +109,11 @@ Partial Public Class FrmVELLANO3
 
     Private Sub DG3_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles DG3.MouseDown
         On Error Resume Next
-        ' The menu and the lookup act on the current row, not the row under the pointer. A
-        ' right-click does not move the current cell.
+        ' The menu and the lookup act on the current row. A right-click first moves the current
+        ' cell to the cell under the pointer.
         If DG3.RowCount = 0 Then Exit Sub
+        Dim Hti As System.Windows.Forms.DataGridView.HitTestInfo = DG3.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hti.RowIndex >= 0 AndAlso Hti.ColumnIndex >= 0 Then DG3.CurrentCell = DG3.Item(Hti.ColumnIndex, Hti.RowIndex)
         If DG3.Item(2, DG3.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim point As System.Drawing.Point
