@@ -541,7 +541,7 @@ Public Class Part4Tests
         F.Close() : L.Close()
     End Sub
 
-    ''' <summary>The purchase request list shows both dates on its bar and the supplier of each request.</summary>
+    ''' <summary>The purchase request list shows both dates on its bar and the supplier of each request; a line note with a quote and a backslash is saved as typed.</summary>
     <Theory, InlineData(0), InlineData(1)>
     Public Sub PurchaseRequestList_DatesAndSupplier(ByVal Lang As Byte)
         Fixture("i15_list" & Lang) : xLang = Lang
@@ -554,10 +554,11 @@ Public Class Part4Tests
         L.P(0).PerformClick()
         Dim F As Form = Opened()
         Ctl(F, "SCode").Text = "2101"
-        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2") : Type(F, 15, 0, "O'Neil C:\")
         Click(F, "CmdSave")
         F.Close() : L.P(4).PerformClick()
         Assert.Equal("مورد", L.DG(4, 0).Value)
+        Assert.Equal("O'Neil C:\", Scalar("SELECT [Note] FROM [Stock_G]"))
         L.Close()
     End Sub
 
