@@ -63,6 +63,7 @@ Partial Public Class FrmQUABELIX11
                 DG.Item(12, DG.CurrentRow.Index).Value = Val(CutS(FrmPriceA.List1.Text))
                 Sum_Qty(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index)
             End If
+            FrmPriceA.Dispose()
         ElseIf e.KeyCode = Keys.F5 Then
             Cmd_Copy(DG, SDate)
         ElseIf e.KeyCode = Keys.F6 Then
@@ -178,6 +179,10 @@ Partial Public Class FrmQUABELIX11
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim Hit As DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If Hit.RowIndex >= 0 And Hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(Hit.ColumnIndex, Hit.RowIndex)
+        End If
         ' The item menu appears only for rows that hold an item code.
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
@@ -341,6 +346,7 @@ Partial Public Class FrmQUABELIX11
         ' Only entries of Type 0 for this invoice whose debit plus credit is not zero are printed,
         ' in date order.
         Read_To_DataSet("SELECT * FROM ACC_D_E Where [Type] = 0 And [NumDoc] = " & NumRec & " And (E_Maden + E_Daen) <> 0 Order By E_Date, [Number]", "ACC_D_E", DS)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : DS.Clear() : Exit Sub
         Print_Crystal(DS, 55, True)
         ' Both tables share DS. Clearing it keeps the next print from showing rows from this one.
         DS.Clear()
