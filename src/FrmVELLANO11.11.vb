@@ -86,6 +86,7 @@ Partial Public Class FrmVELLANO11
     End Sub
 
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 0 Then
             Call Read_Stock(ACombo1) : Call Activation_Item(1) : ACombo1.Text = DG.Item(0, DG.CurrentRow.Index).Value
 
