@@ -327,5 +327,6 @@ Partial Public Class FrmVELLANO11
                 DS.Clear()
             Next
         End If
+        F.Dispose()
     End Sub
 End Class
