@@ -354,7 +354,7 @@ Partial Public Class FrmVELLANO11
     ''' DatabaseType leaves Ok untouched.
     ''' </summary>
     Private Sub Is_Older()
-        On Error Resume Next
+        On Error GoTo Is_Older_Err
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] = 8) And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
@@ -409,5 +409,8 @@ Partial Public Class FrmVELLANO11
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        Exit Sub
+Is_Older_Err:
+        Ok = False
     End Sub
 End Class
