@@ -291,7 +291,7 @@ Partial Public Class FrmVELLANO11
                     End If
                     If Users_Check(11) Then .Item(13, I).Value = Math.Round(Val(.Item(8, I).Value) * Val(.Item(12, I).Value), Users_Digits) _
                     Else .Item(13, I).Value = Math.Round(Val(.Item(9, I).Value) * Val(.Item(12, I).Value), Users_Digits)
-                    .Item(13, I).Value = Math.Round(Val(.Item(13, I).Value) - Val(.Item(13, I).Value) * Val(.Item(10, I).Value) / 100, Users_Digits)
+                    If .Item(10, I).Visible = True Then .Item(13, I).Value = Math.Round(Val(.Item(13, I).Value) - Val(.Item(13, I).Value) * Val(.Item(10, I).Value) / 100, Users_Digits)
                     ' SumNumbers below recomputes column 14 using the Audit setting.
                     .Item(14, I).Value = Math.Round(Val(.Item(13, I).Value) * Val(.Item(11, I).Value) / 100, Users_Digits)
                 Next
