@@ -77,7 +77,7 @@ Partial Public Class FrmVELLANO11
                         .Item(13, J1).value = Val(.Item(9, J1).Value) * Val(.Item(12, J1).Value)
                     End If
                     .Item(13, J1).value = Val(.Item(13, J1).Value) - Val(.Item(13, J1).Value) * Val(.Item(10, J1).Value) / 100
-                    .Item(14, J1).value = Val(.Item(13, J1).Value) * Val(.Item(11, J1).Value / 100)
+                    .Item(14, J1).value = Val(.Item(13, J1).Value) * Val(.Item(11, J1).Value) / 100
                 Next
                 ' Zeroed so the same discount is not applied again on a second press.
                 Discount.Text = 0
@@ -105,7 +105,7 @@ Partial Public Class FrmVELLANO11
 
             Dim SECL, SECR As Integer
 
-            For SECL = 0 To FE.DG.RowCount
+            For SECL = 0 To FE.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
@@ -129,6 +129,7 @@ Partial Public Class FrmVELLANO11
 
             Me.Cursor = Cursors.Default
         End If
+        FE.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(sender As Object, e As EventArgs) Handles CmdXls1.Click
