@@ -26,7 +26,9 @@ Partial Public Class FrmVELLANO11
         ' i is the form's shared vertical cursor. The logo takes up to y 105, so text starts at
         ' 110. Without a logo, text starts at 10.
         If (File.Exists(Application.StartupPath & "\Logo.Png") = True) Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100) : i = 110
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100) : i = 110
+            End Using
         Else
             i = 10
         End If
@@ -276,5 +278,6 @@ Partial Public Class FrmVELLANO11
                 e.Graphics.DrawString(Users_ACC_T_Users_Footer(iR), F1, Brushes.Black, New RectangleF(5, i, 265, 15), centerFormat) : i = i + 15
             End If
         Next : e.HasMorePages = False
+        F1.Dispose() : FB2.Dispose() : FBL.Dispose() : FB.Dispose() : centerFormat.Dispose()
     End Sub
 End Class
