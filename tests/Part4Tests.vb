@@ -383,6 +383,29 @@ Public Class Part4Tests
         F.Close()
     End Sub
 
+    ''' <summary>
+    ''' With the stock limit (right 94) but without the balance column (right 16), a quantity within
+    ''' the store's 5 is taken and one above it is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub SalesInvoice_StockLimitWithoutBalanceColumn()
+        Fixture("p4_limit") : xLang = 0
+        Data_Execute("INSERT INTO [Stock_B] ([Number], [Code], [Pay], [Stock], [Mensure], [Color], [NumNow1], [NumNow2]) SELECT [Number], [Code], 'صالحة', 'المستودع', '', '', 5, 5 FROM [Stock_A] WHERE [Code] = 'I1'")
+        Data_UpDate("Users", "[Code] = False, [U16] = False", " Where [Number] = " & Users_Number)
+        Data_UpDate("Emp_Users", "[U94] = True", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        T_NumRec = 0 : New_Edit(9) = True
+        Dim F As New FrmQUABELIX11
+        F.Show()
+        F.SCode.Text = "1101"
+        Answer("")
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "3")
+        Assert.Equal(3.0, Val(F.DG(7, 0).Value))
+        Type(F, 7, 0, "9")
+        Assert.Equal(3.0, Val(F.DG(7, 0).Value))
+        F.Close()
+    End Sub
+
     ''' <summary>An Arabic return-out note without its customer is refused with its message, and nothing is saved.</summary>
     <Fact>
     Public Sub ReturnOutNote_NoCustomer_SaysWhy()
