@@ -408,7 +408,7 @@ Partial Public Class FrmVELLANO21
                                 .Item(13, i).Value = Val(BarCode_Price)
                                 If Not Users_Check(11) = True Then
                                     .Item(8, i).Value = 1
-                                    .Item(9, i).Value = 1
+                                    .Item(9, i).Value = Math.Round(Val(.Item(7, i).Value) * Val(.Item(8, i).Value), Users_Digits)
                                 End If
                             Else
                                 If Users_Check(11) = True Then
