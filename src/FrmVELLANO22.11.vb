@@ -337,7 +337,7 @@ Partial Public Class FrmVELLANO22
                             ' price, so a barcode price of 7.50 on a 2.50 item gives 3.
                             If Val(.Item(12, i).Value) = 0 Then
                                 .Item(12, i).Value = Val(BarCode_Price) : .Item(13, i).Value = Val(BarCode_Price)
-                                If Users_Check(11) = False Then .Item(8, i).Value = 1 : .Item(9, i).Value = 1
+                                If Users_Check(11) = False Then .Item(8, i).Value = 1 : .Item(9, i).Value = Math.Round(Val(.Item(7, i).Value) * Val(.Item(8, i).Value), Users_Digits)
                             Else
                                 If Users_Check(11) Then
                                     .Item(8, i).Value = Val(.Item(8, i).Value) * Math.Round(Val(BarCode_Price) / Val(.Item(12, i).Value), Users_Digits)
