@@ -13,11 +13,14 @@ Partial Public Class FrmQUABELIX22
 
     Private Sub BBarCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BBarCode.TextChanged
         On Error Resume Next
+        ' Busy keeps the TextChanged that the rewritten text raises from adding the item itself.
+        Static Busy As Boolean
+        If Busy Then Exit Sub
         ' With Users_Check(23) False, the lookup runs on every text change; otherwise it waits for
         ' Enter in BBarCode_KeyDown. Clearing the box below raises TextChanged again, and the
         ' empty-text test stops that pass.
         If Users_Check(23) = False And Not BBarCode.Text = "" Then
-            BBarCode.Text = Check_Scale_BarCode(BBarCode.Text)
+            Busy = True : BBarCode.Text = Check_Scale_BarCode(BBarCode.Text) : Busy = False
             ' Single quotes are doubled so the text stays inside the SQL string literal. Every
             ' value concatenated into a query in this form is doubled the same way.
             Dim BarCodeText As String = Replace(BBarCode.Text, "'", "''")
