@@ -432,11 +432,14 @@ Partial Public Class FrmVELLANO21
 
     Private Sub BBarCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BBarCode.TextChanged
         On Error Resume Next
+        ' Busy keeps the TextChanged that the rewritten text raises from adding the item itself.
+        Static Busy As Boolean
+        If Busy Then Exit Sub
         ' Unless Users_Check(23) is set, every text change triggers a lookup, so a scanner needs
         ' no Enter. Clearing the box re-fires this handler, but the empty-text guard stops it
         ' there.
         If Users_Check(23) = False And Not BBarCode.Text = "" Then
-            BBarCode.Text = Check_Scale_BarCode(BBarCode.Text)
+            Busy = True : BBarCode.Text = Check_Scale_BarCode(BBarCode.Text) : Busy = False
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & _
                                  Replace(BBarCode.Text, "'", "''") & "' Or [Serial2] = '" & Replace(BBarCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
             Call Add_To_DG1("Stock_A", -1)
