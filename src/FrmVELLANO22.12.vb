@@ -12,8 +12,11 @@ Partial Public Class FrmVELLANO22
 
     Private Sub BBarCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BBarCode.TextChanged
         On Error Resume Next
+        ' Busy keeps the TextChanged that the rewritten text raises from adding the item itself.
+        Static Busy As Boolean
+        If Busy Then Exit Sub
         If Users_Check(23) = False And BBarCode.Text <> "" Then
-            BBarCode.Text = Check_Scale_BarCode(BBarCode.Text)
+            Busy = True : BBarCode.Text = Check_Scale_BarCode(BBarCode.Text) : Busy = False
             ' Single quotes are doubled so the scanned text stays inside each SQL string literal.
             ' One value is matched against five columns.
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Serial2] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Code] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [NameA] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [NameE] = '" & Replace(BBarCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
