@@ -364,6 +364,28 @@ Public Class Part4Tests
         F.Close()
     End Sub
 
+    ''' <summary>
+    ''' A scale label looked up as it is typed (option 23 off), on the plain or the touch screen,
+    ''' sells its weight once: one line of 1.25, no second line.
+    ''' </summary>
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub PointOfSale_ScaleLabelTyped(ByVal Touch As Boolean)
+        Fixture("p4_scalet" & Touch) : xLang = 0
+        For Each N As Integer() In {New Integer() {1, 0}, New Integer() {2, 21}, New Integer() {3, 2}, New Integer() {4, 3}, New Integer() {5, 5}, New Integer() {6, 8}, New Integer() {7, 5}, New Integer() {8, 3}}
+            Data_UpDate("ACC_T", "[Amount] = " & N(1), " Where [Number] = 0 And [Num] = " & N(0))
+        Next
+        Data_UpDate("Stock_A", "[Serial1] = '12345'", " Where [Code] = 'I1'")
+        Data_UpDate("Constants", "[Check23] = False", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        T_NumRec = 0 : New_Edit(18) = True
+        Dim F As Form = If(Touch, New FrmQUABELIX22, CType(New FrmQUABELIX21, Form))
+        F.Show()
+        Ctl(F, "BBarCode").Text = "2112345012505"
+        Assert.Equal(12.5, Val(Ctl(F, "SolNet").Text))
+        Assert.Equal("", CType(Member(F, "DG1"), DataGridView)(2, 1).Value & "")
+        F.Close()
+    End Sub
+
     ''' <summary>A statement saved without posting moves only the unposted counts, not the stock or the accounts.</summary>
     <Fact>
     Public Sub SalesInvoice_NotPosted_MovesOnlyUnpostedCounts()
