@@ -488,11 +488,12 @@ Partial Public Class FrmVELLANO21
             GDR = GSQLCmd.ExecuteReader
             GSQLCmd.Parameters.Clear()
             GDR.Read()
+            Ok = False
 
             If Not GDR.HasRows Then
-                Ok = True
+                Ok = Not GDR.HasRows
             ElseIf GDR.Item("Number") = NumRec Then
-                Ok = True
+                Ok = (GDR.Item("Number") = NumRec)
             ElseIf GDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
@@ -511,11 +512,12 @@ Partial Public Class FrmVELLANO21
             AccessDR = AccessCmd.ExecuteReader
             AccessCmd.Parameters.Clear()
             AccessDR.Read()
+            Ok = False
 
             If Not AccessDR.HasRows Then
-                Ok = True
+                Ok = Not AccessDR.HasRows
             ElseIf AccessDR.Item("Number") = NumRec Then
-                Ok = True
+                Ok = (AccessDR.Item("Number") = NumRec)
             ElseIf AccessDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
@@ -532,11 +534,12 @@ Partial Public Class FrmVELLANO21
             MyDR = MySQLCmd.ExecuteReader
             MySQLCmd.Parameters.Clear()
             MyDR.Read()
+            Ok = False
 
             If Not MyDR.HasRows Then
-                Ok = True
+                Ok = Not MyDR.HasRows
             ElseIf MyDR.Item("Number") = NumRec Then
-                Ok = True
+                Ok = (MyDR.Item("Number") = NumRec)
             ElseIf MyDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
