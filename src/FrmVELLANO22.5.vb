@@ -156,14 +156,15 @@ Partial Public Class FrmVELLANO22
 
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
+            Ok = False
             ' An empty result means the number is free.
             If GDR.HasRows = False Then
-                Ok = True
+                Ok = Not GDR.HasRows
             Else
                 ' Only the first returned row is compared with NumRec. A match with the record
                 ' being edited counts as free.
                 If GDR("Number") = NumRec Then
-                    Ok = True
+                    Ok = (GDR("Number") = NumRec)
                 ElseIf GDR("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -180,11 +181,12 @@ Partial Public Class FrmVELLANO22
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
+            Ok = False
             If AccessDR.HasRows = False Then
-                Ok = True
+                Ok = Not AccessDR.HasRows
             Else
                 If AccessDR("Number") = NumRec Then
-                    Ok = True
+                    Ok = (AccessDR("Number") = NumRec)
                 ElseIf AccessDR("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -201,11 +203,12 @@ Partial Public Class FrmVELLANO22
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
+            Ok = False
             If MyDR.HasRows = False Then
-                Ok = True
+                Ok = Not MyDR.HasRows
             Else
                 If MyDR("Number") = NumRec Then
-                    Ok = True
+                    Ok = (MyDR("Number") = NumRec)
                 ElseIf MyDR("Number") <> NumRec Then
                     Ok = False
                 End If
