@@ -141,7 +141,7 @@ Partial Public Class FrmQUABELIX21
     Private Sub Ins_To_Flex2()
         On Error Resume Next
         With DG2
-            ' Outside "وردية 4", rows 0, 1 and 4 balance. With Total 100, SolOther 5 and MVAT 15:
+            ' Rows 0, 1 and 4 balance. With Total 100, SolOther 5 and MVAT 15:
             ' Audit off gives 105 = 90 + 15, and Audit on gives 120 = 105 + 15.
             If Audit.Checked = False Then
                 .Item(0, 0).Value = Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
@@ -165,9 +165,9 @@ Partial Public Class FrmQUABELIX21
             .Item(0, 1).Value = ""
             If TPay.Text = "وردية 4" Then
                 If Audit.Checked = False Then
-                    .Item(1, 1).Value = Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                    .Item(1, 1).Value = Round(Val(Total.Text) + Val(SolOther.Text) - Val(MVAT.Text), Users_Digits)
                 Else
-                    .Item(1, 1).Value = Round(Val(Total.Text) + Val(MVAT.Text) + Val(SolOther.Text), Users_Digits)
+                    .Item(1, 1).Value = Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
                 End If
                 .Item(2, 1).Value = Users_Code10
                 .Item(3, 1).Value = Users_Name10
