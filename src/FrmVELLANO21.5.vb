@@ -163,8 +163,8 @@ Partial Public Class FrmVELLANO21
         On Error Resume Next
         With DG2
             ' With Audit unchecked, the total already contains VAT, so row 1 gets Total + SolOther
-            ' − MVAT. With Audit checked, VAT is added on top in row 0 instead. Either way, for
-            ' invoices that are not "Shift 4", row 0 equals row 1 plus row 4. Example: Total 100,
+            ' − MVAT. With Audit checked, VAT is added on top in row 0 instead. Either way, row 0
+            ' equals row 1 plus row 4. Example: Total 100,
             ' SolOther 5, MVAT 15. Unchecked gives 105 against 90 + 15; checked gives 120 against
             ' 105 + 15.
             If Audit.Checked = False Then
@@ -191,9 +191,9 @@ Partial Public Class FrmVELLANO21
             .Item(0, 1).Value = ""
             If TPay.Text = "Shift 4" Then
                 If Audit.Checked = False Then
-                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text) - Val(MVAT.Text), Users_Digits)
                 Else
-                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(MVAT.Text) + Val(SolOther.Text), Users_Digits)
+                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
                 End If
                 .Item(2, 1).Value = Users_Code10
                 .Item(3, 1).Value = Users_Name10
