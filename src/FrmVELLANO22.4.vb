@@ -154,6 +154,7 @@ Partial Public Class FrmVELLANO22
                     DS.Clear()
                 Next
             End If
+            FrmP.Dispose()
         End If
     End Sub
 
@@ -187,11 +188,11 @@ Partial Public Class FrmVELLANO22
                     ACombo1.Text = ""
                     ' The editor is activated first, so SendKeys delivers the typed character to
                     ' it rather than to the grid.
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
@@ -206,7 +207,7 @@ Partial Public Class FrmVELLANO22
     Private Sub Ins_To_Flex2()
         On Error Resume Next
         With DG2
-            ' Outside "Shift 4", rows 0 and 1 always differ by MVAT, which row 4 carries, so rows
+            ' Rows 0 and 1 always differ by MVAT, which row 4 carries, so rows
             ' 0, 1 and 4 balance. Example with Total 100, MVAT 15, SolOther 5: unchecked Audit
             ' gives 105 = 90 + 15, checked gives 120 = 105 + 15.
             If Audit.Checked = False Then .Item(0, 0).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits) Else .Item(0, 0).Value = Math.Round(Val(Total.Text) + Val(MVAT.Text) + Val(SolOther.Text), Users_Digits)
@@ -225,7 +226,7 @@ Partial Public Class FrmVELLANO22
             End If
             .Item(0, 1).Value = ""
             If TPay.Text = "Shift 4" Then
-                If Audit.Checked = False Then .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits) Else .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(MVAT.Text) + Val(SolOther.Text), Users_Digits)
+                If Audit.Checked = False Then .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text) - Val(MVAT.Text), Users_Digits) Else .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
                 .Item(2, 1).Value = Users_Code10
                 .Item(3, 1).Value = Users_Name10
                 .Item(4, 1).Value = "Products Out"
