@@ -311,6 +311,7 @@ Partial Public Class FrmVELLANO21
                     DS.Clear()
                 Next DR
             End If
+            FrmAL6.Dispose()
         End If
     End Sub
 
