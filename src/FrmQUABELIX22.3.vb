@@ -233,6 +233,7 @@ Partial Public Class FrmQUABELIX22
     ''' </summary>
     Private Sub PSetCellValue(ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
+        Dim bOk As Boolean, bLow1 As Boolean, bLow2 As Boolean
         With DG1
             If Text1.Visible = True Then
                 ' Numeric columns: quantity is column 8 in this layout and column 7 in the other,
@@ -255,16 +256,19 @@ Partial Public Class FrmQUABELIX22
                     ' each can change the unit price.
                     If Users_Check(18) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(0) = False Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, Row).Value & ""), "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
                             ' In this layout the minimum is chosen by the unit in column 9: Sale01
                             ' for Type1 and Sale11 for Type2.
-                            If DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                 ' Totals are recomputed because the unit price was raised to the
                                 ' minimum.
                                 Sum_Qty(Col, Row)
-                            ElseIf DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                 Sum_Qty(Col, Row)
@@ -283,14 +287,17 @@ Partial Public Class FrmQUABELIX22
                     Sum_Qty(Col, Row)
                     If Users_Check(18) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(0) = False Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, Row).Value & ""), "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
                             ' This layout has no unit column, so DefType selects the minimum price
                             ' instead.
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = True And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = True And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = False And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                 Sum_Qty(Col, Row)
-                            ElseIf DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = False And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                 Sum_Qty(Col, Row)
