@@ -6,6 +6,7 @@ Partial Public Class FrmVELLANO21
         ' skipped and the next one runs, so the editor is still hidden and bDoNotEdit still
         ' cleared.
         On Error Resume Next
+        Dim bOk As Boolean, bLow1 As Boolean, bLow2 As Boolean
         With DG1
             If Text1.Visible = True Then
                 ' Column layout depends on Users_Check(11): when True, quantity is column 8 and
@@ -30,16 +31,19 @@ Partial Public Class FrmVELLANO21
                         ' Quotes in the item code are doubled so the code stays inside the SQL
                         ' literal; appending "" turns a Nothing cell into an empty string.
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
 
                             ' The unit in column 9 picks the price floor: Type1 is checked against
                             ' Sale01, Type2 against Sale11. A price below the floor is raised to
                             ' it, and the totals are recomputed.
-                            If DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                 Sum_Qty(Col, Row)
-                            ElseIf DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                 Sum_Qty(Col, Row)
@@ -60,15 +64,18 @@ Partial Public Class FrmVELLANO21
                     Sum_Qty(Col, Row)
                     If Users_Check(18) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(0) = False Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
 
                             ' Without the unit column, DefType alone picks the floor, Sale01 or
                             ' Sale11.
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = True And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = True And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = False And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                 Sum_Qty(Col, Row)
-                            ElseIf DS.Tables("Stock_A").Rows(0).Item("DefType").ToString = False And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                 Sum_Qty(Col, Row)
