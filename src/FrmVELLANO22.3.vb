@@ -217,6 +217,7 @@ Partial Public Class FrmVELLANO22
     ''' </summary>
     Private Sub PSetCellValue(ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
+        Dim bOk As Boolean, bLow1 As Boolean, bLow2 As Boolean
         With DG1
             If Text1.Visible Then
                 ' The numeric columns depend on the layout: 8 and 10-14 with Users_Check(11), 7-14
@@ -237,16 +238,19 @@ Partial Public Class FrmVELLANO22
                     Call Sum_Qty(Col, Row)
                     If Users_Check(18) And (Col = 10 Or Col = 12 Or Col = 13) And Not Users_CheckL(0) Then
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, Row).Value), "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
                             ' The minimum price follows the unit type in column 9: Type1 uses
                             ' Sale01, Type2 uses Sale11. A lower price is raised to that minimum
                             ' and the totals are summed again.
-                            If DS.Tables("Stock_A").Rows(0)("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0)("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0)("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0)("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = DS.Tables("Stock_A").Rows(0)("Type2").ToString = .Item(9, Row).Value And _
+                            Val(DS.Tables("Stock_A").Rows(0)("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0)("Sale01").ToString
                                 Call Sum_Qty(Col, Row)
-                            ElseIf DS.Tables("Stock_A").Rows(0)("Type2").ToString = .Item(9, Row).Value And _
-                            Val(DS.Tables("Stock_A").Rows(0)("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0)("Sale11").ToString
                                 Call Sum_Qty(Col, Row)
@@ -265,16 +269,19 @@ Partial Public Class FrmVELLANO22
                     Call Sum_Qty(Col, Row)
                     If Users_Check(18) And (Col = 10 Or Col = 12 Or Col = 13) And Not Users_CheckL(0) Then
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, Row).Value), "'", "''") & "'" & SSP(1), "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bOk = False : bOk = DS.Tables("Stock_A").Rows.Count > 0
+                        If bOk Then
                             ' In this layout the minimum is chosen by DefType, not by the row's
                             ' unit type.
-                            If DS.Tables("Stock_A").Rows(0)("DefType").ToString And _
-                            Val(DS.Tables("Stock_A").Rows(0)("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                            bLow1 = False : bLow1 = DS.Tables("Stock_A").Rows(0)("DefType").ToString And _
+                            Val(DS.Tables("Stock_A").Rows(0)("Sale01").ToString) > Val(.Item(12, Row).Value)
+                            bLow2 = False : bLow2 = Not CBool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) And _
+                            Val(DS.Tables("Stock_A").Rows(0)("Sale11").ToString) > Val(.Item(12, Row).Value)
+                            If bLow1 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0)("Sale01").ToString
                                 Call Sum_Qty(Col, Row)
-                            ElseIf Not CBool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) And _
-                            Val(DS.Tables("Stock_A").Rows(0)("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                            ElseIf bLow2 Then
                                 MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                 .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0)("Sale11").ToString
                                 Call Sum_Qty(Col, Row)
