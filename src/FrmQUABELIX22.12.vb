@@ -92,6 +92,7 @@ Partial Public Class FrmQUABELIX22
                 ' Otherwise SCode changes while those fields keep their old values.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode, "'", "''") & "' And [Mos] = 1", "ACC_A", DS1)
                 If DS1.Tables("ACC_A").Rows.Count > 0 Then
+                    NumCode = 0 : Discount = 0
                     NumCode = DS1.Tables("ACC_A").Rows(0)("Number").ToString
                     SName.Text = DS1.Tables("ACC_A").Rows(0)("Name").ToString
                     Discount = DS1.Tables("ACC_A").Rows(0)("Discount").ToString
