@@ -70,6 +70,7 @@ Partial Public Class FrmVELLANO21
                     SCode = F.DG.Item(1, F.DG.CurrentRow.Index).Value
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode, "'", "''") & "' And [Mos] = 1", "ACC_A", dsAcc)
                     If dsAcc.Tables("ACC_A").Rows.Count > 0 Then
+                        NumCode = 0 : Discount = 0
                         NumCode = dsAcc.Tables("ACC_A").Rows(0).Item("Number").ToString
                         SName.Text = dsAcc.Tables("ACC_A").Rows(0).Item("Name").ToString
                         Discount = dsAcc.Tables("ACC_A").Rows(0).Item("Discount").ToString
