@@ -84,6 +84,7 @@ Partial Public Class FrmVELLANO22
                     ' the picked code, but the name, discount and TSale keep their earlier values.
                     Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode, "'", "''") & "' And [Mos] = 1", "ACC_A", dds)
                     If dds.Tables("ACC_A").Rows.Count > 0 Then
+                        NumCode = 0 : Discount = 0
                         NumCode = dds.Tables("ACC_A").Rows(0).Item("Number").ToString
                         SName.Text = dds.Tables("ACC_A").Rows(0).Item("Name").ToString
                         Discount = dds.Tables("ACC_A").Rows(0).Item("Discount").ToString
