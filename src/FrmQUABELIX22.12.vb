@@ -191,6 +191,7 @@ Partial Public Class FrmQUABELIX22
                     DG1.Item(12, DG1.CurrentRow.Index).Value = Val(CutS(FRM.List1.Text))
                     Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
                 End If
+                FRM.Dispose()
             ElseIf e.KeyCode = Keys.F8 Then
                 ' After a row is deleted with F8, both total sets are recalculated.
                 DG1.Rows.RemoveAt(DG1.CurrentRow.Index)
@@ -231,6 +232,7 @@ Partial Public Class FrmQUABELIX22
                 DG1.Item(12, DG1.CurrentRow.Index).Value = Val(CutS(FRM.List1.Text))
                 Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
             End If
+            FRM.Dispose()
         End If
     End Sub
 
@@ -240,6 +242,7 @@ Partial Public Class FrmQUABELIX22
     End Sub
 
     Private Sub DG1_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
 
