@@ -78,6 +78,7 @@ Partial Public Class FrmVELLANO21
                         ' Recomputes the line after the new price so the totals follow it.
                         Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
                     End If
+                    .Dispose()
                 End With
             ElseIf e.KeyCode = Keys.F5 Then
                 ' F5 copies all 19 columns (0 to 18) of the current line into the CardG_ buffer.
@@ -255,6 +256,7 @@ Partial Public Class FrmVELLANO21
                     DG1.Item(12, DG1.CurrentRow.Index).Value = Val(CutS(.List1.Text))
                     Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
                 End If
+                .Dispose()
             End With
         End If
     End Sub
@@ -268,6 +270,7 @@ Partial Public Class FrmVELLANO21
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
         ' Every typed character goes to pEditGrid with the current cell's position. Enter never
         ' arrives here because KeyDown suppresses it.
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
 
