@@ -186,6 +186,7 @@ Partial Public Class FrmVELLANO22
                     DG1.Item(12, DG1.CurrentRow.Index).Value = Val(CutS(f.List1.Text))
                     Call Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
                 End If
+                f.Dispose()
             ElseIf e.KeyCode = Keys.F8 Then
                 ' Both SumNumbers passes run after the removal, so the figures cover only the
                 ' remaining rows.
@@ -229,6 +230,7 @@ Partial Public Class FrmVELLANO22
                 DG1.Item(12, DG1.CurrentRow.Index).Value = Val(CutS(f.List1.Text))
                 Call Sum_Qty(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
             End If
+            f.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -241,6 +243,7 @@ Partial Public Class FrmVELLANO22
         End If
     End Sub
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         Call pEditGrid(e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
     ''' <summary>
