@@ -246,6 +246,7 @@ Partial Public Class FrmVELLANO21
 
         ' The slip always fits on one page.
         e.HasMorePages = False
+        FontTahoma8.Dispose() : FontBoldTahoma8.Dispose() : stringFormat.Dispose()
     End Sub
 
 End Class
