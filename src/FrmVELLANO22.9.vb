@@ -64,6 +64,7 @@ Partial Public Class FrmVELLANO22
 
         ' Indicate that this is the last page to print
         e.HasMorePages = False
+        MyFont8.Dispose() : MyFont8B.Dispose() : MyStringFormat.Dispose()
     End Sub
 
 End Class
