@@ -24,7 +24,9 @@ Partial Public Class FrmVELLANO21
         ' The logo takes 100 units of height from y = 5, so the cursor starts at 110 under it, or
         ' at 10 when there is no logo file.
         If File.Exists(Application.StartupPath & "\Logo.Png") = True Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImage As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImage, 70, 5, 135, 100)
+            End Using
             I = 110
         Else
             I = 10
@@ -465,6 +467,7 @@ Partial Public Class FrmVELLANO21
         ' The receipt is always a single page. Content below the page's printable height is cut
         ' off, not carried to a second page.
         e.HasMorePages = False
+        FontS.Dispose() : FontB.Dispose() : FontT.Dispose() : FontM.Dispose() : sf.Dispose()
 
     End Sub
 
