@@ -41,7 +41,9 @@ Partial Public Class FrmVELLANO22
         ' starts at 10.
         bFlag = IO.File.Exists(Application.StartupPath & "\Logo.Png")
         If bFlag = True Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImage As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImage, 70, 5, 135, 100)
+            End Using
             I1 = 110
         Else
             I1 = 10
@@ -548,6 +550,7 @@ Partial Public Class FrmVELLANO22
 
         ' The receipt is always a single page, and nothing is carried over to a following page.
         e.HasMorePages = False
+        MFont.Dispose() : MFont10.Dispose() : MFont14.Dispose() : MFont10B.Dispose() : CFormat.Dispose()
 
     End Sub
 
