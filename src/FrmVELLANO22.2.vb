@@ -165,7 +165,11 @@ Partial Public Class FrmVELLANO22
 
         ' Old product buttons are disposed, which removes them from Panel1 before the rebuild.
         For i As Integer = 0 To ItemsList.Count - 1
+            Dim OldImage As Image = ItemsList(i).BackgroundImage
+            Dim OldFont As Font = ItemsList(i).Font
             ItemsList(i).Dispose()
+            If OldImage IsNot Nothing Then OldImage.Dispose()
+            If OldFont IsNot Nothing AndAlso OldFont IsNot Panel1.Font Then OldFont.Dispose()
         Next
         ItemsList.Clear()
 
