@@ -31,6 +31,7 @@ Partial Public Class FrmVELLANO22
                 End If
             End If
         End If
+        frm.Dispose()
         BBarCode.Focus()
     End Sub
 
@@ -51,12 +52,14 @@ Partial Public Class FrmVELLANO22
                 SolOther.Text = -Val(frm.Text1.Text)
             End If
         End If
+        frm.Dispose()
         BBarCode.Focus()
     End Sub
 
     Private Sub GroupBox1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GroupBox1.MouseDoubleClick
         Dim A As New FrmZNE1
         A.ShowDialog(Me)
+        A.Dispose()
         ' Old buttons are disposed and the list emptied so the reload starts from an empty list.
         For J As Integer = 0 To GroupList.Count - 1
             GroupList(J).Dispose()
@@ -96,6 +99,7 @@ Partial Public Class FrmVELLANO22
                 xx.Clear()
             End If
         End If
+        frm.Dispose()
         BBarCode.Focus()
     End Sub
 
