@@ -124,7 +124,7 @@ Partial Public Class FrmQUABELIX22
     ''' given.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Error
         With DG1
             ' The name lookup runs only while the code cell is empty, so a row that already has an
             ' item is not replaced.
@@ -225,6 +225,10 @@ Partial Public Class FrmQUABELIX22
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     ''' <summary>
