@@ -9,9 +9,9 @@ Partial Public Class FrmVELLANO21
     ''' is quantity, 8 is NumType and 9 is the computed total.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any statement that fails is skipped and the next one runs, so a failed lookup can leave
-        ' the row only partly filled.
-        On Error Resume Next
+        ' A failing statement stops the lookup and its error is shown, rather than the next
+        ' statement running on a partly filled row.
+        On Error GoTo Check_Wafa_Error
         Dim Check As Boolean
         ' Doubling single quotes keeps the typed text inside the SQL string literal. LIKE
         ' wildcards in the text are not touched.
@@ -317,5 +317,9 @@ Partial Public Class FrmVELLANO21
             ' in the layout without types, where the text is only stored.
             DG1.Item(Col, Row).Value = TextValue
         End If
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 End Class
