@@ -113,7 +113,7 @@ Partial Public Class FrmVELLANO22
     ''' refresh price, balance and weight.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Error
         With DG1
             ' The name lookup runs only while the code cell is empty, so typing a name never
             ' replaces the item already bound to the row.
@@ -210,6 +210,10 @@ Partial Public Class FrmVELLANO22
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     ''' <summary>
