@@ -69,7 +69,7 @@ Partial Public Class FrmQUABELIX22
                     CCode = DSNT.Tables("ACC_A").Rows(0).Item("Code").ToString
                     NCustomer = DSNT.Tables("ACC_A").Rows(0).Item("Number").ToString
                     Customer.Text = DSNT.Tables("ACC_A").Rows(0).Item("Name").ToString
-                    Discount = DSNT.Tables("ACC_A").Rows(0).Item("Discount").ToString
+                    Discount = 0 : Discount = DSNT.Tables("ACC_A").Rows(0).Item("Discount").ToString
                     TSale.Text = DSNT.Tables("ACC_A").Rows(0).Item("TSale").ToString
                     ' An empty KindR keeps the salesman already chosen.
                     If DSNT.Tables("ACC_A").Rows(0).Item("KindR").ToString <> "" Then SalesMan.Text = DSNT.Tables("ACC_A").Rows(0).Item("KindR").ToString
