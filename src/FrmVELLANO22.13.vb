@@ -89,7 +89,7 @@ Partial Public Class FrmVELLANO22
                     CCode = xx.Tables("ACC_A").Rows(0)("Code").ToString
                     NCustomer = xx.Tables("ACC_A").Rows(0)("Number").ToString
                     Customer.Text = xx.Tables("ACC_A").Rows(0)("Name").ToString
-                    Discount = xx.Tables("ACC_A").Rows(0)("Discount").ToString
+                    Discount = 0 : Discount = xx.Tables("ACC_A").Rows(0)("Discount").ToString
                     TSale.Text = xx.Tables("ACC_A").Rows(0)("TSale").ToString
                     ' A blank KindR keeps the salesman already chosen.
                     If xx.Tables("ACC_A").Rows(0)("KindR").ToString <> "" Then
