@@ -231,7 +231,7 @@ Partial Public Class FrmQUABELIX21
                     Customer.Text = ACC_A.Tables("ACC_A").Rows(0).Item("Name").ToString
                     ' The customer's discount replaces any percentage entered earlier; SolH is not
                     ' recalculated here.
-                    Discount = ACC_A.Tables("ACC_A").Rows(0).Item("Discount").ToString
+                    Discount = 0 : Discount = ACC_A.Tables("ACC_A").Rows(0).Item("Discount").ToString
                     TSale.Text = ACC_A.Tables("ACC_A").Rows(0).Item("TSale").ToString
                     ' SalesMan is overwritten only when the customer has a non-empty KindR.
                     If ACC_A.Tables("ACC_A").Rows(0).Item("KindR").ToString <> "" Then SalesMan.Text = ACC_A.Tables("ACC_A").Rows(0).Item("KindR").ToString
