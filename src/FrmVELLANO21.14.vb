@@ -287,7 +287,7 @@ Partial Public Class FrmVELLANO21
                     NCustomer = SetI.Tables("ACC_A").Rows(0).Item("Number").ToString
                     Customer.Text = SetI.Tables("ACC_A").Rows(0).Item("Name").ToString
                     ' The customer's discount replaces Discount. SolH is not recalculated here.
-                    Discount = SetI.Tables("ACC_A").Rows(0).Item("Discount").ToString
+                    Discount = 0 : Discount = SetI.Tables("ACC_A").Rows(0).Item("Discount").ToString
                     TSale.Text = SetI.Tables("ACC_A").Rows(0).Item("TSale").ToString
                     ' The salesman is replaced only when the customer record has a KindR value.
                     ' Otherwise the current entry stays.
