@@ -194,6 +194,7 @@ Partial Public Class FrmQUABELIX21
                 If z.Label2.Text = "" Then MVAT.Text = Math.Round(Val(Total.Text) * Val(z.Text1.Text) / 100, Users_Digits) Else MVAT.Text = -Math.Round(Val(Total.Text) * Val(z.Text1.Text) / 100, Users_Digits)
             End If
         End If
+        z.Dispose()
         BBarCode.Focus()
     End Sub
     Private Sub Label7_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label7.Click
@@ -206,6 +207,7 @@ Partial Public Class FrmQUABELIX21
             ' Other charges have no percentage mode; Label1 is ignored.
             If z.Label2.Text = "" Then SolOther.Text = Val(z.Text1.Text) Else SolOther.Text = -Val(z.Text1.Text)
         End If
+        z.Dispose()
         BBarCode.Focus()
     End Sub
     Private Sub Label8_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label8.Click
@@ -239,6 +241,7 @@ Partial Public Class FrmQUABELIX21
                 ACC_A.Clear()
             End If
         End If
+        W.Dispose()
         BBarCode.Focus()
     End Sub
 
