@@ -245,6 +245,7 @@ Partial Public Class FrmVELLANO21
             End If
 
         End If
+        FClac.Dispose()
         BBarCode.Focus()
     End Sub
 
@@ -262,6 +263,7 @@ Partial Public Class FrmVELLANO21
                 SolOther.Text = -Val(FClac.Text1.Text)
             End If
         End If
+        FClac.Dispose()
         BBarCode.Focus()
     End Sub
 
@@ -296,6 +298,7 @@ Partial Public Class FrmVELLANO21
                 SetI.Clear()
             End If
         End If
+        TF.Dispose()
         BBarCode.Focus()
     End Sub
 End Class
