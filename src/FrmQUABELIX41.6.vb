@@ -185,7 +185,7 @@ Partial Public Class FrmQUABELIX41
                     ' InStr returns a 1-based position, so any match converts to True.
                     Ok = InStr(DG.Rows(i).Cells(j).FormattedValue, SFind)
                     If Ok Then
-                        DG.Rows(i).Cells(j).Selected = True
+                        DG.CurrentCell = DG.Rows(i).Cells(j)
                         DG.Focus()
                         Exit Sub
                     End If
