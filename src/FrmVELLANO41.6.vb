@@ -194,7 +194,7 @@ Partial Public Class FrmVELLANO41
                     ' form-level flag that saving also uses.
                     Ok = InStr(DG.Rows(xx).Cells(xL).FormattedValue, SFind)
                     If Ok = True Then
-                        DG.Rows(xx).Cells(xL).Selected = True
+                        DG.CurrentCell = DG.Rows(xx).Cells(xL)
                         DG.Focus()
                         Exit Sub
                     End If
