@@ -204,6 +204,7 @@ Partial Public Class FrmQUABELIX42
     ''' raised. Read_Serial gets column 1 here, as F4 does.
     ''' </summary>
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 0 Then
             '-------------------------------------------------------------
             Read_SGroup(ACombo1)
@@ -271,6 +272,7 @@ Partial Public Class FrmQUABELIX42
     End Sub
 
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
@@ -284,13 +286,16 @@ Partial Public Class FrmQUABELIX42
     End Sub
 
     ''' <summary>
-    ''' The row comes from CurrentRow, not from the row under the pointer, so a right-click acts on
-    ''' the row already selected.
+    ''' A right-click first makes the row under the pointer current, so the lookup acts on it.
     ''' </summary>
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then
             Exit Sub
+        End If
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(hit.ColumnIndex, hit.RowIndex)
         End If
 
         ' A blank or Nothing code ends the handler before the menu opens, so the menu only appears
