@@ -148,6 +148,7 @@ Public Class FrmSAE13
 
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection()
         DG.DataSource = Nothing : DT.Clear()
+        On Error GoTo Query_Err
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
@@ -167,6 +168,7 @@ Public Class FrmSAE13
             DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
             S_Enabled()
         End If
+        On Error Resume Next
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
@@ -204,6 +206,10 @@ Public Class FrmSAE13
             SBalance.Text = "Total Balance : 0"
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Query_Err:
+        Me.Cursor = Cursors.Default : S_Enabled()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightBlue : DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
@@ -346,7 +352,7 @@ Public Class FrmSAE13
         DS.Clear()
     End Sub
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
         Dim SNumInv As String = ""
         Dim NumB, ANumB, TNum, i_loc As Integer
         If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
@@ -390,6 +396,10 @@ Public Class FrmSAE13
             Flex_Ref() : Close_Net()
             Me.Cursor = Cursors.Default
         End If
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub SalesMan_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Pay.SelectedIndexChanged, SalesMan.SelectedIndexChanged
         If Not Is_SP Then
