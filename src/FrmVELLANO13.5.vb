@@ -329,8 +329,8 @@ Partial Public Class FrmVELLANO13
     Private Sub Is_Older()
         '  هل الفاتورة مكررة ؟
         On Error Resume Next
-        ' For any other DatabaseType, and after any error under Resume Next, Ok keeps whatever
-        ' value it had before this call.
+        ' For any other DatabaseType Ok keeps whatever value it had before this call; if the
+        ' query fails, Ok is False.
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = @NoInvE And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
@@ -341,11 +341,11 @@ Partial Public Class FrmVELLANO13
             ' Only the first matching row is read. Ok is True when no row matches or when that row
             ' is this note itself (Number = NumRec). It is False only when the row belongs to
             ' another note.
-            GDR = GSQLCmd.ExecuteReader : GDR.Read()
+            Ok = False : GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If Not GDR.HasRows Then
-                Ok = True
+                Ok = Not GDR.HasRows
             ElseIf GDR.Item("Number") = NumRec Then
-                Ok = True
+                Ok = GDR.Item("Number") = NumRec
             ElseIf GDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
@@ -359,11 +359,11 @@ Partial Public Class FrmVELLANO13
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NoInvE", If(NoInv, ""))
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
-            AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+            Ok = False : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If Not AccessDR.HasRows Then
-                Ok = True
+                Ok = Not AccessDR.HasRows
             ElseIf AccessDR.Item("Number") = NumRec Then
-                Ok = True
+                Ok = AccessDR.Item("Number") = NumRec
             ElseIf AccessDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
@@ -374,11 +374,11 @@ Partial Public Class FrmVELLANO13
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NoInvE", If(NoInv, ""))
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
-            MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+            Ok = False : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Not MyDR.HasRows Then
-                Ok = True
+                Ok = Not MyDR.HasRows
             ElseIf MyDR.Item("Number") = NumRec Then
-                Ok = True
+                Ok = MyDR.Item("Number") = NumRec
             ElseIf MyDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
