@@ -249,6 +249,7 @@ Partial Public Class FrmVELLANO13
                             Maden += Val(DG2.Item(0, i).Value) * NMoney1
                             Daen += Val(DG2.Item(1, i).Value) * NMoney1
                         Else
+                            If NMoney1 = 0 Then NMoney1 = 1
                             Maden += Val(DG2.Item(0, i).Value) / NMoney1
                             Daen += Val(DG2.Item(1, i).Value) / NMoney1
                         End If
