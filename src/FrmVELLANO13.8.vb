@@ -70,7 +70,7 @@ Partial Public Class FrmVELLANO13
                         .Item(13, i).Value = Math.Round(Val(.Item(9, i).Value) * Val(.Item(12, i).Value), Users_Digits)
                     End If
                     .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100, Users_Digits)
-                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100), Users_Digits)
+                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100, Users_Digits)
                 Next
                 ' Both boxes are cleared before the totals are recomputed, so the sums read zero
                 ' from them.
@@ -94,7 +94,7 @@ Partial Public Class FrmVELLANO13
             End If
             ' Each imported row goes in just below the previous one, starting after the current
             ' row.
-            For X As Integer = 0 To DGFrom.DG.RowCount
+            For X As Integer = 0 To DGFrom.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
