@@ -273,7 +273,7 @@ CPax:
                     If DG.Columns.Item(Col).Visible = False Then GoTo CpaY
                     ' InStr returns a position, so any match above zero counts as True.
                     Ok = InStr(DG.Item(Col, Row).FormattedValue, SFind)
-                    If Me.Ok = True Then DG.Item(Col, Row).Selected = True : DG.Focus() : Exit Sub
+                    If Me.Ok = True Then DG.CurrentCell = DG.Item(Col, Row) : DG.Focus() : Exit Sub
 CpaY:
                 Next
                 Col = 0
