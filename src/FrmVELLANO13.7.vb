@@ -325,7 +325,7 @@ Partial Public Class FrmVELLANO13
                     If DG.Columns(i).Visible = False Then GoTo NextI
                     Ok = InStr(DG.Rows(j1).Cells(i).FormattedValue, SFind) <> 0
                     If Ok Then
-                        DG.Rows(j1).Cells(i).Selected = True
+                        DG.CurrentCell = DG.Rows(j1).Cells(i)
                         DG.Focus()
                         Exit Sub
                     End If
