@@ -47,7 +47,7 @@ Partial Public Class FrmVELLANO13
                         ' True.
                         Ok = InStr(DG.Rows(k1066).Cells(k666).FormattedValue, SFind)
                         If Not Ok = 0 Then
-                            DG.Rows(k1066).Cells(k666).Selected = True
+                            DG.CurrentCell = DG.Rows(k1066).Cells(k666)
                             DG.Focus()
                             Exit Sub
                         End If
