@@ -94,7 +94,7 @@ Partial Public Class FrmVELLANO13
             ' Only accounts with Mos = 1 match. With no match, the name, NumCode and CodeR are
             ' cleared, and the other fields keep their old values.
             Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlString(SCode.Text) & "' And [Mos] = 1", "ACC_A", DS)
-            If DS.Tables("ACC_A").Rows.Count > 0 Then
+            If DS.Tables.Contains("ACC_A") AndAlso DS.Tables("ACC_A").Rows.Count > 0 Then
                 CodeR = DS.Tables("ACC_A").Rows(0).Item("CodeR").ToString()
                 NumCode = DS.Tables("ACC_A").Rows(0).Item("Number").ToString()
                 SName.Text = DS.Tables("ACC_A").Rows(0).Item("Name").ToString()
@@ -317,6 +317,7 @@ Partial Public Class FrmVELLANO13
             ' DialogResult OK (1) or Yes (6) takes the code from column 1 of the picked row.
             ' Setting SCode then runs the account lookup.
             If i = 1 Or i = 6 Then SCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            f.Dispose()
         End If
     End Sub
 
