@@ -88,6 +88,7 @@ Partial Public Class FrmVELLANO13
     End Sub
 
     Private Sub DG_CellDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Return
         If DG.CurrentCell.ColumnIndex = 0 Then
             Call Read_Stock(ACombo1) : Call Activation_Item(1) : ACombo1.Text = DG(0, DG.CurrentRow.Index).Value
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
@@ -146,7 +147,7 @@ Partial Public Class FrmVELLANO13
             EditAC.Visible = False
             MoveAC.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 ' Types 0 and 1 use bracketed names and double the apostrophes. Appending "" turns
                 ' a Nothing cell value into an empty string.
@@ -164,7 +165,7 @@ Partial Public Class FrmVELLANO13
                 ' as well as apostrophes.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & Replace(Replace(DG(2, DG.CurrentRow.Index).Value & "", "\", "\\"), "'", "''") & "'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
-                ' If no stock row matches, T_NumRec keeps whatever value it held before.
+                ' If no stock row matches, T_NumRec stays 0.
                 If MyDR.HasRows = True Then T_NumRec = MyDR("Number")
                 MyDR.Close()
             End If
