@@ -26,7 +26,7 @@ Partial Public Class FrmVELLANO13
             ' The balance is re-read because it depends on the store.
             If Col = 0 And TextValue <> "" Then
                 Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlValue & "'", "Stock_V", DS)
-                If DS.Tables("Stock_V").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_V") AndAlso DS.Tables("Stock_V").Rows.Count > 0 Then
                     .Item(0, Row).Value = TextValue
                     If Users_Check(11) Then
                         If Users_CheckL(16) Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(6, Row).Value, .Item(7, Row).Value, .Item(9, Row).Value, Pay.Text)
@@ -39,18 +39,18 @@ Partial Public Class FrmVELLANO13
                 DS.Clear()
             ElseIf (Col = 1 And TextValue <> "") And .Item(2, Row).Value = "" Then
                 Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlValue & "'", "Stock_W", DS)
-                If DS.Tables("Stock_W").Rows.Count > 0 Then .Item(1, Row).Value = TextValue
+                If DS.Tables.Contains("Stock_W") AndAlso DS.Tables("Stock_W").Rows.Count > 0 Then .Item(1, Row).Value = TextValue
                 DS.Clear()
             ElseIf (Col = 1 And TextValue <> "") And .Item(2, Row).Value <> "" Then
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                 DS.Clear()
             ElseIf (Col = 2 And TextValue <> "") Then
                 ' Partial match on code, narrowed by SSP(1). Only exactly one hit fills the row;
                 ' zero or several go to Activation_FrmAL6. Typed % or _ act as LIKE wildcards,
                 ' since only quotes are escaped.
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] like '%" & SqlValue & "%'" & SSP(1), "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     ' The store defaults to Users_Stock only when empty, so a chosen store
                     ' survives a code change.
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
@@ -120,7 +120,7 @@ Partial Public Class FrmVELLANO13
                 ' Matches either name column, partially; the rest follows the code branch.
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where ([NameA] like '%" & SqlValue & "%' Or [NameE] like '%" & SqlValue & "%')" & SSP(1), "Stock_A", DS)
 
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
 
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
@@ -180,14 +180,14 @@ Partial Public Class FrmVELLANO13
 
                 If DS.Tables("Stock_A").Rows.Count = 0 Then
                     Read_To_DataSet("SELECT * FROM [Stock_C] Where [Color] = '" & SqlValue & "'", "Stock_C", DS)
-                    If DS.Tables("Stock_C").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_C") AndAlso DS.Tables("Stock_C").Rows.Count > 0 Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DS.Tables("Stock_C").Rows(0)("Code").ToString, "'", "''") & "'" & SSP(1), "Stock_A", DS)
                         If DS.Tables("Stock_C").Rows(0)("Type").ToString = "1" Then S = False
                     End If
                 End If
 
                 ' With several matches the first row is used; no chooser is shown.
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
 
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
@@ -249,7 +249,7 @@ Partial Public Class FrmVELLANO13
             ElseIf (Col = 5 And TextValue <> "") And .Item(2, Row).Value = "" And Users_Check(11) Then
 
                 Read_To_DataSet("SELECT * FROM [Stock_G] Where [Serial] like '%" & SqlValue & "%'", "Stock_G", DS)
-                If DS.Tables("Stock_G").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_G") AndAlso DS.Tables("Stock_G").Rows.Count = 1 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
 
                     .Item(1, Row).Value = DS.Tables("Stock_G").Rows(0)("SGroup").ToString
@@ -271,7 +271,7 @@ Partial Public Class FrmVELLANO13
                     ' 11, 19 and 20 keep their previous values, but price and balance are still
                     ' computed from Stock_G's type.
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                    If DS.Tables("Stock_A").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                         .Item(10, Row).Value = DS.Tables("Stock_A").Rows(0)("NH").ToString
                         If Users_ACC_T_VAT <> 0 Then .Item(11, Row).Value = Users_ACC_T_VAT Else .Item(11, Row).Value = DS.Tables("Stock_A").Rows(0)("VAT").ToString
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
@@ -289,7 +289,7 @@ Partial Public Class FrmVELLANO13
                 ' falls back to the DefType default, then price, balance and weight are
                 ' recomputed.
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     If TextValue = DS.Tables("Stock_A").Rows(0)("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
                         .Item(9, Row).Value = TextValue
                     Else
