@@ -156,6 +156,25 @@ Public Class Part4Tests
         Flow(If(Lang = 0, New FrmSAA13, CType(New FrmSAE13, Form)), "NumOut1", 1)
     End Sub
 
+    ''' <summary>On a delivery note, Find and then F11 (find next) each move the current cell on to the next match.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub DeliveryNote_FindNext_MovesOn(ByVal Lang As Byte)
+        Fixture("DeliveryNote_FindNext_MovesOn" & Lang) : xLang = Lang
+        Dim L As Form = If(Lang = 0, New FrmSAA13, CType(New FrmSAE13, Form))
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "1")
+        Dim G As DataGridView = Member(F, "DG")
+        G.CurrentCell = G(0, 0)
+        Click(F, "CmdFind", "1")
+        Dim Found As DataGridViewCell = G.CurrentCell
+        Assert.NotSame(G(0, 0), Found)
+        Call_(F, If(Lang = 0, "FrmQUABELIX13_KeyDown", "FrmVELLANO13_KeyDown"), F, New KeyEventArgs(Keys.F11))
+        Assert.NotSame(Found, G.CurrentCell)
+        F.Close() : L.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub GoodsInNote(ByVal Lang As Byte)
         Fixture("p4_i14_" & Lang) : xLang = Lang
