@@ -175,6 +175,22 @@ Public Class Part4Tests
         F.Close() : L.Close()
     End Sub
 
+    ''' <summary>An Arabic delivery note whose note text and item name hold an apostrophe is saved with its header and its line.</summary>
+    <Fact>
+    Public Sub DeliveryNote_Apostrophe_IsSaved()
+        Fixture("DeliveryNote_Apostrophe_IsSaved") : xLang = 0
+        Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
+        Dim L As New FrmSAA13
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101" : Ctl(F, "Note").Text = "it's"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Click(F, "CmdSave")
+        F.Close() : L.Close()
+        Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_F]")))
+        Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub GoodsInNote(ByVal Lang As Byte)
         Fixture("p4_i14_" & Lang) : xLang = Lang
