@@ -340,6 +340,7 @@ Public Class FrmSEA6
             Customer = Su2.DG.Item(2, Su2.DG.CurrentRow.Index).Value
             CmdAccount.BackColor = Color.Yellow
         End If
+        Su2.Dispose()
     End Sub
 
 End Class
