@@ -34,6 +34,7 @@ Public Class FrmSMA1
             ' Old tiles are disposed first so each date change replaces the grid instead of
             ' stacking on it.
             For i As Integer = 0 To ItemsList.Count - 1
+                If ItemsList.Item(i).Font IsNot Panel1.Font Then ItemsList.Item(i).Font.Dispose()
                 ItemsList.Item(i).Dispose()
             Next
             ItemsList.Clear()
