@@ -167,7 +167,7 @@ Partial Public Class FrmQUABELIX22
 
     Private Sub CmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFind.Click
         If DG1.RowCount = 0 Then Exit Sub
-        Dim keyForm = New FrmKey
+        Using keyForm = New FrmKey
         keyForm.Text1.Text = SFind
         If keyForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             SFind = keyForm.Text1.Text
@@ -191,6 +191,7 @@ Partial Public Class FrmQUABELIX22
                 Next
             End If
         End If
+        End Using
     End Sub
 
     Private Sub CmdRef_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRef.Click
@@ -232,6 +233,7 @@ Partial Public Class FrmQUABELIX22
             NumRec = T_NumRec
             Fill_Card(True)
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub CmdInvList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdInvList.Click
@@ -243,6 +245,7 @@ Partial Public Class FrmQUABELIX22
             NumRec = T_NumRec
             Fill_Card(True)
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub CmdAddNote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdAddNote.Click
