@@ -297,6 +297,7 @@ Partial Public Class FrmVELLANO21
 
         If DG1.RowCount = 0 Then Exit Sub
         Frm = New FrmKey()
+        Using Frm
         Frm.Text1.Text = SFind
         If Frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             SFind = Frm.Text1.Text
@@ -313,6 +314,7 @@ Partial Public Class FrmVELLANO21
                         ' next search starts with the same text.
                         Ok = InStr(DG1.Rows(i2).Cells(J).FormattedValue, SFind) <> 0
                         If Ok Then
+                            DG1.CurrentCell = DG1.Rows(i2).Cells(J)
                             DG1.Rows(i2).Cells(J).Selected = True
                             DG1.Focus()
                             Exit Sub
@@ -325,6 +327,7 @@ Partial Public Class FrmVELLANO21
                 Next
             End If
         End If
+        End Using
     End Sub
 
     Private Sub CmdFields_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFields.Click
@@ -396,6 +399,7 @@ Partial Public Class FrmVELLANO21
             NumRec = T_NumRec
             Fill_Card(True)
         End If
+        Frm.Dispose()
     End Sub
 
     Private Sub CmdInvList_Click(sender As Object, e As EventArgs) Handles CmdInvList.Click
@@ -409,5 +413,6 @@ Partial Public Class FrmVELLANO21
             NumRec = T_NumRec
             Fill_Card(True)
         End If
+        Frm.Dispose()
     End Sub
 End Class
