@@ -192,6 +192,7 @@ S_Save_End:
                     ' give tColor 80 and SolD 70.
                     SolD = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
                     SolPay = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
+                    PCash = Math.Round(PCash - Val(tMensure), Users_Digits)
                     Ins_To_Flex2() : S_Save(False)
                     PCash = Val(SEA6.Cash.Text) : PCredit = Val(SEA6.Credit.Text) : PDebit = Val(SEA6.Debit.Text)
                 End If
