@@ -225,6 +225,7 @@ Partial Public Class FrmVELLANO21
                     ' from PCash and PCredit.
                     SolD = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
                     SolPay = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
+                    PCash = Math.Round(PCash - Val(tMensure), Users_Digits)
                     Call Ins_To_Flex2()
                     Call S_Save(False)
                     ' These are re-read from the dialog after S_Save so the amounts the user
