@@ -234,6 +234,7 @@ Partial Public Class FrmVELLANO22
                     tColor = Math.Round(PCash + PCredit, Users_Digits)
                     SolD = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
                     SolPay = Math.Round(PCash + PCredit - Val(tMensure), Users_Digits)
+                    PCash = Math.Round(PCash - Val(tMensure), Users_Digits)
                     Call Ins_To_Flex2()
                     Call S_Save(False)
                     ' The fields end up holding the dialog amounts, whatever the save calls did to
