@@ -207,7 +207,7 @@ Partial Public Class FrmVELLANO22
                                 ' Any non-zero position returned by InStr counts as a match.
                                 Ok = InStr(DG1.Rows(y).Cells(Z).FormattedValue, SFind)
                                 If Ok = True Then
-                                    DG1.Rows(y).Cells(Z).Selected = True
+                                    DG1.CurrentCell = DG1.Rows(y).Cells(Z)
                                     DG1.Focus()
                                     Exit Sub
                                 End If
@@ -437,7 +437,7 @@ Partial Public Class FrmVELLANO22
         If cslc.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' The calculator result is only written into columns 8 and beyond, and it goes through
             ' Text1 and PSetCellValue.
-            If DG1.Rows.Count > 0 And DG1.CurrentCell.ColumnIndex >= 8 Then
+            If DG1.Rows.Count > 0 AndAlso DG1.CurrentCell IsNot Nothing AndAlso DG1.CurrentCell.ColumnIndex >= 8 Then
                 Text1.Text = cslc.LBlDisplay.Text
                 Text1.Visible = True
                 PSetCellValue(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index)
