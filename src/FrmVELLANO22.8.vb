@@ -190,7 +190,7 @@ Partial Public Class FrmVELLANO22
         If DG1.RowCount = 0 Then
             Exit Sub
         Else
-            Dim key As New FrmKey
+            Using key As New FrmKey
             Dim Z, y As Integer
             key.Text1.Text = SFind
             If key.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
@@ -218,6 +218,7 @@ Partial Public Class FrmVELLANO22
                     Next
                 End If
             End If
+            End Using
         End If
     End Sub
     Private Sub CmdRef_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
@@ -260,6 +261,7 @@ Partial Public Class FrmVELLANO22
             ' Clearing dano makes SumNumbers return at once while Fill_Card loads the record.
             dano = False : NumRec = T_NumRec : Fill_Card(True)
         End If
+        DL.Dispose()
     End Sub
     Private Sub CmdInvList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles CmdInvList.Click
@@ -269,6 +271,7 @@ Partial Public Class FrmVELLANO22
             New_Edit(18) = Users_CheckL(102)
             dano = False : NumRec = T_NumRec : Fill_Card(True)
         End If
+        IL.Dispose()
     End Sub
     Private Sub CmdAddNote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles CmdAddNote.Click
