@@ -421,6 +421,19 @@ Public Class Part4Tests
         F.Close()
     End Sub
 
+    ''' <summary>On the split payment pad, a note key pressed while the copies box has focus leaves the copies alone and throws nothing.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub PaymentPad_NoteKeyOnCopies(ByVal Lang As Byte)
+        Fixture("p4_padkey" & Lang) : xLang = Lang : tColor = "50"
+        Dim F As Form = If(Lang = 0, New FrmSEA6, CType(New FrmSEE6, Form))
+        F.Show()
+        Call_(F, "CPrint_GotFocus", F, EventArgs.Empty)
+        Dim Copies As String = Ctl(F, "CPrint").Text
+        Call_(F, "Key_Click", New Button With {.Tag = "{50}", .Text = "50"}, EventArgs.Empty)
+        Assert.Equal(Copies, Ctl(F, "CPrint").Text)
+        F.Close()
+    End Sub
+
     ''' <summary>A statement saved without posting moves only the unposted counts, not the stock or the accounts.</summary>
     <Fact>
     Public Sub SalesInvoice_NotPosted_MovesOnlyUnpostedCounts()
