@@ -238,8 +238,7 @@ Partial Public Class FrmVELLANO14
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        ' Database types other than 0, 1 and 2 leave Ok unchanged. Because errors resume at the
-        ' next line, a failed query also leaves Ok as it was.
+        ' Database types other than 0, 1 and 2 leave Ok unchanged. A failed query sets Ok False.
         If DatabaseType = 0 Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = @NoInv And [NumInv] = @NumInv"
@@ -306,6 +305,7 @@ Partial Public Class FrmVELLANO14
 
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
