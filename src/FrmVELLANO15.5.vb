@@ -198,5 +198,6 @@ Partial Public Class FrmVELLANO15
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class
