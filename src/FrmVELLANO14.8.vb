@@ -97,7 +97,7 @@ Partial Public Class FrmVELLANO14
                 i = DG.CurrentRow.Index
             End If
             Dim LA As Integer
-            For LA = 0 To oForm.DG.RowCount
+            For LA = 0 To oForm.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
