@@ -101,7 +101,7 @@ Partial Public Class FrmVELLANO15
             Else
                 i = DG.CurrentRow.Index
             End If
-            For ii As Integer = 0 To FrmExcelE.DG.RowCount()
+            For ii As Integer = 0 To FrmExcelE.DG.RowCount() - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
