@@ -247,6 +247,7 @@ Partial Public Class FrmQUABELIX14
                     ' InStr returns a position, and any nonzero position converts to True.
                     Ok = InStr(DG.Rows(I).Cells(J).FormattedValue, SFind)
                     If Ok = True Then
+                        DG.CurrentCell = DG.Rows(I).Cells(J)
                         DG.Rows(I).Cells(J).Selected = True
                         DG.Focus()
                         Exit Sub
