@@ -213,7 +213,7 @@ Partial Public Class FrmVELLANO14
         For i As Integer = DG.CurrentRow.Index To DG.RowCount - 1
             For j As Integer = tCol To DG.ColumnCount - 1
                 If DG.Columns(j).Visible = False Then Continue For
-                Ok = InStr(DG.Rows(i).Cells(j).FormattedValue, SFind) : If Ok Then DG.Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
+                Ok = InStr(DG.Rows(i).Cells(j).FormattedValue, SFind) : If Ok Then DG.CurrentCell = DG.Rows(i).Cells(j) : DG.Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
             Next : tCol = 0
             ' DoEvents keeps the form responsive while long grids are scanned.
             Application.DoEvents()
