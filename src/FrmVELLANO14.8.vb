@@ -250,6 +250,7 @@ Partial Public Class FrmVELLANO14
                     If Not DG.Columns(LB).Visible Then Continue For
                     Ok = InStr(DG.Rows(LC).Cells(LB).FormattedValue, SFind) <> 0
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(LC).Cells(LB)
                         DG.Rows(LC).Cells(LB).Selected = True
                         DG.Focus()
                         Exit Sub
