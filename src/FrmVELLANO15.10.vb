@@ -52,6 +52,7 @@ Partial Public Class FrmVELLANO15
                     ' InStr returns the match position, and any nonzero position becomes True.
                     Ok = InStr(DG.Rows(k).Cells(j).FormattedValue, SFind)
                     If Ok = True Then
+                        DG.CurrentCell = DG.Rows(k).Cells(j)
                         DG.Rows(k).Cells(j).Selected = True
                         DG.Focus()
                         Exit Sub
