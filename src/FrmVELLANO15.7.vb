@@ -283,6 +283,7 @@ Line1:
                     If Not DG.Columns(k).Visible Then Continue For
                     Ok = InStr(DG.Rows(i).Cells(k).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(i).Cells(k)
                         DG.Rows(i).Cells(k).Selected = True
                         DG.Focus()
                         Exit Sub
