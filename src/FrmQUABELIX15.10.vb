@@ -167,8 +167,8 @@ Partial Public Class FrmQUABELIX15
         If e.KeyCode = Keys.Enter Then SendKeys.Send("{TAB}") : Exit Sub
         If e.KeyCode = Keys.F4 Then
             SFind = InputBox("... أدخل رقم المذكرة", STitle, SFind)
-            ' Entering 0 cancels the search.
-            If SFind = 0 Then Exit Sub
+            ' An empty entry cancels the search.
+            If SFind = "" Then Exit Sub
             If DatabaseType = 0 Then 'SQL
                 ' The search is limited to invoices with this form's NoInv. The Number found is
                 ' the record key that Fill_Card loads.
