@@ -241,6 +241,7 @@ Partial Public Class FrmVELLANO14
     ''' Same column-to-lookup mapping as F4 in DG_KeyDown; change both together.
     ''' </summary>
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 0 Then Read_Stock(ACombo1) : Activation_Item(1) : ACombo1.Text = DG(0, DG.CurrentRow.Index).Value : Exit Sub
         If DG.CurrentCell.ColumnIndex = 1 Then Read_SGroup(ACombo1) : Activation_Item(1) : ACombo1.Text = DG(1, DG.CurrentRow.Index).Value : Exit Sub
         If DG.CurrentCell.ColumnIndex = 2 Then Activation_FrmAL6(DG(2, DG.CurrentRow.Index).Value, "", DG(1, DG.CurrentRow.Index).Value, 0) : Exit Sub
