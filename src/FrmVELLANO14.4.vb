@@ -237,6 +237,7 @@ Partial Public Class FrmVELLANO14
                     ' another grid line is inserted.
                     i = 0
                     Row = DG.CurrentRow.Index
+                    Dim bRowPending As Boolean = False
                     Dim MyDGRow As DataGridViewRow
                     ' Lines follow the order of the SelectedRows collection, which need not match
                     ' the order shown in the dialog.
@@ -246,6 +247,7 @@ Partial Public Class FrmVELLANO14
                         ' found still counts toward the insert test.
                         i = i + 1
                         If DS.Tables("Stock_A").Rows.Count > 0 Then
+                            bRowPending = False
                             If DG.Item(0, Row).Value = "" Then
                                 DG.Item(0, Row).Value = Users_Stock
                             End If
@@ -306,14 +308,18 @@ Partial Public Class FrmVELLANO14
                                 Row += 1
                                 DG.Rows.Insert(Row)
                                 DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
+                                bRowPending = True
                             End If
                             Application.DoEvents()
                         End If
                         ' Clearing after every item means Rows(0) is always the item just read.
                         DS.Clear()
                     Next
+                    ' A row inserted ahead of selections that had no record is removed again.
+                    If bRowPending Then DG.Rows.RemoveAt(Row)
                 End If
             End If
+            F.Dispose()
         End If
     End Sub
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
@@ -382,12 +388,12 @@ Partial Public Class FrmVELLANO14
                     ACombo1.Text = ""
                     ' The editor already has focus, so the replayed key becomes its first
                     ' character.
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 1 Then
                     Call Read_SGroup(ACombo1)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Call Activation_Item(2)
                     Text1.Text = ""
@@ -403,32 +409,32 @@ Partial Public Class FrmVELLANO14
                     Call Read_Serial(ACombo1, DG.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 7 And Users_Check(11) Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 9 And Users_Check(11) Then
                     Call Read_Type(ACombo1, DG.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                 ElseIf Col = 16 Or Col = 17 Then
                     Call Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -439,11 +445,16 @@ Partial Public Class FrmVELLANO14
                 Else
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(PKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
         End If
     End Sub
 
+    Private Function PKeyText(ByVal KeyCode As Char) As String
+        ' SendKeys reads these characters as key syntax, so they are wrapped in braces to be sent as text.
+        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
+        Return KeyCode
+    End Function
 End Class
