@@ -208,12 +208,14 @@ Partial Public Class FrmVELLANO15
             ElseIf i = 1 Then
                 i = 0
                 Row = DG.CurrentRow.Index
+                Dim bRowPending As Boolean = False
                 For Each Row1 As DataGridViewRow In tSearch.DG.SelectedRows
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & tSearch.DG.Item(0, Row1.Index).Value, "Stock_A", DS)
                     ' Counts every selected row, including rows whose Number is not found. The
                     ' insert test compares this count against the total selection.
                     i = i + 1
                     If DS.Tables("Stock_A").Rows.Count > 0 Then
+                        bRowPending = False
                         If DG.Item(0, Row).Value = "" Then DG.Item(0, Row).Value = Users_Stock
                         DG.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         DG.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
@@ -265,13 +267,17 @@ Partial Public Class FrmVELLANO15
                             Row = Row + 1
                             DG.Rows.Insert(Row)
                             DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
+                            bRowPending = True
                         End If
                         Application.DoEvents()
                     End If
                     ' Clearing after each lookup keeps Rows(0) pointing at the current item's row.
                     DS.Clear()
                 Next
+                ' A row inserted ahead of selections that had no record is removed again.
+                If bRowPending Then DG.Rows.RemoveAt(Row)
             End If
+            tSearch.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -344,12 +350,12 @@ Partial Public Class FrmVELLANO15
                         ACombo1.Text = ""
                         ' SendKeys goes to the focused control, so Activation_Item must run first.
                         ' That way the typed key lands in the new editor and not in the grid.
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 1 Then
                         Read_SGroup(ACombo1)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
 
                         Activation_Item(2)
@@ -366,32 +372,32 @@ Partial Public Class FrmVELLANO15
                         Read_Serial(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 9 And Users_Check(11) = True Then
                         Read_Type(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                     ElseIf Col = 16 Or Col = 17 Then
                         Activation_Item(3)
                         If DG.Item(Col, Row).Value = "" Then
@@ -402,11 +408,16 @@ Partial Public Class FrmVELLANO15
                     Else
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(PKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
             End If
         End If
     End Sub
+    Private Function PKeyText(ByVal KeyCode As Char) As String
+        ' SendKeys reads these characters as key syntax, so they are wrapped in braces to be sent as text.
+        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
+        Return KeyCode
+    End Function
 End Class
