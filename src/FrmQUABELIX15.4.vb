@@ -217,6 +217,7 @@ Partial Public Class FrmQUABELIX15
                 ElseIf i = DialogResult.OK Then
                     i = 0
                     Row = DG.CurrentRow.Index
+                    Dim bRowPending As Boolean = False
                     For Each R As DataGridViewRow In fQUABELIX3.DG.SelectedRows
                         ' Each picked row is read by the Number in the picker's first column.
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & fQUABELIX3.DG.Item(0, R.Index).Value, "Stock_A", DS)
@@ -225,6 +226,7 @@ Partial Public Class FrmQUABELIX15
                         ' A Number with no Stock_A row is skipped. i still counts it, so no row is
                         ' inserted for it and the next item fills the same row.
                         If DS.Tables("Stock_A").Rows.Count > 0 Then
+                            bRowPending = False
                             If DG.Item(0, Row).Value = "" Then DG.Item(0, Row).Value = Users_Stock
                             DG.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                             DG.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
@@ -268,12 +270,15 @@ Partial Public Class FrmQUABELIX15
                                 Row = Row + 1
                                 DG.Rows.Insert(Row)
                                 DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
+                                bRowPending = True
                             End If
                             Application.DoEvents()
                         End If
                         ' Emptied after every item so that Rows(0) of the next read is that item.
                         DS.Clear()
                     Next
+                    ' A row inserted ahead of selections that had no record is removed again.
+                    If bRowPending Then DG.Rows.RemoveAt(Row)
                 End If
                 .Dispose()
             End With
