@@ -9,7 +9,7 @@ Partial Public Class FrmQUABELIX14
     ''' change to cell indexes must keep both layouts in step.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Error
         Dim With1 As DataGridView = DG
         ' Single quotes are doubled so the text can sit inside the SQL string literals below.
         Dim TextSql As String = Replace(TextValue, "'", "''")
@@ -312,6 +312,9 @@ Partial Public Class FrmQUABELIX14
             ' Any other column, or a case not handled above, stores the text as typed.
             With1.Item(Col, Row).Value = TextValue
         End If
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
     End Sub
 
 End Class
