@@ -17,10 +17,8 @@ Partial Public Class FrmVELLANO14
     ''' and 20 for weight.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Errors are swallowed here: a failing statement is skipped and the next one runs, so a
-        ' lookup that fails partway can leave a row partly filled with the new item and partly
-        ' with the old one.
-        On Error Resume Next
+        ' Any failing statement ends the edit, and DS is emptied before leaving.
+        On Error GoTo Check_Wafa_Error
 
         With Me.DG
             ' The warehouse is kept only if Stock_V knows the name, and the balance is then
@@ -282,6 +280,9 @@ Partial Public Class FrmVELLANO14
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
     End Sub
 
 End Class
