@@ -9,9 +9,8 @@ Partial Public Class FrmVELLANO15
     ''' false, 5 is measure, 6 colour, 7 quantity, 8 NumType, and 9 is 7 × 8.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any failing statement is skipped and the next one runs, so a failed lookup or conversion
-        ' can leave a row only partly filled.
-        On Error Resume Next
+        ' Any failing statement ends the edit, and DS is emptied before leaving.
+        On Error GoTo Check_Wafa_Error
         ' Single quotes are doubled so the typed text stays inside the quoted SQL literal.
         Dim SafeText As String = Replace(TextValue, "'", "''")
         With DG
@@ -340,5 +339,8 @@ Partial Public Class FrmVELLANO15
                 End If
             End If
         End With
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
     End Sub
 End Class
