@@ -158,7 +158,7 @@ Public Class FrmSAA14
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         ' Refreshes are ignored until the form load finishes.
         If Is_SP = False Then Exit Sub
         Cursor = Cursors.WaitCursor
@@ -235,6 +235,19 @@ Public Class FrmSAA14
             SBalance.Text = "إجمالي المتبقي : 0"
         End If
         Cursor = Cursors.Default
+        Exit Sub
+
+Flex_Err:
+        If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        TQty.Text = "عدد المذكرات : " & DG.Rows.Count
+        STotal.Text = "إجمالي المذكرات : 0"
+        SPaid.Text = "إجمالي المسدد : 0"
+        SBalance.Text = "إجمالي المتبقي : 0"
+        Call S_Enabled()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
 
     Private Sub DG_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
