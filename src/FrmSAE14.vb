@@ -137,7 +137,7 @@ Public Class FrmSAE14
 
     Private Sub Flex_Ref()
 
-        On Error Resume Next
+        On Error GoTo Flex_Err
 
         If Not Is_SP Then Exit Sub
 
@@ -210,6 +210,19 @@ Public Class FrmSAE14
             SBalance.Text = "Total Balance : 0"
         End If
         Cursor = Cursors.Default
+        Exit Sub
+
+Flex_Err:
+        If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        TQty.Text = "Entry Notes Total : " & DG.Rows.Count
+        STotal.Text = "Total Amount : 0"
+        SPaid.Text = "Total Paid : 0"
+        SBalance.Text = "Total Balance : 0"
+        Call S_Enabled()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
