@@ -493,6 +493,24 @@ Public Class Part4Tests
         F.Close() : L.Close()
     End Sub
 
+    ''' <summary>F4 on an Arabic return-out note's number finds a saved note whose number is not a figure.</summary>
+    <Fact>
+    Public Sub ReturnOutNote_F4_FindsATextNumber()
+        Fixture("returnoutnote_f4_findsatextnumber") : xLang = 0
+        Dim L As New FrmSAA15
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101" : Ctl(F, "NumInv").Text = "R7"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Click(F, "CmdSave")
+        F.Close() : List(L, 0)
+        F = Opened()
+        Answer("R7")
+        Call_(F, "NumInv_KeyDown", Ctl(F, "NumInv"), New KeyEventArgs(Keys.F4))
+        Assert.Equal("1101", Ctl(F, "SCode").Text)
+        F.Close() : L.Close()
+    End Sub
+
     ''' <summary>Without the confirm question (right 37) an English sales return is saved as a draft, as the Arabic one is.</summary>
     <Fact>
     Public Sub SalesReturn_NoConfirmQuestion_SavesDraft()
