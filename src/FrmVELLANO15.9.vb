@@ -32,7 +32,9 @@ Partial Public Class FrmVELLANO15
         ' at 10.
         FileExists = System.IO.File.Exists(Application.StartupPath & "\Logo.Png")
         If FileExists = True Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100)
+            End Using
             Y = 110
         Else
             Y = 10
@@ -396,6 +398,7 @@ Partial Public Class FrmVELLANO15
         ' The receipt is always a single page; items below the printable height are not carried
         ' onto another page.
         e.HasMorePages = False
+        FontEng.Dispose() : FontEng1.Dispose() : FontEngHead.Dispose() : FontH.Dispose() : strFormat.Dispose()
     End Sub
 
 
