@@ -321,6 +321,7 @@ Partial Public Class FrmVELLANO15
             If i = vbOK Or i = vbYes Then
                 SCode.Text = DB_List.DG.Item(1, DB_List.DG.CurrentRow.Index).Value
             End If
+            DB_List.Dispose()
         End If
     End Sub
 
@@ -337,6 +338,7 @@ Partial Public Class FrmVELLANO15
                 If i = vbOK Or i = vbYes Then
                     CCode.Text = DB_List.DG.Item(1, DB_List.DG.CurrentRow.Index).Value
                 End If
+                DB_List.Dispose()
             End If
             SendKeys.Send("{TAB}")
         ElseIf (e.KeyCode = Keys.F4 Or (e.KeyCode = Keys.Enter And NumCode = 0)) And Users_EmpChk(11) = True Then
@@ -347,6 +349,7 @@ Partial Public Class FrmVELLANO15
             If i = vbOK Or i = vbYes Then
                 SCode.Text = DB_List.DG.Item(1, DB_List.DG.CurrentRow.Index).Value
             End If
+            DB_List.Dispose()
         End If
     End Sub
 
@@ -362,6 +365,7 @@ Partial Public Class FrmVELLANO15
             If i = vbOK Or i = vbYes Then
                 CCode.Text = DB_List.DG.Item(1, DB_List.DG.CurrentRow.Index).Value
             End If
+            DB_List.Dispose()
         End If
     End Sub
 
@@ -377,6 +381,7 @@ Partial Public Class FrmVELLANO15
             If i = vbOK Or i = vbYes Then
                 CCode.Text = DB_List.DG.Item(1, DB_List.DG.CurrentRow.Index).Value
             End If
+            DB_List.Dispose()
         End If
     End Sub
 
