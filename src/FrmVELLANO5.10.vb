@@ -101,7 +101,7 @@ Partial Public Class FrmVELLANO5
             Dim ds As New DataSet
             Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [Mos] = 1", "ACC_A", ds)
             ' Only rows with Mos = 1 count. If several match, the first row is used.
-            If ds.Tables("ACC_A").Rows.Count > 0 Then
+            If ds.Tables.Contains("ACC_A") AndAlso ds.Tables("ACC_A").Rows.Count > 0 Then
                 CodeR = ds.Tables("ACC_A").Rows(0).Item("CodeR").ToString
                 NumCode = CInt(ds.Tables("ACC_A").Rows(0).Item("Number").ToString)
                 SName.Text = ds.Tables("ACC_A").Rows(0).Item("Name").ToString
