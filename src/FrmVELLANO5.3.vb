@@ -11,9 +11,8 @@ Partial Public Class FrmVELLANO5
     ''' text is left unapplied.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Errors do not stop this routine: a failing statement, such as a lookup or a date
-        ' conversion, is skipped and the next line runs.
-        On Error Resume Next
+        ' A failing lookup or conversion stops this routine and the error reaches the caller.
+        ' Only the two date cells below skip a value that cannot be converted.
         Dim Q As Boolean
         With DG
             If Col = 0 And TextValue <> "" Then
@@ -243,8 +242,14 @@ Partial Public Class FrmVELLANO5
                     .Item(15, Row).Value = DS.Tables("Stock_G").Rows(0).Item("Note").ToString
                     ' Dates are shown as dd/MM/yyyy. If a stored date fails to convert, the cell
                     ' keeps its previous value.
-                    .Item(16, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date1").ToString), "dd/MM/yyyy")
-                    .Item(17, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date2").ToString), "dd/MM/yyyy")
+                    Try
+                        .Item(16, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date1").ToString), "dd/MM/yyyy")
+                    Catch ex As InvalidCastException
+                    End Try
+                    Try
+                        .Item(17, Row).Value = Format(CDate(DS.Tables("Stock_G").Rows(0).Item("Date2").ToString), "dd/MM/yyyy")
+                    Catch ex As InvalidCastException
+                    End Try
                     ' NH, VAT, English name and weight come from the item master, not from the
                     ' Stock_G row.
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & CStr(.Item(2, Row).Value & "").Replace("'", "''") & "'", "Stock_A", DS)
