@@ -277,6 +277,7 @@ Partial Public Class FrmVELLANO5
                     End If : DS.Clear()
                 Next
             End If
+            FrmLoadL6.Dispose()
         End If
     End Sub
 
