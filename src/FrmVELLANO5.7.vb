@@ -160,7 +160,7 @@ Partial Public Class FrmVELLANO5
                     ' InStr returns the match position, so any nonzero value means found.
                     Ok = InStr(DG.Rows(B).Cells(A).FormattedValue, SFind)
                     If Ok Then
-                        DG.Rows(B).Cells(A).Selected = True
+                        DG.CurrentCell = DG.Rows(B).Cells(A)
                         DG.Focus()
                         Exit Sub
                     End If
@@ -262,7 +262,8 @@ Proxima:
             Next i
             ' The discount is cleared once it has been applied to the prices, so SumNumbers does
             ' not take it off a second time.
-            Discount.Text = 0 : SolH.Text = 0 : SumNumbers()
+            If Val(Discount.Text) <> 0 Then Discount.Text = 0 : SolH.Text = 0
+            SumNumbers()
         End With
     End Sub
 
@@ -278,7 +279,7 @@ Proxima:
             i = DG.CurrentRow.Index
         End If
         ' Imported rows are inserted one after another below the current row.
-        For Z As Integer = 0 To EFrm.DG.RowCount
+        For Z As Integer = 0 To EFrm.DG.RowCount - 1
             'Add
             If DG.RowCount = 0 Then
                 DG.Rows.Insert(0)
