@@ -43,7 +43,7 @@ Partial Public Class FrmVELLANO5
 
     Private Sub CmdPrint_Click(sender As System.Object, e As System.EventArgs) Handles CmdPrint.Click
 
-        On Error Resume Next
+        On Error GoTo ErrHandler
 
         Dim S1 As String = ""
         Dim S2 As String = ""
@@ -77,7 +77,10 @@ Partial Public Class FrmVELLANO5
         ClassReportE.Print_Crystal(DS, 165, True)
         ' Clearing the tables stops the next print from piling up old rows.
         DS.Clear()
-
+        Exit Sub
+ErrHandler:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub CmdNew_Click(sender As System.Object, e As System.EventArgs) Handles CmdNew.Click
