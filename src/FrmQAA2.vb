@@ -101,6 +101,7 @@ Public Class FrmQAA2
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         ''''''''''''''''''''''''''''''''''''''''' SELECT SQL '''''''''''''''''''''''''''''''''''''''''''''
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInv, Stock_F.Date, Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.SNumInv, Stock_F.SalesMan, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", GSQLConnection)
@@ -125,6 +126,11 @@ Public Class FrmQAA2
             DG.DataSource = DT
             MyDR.Close()
             S_Enabled()
+        End If
+        If Err.Number <> 0 Then
+            Me.Cursor = Cursors.Default
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+            Exit Sub
         End If
         DG.Columns(1).HeaderText = "رقم الفاتورة"
         DG.Columns(2).HeaderText = "نوع الفاتورة"
@@ -272,6 +278,10 @@ Public Class FrmQAA2
                     Data_Delete("ACC_E", " Where [Number] = " & DG.Item(0, K.Index).Value)
                     Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, K.Index).Value)
                     DS.Clear()
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        Exit For
+                    End If
                     DG.Rows.RemoveAt(K.Index)
                     Application.DoEvents()
                 End If
