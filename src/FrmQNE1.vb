@@ -511,8 +511,12 @@ Public Class FrmQNE1
     End Sub
 
     Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' A blank or zero SolM becomes 1. The reassignment fires this handler once more and stops,
-        ' since Val("1") is not 0.
+        ' A blank or zero SolM becomes 1, while typing only once the box is left. The reassignment
+        ' fires this handler once more and stops, since Val("1") is not 0.
+        If Val(SolM.Text) = 0 And Not SolM.Focused Then SolM.Text = 1
+    End Sub
+
+    Private Sub SolM_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 
@@ -576,6 +580,7 @@ Public Class FrmQNE1
             ' Column 1 of the lookup grid's current row holds the account code. Setting SCode
             ' fires SCode_TextChanged, which fills NumCode and SName.
             If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+            F.Dispose()
         End If
     End Sub
 
