@@ -602,8 +602,12 @@ Public Class FrmQNA2
     End Sub
 
     Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' An empty or zero rate is replaced with 1, so the field can never be left blank. The
+        ' An empty or zero rate is replaced with 1, while typing only once the field is left. The
         ' second TextChanged it raises stops here because the value is then 1.
+        If Val(SolM.Text) = 0 And Not SolM.Focused Then SolM.Text = 1
+    End Sub
+
+    Private Sub SolM_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 
