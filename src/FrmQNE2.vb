@@ -414,8 +414,12 @@ Public Class FrmQNE2
         RMoney.Text = LRMoney.Text
     End Sub
     Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' A rate of 0 or an empty rate becomes 1. The assignment raises this event once more and
-        ' then stops.
+        ' A rate of 0 or an empty rate becomes 1, while typing only once the box is left. The
+        ' assignment raises this event once more and then stops.
+        If Val(SolM.Text) = 0 And Not SolM.Focused Then SolM.Text = 1
+    End Sub
+
+    Private Sub SolM_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
     Private Sub SNumDoc_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SNumDoc.SelectedIndexChanged
