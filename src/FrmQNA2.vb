@@ -137,7 +137,8 @@ Public Class FrmQNA2
             If DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString = "" Then
                 CCode.Value = CDate(DS.Tables("ACC_D_E").Rows(0).Item("Date").ToString)
             Else
-                CCode.Value = Convert.ToDateTime(DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString)
+                Dim CD As Date
+                If Date.TryParseExact(DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString, "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, CD) Then CCode.Value = CD Else CCode.Value = Convert.ToDateTime(DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString)
             End If
 
             Customer.Text = DS.Tables("ACC_D_E").Rows(0).Item("Customer").ToString
