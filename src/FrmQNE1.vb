@@ -84,7 +84,8 @@ Public Class FrmQNE1
             If DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString = "" Then
                 CCode.Value = DS.Tables("ACC_D_E").Rows(0).Item("Date").ToString
             Else
-                CCode.Value = Convert.ToDateTime(DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString)
+                Dim CD As Date
+                If Date.TryParseExact(DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString, "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, CD) Then CCode.Value = CD Else CCode.Value = Convert.ToDateTime(DS.Tables("ACC_D_E").Rows(0).Item("CCode").ToString)
             End If
             Customer.Text = DS.Tables("ACC_D_E").Rows(0).Item("Customer").ToString
             NCustomer.Text = DS.Tables("ACC_D_E").Rows(0).Item("NCustomer").ToString
