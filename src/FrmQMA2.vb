@@ -383,7 +383,7 @@ Public Class FrmQMA2
         If Convert.ToString(DG(19, Row).Value) = "" Then
             F_Date = Now.Date
         Else
-            F_Date = CDate(DG(19, Row).Value)
+            F_Date = Date.ParseExact(DG(19, Row).Value, "dd/MM/yyyy", Nothing)
         End If
         Frm.Tag = 4
         Frm.ShowDialog(Me)
