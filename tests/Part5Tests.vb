@@ -116,6 +116,8 @@ Public Class Part5Tests
         Assert.Equal(200.0, Val(M.DG.Item(5, 0).Value))
         Assert.Equal("دفعة جزئية", M.DG.Item(11, 0).Value)
         Run(M, "S_Save")
+        Run(M, "S_Save")                              ' saved again: each voucher keeps its number
+        Assert.Equal(2L, CLng(Scalar("SELECT COUNT(DISTINCT [NumB]) FROM [ACC_D]")))
         M.Close()
         Assert.Equal(200.0, CDbl(Scalar("SELECT [SolPay] FROM [Stock_F] WHERE [Number] = " & Inv1)))
         Assert.Equal(300.0, CDbl(Scalar("SELECT [SolPay] FROM [Stock_F] WHERE [Number] = " & Inv2)))
