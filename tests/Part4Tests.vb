@@ -598,6 +598,22 @@ Public Class Part4Tests
         Assert.Equal(20.0, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F]")))
     End Sub
 
+    ''' <summary>Folding a discount of 0 percent into the prices of a sales order keeps its fixed discount.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub SalesOrder_FoldingNoPercent_KeepsTheFixedDiscount(ByVal Lang As Byte)
+        Fixture("i5_fold_" & Lang) : xLang = Lang
+        Dim L As FrmSList = If(Lang = 0, New FrmSAA5, CType(New FrmSAE5, FrmSList))
+        L.Show()
+        L.P(0).PerformClick()
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2") : Type(F, 12, 0, "10")
+        Ctl(F, "SolH").Text = "5"
+        Click(F, "CmdCDiscount", "Yes")
+        Assert.Equal(15.0, Val(Ctl(F, "SolNet").Text))
+        F.Close() : L.Close()
+    End Sub
+
     ''' <summary>
     ''' The price list (F4 on a line's price) of an item in a currency whose rate is 1500 times the
     ''' document's, either way round of option 33, shows its consumer price 3000 converted: 2, not 0.
