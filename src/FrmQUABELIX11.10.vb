@@ -57,7 +57,7 @@ Partial Public Class FrmQUABELIX11
                     If Not DG.Columns.Item(K1).Visible Then GoTo ExitFor1
                     Ok = InStr(DG.Rows(J).Cells(K1).FormattedValue, SFind) <> 0
                     If Ok Then
-                        DG.Rows(J).Cells(K1).Selected = True
+                        DG.CurrentCell = DG.Rows(J).Cells(K1)
                         DG.Focus()
                         Exit Sub
                     End If
