@@ -257,7 +257,7 @@ Partial Public Class FrmQUABELIX11
                     ' This overwrites the shared Ok flag that the save logic also uses.
                     Ok = InStr(DG.Rows(t).Cells(x).FormattedValue, SFind) <> 0
                     If Ok = True Then
-                        DG.Rows(t).Cells(x).Selected = True : DG.Focus() : Exit Sub
+                        DG.CurrentCell = DG.Rows(t).Cells(x) : DG.Focus() : Exit Sub
                     End If
                 End If
             Next
