@@ -111,7 +111,7 @@ Partial Public Class FrmQUABELIX21
                         If .Columns(iColumn).Visible = False Then Continue For
                         Ok = InStr(.Rows(iRow).Cells(iColumn).FormattedValue, SFind) <> 0
                         If Ok = True Then
-                            .Rows(iRow).Cells(iColumn).Selected = True
+                            .CurrentCell = .Rows(iRow).Cells(iColumn)
                             .Focus()
                             Exit Sub
                         End If
