@@ -142,7 +142,7 @@ Partial Public Class FrmQUABELIX22
                     End If
                     Ok = InStr(DG1.Rows.Item(YY).Cells.Item(XX).FormattedValue, SFind) <> 0
                     If Ok Then
-                        DG1.Rows.Item(YY).Cells.Item(XX).Selected = True
+                        DG1.CurrentCell = DG1.Rows.Item(YY).Cells.Item(XX)
                         DG1.Focus()
                         Exit Sub
                     End If
