@@ -46,7 +46,7 @@ Partial Public Class FrmQUABELIX5
                     ' a scratch flag.
                     Ok = InStr(DG.Rows(Rw).Cells(Cl).FormattedValue, SFind) <> 0
                     If Ok = True Then
-                        DG.Rows(Rw).Cells(Cl).Selected = True
+                        DG.CurrentCell = DG.Rows(Rw).Cells(Cl)
                         DG.Focus()
                         Exit Sub
                     End If
