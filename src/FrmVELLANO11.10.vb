@@ -45,7 +45,7 @@ Partial Public Class FrmVELLANO11
                     ' comparison.
                     Ok = InStr(DG.Rows(j).Cells(r).FormattedValue, SFind) <> 0
                     If Ok = True Then
-                        DG.Rows(j).Cells(r).Selected = True
+                        DG.CurrentCell = DG.Rows(j).Cells(r)
                         DG.Focus()
                         Exit Sub
                     End If
