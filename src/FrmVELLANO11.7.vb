@@ -264,7 +264,7 @@ Partial Public Class FrmVELLANO11
                         ' Ok is the same field S_Save uses, so a search overwrites it.
                         Ok = InStr(CStr(DG.Rows(u).Cells(h).FormattedValue), SFind) <> 0
                         If Ok = True Then
-                            DG.Rows(u).Cells(h).Selected = True
+                            DG.CurrentCell = DG.Rows(u).Cells(h)
                             DG.Focus()
                             Exit Sub
                         End If
