@@ -116,8 +116,7 @@ Partial Public Class FrmVELLANO21
                         Ok = InStr(DG1.Rows(JB).Cells(IB). _
                          FormattedValue, SFind) <> 0
                         If Ok Then
-                            DG1.Rows(JB).Cells(IB). _
-                             Selected = True
+                            DG1.CurrentCell = DG1.Rows(JB).Cells(IB)
                             DG1.Focus()
                             Exit Sub
                         End If
