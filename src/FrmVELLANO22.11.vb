@@ -117,7 +117,7 @@ Partial Public Class FrmVELLANO22
                     If DG1.Columns(Lop2).Visible = False Then Continue For
                     Ok = InStr(DG1.Rows(Lop1).Cells(Lop2).FormattedValue, SFind) <> 0
                     If Ok Then
-                        DG1.Rows(Lop1).Cells(Lop2).Selected = True : DG1.Focus() : Exit Sub
+                        DG1.CurrentCell = DG1.Rows(Lop1).Cells(Lop2) : DG1.Focus() : Exit Sub
                     End If
                 Next Lop2
                 i = 0
