@@ -53,7 +53,7 @@ Partial Public Class FrmVELLANO5
                     ' turns it into a found flag. This overwrites the form-level Ok.
                     Ok = CBool(InStr(DG.Rows(i).Cells(J).FormattedValue, SFind))
                     If Ok = True Then
-                        DG.Rows(i).Cells(J).Selected = True : DG.Focus() : Exit Sub
+                        DG.CurrentCell = DG.Rows(i).Cells(J) : DG.Focus() : Exit Sub
                     End If
                 Next J
                 J = 0
