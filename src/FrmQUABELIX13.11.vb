@@ -191,6 +191,7 @@ Partial Public Class FrmQUABELIX13
     '============================================================================================KeyPress Grid
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) _
     Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
     '============================================================================================CellFormatting Grid
