@@ -262,6 +262,7 @@ Partial Public Class FrmQUABELIX14
         If bDoNotEdit = True Then PSetCellValue(LastCol, LastRow)
     End Sub
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, Me.DG.CurrentCell.ColumnIndex, Me.DG.CurrentCell.RowIndex)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
