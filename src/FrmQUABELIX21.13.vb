@@ -204,6 +204,7 @@ Partial Public Class FrmQUABELIX21
     End Sub
 
     Private Sub DG1_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         ' This mirrors the F4 branches of DG1_KeyDown column for column, so a lookup change must
         ' be made in both.
         If DG1.CurrentCell.ColumnIndex = 0 Then
