@@ -154,6 +154,7 @@ Partial Public Class FrmQUABELIX3
         End If
     End Sub
     Private Sub DG1_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         ' The first matching Case wins. This map must stay in step with the F4 branches in
         ' DG1_KeyDown.
         Select Case True
