@@ -106,6 +106,7 @@ Partial Public Class FrmQUABELIX3
         End If
     End Sub
     Private Sub DG2_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG2.CellDoubleClick
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         If DG2.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo2)
             Activation_Item(2, 1)
