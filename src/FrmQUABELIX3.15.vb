@@ -85,6 +85,7 @@ Partial Public Class FrmQUABELIX3
         End If
     End Sub
     Private Sub DG3_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG3.CellDoubleClick
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         If DG3.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo3)
             Activation_Item(3, 1)
