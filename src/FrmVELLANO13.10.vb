@@ -126,6 +126,7 @@ Partial Public Class FrmVELLANO13
         If bDoNotEdit = True Then Call PSetCellValue(LastCol, LastRow)
     End Sub
     Private Sub DG_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         Call pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
