@@ -213,6 +213,7 @@ Partial Public Class FrmVELLANO22
         End If
     End Sub
     Private Sub DG1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         If DG1.CurrentCell.ColumnIndex = 3 Then
             Activation_FrmAL6("", DG1.Item(3, DG1.CurrentRow.Index).Value, DG1.Item(1, DG1.CurrentRow.Index).Value, 0)
         ElseIf DG1.CurrentCell.ColumnIndex = 9 And Users_Check(11) = True Then
