@@ -91,6 +91,7 @@ Partial Public Class FrmVELLANO3
     End Sub
 
     Private Sub DG2_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG2.CellDoubleClick
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         If DG2.CurrentCell.ColumnIndex = 0 Then
             Call Read_Stock(ACombo2)
             Call Activation_Item(2, 1)
