@@ -67,6 +67,7 @@ Partial Public Class FrmVELLANO3
     End Sub
 
     Private Sub DG3_CellDoubleClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG3.CellDoubleClick
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         If DG3.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo3) : Activation_Item(3, 1) : ACombo3.Text = DG3.Item(0, DG3.CurrentRow.Index).Value
         ElseIf DG3.CurrentCell.ColumnIndex = 1 Then
