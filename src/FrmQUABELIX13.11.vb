@@ -205,6 +205,10 @@ Partial Public Class FrmQUABELIX13
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
     Handles DG.MouseDown
         On Error Resume Next
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(hit.ColumnIndex, hit.RowIndex)
+        End If
         If DG.RowCount = 0 Then Return
         ' The menu appears only for rows that have a code in column 2.
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Return
