@@ -184,6 +184,10 @@ Partial Public Class FrmQUABELIX5
 
     Private Sub DG_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(hit.ColumnIndex, hit.RowIndex)
+        End If
         If DG.RowCount = 0 Then Exit Sub
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
