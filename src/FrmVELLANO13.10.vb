@@ -136,6 +136,10 @@ Partial Public Class FrmVELLANO13
 
     Private Sub DG_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(hit.ColumnIndex, hit.RowIndex)
+        End If
         ' The item menu appears only for rows that have an item code in column 2.
         If DG.RowCount = 0 Then Exit Sub
         If DG(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
