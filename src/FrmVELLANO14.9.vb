@@ -290,11 +290,15 @@ Partial Public Class FrmVELLANO14
         DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
     End Sub
     ''' <summary>
-    ''' Right-click works on the current row, not the row under the pointer. It needs an item code
-    ''' in column 2.
+    ''' Right-click first makes the row under the pointer current. It needs an item code in
+    ''' column 2.
     ''' </summary>
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(hit.ColumnIndex, hit.RowIndex)
+        End If
         If DG.RowCount = 0 Then Exit Sub
         If DG(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
