@@ -289,6 +289,10 @@ Partial Public Class FrmVELLANO22
     End Sub
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
         On Error Resume Next
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG1.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG1.CurrentCell = DG1.Item(hit.ColumnIndex, hit.RowIndex)
+        End If
         If DG1.RowCount = 0 Then Exit Sub
         ' Rows without a product code get no shortcut menu.
         If DG1.Item(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
