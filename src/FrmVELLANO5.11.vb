@@ -192,6 +192,10 @@ Partial Public Class FrmVELLANO5
 
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If hit.RowIndex >= 0 And hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(hit.ColumnIndex, hit.RowIndex)
+        End If
         If DG.RowCount = 0 Then Exit Sub
         ' The menu opens only for rows that hold an item code in column 2.
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
