@@ -117,6 +117,7 @@ Public Class FrmQNA1
             ElseIf GDR("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & NoInv.Text & "' And [NumRec] = '" & Sql_Text(SNumRec.Text) & "'"
@@ -130,6 +131,7 @@ Public Class FrmQNA1
                 Ok = False
             End If
 
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInv = '" & NoInv.Text & "' And NumRec = '" & Sql_Text(SNumRec.Text) & "'"
@@ -142,6 +144,7 @@ Public Class FrmQNA1
             ElseIf MyDR("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
         End If
     End Sub
