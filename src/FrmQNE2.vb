@@ -157,6 +157,7 @@ Public Class FrmQNE2
             ElseIf GDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -174,6 +175,7 @@ Public Class FrmQNE2
             ElseIf AccessDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -189,6 +191,7 @@ Public Class FrmQNE2
             ElseIf MyDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
