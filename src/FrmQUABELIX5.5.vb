@@ -248,6 +248,7 @@ Partial Public Class FrmQUABELIX5
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -265,6 +266,7 @@ Partial Public Class FrmQUABELIX5
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -284,6 +286,7 @@ Partial Public Class FrmQUABELIX5
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
