@@ -128,6 +128,7 @@ Partial Public Class FrmVELLANO16
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -146,6 +147,7 @@ Partial Public Class FrmVELLANO16
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -163,6 +165,7 @@ Partial Public Class FrmVELLANO16
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
