@@ -263,6 +263,7 @@ Partial Public Class FrmVELLANO5
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
@@ -284,6 +285,7 @@ Partial Public Class FrmVELLANO5
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
@@ -304,6 +306,7 @@ Partial Public Class FrmVELLANO5
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
 
