@@ -67,7 +67,7 @@ Partial Public Class FrmQUABELIX14
                         .Item(13, i).Value = Math.Round(Val(.Item(9, i).Value) * Val(.Item(12, i).Value), Users_Digits)
                     End If
                     .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - (Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100), Users_Digits)
-                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100), Users_Digits)
+                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100, Users_Digits)
                 Next
                 ' The discount is now inside each line price, so the invoice-level percent and
                 ' amount are zeroed to keep it from being taken twice.
