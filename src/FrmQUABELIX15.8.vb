@@ -85,7 +85,7 @@ Partial Public Class FrmQUABELIX15
                     End If
 
                     .Item(13, i).Value = Val(.Item(13, i).Value) - (Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100)  'Sum
-                    .Item(14, i).Value = Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100)  'Tax
+                    .Item(14, i).Value = Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100  'Tax
 
                 Next
                 ' The discount is zeroed after use so that pressing the button again does not
