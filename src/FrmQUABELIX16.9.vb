@@ -25,7 +25,7 @@ Partial Public Class FrmQUABELIX16
                 ' Column 13 must be rebuilt from the new column 12 before this line applies the
                 ' column 10 percent and before column 14 is taken from it.
                 DG.Item(13, i).Value = Math.Round(Val(DG.Item(13, i).Value) - Val(DG.Item(13, i).Value) * Val(DG.Item(10, i).Value) / 100, Users_Digits)
-                DG.Item(14, i).Value = Math.Round(Val(DG.Item(13, i).Value) * Val(DG.Item(11, i).Value / 100), Users_Digits)
+                DG.Item(14, i).Value = Math.Round(Val(DG.Item(13, i).Value) * Val(DG.Item(11, i).Value) / 100, Users_Digits)
             Next
             ' Resetting the rate to 0 means a second click applies 0% rather than compounding the
             ' same discount.
