@@ -75,7 +75,7 @@ Partial Public Class FrmVELLANO14
                         .Item(13, loopA).Value = Math.Round(Val(.Item(9, loopA).Value) * Val(.Item(12, loopA).Value), Users_Digits)
                     End If
                     .Item(13, loopA).Value = Math.Round(Val(.Item(13, loopA).Value) - Val(.Item(13, loopA).Value) * Val(.Item(10, loopA).Value) / 100, Users_Digits)
-                    .Item(14, loopA).Value = Math.Round(Val(.Item(13, loopA).Value) * Val(.Item(11, loopA).Value / 100), Users_Digits)
+                    .Item(14, loopA).Value = Math.Round(Val(.Item(13, loopA).Value) * Val(.Item(11, loopA).Value) / 100, Users_Digits)
                 Next loopA
                 ' The discount now lives in the prices, so it and its amount are zeroed here to
                 ' keep it from being deducted again from the total.
