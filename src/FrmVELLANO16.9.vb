@@ -32,7 +32,7 @@ Partial Public Class FrmVELLANO16
                 ' Column 10 is a percentage taken off column 13; e.g. 360 with 5 becomes 342.
                 DG.Item(13, i).Value = Math.Round(Val(DG.Item(13, i).Value) - Val(DG.Item(13, i).Value) * Val(DG.Item(10, i).Value) / 100, Users_Digits)
                 ' Column 14 is column 11 percent of column 13.
-                DG.Item(14, i).Value = Math.Round(Val(DG.Item(13, i).Value) * Val(DG.Item(11, i).Value / 100), Users_Digits)
+                DG.Item(14, i).Value = Math.Round(Val(DG.Item(13, i).Value) * Val(DG.Item(11, i).Value) / 100, Users_Digits)
             Next
             ' With the discount already applied to each line, both fields return to 0, so a second
             ' click leaves the lines unchanged.
