@@ -258,7 +258,7 @@ Proxima:
                     .Item(13, i).Value = Math.Round(Val(.Item(9, i).Value) * Val(.Item(12, i).Value), Users_Digits)
                 End If
                 .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - (Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100), Users_Digits)
-                .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * (Val(.Item(11, i).Value / 100)), Users_Digits)
+                .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * (Val(.Item(11, i).Value) / 100), Users_Digits)
             Next i
             ' The discount is cleared once it has been applied to the prices, so SumNumbers does
             ' not take it off a second time.
