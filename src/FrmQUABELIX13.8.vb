@@ -123,6 +123,7 @@ Partial Public Class FrmQUABELIX13
             SumNumbers(2, False)
             Cursor = Cursors.Default
         End If
+        XDG.Dispose()
     End Sub
     '--------------------------------------------------------------
     Private Sub CmdXls1_Click(ByVal sender As System.Object, _
