@@ -113,6 +113,7 @@ Partial Public Class FrmQUABELIX14
             SumNumbers(2, False)
             Cursor = Cursors.Default
         End If
+        C01.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
