@@ -141,6 +141,7 @@ Partial Public Class FrmQUABELIX15
             SumNumbers(1, False) : SumNumbers(2, False) : Me.Cursor = Cursors.Default
 
         End If
+        CExcel.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
