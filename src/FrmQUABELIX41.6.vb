@@ -258,6 +258,7 @@ Partial Public Class FrmQUABELIX41
             Call SumNumbers()
             Me.Cursor = Cursors.Default
         End If
+        FrmExcelA1.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
