@@ -394,6 +394,7 @@ Partial Public Class FrmQUABELIX42
             Call SumNumbers()
             Me.Cursor = Cursors.Default
         End If
+        FrmExcelA.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
