@@ -262,7 +262,7 @@ Partial Public Class FrmQUABELIX5
         On Error Resume Next
 
         Dim FrmXlsA As New FrmExcelA
-        If FrmXlsA.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then Exit Sub
+        If FrmXlsA.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then FrmXlsA.Dispose() : Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -295,6 +295,7 @@ Partial Public Class FrmQUABELIX5
         Next
         SumNumbers()
         Me.Cursor = Cursors.Default
+        FrmXlsA.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
