@@ -117,6 +117,7 @@ Partial Public Class FrmVELLANO13
             SumNumbers(2, False)
             Me.Cursor = Cursors.Default
         End If
+        DGFrom.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
