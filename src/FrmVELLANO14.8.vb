@@ -124,6 +124,7 @@ Partial Public Class FrmVELLANO14
             SumNumbers(2, False)
             Cursor = Cursors.Default
         End If
+        oForm.Dispose()
     End Sub
     Private Sub CmdXls1_Click(sender As Object, e As EventArgs) Handles CmdXls1.Click
         ExpExcelE.DG = DG
