@@ -124,6 +124,7 @@ Partial Public Class FrmVELLANO15
             SumNumbers(2, False)
             Cursor = Cursors.Default
         End If
+        FrmExcelE.Dispose()
     End Sub
     Private Sub CmdXls1_Click(ByVal sender As Object, _
     ByVal e As System.EventArgs) Handles CmdXls1.Click
