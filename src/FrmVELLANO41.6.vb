@@ -266,6 +266,7 @@ Partial Public Class FrmVELLANO41
                 Call SumNumbers()
                 Me.Cursor = Cursors.Default
             End If
+            .Dispose()
         End With
 
     End Sub
