@@ -338,6 +338,7 @@ Partial Public Class FrmVELLANO42
             Next
             SumNumbers() : Me.Cursor = Cursors.Default
         End If
+        DG1.Dispose()
     End Sub
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
         ExpExcelE.DG = DG : ExpExcelE.ShowDialog(Me)
