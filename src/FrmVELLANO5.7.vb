@@ -271,7 +271,7 @@ Proxima:
         Dim B As Integer
         On Error Resume Next
         Dim EFrm = New FrmExcelE
-        If EFrm.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then Exit Sub
+        If EFrm.ShowDialog(Me) <> Windows.Forms.DialogResult.Yes Then EFrm.Dispose() : Exit Sub
         Cursor = Cursors.WaitCursor
         If DG.RowCount = 0 Then
             i = 0
@@ -301,6 +301,7 @@ Proxima:
         Next Z
         SumNumbers()
         Cursor = Cursors.Default
+        EFrm.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
