@@ -200,10 +200,6 @@ Partial Public Class FrmANA6
             End If
     End Sub
 
-    Private Function SendKeyText(ByVal c As Char) As String
-        If "+^%~(){}[]".IndexOf(c) >= 0 Then Return "{" & c & "}"
-        Return c.ToString
-    End Function
     ''' <summary>
     ''' Expects DS1 to hold at least one Stock_A row. There is no error handler here, so an empty
     ''' table raises. The default is Type1 when DefType reads True, otherwise Type2.

@@ -168,11 +168,6 @@ Partial Public Class FrmANE6
         End If
     End Sub
 
-    Private Function SendKeyText(ByVal c As Char) As String
-        If "+^%~(){}[]".IndexOf(c) >= 0 Then Return "{" & c & "}"
-        Return c.ToString
-    End Function
-
     ''' <summary>
     ''' Needs at least one Stock_A row in DS1. No error trap here, so an empty table raises an
     ''' error.

@@ -438,12 +438,12 @@ Public Class FrmQMA2
                     End If
                 ElseIf Col = 6 Then
                     Read_SMoney(ACombo1)
-                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeysText(KeyCode))
+                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 8 Then
                     Read_MOfPay(ACombo1)
-                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeysText(KeyCode))
+                    Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                 Else
-                    Activation_Item(2) : Text1.Text = "" : SendKeys.Send(SendKeysText(KeyCode)) : SendKeys.Send("{End}")
+                    Activation_Item(2) : Text1.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                 End If
 
             End If
@@ -464,14 +464,6 @@ Public Class FrmQMA2
     ''' </summary>
     Private Function SqlText(ByVal Value As Object) As String
         Return Convert.ToString(Value).Replace("'", "''")
-    End Function
-
-    ''' <summary>
-    ''' Wraps a character that SendKeys treats as a control code in braces so it is sent as typed.
-    ''' </summary>
-    Private Function SendKeysText(ByVal C As Char) As String
-        If "+^%~(){}[]".IndexOf(C) >= 0 Then Return "{" & C & "}"
-        Return C.ToString
     End Function
 
     ''' <summary>

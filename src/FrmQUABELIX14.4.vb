@@ -347,12 +347,12 @@ Partial Public Class FrmQUABELIX14
                 ' old value. SendKeys reaches the combo because Activation_Item has just focused
                 ' it.
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf Col = 1 Then
                 Read_SGroup(ACombo1)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                 Activation_Item(2)
                 Text1.Text = ""
@@ -368,32 +368,32 @@ Partial Public Class FrmQUABELIX14
                 Read_Serial(ACombo1, DG.Item(2, Row).Value)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf Col = 6 And Users_Check(11) Then
                 Read_Text(ACombo1, "Stock_B", "Mensure")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf Col = 7 And Users_Check(11) Then
                 Read_Text(ACombo1, "Stock_B", "Color")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf Col = 5 And Users_Check(11) = False Then
                 Read_Text(ACombo1, "Stock_B", "Mensure")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf Col = 6 And Users_Check(11) = False Then
                 Read_Text(ACombo1, "Stock_B", "Color")
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf Col = 9 And Users_Check(11) Then
                 Read_Type(ACombo1, DG.Item(2, Row).Value)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
             ElseIf (Col = 16 Or Col = 17) Then
                 Activation_Item(3)
                 If DG.Item(Col, Row).Value = "" Then
@@ -404,14 +404,9 @@ Partial Public Class FrmQUABELIX14
             Else
                 Activation_Item(2)
                 Text1.Text = ""
-                SendKeys.Send(PKeyText(KeyCode))
+                SendKeys.Send(SendKeyText(KeyCode))
                 SendKeys.Send("{End}")
             End If
         End If
     End Sub
-    Private Function PKeyText(ByVal KeyCode As Char) As String
-        ' SendKeys reads these characters as key syntax, so they are wrapped in braces to be sent as text.
-        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
-        Return KeyCode
-    End Function
 End Class

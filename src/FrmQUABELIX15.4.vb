@@ -417,12 +417,4 @@ Partial Public Class FrmQUABELIX15
         End With
     End Sub
 
-    ''' <summary>
-    ''' Returns the key as SendKeys text, wrapping characters that SendKeys treats as syntax in braces.
-    ''' </summary>
-    Private Function SendKeyText(ByVal K As Char) As String
-        If "+^%~(){}[]".IndexOf(K) >= 0 Then Return "{" & K & "}"
-        Return K.ToString
-    End Function
-
 End Class

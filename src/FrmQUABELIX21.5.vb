@@ -73,16 +73,16 @@ Partial Public Class FrmQUABELIX21
                     ACombo1.Text = ""
                     ' SendKeys replays the key after the editor has focus, so the first keystroke
                     ' lands in the new control and is not lost.
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 1 Then
                     Call Read_SGroup(ACombo1)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                     Call Activation_Item(2)
@@ -94,36 +94,36 @@ Partial Public Class FrmQUABELIX21
                     Call Read_Serial(ACombo1, DG1.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = True Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 7 And Users_Check(11) = True Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 9 And Users_Check(11) = True Then
                     Call Read_Type(ACombo1, DG1.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 Else
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

@@ -178,11 +178,11 @@ Partial Public Class FrmQUABELIX22
                     Read_Type(ACombo1, DG1(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then SendKeys.Send("{" & KeyCode & "}") Else SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then SendKeys.Send("{" & KeyCode & "}") Else SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

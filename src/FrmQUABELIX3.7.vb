@@ -79,7 +79,7 @@ Partial Public Class FrmQUABELIX3
                         If Col = 13 Or Col = 14 Then
                             Activation_Item(1, 3) : If Me.DG1.Item(Col, Row).Value = "" Then Me.TDate1.Value = Me.SDate.Value Else Me.TDate1.Value = Me.DG1.Item(Col, Row).Value
                         Else
-                            Activation_Item(1, 2) : Me.Text1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                            Activation_Item(1, 2) : Me.Text1.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                         End If
                     End If
                 End If
@@ -137,7 +137,7 @@ Partial Public Class FrmQUABELIX3
                         If Col = 13 Or Col = 14 Then
                             Activation_Item(2, 3) : If Me.DG2.Item(Col, Row).Value = "" Then Me.TDate2.Value = Me.SDate.Value Else Me.TDate2.Value = Me.DG2.Item(Col, Row).Value
                         Else
-                            Activation_Item(2, 2) : Me.Text2.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                            Activation_Item(2, 2) : Me.Text2.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                         End If
                     End If
                 End If
@@ -196,7 +196,7 @@ Partial Public Class FrmQUABELIX3
                         If Col = 13 Or Col = 14 Then
                             Activation_Item(3, 3) : If Me.DG3.Item(Col, Row).Value = "" Then Me.TDate3.Value = Me.SDate.Value Else Me.TDate3.Value = Me.DG3.Item(Col, Row).Value
                         Else
-                            Activation_Item(3, 2) : Me.Text3.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                            Activation_Item(3, 2) : Me.Text3.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                         End If
                     End If
                 End If

@@ -196,7 +196,7 @@ Partial Public Class FrmQUABELIX42
                     ACombo1.Text = ""
                     ' SendKeys types into whichever control has focus, so the editor must already
                     ' be focused when this runs.
-                    SendKeys.Send("{" & KeyCode & "}")
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 3 And Asc(KeyCode) = 22 Then
                     Activation_Item(2)
                     Text1.Text = ""

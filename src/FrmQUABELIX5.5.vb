@@ -65,16 +65,16 @@ Partial Public Class FrmQUABELIX5
                     ACombo1.Text = ""
                     ' The list is filled and shown before the key is replayed, so the typed
                     ' character lands in ACombo1 as its first letter.
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 1 Then
                     Read_SGroup(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                     Activation_Item(2)
@@ -84,32 +84,32 @@ Partial Public Class FrmQUABELIX5
                     Read_Serial(ACombo1, DG.Item(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Mensure")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 7 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Mensure")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 9 And Users_Check(11) = True Then
                     Read_Type(ACombo1, DG.Item(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 16 Or Col = 17 Then
                     Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -120,17 +120,12 @@ Partial Public Class FrmQUABELIX5
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
         End If
     End Sub
-
-    Private Function pKeyText(ByVal KeyCode As Char) As String
-        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
-        Return KeyCode
-    End Function
 
     Private Sub Fill_Card(ByVal MR As Boolean)
         ' Any failing step is skipped and the next statement still runs, in this routine and in

@@ -388,12 +388,12 @@ Partial Public Class FrmVELLANO14
                     ACombo1.Text = ""
                     ' The editor already has focus, so the replayed key becomes its first
                     ' character.
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 1 Then
                     Call Read_SGroup(ACombo1)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Call Activation_Item(2)
                     Text1.Text = ""
@@ -409,32 +409,32 @@ Partial Public Class FrmVELLANO14
                     Call Read_Serial(ACombo1, DG.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 7 And Users_Check(11) Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Mensure")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Call Read_Text(ACombo1, "Stock_B", "Color")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 9 And Users_Check(11) Then
                     Call Read_Type(ACombo1, DG.Item(2, Row).Value)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 16 Or Col = 17 Then
                     Call Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -445,16 +445,11 @@ Partial Public Class FrmVELLANO14
                 Else
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(PKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
         End If
     End Sub
 
-    Private Function PKeyText(ByVal KeyCode As Char) As String
-        ' SendKeys reads these characters as key syntax, so they are wrapped in braces to be sent as text.
-        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
-        Return KeyCode
-    End Function
 End Class

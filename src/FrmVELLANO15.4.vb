@@ -350,12 +350,12 @@ Partial Public Class FrmVELLANO15
                         ACombo1.Text = ""
                         ' SendKeys goes to the focused control, so Activation_Item must run first.
                         ' That way the typed key lands in the new editor and not in the grid.
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 1 Then
                         Read_SGroup(ACombo1)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
 
                         Activation_Item(2)
@@ -372,32 +372,32 @@ Partial Public Class FrmVELLANO15
                         Read_Serial(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 9 And Users_Check(11) = True Then
                         Read_Type(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 16 Or Col = 17 Then
                         Activation_Item(3)
                         If DG.Item(Col, Row).Value = "" Then
@@ -408,16 +408,11 @@ Partial Public Class FrmVELLANO15
                     Else
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(PKeyText(KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
             End If
         End If
     End Sub
-    Private Function PKeyText(ByVal KeyCode As Char) As String
-        ' SendKeys reads these characters as key syntax, so they are wrapped in braces to be sent as text.
-        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
-        Return KeyCode
-    End Function
 End Class

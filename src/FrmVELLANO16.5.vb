@@ -441,11 +441,7 @@ Partial Public Class FrmVELLANO16
                     Else
                         Activation_Item(2)
                         Text1.Text = ""
-                        If InStr("+^%~(){}[]", KeyCode) > 0 Then
-                            SendKeys.Send("{" & KeyCode & "}")
-                        Else
-                            SendKeys.Send(KeyCode)
-                        End If
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If

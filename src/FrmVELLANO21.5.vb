@@ -79,18 +79,18 @@ Partial Public Class FrmVELLANO21
                     Read_Stock(ACombo1)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 Else
                     If Col = 1 Then
                         Read_SGroup(ACombo1)
                         Call Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                        SendKeys.Send(SendKeyText(KeyCode))
                     Else
                         If Col = 4 And Asc(KeyCode) = 22 Then
                             Call Activation_Item(2)
                             Text1.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                            SendKeys.Send(SendKeyText(KeyCode))
                             SendKeys.Send("{End}")
                         ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                             Call Activation_Item(2)
@@ -101,31 +101,31 @@ Partial Public Class FrmVELLANO21
                                 Read_Serial(ACombo1, DG1.Item(2, Row).Value)
                                 Call Activation_Item(1)
                                 ACombo1.Text = ""
-                                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                                SendKeys.Send(SendKeyText(KeyCode))
                             Else
                                 If Col = 6 And Users_Check(11) = True Then
                                     Read_Text(ACombo1, "Stock_B", "Mensure")
                                     Call Activation_Item(1)
                                     ACombo1.Text = ""
-                                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                                    SendKeys.Send(SendKeyText(KeyCode))
                                 Else
                                     If Col = 7 And Users_Check(11) = True Then
                                         Read_Text(ACombo1, "Stock_B", "Color")
                                         Call Activation_Item(1)
                                         ACombo1.Text = ""
-                                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                                        SendKeys.Send(SendKeyText(KeyCode))
                                     Else
                                         If Col = 5 And Users_Check(11) = False Then
                                             Read_Text(ACombo1, "Stock_B", "Mensure")
                                             Call Activation_Item(1)
                                             ACombo1.Text = ""
-                                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                                            SendKeys.Send(SendKeyText(KeyCode))
                                         Else
                                             If Col = 6 And Users_Check(11) = False Then
                                                 Read_Text(ACombo1, "Stock_B", "Color")
                                                 Call Activation_Item(1)
                                                 ACombo1.Text = ""
-                                                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                                                SendKeys.Send(SendKeyText(KeyCode))
 
 
                                             Else
@@ -133,11 +133,11 @@ Partial Public Class FrmVELLANO21
                                                     Read_Type(ACombo1, DG1.Item(2, Row).Value)
                                                     Call Activation_Item(1)
                                                     ACombo1.Text = ""
-                                                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                                                    SendKeys.Send(SendKeyText(KeyCode))
                                                 Else
                                                     Call Activation_Item(2)
                                                     Text1.Text = ""
-                                                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                                                    SendKeys.Send(SendKeyText(KeyCode))
                                                     SendKeys.Send("{End}")
                                                 End If
                                             End If

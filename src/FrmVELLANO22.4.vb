@@ -188,11 +188,11 @@ Partial Public Class FrmVELLANO22
                     ACombo1.Text = ""
                     ' The editor is activated first, so SendKeys delivers the typed character to
                     ' it rather than to the grid.
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

@@ -72,16 +72,16 @@ Partial Public Class FrmVELLANO5
                     ACombo1.Text = ""
                     ' Replaying the key into the newly shown combo keeps the first typed
                     ' character.
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 1 Then
                     Read_SGroup(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                     Activation_Item(2)
@@ -92,32 +92,32 @@ Partial Public Class FrmVELLANO5
                     Read_Serial(ACombo1, DG.Rows(Row).Cells.Item(2).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Mensure")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 7 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Mensure")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 9 And Users_Check(11) = True Then
                     Read_Type(ACombo1, DG.Rows(Row).Cells.Item(2).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 16 Or Col = 17 Then
                     Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -128,17 +128,12 @@ Partial Public Class FrmVELLANO5
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(pKeyText(KeyCode))
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
         End If
     End Sub
-
-    Private Function pKeyText(ByVal KeyCode As Char) As String
-        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
-        Return KeyCode
-    End Function
 
     ''' <summary>
     ''' MR True also resets customer, seller, money and price-type fields to user defaults. MR False

@@ -11,6 +11,14 @@ Module Module2
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
+    ''' A typed key as SendKeys replays it: + ^ % ~ ( ) { } [ ] are key syntax there, so they are
+    ''' wrapped in braces to be sent as the characters themselves.
+    ''' </summary>
+    Public Function SendKeyText(ByVal C As Char) As String
+        If "+^%~(){}[]".IndexOf(C) >= 0 Then Return "{" & C & "}"
+        Return C.ToString
+    End Function
+    ''' <summary>
     ''' Returns the next Code in STable: the highest plus 1, sorted DESC so Rows(0) is the top.
     ''' Returns "1001" when the table is empty; e.g. a top of 1050 gives "1051".
     ''' </summary>
