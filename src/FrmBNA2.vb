@@ -307,7 +307,7 @@ Public Class FrmBNA2
                 Activation_Item()
                 Text1.Text = ""
                 ' The typed character is replayed into the text box once it has focus.
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(SendKeyText(KeyCode))
                 SendKeys.Send("{End}")
             End If
         End If
