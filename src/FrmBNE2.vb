@@ -263,7 +263,7 @@ Public Class FrmBNE2
                 System.Windows.Forms.SendKeys.Send("{End}")
             Else
                 Activation_Item() : Text1.Text = ""
-                System.Windows.Forms.SendKeys.Send(KeyCode)
+                System.Windows.Forms.SendKeys.Send(SendKeyText(KeyCode))
                 System.Windows.Forms.SendKeys.Send("{End}")
             End If
         End If
