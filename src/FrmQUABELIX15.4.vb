@@ -363,7 +363,7 @@ Partial Public Class FrmQUABELIX15
                     ElseIf Col = 4 And (Asc(KeyCode) = 22) Then
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     ElseIf Col = 4 And Not (Asc(KeyCode) = 22) Then
                         Activation_Item(2)
