@@ -334,19 +334,19 @@ Partial Public Class FrmQUABELIX16
                     ' SendKeys goes to the focused control, so Activation_Item must show and focus
                     ' the editor first. The typed key then lands in the emptied combo, not in the
                     ' grid.
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 1 Then
                     Read_SGroup(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     ' Character code 22 is replayed through SendKeys into an empty box rather than
                     ' set as the text.
                     Activation_Item(2)
 
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
 
                 ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
@@ -363,37 +363,37 @@ Partial Public Class FrmQUABELIX16
                     Activation_Item(1)
 
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 ElseIf Col = 6 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Mensure")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 ElseIf Col = 7 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Mensure")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 ElseIf Col = 9 And Users_Check(11) = True Then
                     Read_Type(ACombo1, DG.Item(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 ElseIf Col = 16 Or Col = 17 Then
                     Activation_Item(3)
