@@ -54,25 +54,25 @@ Partial Public Class FrmQUABELIX3
                     ' Typed-key path: the editor is cleared, then the key is re-sent with SendKeys
                     ' so it lands in the newly focused editor as the first character.
                     If Col = 0 Then    ' Stock No
-                        Call Read_Stock(Me.ACombo1) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Stock(Me.ACombo1) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 1 Then    ' SGroup
-                        Call Read_SGroup(Me.ACombo1) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_SGroup(Me.ACombo1) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
-                        Activation_Item(1, 2) : Me.Text1.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
+                        Activation_Item(1, 2) : Me.Text1.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                     ElseIf Col = 4 And Not Asc(KeyCode) = 22 Then
                         Activation_Item(1, 2) : Me.Text1.Text = KeyCode : Me.Text1.SelectionStart = Me.Text1.Text.Length
                     ElseIf Col = 5 And Users_Check(11) = True Then  ' Serial
-                        Call Read_Serial(Me.ACombo1, Me.DG1.Item(2, Row).Value) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Serial(Me.ACombo1, Me.DG1.Item(2, Row).Value) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then  ' Mensure
-                        Call Read_Text(Me.ACombo1, "Stock_B", "Mensure") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo1, "Stock_B", "Mensure") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then  ' Color
-                        Call Read_Text(Me.ACombo1, "Stock_B", "Color") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo1, "Stock_B", "Color") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then  ' Mensure
-                        Call Read_Text(Me.ACombo1, "Stock_B", "Mensure") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo1, "Stock_B", "Mensure") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then  ' Color
-                        Call Read_Text(Me.ACombo1, "Stock_B", "Color") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo1, "Stock_B", "Color") : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 9 And Users_Check(11) = True Then  ' Type ของ Stock
-                        Call Read_Type(Me.ACombo1, Me.DG1.Item(2, Row).Value) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Type(Me.ACombo1, Me.DG1.Item(2, Row).Value) : Activation_Item(1, 1) : Me.ACombo1.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     Else
                         ' On a date column the typed key is not forwarded. The picker only opens,
                         ' on the cell's date or on SDate if the cell is empty.
@@ -114,25 +114,25 @@ Partial Public Class FrmQUABELIX3
                     If Not Col = 13 And Not Col = 14 Then SendKeys.Send("{End}")
                 Else
                     If Col = 0 Then    ' Stock No
-                        Call Read_Stock(Me.ACombo2) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Stock(Me.ACombo2) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 1 Then    ' SGroup
-                        Call Read_SGroup(Me.ACombo2) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_SGroup(Me.ACombo2) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
-                        Activation_Item(2, 2) : Me.Text2.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
+                        Activation_Item(2, 2) : Me.Text2.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                     ElseIf Col = 4 And Not Asc(KeyCode) = 22 Then
                         Activation_Item(2, 2) : Me.Text2.Text = KeyCode : Me.Text2.SelectionStart = Me.Text2.Text.Length
                     ElseIf Col = 5 And Users_Check(11) = True Then  ' Serial
-                        Call Read_Serial(Me.ACombo2, Me.DG2.Item(2, Row).Value) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Serial(Me.ACombo2, Me.DG2.Item(2, Row).Value) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then  ' Mensure
-                        Call Read_Text(Me.ACombo2, "Stock_B", "Mensure") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo2, "Stock_B", "Mensure") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then  ' Color
-                        Call Read_Text(Me.ACombo2, "Stock_B", "Color") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo2, "Stock_B", "Color") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then  ' Mensure
-                        Call Read_Text(Me.ACombo2, "Stock_B", "Mensure") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo2, "Stock_B", "Mensure") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then  ' Color
-                        Call Read_Text(Me.ACombo2, "Stock_B", "Color") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo2, "Stock_B", "Color") : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 9 And Users_Check(11) = True Then  ' Type ของ Stock
-                        Call Read_Type(Me.ACombo2, Me.DG2.Item(2, Row).Value) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Type(Me.ACombo2, Me.DG2.Item(2, Row).Value) : Activation_Item(2, 1) : Me.ACombo2.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     Else
                         If Col = 13 Or Col = 14 Then
                             Activation_Item(2, 3) : If Me.DG2.Item(Col, Row).Value = "" Then Me.TDate2.Value = Me.SDate.Value Else Me.TDate2.Value = Me.DG2.Item(Col, Row).Value
@@ -175,23 +175,23 @@ Partial Public Class FrmQUABELIX3
                     If Not Col = 13 And Not Col = 14 Then SendKeys.Send("{End}")
                 Else
                     If Col = 0 Then    ' Stock No
-                        Call Read_Stock(Me.ACombo3) : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Stock(Me.ACombo3) : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 1 Then    ' SGroup
-                        Call Read_SGroup(Me.ACombo3) : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_SGroup(Me.ACombo3) : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
-                        Activation_Item(3, 2) : Me.Text3.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
+                        Activation_Item(3, 2) : Me.Text3.Text = "" : SendKeys.Send(SendKeyText(KeyCode)) : SendKeys.Send("{End}")
                     ElseIf Col = 4 And Not Asc(KeyCode) = 22 Then
                         Activation_Item(3, 2) : Me.Text3.Text = KeyCode : Me.Text3.SelectionStart = Me.Text3.Text.Length
                     ElseIf Col = 5 And Users_Check(11) = True Then  ' Serial
-                        Call Read_Serial(Me.ACombo3, Me.DG3.Item(2, Row).Value) : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Serial(Me.ACombo3, Me.DG3.Item(2, Row).Value) : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then  ' Mensure
-                        Call Read_Text(Me.ACombo3, "Stock_B", "Mensure") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo3, "Stock_B", "Mensure") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then  ' Color
-                        Call Read_Text(Me.ACombo3, "Stock_B", "Color") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo3, "Stock_B", "Color") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then  ' Mensure
-                        Call Read_Text(Me.ACombo3, "Stock_B", "Mensure") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo3, "Stock_B", "Mensure") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then  ' Color
-                        Call Read_Text(Me.ACombo3, "Stock_B", "Color") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(KeyCode)
+                        Call Read_Text(Me.ACombo3, "Stock_B", "Color") : Activation_Item(3, 1) : Me.ACombo3.Text = "" : SendKeys.Send(SendKeyText(KeyCode))
                     Else
                         If Col = 13 Or Col = 14 Then
                             Activation_Item(3, 3) : If Me.DG3.Item(Col, Row).Value = "" Then Me.TDate3.Value = Me.SDate.Value Else Me.TDate3.Value = Me.DG3.Item(Col, Row).Value
