@@ -397,7 +397,7 @@ Partial Public Class FrmVELLANO14
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 ElseIf Col = 4 And Not (Asc(KeyCode) = 22) Then
                     Call Activation_Item(2)
