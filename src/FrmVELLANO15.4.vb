@@ -360,7 +360,7 @@ Partial Public Class FrmVELLANO15
 
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                         Activation_Item(2)
