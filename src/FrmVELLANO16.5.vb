@@ -385,16 +385,16 @@ Partial Public Class FrmVELLANO16
                         ACombo1.Text = ""
                         ' The key is replayed into the newly focused combo, so the first keystroke
                         ' becomes its first character instead of being lost.
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 1 Then
                         Read_SGroup(ACombo1)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                         Activation_Item(2)
@@ -405,32 +405,32 @@ Partial Public Class FrmVELLANO16
                         Read_Serial(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 9 And Users_Check(11) = True Then
                         Read_Type(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 16 Or Col = 17 Then
                         Activation_Item(3)
                         If DG.Item(Col, Row).Value = "" Then
