@@ -10,7 +10,7 @@ Partial Public Class FrmANA6
         If DG2.RowCount > 0 Then
 
             If e.KeyCode = Keys.F2 Then
-                pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+                pEditGrid(2, Chr(0), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
                 DG2(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG2.CurrentCell.ColumnIndex = 0 Then
@@ -237,7 +237,7 @@ Partial Public Class FrmANA6
         If DG4.RowCount > 0 Then
 
             If e.KeyCode = Keys.F2 Then
-                pEditGrid(4, Chr(e.KeyCode), DG4.CurrentCell.ColumnIndex, DG4.CurrentCell.RowIndex)
+                pEditGrid(4, Chr(0), DG4.CurrentCell.ColumnIndex, DG4.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG4.CurrentCell.RowIndex > 0 Then
                 DG4(DG4.CurrentCell.ColumnIndex, DG4.CurrentRow.Index).Value = DG4(DG4.CurrentCell.ColumnIndex, DG4.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG4.CurrentCell.ColumnIndex = 0 Then
