@@ -105,10 +105,10 @@ Partial Public Class FrmANA6
         If Index = 2 Then
             ' Enter (13) and Escape (27) never open an editor.
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                ' Character code 113 opens the editor with the cell's current value and the caret
+                ' Code 0 (F2) opens the editor with the cell's current value and the caret
                 ' at the end. Any other character opens it empty and replays that character into
                 ' it as the first typed key.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 2 Then
                         Read_Text(ACombo2, "Stock_B", "Mensure")
                         Activation_Item(Index, 1)
@@ -167,7 +167,7 @@ Partial Public Class FrmANA6
             End If
             ElseIf Index = 4 Then
                 If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                    If Asc(KeyCode) = 113 Then
+                    If Asc(KeyCode) = 0 Then
                         ' Column 3 of DG4 offers only this card's current Type1 and Type2 text,
                         ' including edits not yet saved.
                         If Col = 3 Then
