@@ -8,9 +8,9 @@ Partial Public Class FrmANE6
         On Error Resume Next
         If DG2.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                ' F2 passes Chr of the key code, not a typed character, through the same pEditGrid
+                ' F2 passes Chr(0), which no typed key gives, through the same pEditGrid
                 ' argument that KeyPress uses.
-                pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+                pEditGrid(2, Chr(0), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
                 ' Copies the value from the same column of the row above. The RowIndex > 0 test
                 ' keeps the first row from reading row -1.
@@ -241,7 +241,7 @@ Partial Public Class FrmANE6
         On Error Resume Next
         If DG4.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                pEditGrid(4, Chr(e.KeyCode), DG4.CurrentCell.ColumnIndex, DG4.CurrentCell.RowIndex)
+                pEditGrid(4, Chr(0), DG4.CurrentCell.ColumnIndex, DG4.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG4.CurrentCell.RowIndex > 0 Then
                 DG4.Item(DG4.CurrentCell.ColumnIndex, DG4.CurrentRow.Index).Value = DG4.Item(DG4.CurrentCell.ColumnIndex, DG4.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG4.CurrentCell.ColumnIndex = 0 Then
