@@ -113,9 +113,9 @@ Partial Public Class FrmANE6
 
             ' Enter and Escape open no editor.
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                ' Code 113 opens the editor holding the cell's current text. Any other key opens
+                ' Code 0 (F2) opens the editor holding the cell's current text. Any other key opens
                 ' it empty and sends the key on, so the typed character lands in the editor.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
 
                     If Col = 2 Then
                         Read_Text(ACombo2, "Stock_B", "Mensure") : Activation_Item(Index, 1) : ACombo2.Text = DG2.Item(Col, Row).Value
@@ -146,7 +146,7 @@ Partial Public Class FrmANE6
         ElseIf Index = 4 Then
 
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
 
                     If Col = 3 Then
                         ' The list is rebuilt on every open from the card's current Type1 and
