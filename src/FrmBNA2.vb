@@ -297,9 +297,9 @@ Public Class FrmBNA2
         If (Col < 10 Or Col > 12) And Users_Check(11) = False Then Exit Sub
         ' Enter (13) and Escape (27) never open the editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' 113 is the F2 key code that DG_KeyDown passes through Chr. F2 edits the existing
+            ' 0 is what DG_KeyDown passes for F2. F2 edits the existing
             ' value, and other keys start a fresh value.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 Activation_Item()
                 Text1.Text = DG.Item(Col, Row).Value
                 SendKeys.Send("{End}")
@@ -481,7 +481,7 @@ Public Class FrmBNA2
         On Error Resume Next
         If DG.RowCount > 0 Then
             If (e.KeyCode = System.Windows.Forms.Keys.F2) Then
-                pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
             ElseIf (e.KeyCode = System.Windows.Forms.Keys.F8) Then
                 ' A removed row is dropped from the list and so is never saved.
                 DG.Rows.RemoveAt(DG.CurrentRow.Index)
