@@ -248,7 +248,7 @@ Public Class FrmBNE2
     End Sub
     ''' <summary>
     ''' Only column 9 is editable in the first layout, and only columns 10 to 12 in the second.
-    ''' Enter (13) and Escape (27) never open the editor. 113 is Keys.F2 as passed by DG_KeyDown,
+    ''' Enter (13) and Escape (27) never open the editor. 0 is F2 as passed by DG_KeyDown,
     ''' and it opens the editor with the cell's current value. Any other key opens it empty and
     ''' re-sends that key as the first character.
     ''' </summary>
@@ -257,7 +257,7 @@ Public Class FrmBNE2
         If Col <> 9 And Users_Check(11) Then Exit Sub
         If (Col < 10 Or Col > 12) And Not Users_Check(11) Then Exit Sub
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 Activation_Item()
                 Text1.Text = DG.Item(Col, Row).Value
                 System.Windows.Forms.SendKeys.Send("{End}")
@@ -427,7 +427,7 @@ Public Class FrmBNE2
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F8 Then
                 ' The row is removed from the grid only; it is not saved, and the row header
                 ' numbers are not renumbered.
