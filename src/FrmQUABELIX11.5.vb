@@ -17,11 +17,11 @@ Partial Public Class FrmQUABELIX11
         On Error Resume Next
         ' Columns 18 and beyond never open an editor.
         If Col >= 18 Then Exit Sub
-        ' Character codes 13 and 27 (ASCII Enter and Escape) are ignored. Code 113 opens the
+        ' Character codes 13 and 27 (ASCII Enter and Escape) are ignored. Code 0 (F2) opens the
         ' editor on the cell's current value. Any other key opens it empty and replays the key
         ' into it.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 ' When Users_Check(11) is True, column 5 is the serial, 6 the measure, 7 the
                 ' colour and 9 the type. When it is False, measure and colour shift down to
                 ' columns 5 and 6, and column 9 uses the plain text editor.
