@@ -15,7 +15,7 @@ Partial Public Class FrmQUABELIX13
         If e.KeyCode = Keys.F2 Then
             ' F2 goes through the same editor as typed characters, passing the current column and
             ' row.
-            pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' F3 copies the value from the cell directly above. Row 0 has no row above it, so it
             ' is left alone.
