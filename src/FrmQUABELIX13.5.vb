@@ -14,7 +14,7 @@ Partial Public Class FrmQUABELIX13
 
         ' Enter and Escape never open an editor.
         If Asc(KeyCode) <> Keys.Enter And Asc(KeyCode) <> Keys.Escape Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_Stock(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(Col, Row).Value
                 ElseIf Col = 1 Then
