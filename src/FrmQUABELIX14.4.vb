@@ -289,9 +289,9 @@ Partial Public Class FrmQUABELIX14
         If Col >= 18 Then Exit Sub
         ' Enter (13) and Escape (27) open no editor.
         If Asc(KeyCode) = 13 Or Asc(KeyCode) = 27 Then Exit Sub
-        ' Character code 113 opens the editor on the cell's current value. Any other character
+        ' Code 0 (F2) opens the editor on the cell's current value. Any other character
         ' opens it empty and replays that character into it.
-        If Asc(KeyCode) = 113 Then
+        If Asc(KeyCode) = 0 Then
             If Col = 0 Then
                 Read_Stock(ACombo1)
                 Activation_Item(1)
