@@ -114,7 +114,7 @@ Partial Public Class FrmQUABELIX14
         ' On an empty grid there is no current cell to act on.
         If Me.DG.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
-            pEditGrid(Chr(e.KeyCode), Me.DG.CurrentCell.ColumnIndex, Me.DG.CurrentCell.RowIndex)
+            pEditGrid(Chr(0), Me.DG.CurrentCell.ColumnIndex, Me.DG.CurrentCell.RowIndex)
             Exit Sub
         ElseIf e.KeyCode = Keys.F3 And Not DG.CurrentCell.RowIndex <= 0 Then      'COPY
             DG(DG.CurrentCell.ColumnIndex, Me.DG.CurrentRow.Index).Value = DG(DG.CurrentCell.ColumnIndex, Me.DG.CurrentRow.Index - 1).Value
