@@ -294,9 +294,9 @@ Partial Public Class FrmQUABELIX15
         If Col > 17 Then Exit Sub
         With DG
             If Not (Asc(KeyCode) = 13 Or Asc(KeyCode) = 27) Then
-                ' Code 113 opens the editor holding the cell's current value. Any other key opens
+                ' Code 0 (F2) opens the editor holding the cell's current value. Any other key opens
                 ' it empty and feeds that key in.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 0 Then
                         Read_Stock(ACombo1)
                         Activation_Item(1)
