@@ -274,7 +274,7 @@ Partial Public Class FrmQUABELIX16
         ' opened for editing.
         If Col >= 18 Then Exit Sub
         If Not (Asc(KeyCode) = Keys.Enter) And Not (Asc(KeyCode) = Keys.Escape) Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)
