@@ -8,9 +8,9 @@ Partial Public Class FrmQUABELIX21
         ' With no rows, every key below is ignored, Enter included.
         If DG1.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                ' F2 goes through the same pEditGrid path as typed characters, with the key code
-                ' passed as a character.
-                pEditGrid(Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+                ' F2 goes through the same pEditGrid path as typed characters, with Chr(0)
+                ' standing for it.
+                pEditGrid(Chr(0), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
                 ' This copies the cell above in the same column. The RowIndex > 0 test keeps out
                 ' the first row, which has nothing above it.
