@@ -23,7 +23,7 @@ Partial Public Class FrmQUABELIX21
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
             ' F2 opens the editor on the cell's current value. Any other key opens it empty and
             ' forwards the typed key into it.
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = 0 Then
                 ' Activation_Item(1) always goes with ACombo1 and Activation_Item(2) with Text1,
                 ' so each branch must fill the control it shows.
                 If Col = 0 Then
