@@ -158,9 +158,9 @@ Partial Public Class FrmQUABELIX22
         If Users_EmpChk(91) = False And Col >= 10 And Col <= 14 Then Exit Sub
         ' Codes 13 and 27 open no editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' Code 113 opens the editor with the cell's current value. Any other key opens it
+            ' Code 0 (F2) opens the editor with the cell's current value. Any other key opens it
             ' empty and replays that key into it.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 9 And Users_Check(11) = True Then
                     ' The combo is filled with the types of the item whose code is in column 2.
                     Read_Type(ACombo1, DG1(2, Row).Value)
