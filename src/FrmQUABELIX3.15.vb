@@ -8,7 +8,7 @@ Partial Public Class FrmQUABELIX3
 
         If DG3.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
-            Call pEditGrid(3, Chr(e.KeyCode), DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
+            Call pEditGrid(3, Chr(0), DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
         ElseIf e.KeyCode = Keys.F3 And DG3.CurrentCell.RowIndex > 0 Then
             DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index).Value = DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG3.CurrentCell.ColumnIndex = 0 Then
