@@ -14,7 +14,7 @@ Partial Public Class FrmQUABELIX3
         If Index = 1 Then
             ' Codes 13 and 27 open no editor.
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                If Asc(KeyCode) = 113 Then 'กด F2 ก่อน Edit
+                If Asc(KeyCode) = 0 Then 'กด F2 ก่อน Edit
                     ' F2 path: the editor is loaded with the cell's current value so it can be
                     ' changed rather than retyped.
                     If Col = 0 Then    ' Stock No
@@ -87,7 +87,7 @@ Partial Public Class FrmQUABELIX3
         ElseIf Index = 2 Then
             ' Same rules as grid 1, applied to DG2, ACombo2, Text2 and TDate2.
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                If Asc(KeyCode) = 113 Then 'กด F2 ก่อน Edit
+                If Asc(KeyCode) = 0 Then 'กด F2 ก่อน Edit
                     If Col = 0 Then    ' Stock No
                         Call Read_Stock(Me.ACombo2) : Activation_Item(2, 1) : Me.ACombo2.Text = Me.DG2.Item(Col, Row).Value
                     ElseIf Col = 1 Then    ' SGroup
@@ -150,7 +150,7 @@ Partial Public Class FrmQUABELIX3
             ' Same rules as grid 1 for every other column, applied to DG3, ACombo3, Text3 and
             ' TDate3.
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                If Asc(KeyCode) = 113 Then 'กด F2 ก่อน Edit
+                If Asc(KeyCode) = 0 Then 'กด F2 ก่อน Edit
                     If Col = 0 Then    ' Stock No
                         Call Read_Stock(Me.ACombo3) : Activation_Item(3, 1) : Me.ACombo3.Text = Me.DG3.Item(Col, Row).Value
                     ElseIf Col = 1 Then    ' SGroup
