@@ -159,9 +159,9 @@ Partial Public Class FrmQUABELIX41
         On Error Resume Next
         '``````````````````````````````````````````````````
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-            ' Code 113 opens the editor preloaded with the cell's value. Any other key opens it
+            ' Code 0 (F2) opens the editor preloaded with the cell's value. Any other key opens it
             ' empty and replays the key, so the first keystroke becomes the new value.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
 
                     ' Activation_Item(1) pairs with ACombo1, (2) with Text1 and (3) with TDate.
