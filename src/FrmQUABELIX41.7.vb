@@ -136,7 +136,7 @@ Partial Class FrmQUABELIX41
         ' With no rows, none of the keys below apply, since DG.CurrentRow would be Nothing.
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
 
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then 'äÓÎ ÇáãÄäÌÑÉ Ãáì ÇáÊí ÊÞÓåÇ
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
