@@ -141,9 +141,9 @@ Partial Public Class FrmQUABELIX42
         On Error Resume Next
         ' Codes 13 and 27 (Enter and Escape) never open an editor.
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-            ' Code 113 opens the editor holding the cell's current value. Any other key opens it
+            ' Code 0 (F2) opens the editor holding the cell's current value. Any other key opens it
             ' empty and replays that key into it.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_SGroup(ACombo1)
                     Activation_Item(1)
