@@ -8,9 +8,9 @@ Partial Public Class FrmQUABELIX42
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                ' F2 goes through the same pEditGrid path as typed keys, with the key code turned
-                ' into a character.
-                pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                ' F2 goes through the same pEditGrid path as typed keys, with Chr(0)
+                ' standing for it.
+                pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 '-------------------------------------------------------------
                 DG(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
