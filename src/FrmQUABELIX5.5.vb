@@ -7,9 +7,9 @@ Partial Public Class FrmQUABELIX5
         If Col >= 18 Then Exit Sub
         ' Character codes 13 and 27 (Enter and Escape) open nothing, so the cell stays as it is.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' With code 113 the editor opens holding the cell's current value. With any other key
+            ' With code 0 (F2) the editor opens holding the cell's current value. With any other key
             ' it opens empty and the key is replayed into it.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)
