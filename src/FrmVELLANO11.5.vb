@@ -15,9 +15,9 @@ Partial Public Class FrmVELLANO11
         ' Columns 18 and above are never edited here.
         If Col >= 18 Then Exit Sub
         If (Asc(KeyCode) <> System.Windows.Forms.Keys.Enter) And (Asc(KeyCode) <> System.Windows.Forms.Keys.Escape) Then
-            ' Key code 113 opens the editor on the cell's current value. Any other key opens it
+            ' Code 0 (F2) opens the editor on the cell's current value. Any other key opens it
             ' empty and replays the key, so it becomes the first typed character.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
 
                 If Col = 0 Then
                     Read_Stock(ACombo1)
