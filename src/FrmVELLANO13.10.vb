@@ -10,10 +10,10 @@ Partial Public Class FrmVELLANO13
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                ' F2 sends the key code, converted by Chr, to the same pEditGrid routine that
+                ' F2 sends Chr(0) to the same pEditGrid routine that
                 ' typed characters reach through KeyPress. Exit Sub keeps the other key branches
                 ' from running.
-                Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex) : Exit Sub
+                Call pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex) : Exit Sub
             End If
             ' F3 copies the value from the same column one row up, so it needs a row above. VB And
             ' does not short-circuit, so both sides are always evaluated.
