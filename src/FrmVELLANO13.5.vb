@@ -8,9 +8,9 @@ Partial Public Class FrmVELLANO13
         ' ignored.
         If Col >= 18 Then Exit Sub
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-            ' Code 113 loads the cell's current value into the editor. Every other key starts an
+            ' Code 0 (F2) loads the cell's current value into the editor. Every other key starts an
             ' empty editor and replays the key into it.
-            If Asc(KeyCode) = 113 Then ' Key F2
+            If Asc(KeyCode) = 0 Then ' Key F2
                 If Col = 0 Then
                     ' Activation_Item(1) pairs with ACombo1, 2 with Text1 and 3 with TDate.
                     Read_Stock(ACombo1)
