@@ -331,7 +331,7 @@ Partial Public Class FrmVELLANO14
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
             ' This key opens the editor with the cell's current value. Any other key opens it
             ' empty and replays that key into it.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     ' The combo list is filled before it is shown, so the value assigned
                     ' afterwards can match an entry.
