@@ -289,9 +289,9 @@ Partial Public Class FrmVELLANO15
         If Col < 18 Then
             ' Character codes 13 and 27 (carriage return and escape) open no editor.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                ' With code 113 the editor opens preloaded with the cell's current value. With any
+                ' With code 0 (F2) the editor opens preloaded with the cell's current value. With any
                 ' other key it opens empty and receives the typed key.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 0 Then
                         ' The list is filled before Activation_Item shows and focuses it, so the
                         ' text set next can match an entry.
