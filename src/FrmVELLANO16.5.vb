@@ -321,9 +321,9 @@ Partial Public Class FrmVELLANO16
         If Col < 18 Then
             ' Enter and Escape open no editor.
             If (Asc(KeyCode) <> 13) And (Asc(KeyCode) <> 27) Then
-                ' Code 113 opens the editor preloaded with the cell's current value. Any other key
+                ' Code 0 (F2) opens the editor preloaded with the cell's current value. Any other key
                 ' opens an empty editor and replays the key into it.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 0 Then
                         Read_Stock(ACombo1)
                         Activation_Item(1)
