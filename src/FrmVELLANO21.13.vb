@@ -15,9 +15,9 @@ Partial Public Class FrmVELLANO21
         ' On an empty grid every shortcut below is ignored.
         If DG1.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                ' F2 goes through the same editor entry as typed characters, with its key code
-                ' converted by Chr.
-                pEditGrid(Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+                ' F2 goes through the same editor entry as typed characters, with Chr(0)
+                ' standing for it.
+                pEditGrid(Chr(0), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
                 DG1.Item(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index).Value = DG1.Item(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG1.CurrentCell.ColumnIndex = 0 Then
