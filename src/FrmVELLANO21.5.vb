@@ -17,9 +17,9 @@ Partial Public Class FrmVELLANO21
         If Col >= 16 Then Exit Sub
         If Not Users_EmpChk(91) And Col >= 10 And Col <= 14 Then Exit Sub
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' Code 113 opens the editor with the cell's current text and moves the caret to the
+            ' Code 0 (F2) opens the editor with the cell's current text and moves the caret to the
             ' end. Any other key opens the editor empty and replays that key through SendKeys.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Call Activation_Item(1)
