@@ -169,7 +169,7 @@ Partial Public Class FrmVELLANO22
         If Users_EmpChk(91) = False And Col >= 10 And Col <= 14 Then Exit Sub
         ' Enter and Escape open no editor.
         If Not Asc(KeyCode) = Keys.Enter And Not Asc(KeyCode) = Keys.Escape Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = 0 Then
                 ' In the Users_Check(11) layout, column 9 is edited through ACombo1, filled with
                 ' the types for the item code in column 2.
                 If Col = 9 And Users_Check(11) = True Then
