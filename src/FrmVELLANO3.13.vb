@@ -77,7 +77,7 @@ Partial Public Class FrmVELLANO3
             If e.KeyCode = Keys.F2 Then
                 ' F2 opens the editor for the current cell, the same way a typed key does in
                 ' DG1_KeyPress.
-                pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+                pEditGrid(1, Chr(0), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
                 'RECALL LAST CELL FROM ABOVE  F3
             ElseIf e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
                 ' F3 copies the value from the same column one row up. The row check keeps row
