@@ -9,8 +9,8 @@ Partial Public Class FrmVELLANO3
         If DG2.RowCount <= 0 Then Exit Sub
 
         If e.KeyCode = Keys.F2 Then
-            ' Keys.F2 is 113, so pEditGrid receives Chr(113), the letter q, as the key character.
-            Call pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+            ' pEditGrid receives Chr(0) for F2, a character no typed key gives.
+            Call pEditGrid(2, Chr(0), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
         ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
             DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG2.CurrentCell.ColumnIndex = 0 Then
