@@ -10,7 +10,7 @@ Partial Public Class FrmVELLANO3
         On Error Resume Next
         If DG3.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                pEditGrid(3, Chr(e.KeyCode), DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
+                pEditGrid(3, Chr(0), DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG3.CurrentCell.RowIndex > 0 Then
                 DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index).Value = DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG3.CurrentCell.ColumnIndex = 0 Then
