@@ -14,9 +14,9 @@ Partial Public Class FrmVELLANO3
             ' Enter (13) and Escape (27) open no editor, so the grid handles those keys itself.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
 
-                ' Code 113 opens the editor already holding the cell's current value. Any other
+                ' Code 0 (F2) opens the editor already holding the cell's current value. Any other
                 ' key opens an empty editor and passes that key on.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 0 Then
                         ' Each list is filled before the cell value is written into the combo's
                         ' text.
@@ -165,7 +165,7 @@ Partial Public Class FrmVELLANO3
             ' editors.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
 
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 0 Then
                         Read_Stock(ACombo2)
                         Activation_Item(2, 1)
@@ -297,7 +297,7 @@ Partial Public Class FrmVELLANO3
             ' excluded.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
 
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 0 Then
                         Read_Stock(ACombo3)
                         Activation_Item(3, 1)
