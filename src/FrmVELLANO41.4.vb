@@ -137,13 +137,13 @@ Partial Public Class FrmVELLANO41
     End Sub
 
     ''' <summary>
-    ''' Enter (13) and Escape (27) are ignored. Code 113 opens the editor with the cell's current
+    ''' Enter (13) and Escape (27) are ignored. Code 0 (F2) opens the editor with the cell's current
     ''' value. Any other key opens it empty and replays the key into it.
     ''' </summary>
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)
