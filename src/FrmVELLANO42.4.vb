@@ -136,7 +136,7 @@ Partial Public Class FrmVELLANO42
         ' Enter and Escape are ignored. F2 opens the editor holding the cell's current value. Any
         ' other key opens it empty and replays the typed key into it.
         If (Asc(KeyCode) <> Keys.Enter) And (Asc(KeyCode) <> Keys.Escape) Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_SGroup(ACombo1)
                     Activation_Item(1)
