@@ -18,8 +18,8 @@ Partial Public Class FrmVELLANO42
         If DG.RowCount > 0 Then
 
             If e.KeyCode = Keys.F2 Then
-                ' Chr(Keys.F2) is Chr(113), the same character KeyPress delivers for a typed "q".
-                Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                ' F2 passes Chr(0), so a typed "q" (also 113) is not taken for it.
+                Call pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 ' F3 copies the value of the same column from the row above. The RowIndex > 0 test
                 ' keeps it off the first row.
