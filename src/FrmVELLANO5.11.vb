@@ -10,7 +10,7 @@ Partial Public Class FrmVELLANO5
         If DG.RowCount = 0 Then Exit Sub
         'Edit Grid
         If e.KeyCode = Keys.F2 Then
-            pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
             'Copy Last Row
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' Copies the cell in the same column of the row above. The RowIndex > 0 guard keeps
