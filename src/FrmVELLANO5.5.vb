@@ -5,7 +5,7 @@ Partial Public Class FrmVELLANO5
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Enter (13) and Escape (27) are ignored and columns 18 and up are never edited. Code 113
+    ''' Enter (13) and Escape (27) are ignored and columns 18 and up are never edited. Code 0 (F2)
     ''' opens the editor holding the cell's current value. Any other key opens it empty and replays
     ''' that key into it.
     ''' </summary>
@@ -16,7 +16,7 @@ Partial Public Class FrmVELLANO5
         If Col >= 18 Then Exit Sub
 
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)
