@@ -349,9 +349,9 @@ Public Class FrmSAA2
             Dim DRow As DataGridViewRow
             For Each DRow In DG.SelectedRows
 
-                T_NumRec = DG.Item(0, DRow.Index).Value
+                Err.Clear() : T_NumRec = DG.Item(0, DRow.Index).Value
                 Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS)
-                tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString
+                tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString : If Err.Number <> 0 Then Exit For
                 If Val(DS.Tables("Stock_F").Rows(0).Item("CPay").ToString) = True And Users_CheckL(110) = False Then
                     MsgBox("لا تستطيع حذف الفاتورة لأنها مصدّرة", MsgBoxStyle.Exclamation, STitle)
                     DS.Clear()
@@ -361,14 +361,14 @@ Public Class FrmSAA2
                 ' Runs while the invoice rows still exist. The deletes below remove the ACC_D
                 ' entry found through NumRec, the Stock_F header, the Stock_I and Stock_J rows,
                 ' and the Stock_D rows matched on UPrice.
-                RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
-                Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
-                Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
-                Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
-                Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec)
-                Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0) : If Err.Number <> 0 Then Exit For
+                Data_Delete("ACC_D", " Where [Number] = " & tNumInv) : If Err.Number <> 0 Then Exit For
+                Data_Delete("Stock_F", " Where [Number] = " & T_NumRec) : If Err.Number <> 0 Then Exit For
+                Data_Delete("Stock_I", " Where [Number] = " & T_NumRec) : If Err.Number <> 0 Then Exit For
+                Data_Delete("Stock_J", " Where [NumInv] = " & T_NumRec) : If Err.Number <> 0 Then Exit For
+                Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv) : If Err.Number <> 0 Then Exit For
 
-                Call RemoveVouchersBalance(T_NumRec)
+                Call RemoveVouchersBalance(T_NumRec) : If Err.Number <> 0 Then Exit For
                 ' Cleared each pass so that the next Read_To_DataSet starts from an empty table.
                 DS.Clear()
                 Application.DoEvents()
@@ -378,6 +378,7 @@ Public Class FrmSAA2
                 DT.DefaultView.Delete(DRow.Index)
 
             Next
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : DS.Clear()
 
             Cursor = Cursors.Default
             Call S_Enabled()
@@ -557,6 +558,7 @@ Public Class FrmSAA2
             ' The counter runs across every invoice of kind 0 and 8 in date order, ignoring the
             ' screen's date range and filters, so each run renumbers the whole table from 1.
             For J = 0 To DS.Tables("Stock_F").Rows.Count - 1
+                Err.Clear()
                 If Users_Check(4) = True Then
                     If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
                         ' With format "000", the seventh invoice gets counter "007", written after
@@ -573,6 +575,7 @@ Public Class FrmSAA2
                     tACC_NumRecA = DS.Tables("Stock_F").Rows(J).Item("NumInv").ToString
                 End If
                 Call Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(J).Item("NumRec").ToString, "ACC_D", DS)
+                If Err.Number <> 0 Then Exit For
 
                 Dim ACC_NumB As Integer
                 ' With no accounting row yet, one is created with Code = CodeInv + 5, which is 5
@@ -581,6 +584,7 @@ Public Class FrmSAA2
                 If DS.Tables("ACC_D").Rows.Count = 0 Then
 
                     Call Read_NumB_ACC_D(DS.Tables("Stock_F").Rows(J).Item("NoInv").ToString, ACC_NumB, TTi)
+                    If Err.Number <> 0 Then Exit For
 
                     tNumInv = Add_Rec_Empty(12, "ACC_D")
                     Data_UpDate("ACC_D", "[NumB] = " & ACC_NumB & ", [NumRec] = '" & Sql_Text(tACC_NumRecA) & "', [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(J).Item("Date").ToString), S_Date) & "', [NumInv] = " & DS.Tables("Stock_F").Rows(J).Item("Number").ToString & ", [Code] = " & Val(DS.Tables("Stock_F").Rows(J).Item("CodeInv").ToString) + 5 & ", [NoInv] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("NoInv").ToString) & "', [NoInvE] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("NoInvE").ToString) & "', [Money] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("Money").ToString) & "', [RMoney] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("RMoney").ToString) & "', [SolM] = " & DS.Tables("Stock_F").Rows(J).Item("SolM").ToString & ", [Note] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("Note").ToString) & "', [SSend] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("SSend").ToString) & "', [SSendE] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("SSendE").ToString) & "', [SP] = " & Change_To_String(DS.Tables("Stock_F").Rows(J).Item("SP").ToString) & ", [Send] = " & Change_To_String(DS.Tables("Stock_F").Rows(J).Item("Send").ToString), " Where [Number] = " & tNumInv)
@@ -590,6 +594,7 @@ Public Class FrmSAA2
                     Data_UpDate("ACC_D", "[NumRec] = '" & Sql_Text(tACC_NumRecA) & "', [Note] = '" & Sql_Text(DS.Tables("Stock_F").Rows(J).Item("Note").ToString) & "'", " Where [Number] = " & tNumInv)
                     Data_UpDate("ACC_E", "[SNumDoc] = '" & Sql_Text(tACC_NumRecA) & "'", " Where [NumDoc] = " & DS.Tables("Stock_F").Rows(J).Item("Number").ToString)
                 End If
+                If Err.Number <> 0 Then Exit For
 
                 T_NumRec = DS.Tables("Stock_F").Rows(J).Item("Number").ToString
                 ' Written last, so NumRec points at the accounting row found or created above.
@@ -599,6 +604,7 @@ Public Class FrmSAA2
                 Application.DoEvents()
                 T_ACC_NumBA = T_ACC_NumBA + 1
             Next
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             DS.Clear()
 
             Call Flex_Ref()
