@@ -427,7 +427,7 @@ Flex_Err:
     End Sub
 
     Private Sub P11_Click(sender As Object, e As EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
         Dim tNumRet As String = ""
         Dim tNumB, TT As Integer
         If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) <> MsgBoxResult.Yes Then Exit Sub
@@ -486,6 +486,10 @@ Flex_Err:
         Flex_Ref()
         Close_Net()
         Cursor = Cursors.Default
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub SalesMan_SelectedIndexChanged(sender As Object, e As EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
