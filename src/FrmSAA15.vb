@@ -435,7 +435,7 @@ Flex_Err:
     End Sub
 
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
         Dim SNumInv As String = ""
         Dim Xi As Integer
         Dim NumBill As Integer
@@ -487,6 +487,10 @@ Flex_Err:
             Close_Net()
             Me.Cursor = Cursors.Default
         End If
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub SalesMan_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
