@@ -427,7 +427,7 @@ Flex_Ref_Error:
     End Sub
 
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
 
         Dim sInvNum As String = ""
 
@@ -471,7 +471,10 @@ Flex_Ref_Error:
 
             Cursor = Cursors.Default
         End If
-
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub NoInv_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NoInv.SelectedIndexChanged
