@@ -411,7 +411,7 @@ Flex_Err:
 
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
 
-        On Error Resume Next
+        On Error GoTo Renum_Err
 
         Dim S1 As String = ""
         Dim I As Integer
@@ -457,6 +457,10 @@ Flex_Err:
             Close_Net()
             Cursor = Cursors.Default
         End If
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub SalesMan_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
