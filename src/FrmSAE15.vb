@@ -521,7 +521,7 @@ Flex_Err:
 
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
 
-        On Error Resume Next
+        On Error GoTo Renum_Err
 
         Dim NewNumInv As String = ""
         Dim NumB As Integer
@@ -591,7 +591,10 @@ Flex_Err:
             Me.Cursor = Cursors.Default
 
         End If
-
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub SalesMan_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
