@@ -554,7 +554,7 @@ Flex_Ref_Error:
         ExpExcelE.ShowDialog(Me)
     End Sub
     Private Sub P11_Click(sender As System.Object, e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
         Dim NumInvE As String = ""
 
         ' 36 is Yes/No plus the question icon.
@@ -598,6 +598,10 @@ Flex_Ref_Error:
             Close_Net()
             Cursor = Windows.Forms.Cursors.Default
         End If
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Cursor = Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub NoInv_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles NoInv.SelectedIndexChanged
         If Not Is_SP Then Exit Sub
