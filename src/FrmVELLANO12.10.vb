@@ -46,7 +46,7 @@ Partial Public Class FrmVELLANO12
                     ' InStr returns the match position, so any nonzero result counts as found.
                     Ok = InStr(DG.Rows.Item(J).Cells(K).FormattedValue, SFind)
                     If Ok Then
-                        DG.Rows.Item(J).Cells(K).Selected = True
+                        DG.CurrentCell = DG.Rows.Item(J).Cells(K)
                         DG.Focus()
                         Exit Sub
                     End If
