@@ -276,7 +276,7 @@ Partial Public Class FrmVELLANO12
                     If Not DG.Columns(j).Visible Then Continue For
                     Ok = (InStr(DG.Rows(t).Cells(j).FormattedValue, SFind) <> 0)
                     If Ok Then
-                        DG.Rows(t).Cells(j).Selected = True
+                        DG.CurrentCell = DG.Rows(t).Cells(j)
                         DG.Focus() : Exit Sub
                     End If
                 Next j
