@@ -395,7 +395,7 @@ ERR1:
                 ' The text shown in the cell is matched, not its stored value.
                 Ok = (InStr(CStr(DG.Rows.Item(i).Cells(j).FormattedValue), SFind) <> 0)
                 If Ok Then
-                    DG.Rows.Item(i).Cells(j).Selected = True
+                    DG.CurrentCell = DG.Rows.Item(i).Cells(j)
                     DG.Focus()
                     Exit Sub
                 End If
