@@ -165,6 +165,10 @@ Partial Public Class FrmVELLANO12
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim Hit As DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+            If Hit.RowIndex >= 0 And Hit.ColumnIndex >= 0 Then DG.CurrentCell = DG.Item(Hit.ColumnIndex, Hit.RowIndex)
+        End If
         ' The item menu is offered only for rows that hold an item code.
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
