@@ -4,7 +4,7 @@ Partial Public Class FrmVELLANO12
 #End Region
 #Region " Movimiento "
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
-        ' Needs at least one entry, because an empty list has no index 0.
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Text follows the selected entry, so it is read only after SelectedIndex changes, and it
