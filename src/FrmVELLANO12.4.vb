@@ -272,6 +272,7 @@ Partial Public Class FrmVELLANO12
                     Next
                 End With
             End If
+            PbForm.Dispose()
         End If
     End Sub
 
@@ -358,7 +359,7 @@ Partial Public Class FrmVELLANO12
                     End If
                 Else
                     Activation_Item(2) : Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then SendKeys.Send("{" & KeyCode & "}") Else SendKeys.Send(KeyCode)
                     SendKeys.Send("{End}")
                 End If
             End If
