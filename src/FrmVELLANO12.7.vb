@@ -196,6 +196,7 @@ Partial Public Class FrmVELLANO12
                             DG2.Item(8, j).Value = RMoney.Text
                         Else
                             TSum2 = Val(DG2.Item(7, j).Value)
+                            If TSum2 = 0 Then TSum2 = Val(SolM.Text)
                         End If
                         ' Users_Check(33) picks the rate convention: multiply by the rate here and
                         ' divide by SolM afterwards, or the other way round. For example, 100 at
@@ -304,9 +305,8 @@ Partial Public Class FrmVELLANO12
                     Else
                         .Item(13, i).Value = Math.Round(Val(.Item(9, i).Value) * Val(.Item(12, i).Value), Users_Digits)
                     End If
-                    ' Unlike Sum_Qty, the column 10 discount is applied here even when the column
-                    ' is hidden.
-                    .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100, Users_Digits)
+                    ' As in Sum_Qty, the column 10 discount is applied only while the column is shown.
+                    If .Item(10, i).Visible Then .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100, Users_Digits)
                     .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100, Users_Digits)
                 Next i
                 ' The new rate becomes the base, so running the conversion again does not convert
