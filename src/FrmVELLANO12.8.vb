@@ -73,7 +73,7 @@ Partial Public Class FrmVELLANO12
                         .Item(13, I).Value = Math.Round(Val(.Item(9, I).Value) * Val(.Item(12, I).Value), Users_Digits)
                     End If
                     .Item(13, I).Value = Math.Round(Val(.Item(13, I).Value) - (Val(.Item(13, I).Value) * Val(.Item(10, I).Value) / 100), Users_Digits)
-                    .Item(14, I).Value = Math.Round(Val(.Item(13, I).Value) * Val(.Item(11, I).Value / 100), Users_Digits)
+                    .Item(14, I).Value = Math.Round(Val(.Item(13, I).Value) * Val(.Item(11, I).Value) / 100, Users_Digits)
                 Next
                 ' These are reset to 0 so a second click does not cut the prices again.
                 Discount.Text = 0
@@ -99,7 +99,7 @@ Partial Public Class FrmVELLANO12
             Dim K, C As Integer
             ' Imported rows are inserted one after another below the current row, or from row 0
             ' when the grid is empty.
-            For K = 0 To Frm.DG.RowCount
+            For K = 0 To Frm.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
@@ -122,7 +122,7 @@ Partial Public Class FrmVELLANO12
             SumNumbers(2, False)
             Cursor = Cursors.Default
         End If
-
+        Frm.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(sender As System.Object, e As System.EventArgs) Handles CmdXls1.Click
