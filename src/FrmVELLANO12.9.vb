@@ -30,7 +30,9 @@ Partial Public Class FrmVELLANO12
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
             ' The logo is 135 wide at x 70, centred in the 5 to 270 span. The 110 below is its
             ' bottom edge at 105 plus a 5 gap.
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImg As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImg, 70, 5, 135, 100)
+            End Using
             LastL = 110
         Else
             ' LastL is set in both branches, so each print starts from the top whatever value the
@@ -430,5 +432,10 @@ Partial Public Class FrmVELLANO12
         ' The whole receipt is one page. Nothing continues onto a further page, however many rows
         ' the grid has.
         e.HasMorePages = False
+        f8.Dispose()
+        f8b.Dispose()
+        f14b.Dispose()
+        f10b.Dispose()
+        strFormat.Dispose()
     End Sub
 End Class
