@@ -344,16 +344,16 @@ Partial Public Class FrmQUABELIX12
                         ACombo1.Text = ""
                         ' Replaying the key that started editing makes it the first character in
                         ' the new editor.
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 1 Then
                         Read_SGroup(ACombo1)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                         Activation_Item(2)
@@ -365,32 +365,32 @@ Partial Public Class FrmQUABELIX12
                         Read_Serial(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 7 And Users_Check(11) = True Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 5 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Mensure")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 6 And Users_Check(11) = False Then
                         Read_Text(ACombo1, "Stock_B", "Color")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 9 And Users_Check(11) = True Then
                         Read_Type(ACombo1, DG.Item(2, Row).Value)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(SendKeyText(KeyCode))
                     ElseIf Col = 16 Or Col = 17 Then
                         Activation_Item(3)
                         If DG.Item(Col, Row).Value = "" Then
@@ -402,11 +402,7 @@ Partial Public Class FrmQUABELIX12
                         ' Any other column below 18 uses the plain text box.
                         Activation_Item(2)
                         Text1.Text = ""
-                        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then
-                            SendKeys.Send("{" & KeyCode & "}")
-                        Else
-                            SendKeys.Send(KeyCode)
-                        End If
+                        SendKeys.Send(SendKeyText(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
