@@ -322,34 +322,34 @@ Partial Public Class FrmVELLANO12
             Else
                 If Col = 0 Then
                     Read_Stock(ACombo1) : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 1 Then
                     Read_SGroup(ACombo1) : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Activation_Item(2) : Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                     Activation_Item(2) : Text1.Text = KeyCode : Text1.SelectionStart = Text1.Text.Length
                 ElseIf Col = 5 And Users_Check(11) = True Then
                     Read_Serial(ACombo1, DG.Item(2, Row).Value) : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Mensure") : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 7 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Color") : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Mensure") : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Color") : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 9 And Users_Check(11) = True Then
                     Read_Type(ACombo1, DG.Item(2, Row).Value) : Activation_Item(1) : ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                 ElseIf Col = 16 Or Col = 17 Then
                     Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -359,7 +359,7 @@ Partial Public Class FrmVELLANO12
                     End If
                 Else
                     Activation_Item(2) : Text1.Text = ""
-                    If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then SendKeys.Send("{" & KeyCode & "}") Else SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
