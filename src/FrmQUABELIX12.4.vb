@@ -285,9 +285,9 @@ Partial Public Class FrmQUABELIX12
         If Col < 18 Then
             ' Key codes 13 and 27 never open an editor.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                ' Code 113 opens the editor holding the cell's current value. Any other key opens
+                ' Code 0 (F2) opens the editor holding the cell's current value. Any other key opens
                 ' it empty and replays that key into it.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 0 Then
                     If Col = 0 Then
                         ' Each list is filled before Activation_Item shows and focuses the
                         ' drop-down, and the text is set only after it is shown.
