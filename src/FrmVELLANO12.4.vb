@@ -285,9 +285,9 @@ Partial Public Class FrmVELLANO12
         If Col >= 18 Then Exit Sub
         ' Enter (13) and Esc (27) open no editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' Code 113 opens the editor holding the cell's current value. Any other key opens it
+            ' Code 0 (F2) opens the editor holding the cell's current value. Any other key opens it
             ' empty and replays that key into it.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 0 Then
                 If Col = 0 Then
                     ' The list is filled before the editor opens, and the cell text is set after.
                     Read_Stock(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(Col, Row).Value
