@@ -143,6 +143,7 @@ Partial Public Class FrmQUABELIX12
     ''' This mirrors the F4 branches of DG_KeyDown column by column. Change both together.
     ''' </summary>
     Private Sub DG_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
 
         If DG.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
@@ -216,6 +217,7 @@ Partial Public Class FrmQUABELIX12
     End Sub
 
     Private Sub DG_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
