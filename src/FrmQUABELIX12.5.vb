@@ -230,6 +230,7 @@ Partial Public Class FrmQUABELIX12
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -249,6 +250,7 @@ Partial Public Class FrmQUABELIX12
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -266,6 +268,7 @@ Partial Public Class FrmQUABELIX12
                     Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
