@@ -163,6 +163,7 @@ Partial Public Class FrmVELLANO12
                     If GDR("Number") <> NumRec Then Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -181,6 +182,7 @@ Partial Public Class FrmVELLANO12
                     If AccessDR("Number") <> NumRec Then Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -199,6 +201,7 @@ Partial Public Class FrmVELLANO12
                     If MyDR("Number") <> NumRec Then Ok = False
                 End If
             End If
+            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
