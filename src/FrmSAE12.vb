@@ -98,6 +98,7 @@ Public Class FrmSAE12
         If Is_SP = False Then Exit Sub
         Me.Cursor = Cursors.WaitCursor : Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        On Error GoTo Query_Err
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection) : GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]" : GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
         ElseIf DatabaseType = 1 Then
@@ -105,6 +106,7 @@ Public Class FrmSAE12
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection) : GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB" : MyDR = MySQLCmd.ExecuteReader() : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
+        On Error Resume Next
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
@@ -127,6 +129,11 @@ Public Class FrmSAE12
         Else : TQty.Text = "Invoices Total : 0" : STotal.Text = "Total Amount : 0" : SPaid.Text = "Total Paid : 0" : SBalance.Text = "Total Balance : 0"
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Query_Err:
+        TQty.Text = "Invoices Total : 0" : STotal.Text = "Total Amount : 0" : SPaid.Text = "Total Paid : 0" : SBalance.Text = "Total Balance : 0"
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightGreen : DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
