@@ -438,7 +438,7 @@ Query_Err:
     End Sub
 
     Private Sub P11_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
         Dim tNumInv_ As String = ""
         If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
@@ -500,6 +500,10 @@ Query_Err:
             Close_Net()
             Me.Cursor = Cursors.Default
         End If
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub SalesMan_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, Pay.SelectedIndexChanged
