@@ -237,7 +237,7 @@ Query_Err:
     End Sub
     'Create Inv. No
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        On Error GoTo Renum_Err
         Dim T1 As String = "", T As Integer, I As Integer : Dim NumB As Integer
         If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor : Open_Net() : T = 1 : Read_To_DataSet("SELECT * FROM [Stock_F] Where [CodeInv] = 0 Or [CodeInv] = 8 Order By [Date], [NumB]", "Stock_F", DS)
@@ -261,6 +261,10 @@ Query_Err:
                 T_NumRec = DS.Tables("Stock_F").Rows(I)("Number").ToString : Data_UpDate("Stock_F", "[NumB] = " & T & ", [NumInv] = '" & Replace(T1, "'", "''") & "', [NumRec] = " & tNumInv, " Where [Number] = " & T_NumRec) : DS.Tables("ACC_D").Clear() : Application.DoEvents() : T = T + 1
             Next : DS.Clear() : Flex_Ref() : Close_Net() : Me.Cursor = Cursors.Default
         End If
+        Exit Sub
+Renum_Err:
+        DS.Clear() : Close_Net() : Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub SalesMan_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Pay.SelectedIndexChanged, SalesMan.SelectedIndexChanged
         If Is_SP = False Then Exit Sub Else Flex_Ref()
