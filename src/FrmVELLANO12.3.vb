@@ -7,9 +7,9 @@ Partial Public Class FrmVELLANO12
     ''' colour, 7 quantity, 8 the item's NumType and 9 their product.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any failing statement is skipped and the next one runs, so a lookup or conversion error
-        ' leaves only that cell unchanged while the rest of the row is still filled.
-        On Error Resume Next
+        ' A failing statement stops the filling of the line, the error is shown and the lookup
+        ' rows are cleared.
+        On Error GoTo Check_Wafa_Err
         Dim K As Boolean
         With DG
             ' A warehouse is kept only if Stock_V has it. The balance is then refreshed for it,
@@ -309,5 +309,9 @@ Partial Public Class FrmVELLANO12
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description)
     End Sub
 End Class
