@@ -8,9 +8,7 @@ Partial Public Class FrmQUABELIX16
     ''' condition not matched below stores the text as typed.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Errors do not stop this sub. A failed query or a missing column skips only that
-        ' statement, and the rest still run, so a row can be left partly filled.
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Err
         ' Single quotes are doubled because typed values are joined into SQL string literals.
         Dim SqlValue As String = Replace(TextValue, "'", "''")
         With DG
@@ -251,6 +249,10 @@ Partial Public Class FrmQUABELIX16
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
 End Class
