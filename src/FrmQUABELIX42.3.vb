@@ -8,9 +8,7 @@ Partial Public Class FrmQUABELIX42
     ''' product. In both, 12 is unit price, 13 line total and 14 weight.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' A failing lookup or conversion skips only that statement and carries on, so a row can be
-        ' left partly filled.
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Err
         Dim MyBool As Boolean
         With DG
             ' With no code yet, the typed group is kept only if a Stock_W row has that Name.
@@ -227,6 +225,10 @@ Partial Public Class FrmQUABELIX42
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     ''' <summary>
