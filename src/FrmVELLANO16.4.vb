@@ -8,9 +8,7 @@ Partial Public Class FrmVELLANO16
     ''' colour, 7 is quantity, 8 is NumType and 9 is the computed total.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any failing step is skipped and the following steps still run, so a row can end up only
-        ' partly filled.
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Err
         Dim UseType1 As Boolean
         With DG
             '_____________The Stock______________
@@ -306,5 +304,9 @@ Partial Public Class FrmVELLANO16
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 End Class
