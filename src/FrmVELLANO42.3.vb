@@ -8,9 +8,7 @@ Partial Public Class FrmVELLANO42
     ''' use 12 unit price, 13 line total, 14 weight.
     ''' </summary>
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Every statement runs even if an earlier one raised an error, so a failed lookup or
-        ' conversion can leave a row partly filled rather than stopping.
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Err
         ' Quotes are doubled so typed text can sit inside the single-quoted SQL literals below.
         Dim SqlValue As String = Replace(TextValue, "'", "''")
         With DG
@@ -214,6 +212,10 @@ Partial Public Class FrmVELLANO42
                 .Item(Col, Row).Value = TextValue
             End If
         End With
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
     ''' <summary>
     ''' Commits whichever overlay editor is visible, checked in the order text box, date picker,
