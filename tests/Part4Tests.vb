@@ -373,20 +373,25 @@ Public Class Part4Tests
         F.Close()
     End Sub
 
+    ''' <summary>Scale labels of prefix 21 (item 12345, weight in grams); Check23 reads them at Enter rather than as typed.</summary>
+    Private Shared Sub ScaleLabels(ByVal Name As String, ByVal Check23 As Boolean)
+        Fixture(Name) : xLang = 0
+        For Each N As Integer() In {New Integer() {1, 0}, New Integer() {2, 21}, New Integer() {3, 2}, New Integer() {4, 3}, New Integer() {5, 5}, New Integer() {6, 8}, New Integer() {7, 5}, New Integer() {8, 3}}
+            Data_UpDate("ACC_T", "[Amount] = " & N(1), " Where [Number] = 0 And [Num] = " & N(0))
+        Next
+        Data_UpDate("Stock_A", "[Serial1] = '12345'", " Where [Code] = 'I1'")
+        Data_UpDate("Constants", "[Check23] = " & Check23, " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        T_NumRec = 0 : New_Edit(18) = True
+    End Sub
+
     ''' <summary>
     ''' The touch point of sale: a scale label read at the barcode (prefix 21, item 12345, weight
     ''' 01250 in grams) sells 1.25 of the item; the amount pad then gives 10 % discount.
     ''' </summary>
     <Fact>
     Public Sub PointOfSale_ScaleLabelAndPercentDiscount()
-        Fixture("p4_scale") : xLang = 0
-        For Each N As Integer() In {New Integer() {1, 0}, New Integer() {2, 21}, New Integer() {3, 2}, New Integer() {4, 3}, New Integer() {5, 5}, New Integer() {6, 8}, New Integer() {7, 5}, New Integer() {8, 3}}
-            Data_UpDate("ACC_T", "[Amount] = " & N(1), " Where [Number] = 0 And [Num] = " & N(0))
-        Next
-        Data_UpDate("Stock_A", "[Serial1] = '12345'", " Where [Code] = 'I1'")
-        Data_UpDate("Constants", "[Check23] = True", " Where [Number] = " & Users_Number)
-        Users_Login("Admin", "")
-        T_NumRec = 0 : New_Edit(18) = True
+        ScaleLabels("p4_scale", True)
         Dim F As New FrmQUABELIX22
         F.Show()
         F.BBarCode.Text = "2112345012505"
@@ -405,14 +410,7 @@ Public Class Part4Tests
     ''' </summary>
     <Theory, InlineData(False), InlineData(True)>
     Public Sub PointOfSale_ScaleLabelTyped(ByVal Touch As Boolean)
-        Fixture("p4_scalet" & Touch) : xLang = 0
-        For Each N As Integer() In {New Integer() {1, 0}, New Integer() {2, 21}, New Integer() {3, 2}, New Integer() {4, 3}, New Integer() {5, 5}, New Integer() {6, 8}, New Integer() {7, 5}, New Integer() {8, 3}}
-            Data_UpDate("ACC_T", "[Amount] = " & N(1), " Where [Number] = 0 And [Num] = " & N(0))
-        Next
-        Data_UpDate("Stock_A", "[Serial1] = '12345'", " Where [Code] = 'I1'")
-        Data_UpDate("Constants", "[Check23] = False", " Where [Number] = " & Users_Number)
-        Users_Login("Admin", "")
-        T_NumRec = 0 : New_Edit(18) = True
+        ScaleLabels("p4_scalet" & Touch, False)
         Dim F As Form = If(Touch, New FrmQUABELIX22, CType(New FrmQUABELIX21, Form))
         F.Show()
         Ctl(F, "BBarCode").Text = "2112345012505"
