@@ -117,7 +117,6 @@ Public Class FrmQNA1
             ElseIf GDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & NoInv.Text & "' And [NumRec] = '" & Sql_Text(SNumRec.Text) & "'"
@@ -131,7 +130,6 @@ Public Class FrmQNA1
                 Ok = False
             End If
 
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInv = '" & NoInv.Text & "' And NumRec = '" & Sql_Text(SNumRec.Text) & "'"
@@ -144,9 +142,9 @@ Public Class FrmQNA1
             ElseIf MyDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
     '================================================= (Save the Edit in The Form)
     Private Sub SS_Save()

@@ -183,7 +183,6 @@ Public Class FrmQNA2
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & SqlText(NoInv) & "' And [NumRec] = '" & SqlText(SNumRec.Text) & "'"
@@ -199,7 +198,6 @@ Public Class FrmQNA2
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             ' Same check as the other branches, but written without square brackets around the
@@ -217,9 +215,9 @@ Public Class FrmQNA2
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
     '----------------------------------------------------------------------------
     '   SS Save

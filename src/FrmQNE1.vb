@@ -121,7 +121,6 @@ Public Class FrmQNE1
             GSQLCmd.Parameters.Clear()
             GDR.Read()
             If GDR.HasRows = False Then Ok = True Else Ok = (GDR.Item("Number") = NumRec)
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             ' OleDb binds parameters by position and ignores their names, so the AddWithValue
@@ -134,7 +133,6 @@ Public Class FrmQNE1
             AccessCmd.Parameters.Clear()
             AccessDR.Read()
             If AccessDR.HasRows = False Then Ok = True Else Ok = (AccessDR.Item("Number") = NumRec)
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInvE = @NoInvE And NumRec = @NumRec"
@@ -145,9 +143,9 @@ Public Class FrmQNE1
             MySQLCmd.Parameters.Clear()
             MyDR.Read()
             If MyDR.HasRows = False Then Ok = True Else Ok = (MyDR.Item("Number") = NumRec)
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     ''' <summary>

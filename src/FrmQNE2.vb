@@ -157,7 +157,6 @@ Public Class FrmQNE2
             ElseIf GDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -175,7 +174,6 @@ Public Class FrmQNE2
             ElseIf AccessDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -191,10 +189,10 @@ Public Class FrmQNE2
             ElseIf MyDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
     ''' <summary>
     ''' Saves the voucher. If it is already saved and was posted, every stored ACC_E line is first

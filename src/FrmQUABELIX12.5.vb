@@ -230,7 +230,6 @@ Partial Public Class FrmQUABELIX12
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -250,7 +249,6 @@ Partial Public Class FrmQUABELIX12
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -268,9 +266,9 @@ Partial Public Class FrmQUABELIX12
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class

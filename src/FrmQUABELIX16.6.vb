@@ -121,7 +121,6 @@ Partial Public Class FrmQUABELIX16
             ElseIf GDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             ' OleDb binds ? by position, so the parameter name is not used for matching.
@@ -138,7 +137,6 @@ Partial Public Class FrmQUABELIX16
             ElseIf AccessDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 4 And NumInv = @NumInv"
@@ -154,9 +152,9 @@ Partial Public Class FrmQUABELIX16
             ElseIf MyDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 #End Region
 

@@ -353,7 +353,6 @@ Partial Public Class FrmQUABELIX42
             End If
             ' The reader is closed and the parameters cleared so the shared command and its
             ' connection can run the next query without stale state.
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -371,7 +370,6 @@ Partial Public Class FrmQUABELIX42
             ElseIf AccessDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -387,10 +385,10 @@ Partial Public Class FrmQUABELIX42
             ElseIf MyDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class

@@ -243,7 +243,6 @@ Partial Public Class FrmQUABELIX5
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -261,7 +260,6 @@ Partial Public Class FrmQUABELIX5
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -281,9 +279,9 @@ Partial Public Class FrmQUABELIX5
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class

@@ -163,7 +163,6 @@ Partial Public Class FrmVELLANO12
                     If GDR("Number") <> NumRec Then Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -182,7 +181,6 @@ Partial Public Class FrmVELLANO12
                     If AccessDR("Number") <> NumRec Then Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -201,10 +199,10 @@ Partial Public Class FrmVELLANO12
                     If MyDR("Number") <> NumRec Then Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class

@@ -128,7 +128,6 @@ Partial Public Class FrmVELLANO16
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -147,7 +146,6 @@ Partial Public Class FrmVELLANO16
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -165,10 +163,10 @@ Partial Public Class FrmVELLANO16
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
 
     End Sub
 #End Region

@@ -323,7 +323,6 @@ Partial Public Class FrmVELLANO42
             ElseIf GDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             ' Parameters are cleared again because the command object is shared and must not carry
             ' this value into the next query.
@@ -343,7 +342,6 @@ Partial Public Class FrmVELLANO42
             ElseIf AccessDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -359,10 +357,10 @@ Partial Public Class FrmVELLANO42
             ElseIf MyDR("Number") <> NumRec Then
                 Ok = False
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class

@@ -258,7 +258,6 @@ Partial Public Class FrmVELLANO5
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
@@ -280,7 +279,6 @@ Partial Public Class FrmVELLANO5
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
@@ -301,11 +299,11 @@ Partial Public Class FrmVELLANO5
                     Ok = False
                 End If
             End If
-            If Err.Number <> 0 Then Ok = False
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
 
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
