@@ -21,7 +21,7 @@ Partial Public Class FrmVELLANO11
             ' The warehouse is written back only if it exists in Stock_V, and the stock balance is
             ' then reread for the new warehouse.
             Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_V", DS)
-            If DS.Tables("Stock_V").Rows.Count > 0 Then
+            If DS.Tables.Contains("Stock_V") AndAlso DS.Tables("Stock_V").Rows.Count > 0 Then
                 DG1.Item(0, Row).Value = TextValue
                 If Users_Check(11) = True Then
                     If Users_CheckL(16) = True Then DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(6, Row).Value, DG1.Item(7, Row).Value, DG1.Item(9, Row).Value, Pay.Text)
@@ -36,13 +36,13 @@ Partial Public Class FrmVELLANO11
             ' With no item code yet, the group is only checked against Stock_W.
             If Col = 1 And TextValue <> "" And DG1.Item(2, Row).Value = "" Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_W", DS)
-                If DS.Tables("Stock_W").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_W") AndAlso DS.Tables("Stock_W").Rows.Count > 0 Then
                     DG1.Item(1, Row).Value = TextValue
                 End If
                 DS.Clear()
             ElseIf Col = 1 And TextValue <> "" And DG1.Item(2, Row).Value <> "" Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG1.Item(2, Row).Value), "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     DG1.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                 End If
                 DS.Clear()
@@ -50,7 +50,7 @@ Partial Public Class FrmVELLANO11
                 ' Partial code match. Only a single hit fills the row, and zero or several hits
                 ' open the picker instead.
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] like '%" & Replace(TextValue, "'", "''") & "%'" & SSP(1), "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     ' The user's default warehouse fills column 0 only when it is empty.
                     If DG1.Item(0, Row).Value = "" Then DG1.Item(0, Row).Value = Users_Stock
                     DG1.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
@@ -118,7 +118,7 @@ Partial Public Class FrmVELLANO11
                 ' The parentheses keep the OR together, so the text appended after it applies to
                 ' both name matches.
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where ([NameA] like '%" & Replace(TextValue, "'", "''") & "%' Or [NameE] like '%" & Replace(TextValue, "'", "''") & "%')" & SSP(1), "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     If DG1.Item(0, Row).Value = "" Then DG1.Item(0, Row).Value = Users_Stock
                     DG1.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                     DG1.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
@@ -168,19 +168,19 @@ Partial Public Class FrmVELLANO11
                 ' text was found in Stock_C with Type "1", and Type2 is then used instead.
                 TA = True
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where ([Serial1] = '" & Replace(TextValue, "'", "''") & "' Or [Serial2] = '" & Replace(TextValue, "'", "''") & "')" & SSP(1), "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count = 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 0 Then
                     ' When no serial matches, the text is looked up in Stock_C, and that row's
                     ' Code gives the item. If nothing is found there, Stock_A stays empty and the
                     ' picker opens.
                     Call Read_To_DataSet("SELECT * FROM [Stock_C] Where [Color] = '" & Replace(TextValue, "'", "''") & "'", "Stock_C", DS)
-                    If DS.Tables("Stock_C").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_C") AndAlso DS.Tables("Stock_C").Rows.Count > 0 Then
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DS.Tables("Stock_C").Rows(0).Item("Code").ToString, "'", "''") & "'" & SSP(1), "Stock_A", DS)
                         If DS.Tables("Stock_C").Rows(0).Item("Type").ToString = "1" Then TA = False
                     End If
                 End If
                 ' Serials are matched exactly, so the first row is taken even if more than one
                 ' comes back.
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     If DG1.Item(0, Row).Value = "" Then DG1.Item(0, Row).Value = Users_Stock
                     DG1.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                     DG1.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
@@ -234,7 +234,7 @@ Partial Public Class FrmVELLANO11
                 DS.Clear()
             ElseIf Col = 5 And TextValue <> "" And DG1.Item(2, Row).Value = "" And Users_Check(11) = True Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_G] Where [Serial] like '%" & Replace(TextValue, "'", "''") & "%'", "Stock_G", DS)
-                If DS.Tables("Stock_G").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_G") AndAlso DS.Tables("Stock_G").Rows.Count = 1 Then
                     If DG1.Item(0, Row).Value = "" Then DG1.Item(0, Row).Value = Users_Stock
                     DG1.Item(1, Row).Value = DS.Tables("Stock_G").Rows(0).Item("SGroup").ToString
                     DG1.Item(2, Row).Value = DS.Tables("Stock_G").Rows(0).Item("Code").ToString
@@ -252,7 +252,7 @@ Partial Public Class FrmVELLANO11
                     ' Stock_G gives no NH, VAT, NameE or weight, so these come from the item's
                     ' Stock_A row.
                     Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG1.Item(2, Row).Value), "'", "''") & "'", "Stock_A", DS)
-                    If DS.Tables("Stock_A").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                         DG1.Item(10, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NH").ToString
                         If Users_ACC_T_VAT <> 0 Then DG1.Item(11, Row).Value = Users_ACC_T_VAT Else DG1.Item(11, Row).Value = DS.Tables("Stock_A").Rows(0).Item("VAT").ToString
                         DG1.Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString
@@ -266,7 +266,7 @@ Partial Public Class FrmVELLANO11
                 DS.Clear()
             ElseIf Col = 9 And TextValue <> "" And DG1.Item(2, Row).Value <> "" And Users_Check(11) = True Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG1.Item(2, Row).Value), "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     ' A typed unit type is kept only if it is one of the item's two types. Any
                     ' other text falls back to the DefType default.
                     If TextValue = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString _
