@@ -192,6 +192,7 @@ Partial Public Class FrmVELLANO11
                             DG2.Item(8, I1).Value = RMoney.Text
                         Else
                             Gr = Val(DG2.Item(7, I1).Value)
+                            If Gr = 0 Then Gr = Val(SolM.Text)
                         End If
                         ' Permission 33 means rates multiply into the base currency. The sums are
                         ' then divided by the invoice rate: 100 at rate 3 with an invoice rate of
