@@ -258,7 +258,7 @@ Partial Public Class FrmVELLANO12
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("Enter invoice no. ...", STitle, SFind)
-            If SFind = 0 Then Exit Sub
+            If SFind = "" Then Exit Sub
             ' Each branch runs the same lookup on a different shared command. The search is
             ' limited to invoices of the same kind, NoInv.
             If DatabaseType = 0 Then
@@ -334,6 +334,7 @@ Partial Public Class FrmVELLANO12
             If i = 1 Or i = 6 Then
                 SCode.Text = Msg.DG.Item(1, Msg.DG.CurrentRow.Index).Value
             End If
+            Msg.Dispose()
         End If
     End Sub
 
