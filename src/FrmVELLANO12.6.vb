@@ -29,7 +29,7 @@ Partial Public Class FrmVELLANO12
         With DG
             For I = 0 To .RowCount - 1
                 If Not .Item(2, I).Value = "" Then
-                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "'", "Stock_A", DS)
 
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
@@ -74,7 +74,7 @@ Partial Public Class FrmVELLANO12
                                         & "', " & "[RMoney] = '" & RMoney.Text _
                                         & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
                         End If
-                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "'", "Stock_A", DS)
                     End If
                     ''''''' -------- Stock_G
                     If .Item(16, I).Value = "" Then : SR = Format(SDate.Value, S_Date) : Else : SR = Format(CDate(.Item(16, I).Value), S_Date) : End If
@@ -101,9 +101,9 @@ Partial Public Class FrmVELLANO12
                         Else : SExDA = 0
                         End If
                         If Users_Check(11) Then
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & SR & "', '" & DateStock & "', '" & .Item(9, I).Value & "', 'X', 0, 0, " & Val(.Item(8, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(8, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & SR & "', '" & DateStock & "', '" & .Item(9, I).Value & "', 'X', 0, 0, " & Val(.Item(8, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(8, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True))
                         Else
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', 'X', 0, 0, " & Val(.Item(9, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(9, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', 'X', 0, 0, " & Val(.Item(9, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(9, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True))
                         End If
                         If Users_Check(11) Then
                             Call Add_Items_Gather(NumRec, NoInv, SMoney.Text, Val(SolM.Text), Send, DS.Tables("Stock_A").Rows(0)("Number").ToString(), .Item(0, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, Val(.Item(8, I).Value), True, SExDA, True, SDate.Value, Pay.Text)
@@ -116,13 +116,13 @@ Partial Public Class FrmVELLANO12
                     If Users_Check(11) Then
                         Call Add_Items_Balance(NoInv, SMoney.Text, SolM.Text, tCostM, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, Val(.Item(8, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), SExDA, NumRec, SDate.Value, Pay.Text)
                         ASolPay = Math.Round(ASolPay + SExDA, Users_Digits)
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & SR & "', '" & DateStock & "', '" & .Item(9, I).Value & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()))
-                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & SR & "', '" & DateStock & "', '" & .Item(9, I).Value & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()))
+                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & SqlLiteral(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
                     Else
                         Call Add_Items_Balance11(NoInv, SMoney.Text, SolM.Text, tCostM, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(5, I).Value, .Item(6, I).Value, Val(.Item(7, I).Value), Val(.Item(8, I).Value), Val(.Item(9, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), SExDA, NumRec, SDate.Value, Pay.Text)
                         ASolPay = Math.Round(ASolPay + SExDA, Users_Digits)
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()))
-                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & "," & " '" & SCode.Text & "', '" & .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0)("Type1").ToString() & "'")
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()))
+                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & "," & " '" & SCode.Text & "', '" & SqlLiteral(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0)("Type1").ToString() & "'")
                     End If
                     DS.Tables("Stock_A").Clear()
                     NumP = NumP + 1
@@ -185,7 +185,7 @@ Partial Public Class FrmVELLANO12
                     & "[Money] = '" & SMoney.Text & "', " _
                     & "[RMoney] = '" & RMoney.Text & "', " _
                     & "[SolM] = " & Val(SolM.Text) & ", " _
-                    & "[Note] = '" & Note.Text & "', " _
+                    & "[Note] = '" & Note.Text.Replace("'", "''") & "', " _
                     & "[Audit] = " & Change_To_String(False) & ", " _
                     & "[SP] = " & Change_To_String(SP.Checked) & ", " _
                     & "[Send] = " & Change_To_String(Send) & ", " _
@@ -219,14 +219,14 @@ Partial Public Class FrmVELLANO12
                     & "[Name] = '" & SName.Text & "', " _
                     & "[NCustomer] = " & NCustomer & ", " _
                     & "[CCode] = '" & CCode.Text & "', " _
-                    & "[Customer] = '" & Customer.Text & "', " _
+                    & "[Customer] = '" & Customer.Text.Replace("'", "''") & "', " _
                     & "[TSaleE] = '" & TSale.Text & "', " _
                     & "[TSale] = '" & To_Arabic(TSale.Text) & "', " _
                     & "[Pay] = '" & Pay.Text & "', " _
                     & "[TPayE] = '" & TPay.Text & "', " _
                     & "[TPay] = '" & To_Arabic(TPay.Text) & "', " _
                     & "[PayTime] = " & Val(PayTime.Text) & ", " _
-                    & "[Note] = '" & Note.Text & "', " _
+                    & "[Note] = '" & Note.Text.Replace("'", "''") & "', " _
                     & "[SalesMan] = '" & SalesMan.Text & "', " _
                     & "[Audit] = " & Change_To_String(Audit.Checked) & ", " _
                     & "[SP] = " & Change_To_String(SP.Checked) & ", " _
