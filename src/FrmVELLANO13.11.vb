@@ -4,7 +4,8 @@ Partial Public Class FrmVELLANO13
 #Region "NAVEGADOR"
 
     Private Sub MoveFirst_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
-        ' Index 0 throws when the list is empty.
+        ' Index 0 does not exist when the list is empty, so there is nothing to move to.
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Text reflects the item selected just above; the implicit conversion to Integer throws if
