@@ -149,12 +149,12 @@ Partial Public Class FrmVELLANO13
             .Item(9, 0).Value = 0
             .Item(4, 0).Value = "Products Out"
 
-            ' Row 1 repeats the row 0 amount in column 1, so both sides of the sale entry stay
-            ' equal.
+            ' Row 1 repeats the row 0 amount in column 1, less any VAT that row 6 credits, so both
+            ' sides of the sale entry stay equal.
             If Not Audit.Checked Then
                 .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
             Else
-                .Item(1, 1).Value = Math.Round(Val(Total.Text) + MVAT + Val(SolOther.Text), Users_Digits)
+                .Item(1, 1).Value = Math.Round(Val(Total.Text) + If(DG.Columns(11).Visible, 0, MVAT) + Val(SolOther.Text), Users_Digits)
             End If
             ' Accounts on rows 1, 2, 4 and 6 are filled only when the row's account is empty or CH
             ' is True. A refresh with CH False keeps accounts the user changed by hand.
