@@ -292,8 +292,8 @@ Partial Public Class FrmVELLANO13
 
 
                         Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", "" _
-                                         & (NumRec) & ", '" & (SCode.Text) & "', '" & DG.Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) _
-                                         & "', " & Val(DG.Item(12, I).Value) & ", '" & (SMoney.Text) & "', " & Val(SolM.Text) _
+                                         & (NumRec) & ", '" & SqlText(SCode.Text) & "', '" & SqlText(DG.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) _
+                                         & "', " & Val(DG.Item(12, I).Value) & ", '" & SqlText(SMoney.Text) & "', " & Val(SolM.Text) _
                                          & ", '" & SqlText(DG.Item(9, I).Value) & "'")
 
 
@@ -331,8 +331,8 @@ Partial Public Class FrmVELLANO13
 
 
                         Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", "" _
-                                         & (NumRec) & ", '" & (SCode.Text) & "', '" & DG.Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) _
-                                         & "', " & Val(DG.Item(12, I).Value) & ", '" & (SMoney.Text) & "', " & Val(SolM.Text) _
+                                         & (NumRec) & ", '" & SqlText(SCode.Text) & "', '" & SqlText(DG.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) _
+                                         & "', " & Val(DG.Item(12, I).Value) & ", '" & SqlText(SMoney.Text) & "', " & Val(SolM.Text) _
                                          & ", '" & SqlText(DS.Tables("Stock_A").Rows(0).Item("Type1").ToString) & "'")
 
 
