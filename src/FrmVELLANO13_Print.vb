@@ -29,7 +29,9 @@ Partial Public Class FrmVELLANO13
         ' top 5 pushes the first text down to 110.
         Dim Chk As Boolean = System.IO.File.Exists(Application.StartupPath & "\Logo.Png")
         If Chk = True Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Using LogoImage As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+                e.Graphics.DrawImage(LogoImage, 70, 5, 135, 100)
+            End Using
             i = 110
         Else
             i = 10
