@@ -32,7 +32,7 @@ Partial Public Class FrmVELLANO14
             For I = 0 To .RowCount - 1
                 If .Item(2, I).Value <> "" Then
 
-                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
 
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
 
@@ -95,7 +95,7 @@ Partial Public Class FrmVELLANO14
 
                         End If
 
-                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
 
                     End If
 
@@ -143,11 +143,11 @@ Partial Public Class FrmVELLANO14
 
                         Call Data_Insert("Stock_G",
                         "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]",
-                        CStr(NumRec) & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & SE1 & "', '" & SD1 & "', " & "'" & .Item(9, I).Value & "', " & "'" & "" & "', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & DB1 & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                        CStr(NumRec) & ", " & NumP & ", '" & SqlText(.Item(0, I).Value) & "', '" & SqlText(.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & SqlText(.Item(2, I).Value) & "', '" & SqlText(.Item(3, I).Value) & "', '" & SqlText(.Item(5, I).Value) & "', '" & SqlText(.Item(4, I).Value) & "', '" & SqlText(.Item(15, I).Value) & "', '" & SqlText(.Item(6, I).Value) & "'" & ", '" & SqlText(.Item(7, I).Value) & "', '" & SE1 & "', '" & SD1 & "', " & "'" & SqlText(.Item(9, I).Value) & "', " & "'" & "" & "', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & DB1 & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
 
                         If Val(.Item(12, I).Value) <> 0 Then Call Data_Insert("Stock_D",
                         "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]",
-                        CStr(NumRec) & ", '" & SCode.Text & "', " & "'" & .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
+                        CStr(NumRec) & ", '" & SqlText(SCode.Text) & "', " & "'" & SqlText(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SqlText(SMoney.Text) & "', " & Val(SolM.Text) & ", '" & SqlText(.Item(9, I).Value) & "'")
 
                     Else
 
@@ -160,11 +160,11 @@ Partial Public Class FrmVELLANO14
 
                         Call Data_Insert("Stock_G",
                         "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]",
-                        CStr(NumRec) & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & SE1 & "', '" & SD1 & "', '" & Val(.Item(8, I).Value) & "', '" & "" & "', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & ", " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & DB1 & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                        CStr(NumRec) & ", " & NumP & ", '" & SqlText(.Item(0, I).Value) & "', '" & SqlText(.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & SqlText(.Item(2, I).Value) & "', '" & SqlText(.Item(3, I).Value) & "', '" & Val(.Item(7, I).Value) & "'," & " '" & SqlText(.Item(4, I).Value) & "', '" & SqlText(.Item(15, I).Value) & "', '" & SqlText(.Item(5, I).Value) & "', '" & SqlText(.Item(6, I).Value) & "'" & ", '" & SE1 & "', '" & SD1 & "', '" & Val(.Item(8, I).Value) & "', '" & "" & "', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & ", " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & DB1 & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
 
                         If Val(.Item(12, I).Value) <> 0 Then Call Data_Insert("Stock_D",
                         "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]",
-                        CStr(NumRec) & ", '" & SCode.Text & "', " & "'" & .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0).Item("Type1").ToString & "'")
+                        CStr(NumRec) & ", '" & SqlText(SCode.Text) & "', " & "'" & SqlText(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SqlText(SMoney.Text) & "', " & Val(SolM.Text) & ", '" & SqlText(DS.Tables("Stock_A").Rows(0).Item("Type1").ToString) & "'")
 
                     End If
 
@@ -300,7 +300,7 @@ Partial Public Class FrmVELLANO14
         "[Money] = '" & SMoney.Text & "', " &
         "[RMoney] = '" & RMoney.Text & "', " &
         "[SolM] = " & Val(SolM.Text) & ", " &
-        "[Note] = '" & Note.Text & "', " &
+        "[Note] = '" & Replace(Note.Text, "'", "''") & "', " &
         "[Audit] = " & Change_To_String(False) & ", " &
         "[SP] = " & Change_To_String(SP.Checked) & ", " &
         "[Send] = " & Change_To_String(Send) & ", " &
@@ -342,7 +342,7 @@ Partial Public Class FrmVELLANO14
         "[TPayE] = '" & TPay.Text & "', " &
         "[TPay] = '" & To_Arabic(TPay.Text) & "', " &
         "[PayTime] = " & Val(PayTime.Text) & ", " &
-        "[Note] = '" & Note.Text & "', " &
+        "[Note] = '" & Replace(Note.Text, "'", "''") & "', " &
         "[SalesMan] = '" & SalesMan.Text & "', " &
         "[Audit] = " & Change_To_String(Audit.Checked) & ", " &
         "[SP] = " & Change_To_String(SP.Checked) & ", " &
