@@ -259,8 +259,8 @@ Partial Public Class FrmVELLANO15
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("Enter return list no. ...", STitle, SFind)
-            ' SFind is a string compared with 0.
-            If SFind <> 0 Then
+            ' SFind is a string compared with an empty string.
+            If SFind <> "" Then
                 If DatabaseType = 0 Then
                     ' Matching NoInvE against NoInv limits the search to lists of this kind. The
                     ' first matching row supplies the record number.
