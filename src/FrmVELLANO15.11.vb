@@ -197,6 +197,7 @@ Partial Public Class FrmVELLANO15
             ' The menu opens before the lookup below runs. Show does not wait, so T_NumRec is
             ' filled while the menu is already visible.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' All three backends run the same lookup. SQL Server and MySQL use the named @Code
             ' parameter, while OleDb for Access binds the positional "?".
             If (DatabaseType = 0) Then
@@ -205,8 +206,7 @@ Partial Public Class FrmVELLANO15
                 GSQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(2, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no stock row matches the code, T_NumRec keeps whatever value it held
-                ' before.
+                ' When no stock row matches the code, T_NumRec stays 0.
                 If GDR.HasRows() Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
