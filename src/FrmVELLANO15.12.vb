@@ -2,6 +2,7 @@ Partial Public Class FrmVELLANO15
     Inherits System.Windows.Forms.Form
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Read after the index changes, because Text follows the selected item; it converts
@@ -28,6 +29,7 @@ Partial Public Class FrmVELLANO15
         End If
     End Sub
     Private Sub MoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveLast.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1
         ShowPosition()
         NumRec = Id_Number.Text
