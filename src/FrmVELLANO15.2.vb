@@ -286,7 +286,7 @@ Partial Public Class FrmVELLANO15
                         StockDG(18, loopC).Value = Read_Balance(StockDG(2, loopC).Value, StockDG(0, loopC).Value, StockDG(5, loopC).Value, StockDG(6, loopC).Value, "", Pay.Text)
                     End If
                 End If
-                StockDG(19, loopC).Value = Read_NameE(StockDG(2, loopC).Value, StockDG(9, loopC).Value)
+                StockDG(19, loopC).Value = Read_NameE(StockDG(2, loopC).Value, StockDG(If(Users_Check(11) = True, 9, 8), loopC).Value)
                 StockDG(20, loopC).Value = tKg
 
             Next I
