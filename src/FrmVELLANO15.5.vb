@@ -158,8 +158,8 @@ Partial Public Class FrmVELLANO15
     End Sub
     ''' <summary>
     ''' Sets Ok to True when no return shares this NoInvE and NumInv, or when the match is this
-    ''' record itself. Only the first matching row is compared. Ok is not reset first, so a failed
-    ''' query or an unknown DatabaseType leaves its earlier value.
+    ''' record itself. Only the first matching row is compared. Ok is not reset first, so an
+    ''' unknown DatabaseType leaves its earlier value. A failed query sets Ok to False.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
