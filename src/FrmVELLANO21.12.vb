@@ -83,6 +83,7 @@ Partial Public Class FrmVELLANO21
                     End If
                     dsAcc.Clear()
                 End If
+                F.Dispose()
             End If
         End If
     End Sub
