@@ -214,10 +214,12 @@ Partial Public Class FrmVELLANO21
                     Discount = -Val(FClac.Text1.Text)
                 End If
                 ' A percentage keeps its rate in Discount. With Total 250, rate 10 and
-                ' Users_Digits 2, SolH becomes 25. A rate of 0 leaves SolH unchanged. A plain
+                ' Users_Digits 2, SolH becomes 25. A rate of 0 sets SolH to 0. A plain
                 ' amount resets Discount to 0.
                 If Discount <> 0 Then
                     SolH.Text = Math.Round(Val(Total.Text) * Discount / 100, Users_Digits)
+                Else
+                    SolH.Text = 0
                 End If
 
             End If
