@@ -308,7 +308,7 @@ Partial Class FrmVELLANO21
                 ' Read_NameE and Read_Balance read the cells just filled, so they must stay after
                 ' the column copies. Without option 11 the balance gets Mensure and Color from
                 ' columns 5 and 6 and an empty type.
-                DGF(16, J).Value = Read_NameE(DGF(2, J).Value, DGF(9, J).Value)
+                DGF(16, J).Value = Read_NameE(DGF(2, J).Value, If(Users_Check(11) = True, DGF(9, J).Value, DGF(8, J).Value))
                 If Users_Check(11) = True Then
                     DGF(17, J).Value = Read_Balance(DGF(2, J).Value, DGF(0, J).Value, DGF(6, J).Value, DGF(7, J).Value, DGF(9, J).Value, Pay)
                 Else
