@@ -114,6 +114,7 @@ Partial Public Class FrmVELLANO21
                             DG2(8, a).Value = RMoney.Text
                         Else
                             SoN = Val(DG2(7, a).Value)
+                            If SoN = 0 And Not Users_Check(33) Then SoN = Val(SolM.Text)
                         End If
 
                         '=Money
