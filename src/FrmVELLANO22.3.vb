@@ -61,7 +61,7 @@ Partial Public Class FrmVELLANO22
                     .Item(13, A).Value = DS.Tables("Stock_G").Rows(A)("Total").ToString
                     .Item(14, A).Value = DS.Tables("Stock_G").Rows(A)("TVAT").ToString
                     .Item(15, A).Value = DS.Tables("Stock_G").Rows(A)("Note").ToString
-                    .Item(16, A).Value = Read_NameE(.Item(2, A).Value, .Item(9, A).Value)
+                    .Item(16, A).Value = Read_NameE(.Item(2, A).Value, If(Users_Check(11), .Item(9, A).Value, .Item(8, A).Value))
                     ' The Read_Balance arguments follow the column layout. Without
                     ' Users_Check(11), the type is passed empty.
                     If Users_Check(11) Then
@@ -175,7 +175,7 @@ Partial Public Class FrmVELLANO22
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode, DS.Tables("Stock_A").Rows(0)("Type1").ToString, TSale.Text, Val(SolM.Text), SMoney.Text, True)
                         .Item(16, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
                         .Item(17, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(5, Row).Value, .Item(6, Row).Value, "", Pay)
-                        .Item(18, Row).Value = Read_KG(DS, 0, .Item(9, Row).Value)
+                        .Item(18, Row).Value = Read_KG(DS, 0, DS.Tables("Stock_A").Rows(0)("Type1").ToString)
                     End If
                     Call Sum_Qty(Col, Row)
                 Else
