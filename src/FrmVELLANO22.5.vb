@@ -161,7 +161,7 @@ Partial Public Class FrmVELLANO22
             If GDR.HasRows = False Then
                 Ok = Not GDR.HasRows
             Else
-                ' Only the first returned row is compared with NumRec. A match with the record
+                ' Every returned row is compared with NumRec. Only a match with the record
                 ' being edited counts as free.
                 If GDR("Number") = NumRec Then
                     Ok = (GDR("Number") = NumRec)
@@ -169,6 +169,9 @@ Partial Public Class FrmVELLANO22
                     Ok = False
                 End If
             End If
+            Do While Ok AndAlso GDR.Read()
+                If GDR("Number") <> NumRec Then Ok = False
+            Loop
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
@@ -191,6 +194,9 @@ Partial Public Class FrmVELLANO22
                     Ok = False
                 End If
             End If
+            Do While Ok AndAlso AccessDR.Read()
+                If AccessDR("Number") <> NumRec Then Ok = False
+            Loop
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -213,9 +219,13 @@ Partial Public Class FrmVELLANO22
                     Ok = False
                 End If
             End If
+            Do While Ok AndAlso MyDR.Read()
+                If MyDR("Number") <> NumRec Then Ok = False
+            Loop
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
