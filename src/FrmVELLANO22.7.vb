@@ -147,6 +147,7 @@ Partial Public Class FrmVELLANO22
                 '</Garsarex28/02/2010>
             End If
             Call Open_Pole()
+            FrmSEE2.Dispose()
         ElseIf Ok And Send And PayE = "Credit" Then
             Dim FrmSEE5 As New FrmSEE5
             tColor = SolNet.Text
@@ -179,6 +180,7 @@ Partial Public Class FrmVELLANO22
                 '</Garsarex28/02/2010>
             End If
             Call Open_Pole()
+            FrmSEE5.Dispose()
         ElseIf Ok And Send And PayE = "Debit" Then 'News 23/11/2013 Shift Open News 12/12/2013
             Dim FrmSEE6 As New FrmSEE6
             tColor = SolNet.Text
@@ -272,6 +274,7 @@ Partial Public Class FrmVELLANO22
                 '</Garsarex28/02/2010>
             End If
             Call Open_Pole()
+            FrmSEE6.Dispose()
         End If
 
         BBarCode.Focus()
