@@ -98,21 +98,21 @@ Partial Public Class FrmVELLANO3
             With DG1
                 For N = 0 To .RowCount - 1
                     If .Item(2, N).Value <> "" Then
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, N).Value & "'", "Stock_A", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             DS.Tables("Stock_A").Clear()
-                            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, N).Value & "'", "Stock_V", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(.Item(0, N).Value & "", "'", "''") & "'", "Stock_V", DS)
                             If DS.Tables("Stock_V").Rows.Count = 0 Then
                                 SNSN = Read_SCode_Stock("Stock_V")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                                Data_UpDate("Stock_V", "[Code] = '" & SNSN & "', [Name] = '" & .Item(0, N).Value & "'", " Where [Number] = " & T_NumRec)
+                                Data_UpDate("Stock_V", "[Code] = '" & SNSN & "', [Name] = '" & Replace(.Item(0, N).Value & "", "'", "''") & "'", " Where [Number] = " & T_NumRec)
                             End If
                             DS.Tables("Stock_V").Clear()
-                            Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, N).Value & "'", "Stock_W", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "'", "Stock_W", DS)
                             If DS.Tables("Stock_W").Rows.Count = 0 Then
                                 SNSN = Read_SCode_Stock("Stock_W")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                                Data_UpDate("Stock_W", "[Code] = '" & SNSN & "', [Name] = '" & .Item(1, N).Value & "'", " Where [Number] = " & T_NumRec)
+                                Data_UpDate("Stock_W", "[Code] = '" & SNSN & "', [Name] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "'", " Where [Number] = " & T_NumRec)
                             Else
                                 SNSN = DS.Tables("Stock_W").Rows(0)("Code").ToString
                                 T_NumRec = DS.Tables("Stock_W").Rows(0)("Number").ToString
@@ -120,29 +120,29 @@ Partial Public Class FrmVELLANO3
                             DS.Tables("Stock_W").Clear()
                             tNumInv = Add_Rec_Empty(1, "Stock_A")
                             If Users_Check(11) = True Then
-                                Data_UpDate("Stock_A", "[Code] = '" & .Item(2, N).Value & "', " &
-                                                       "[NameA] = '" & .Item(3, N).Value & "', " &
-                                                       "[SGroup] = '" & .Item(1, N).Value & "', " &
-                                                       "[Mensure] = '" & .Item(6, N).Value & "', " &
-                                                       "[Color] = '" & .Item(7, N).Value & "', " &
+                                Data_UpDate("Stock_A", "[Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "', " &
+                                                       "[NameA] = '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                                                       "[SGroup] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                                                       "[Mensure] = '" & Replace(.Item(6, N).Value & "", "'", "''") & "', " &
+                                                       "[Color] = '" & Replace(.Item(7, N).Value & "", "'", "''") & "', " &
                                                        "[Money] = '" & Users_Money & "', " &
                                                        "[RMoney] = '" & Users_RmzMoney & "', " &
-                                                       "[Type1] = '" & .Item(9, N).Value & "', " &
-                                                       "[Serial1] = '" & .Item(4, N).Value & "'",
+                                                       "[Type1] = '" & Replace(.Item(9, N).Value & "", "'", "''") & "', " &
+                                                       "[Serial1] = '" & Replace(.Item(4, N).Value & "", "'", "''") & "'",
                                                        " Where [Number] = " & tNumInv)
                             Else
-                                Data_UpDate("Stock_A", "[Code] = '" & .Item(2, N).Value & "', " &
-                                                       "[NameA] = '" & .Item(3, N).Value & "', " &
-                                                       "[SGroup] = '" & .Item(1, N).Value & "', " &
-                                                       "[Mensure] = '" & .Item(5, N).Value & "', " &
-                                                       "[Color] = '" & .Item(6, N).Value & "', " &
+                                Data_UpDate("Stock_A", "[Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "', " &
+                                                       "[NameA] = '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                                                       "[SGroup] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                                                       "[Mensure] = '" & Replace(.Item(5, N).Value & "", "'", "''") & "', " &
+                                                       "[Color] = '" & Replace(.Item(6, N).Value & "", "'", "''") & "', " &
                                                        "[Money] = '" & Users_Money & "', " &
                                                        "[RMoney] = '" & Users_RmzMoney & "', " &
-                                                       "[Serial1] = '" & .Item(4, N).Value & "'",
+                                                       "[Serial1] = '" & Replace(.Item(4, N).Value & "", "'", "''") & "'",
                                                        " Where [Number] = " & tNumInv)
                             End If
 
-                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, N).Value & "'", "Stock_A", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "'", "Stock_A", DS)
                         End If
                         '=====================================================================================
                         If .Item(13, N).Value = "" Then
@@ -176,20 +176,20 @@ Partial Public Class FrmVELLANO3
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', " &
-                            "'" & .Item(5, N).Value & "', '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(6, N).Value & "'" &
-                            ", '" & .Item(7, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & .Item(9, N).Value & "'," &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                            "'" & Replace(.Item(5, N).Value & "", "'", "''") & "', '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(6, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(7, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Replace(.Item(9, N).Value & "", "'", "''") & "'," &
                             " 'X', 0, 0, " & Val(.Item(8, N).Value) & ", " & NetSold & ", " & Math.Round(Val(.Item(8, N).Value) * NetSold, Users_Digits) & ", 0, 0, " & Change_To_String(True))
                             Else
                                 Data_Insert("Stock_G",
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', '" &
-                            Val(.Item(7, N).Value) & "'," & " '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(5, N).Value & "'" &
-                            ", '" & .Item(6, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', '" &
+                            Val(.Item(7, N).Value) & "'," & " '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(5, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(6, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
                             "'X', 0, 0, " & Val(.Item(9, N).Value) & ", " & NetSold & ", " & Math.Round(Val(.Item(9, N).Value) * NetSold, Users_Digits) & ", 0, 0, " & Change_To_String(True))
                             End If
 
@@ -214,20 +214,20 @@ Partial Public Class FrmVELLANO3
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', " &
-                            "'" & .Item(5, N).Value & "', '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(6, N).Value & "'" &
-                            ", '" & .Item(7, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & .Item(9, N).Value & "'," &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                            "'" & Replace(.Item(5, N).Value & "", "'", "''") & "', '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(6, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(7, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Replace(.Item(9, N).Value & "", "'", "''") & "'," &
                             " '', 0, 0, " & Val(.Item(8, N).Value) & ", " & Val(.Item(10, N).Value) & ", " & Val(.Item(11, N).Value) & ", 0, 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
                         Else
                             Data_Insert("Stock_G",
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', '" &
-                            Val(.Item(7, N).Value) & "'," & " '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(5, N).Value & "'" &
-                            ", '" & .Item(6, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', '" &
+                            Val(.Item(7, N).Value) & "'," & " '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(5, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(6, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
                             "'', 0, 0, " & Val(.Item(9, N).Value) & ", " & Val(.Item(10, N).Value) & ", " & Val(.Item(11, N).Value) & ", 0, 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
                         End If
                         DS.Tables("Stock_A").Clear()
@@ -245,21 +245,21 @@ Partial Public Class FrmVELLANO3
             With DG2
                 For N = 0 To .RowCount - 1
                     If .Item(2, N).Value <> "" Then
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, N).Value & "'", "Stock_A", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             DS.Tables("Stock_A").Clear()
-                            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, N).Value & "'", "Stock_V", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(.Item(0, N).Value & "", "'", "''") & "'", "Stock_V", DS)
                             If DS.Tables("Stock_V").Rows.Count = 0 Then
                                 SNSN = Read_SCode_Stock("Stock_V")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                                Data_UpDate("Stock_V", "[Code] = '" & SNSN & "', [Name] = '" & .Item(0, N).Value & "'", " Where [Number] = " & T_NumRec)
+                                Data_UpDate("Stock_V", "[Code] = '" & SNSN & "', [Name] = '" & Replace(.Item(0, N).Value & "", "'", "''") & "'", " Where [Number] = " & T_NumRec)
                             End If
                             DS.Tables("Stock_V").Clear()
-                            Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, N).Value & "'", "Stock_W", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "'", "Stock_W", DS)
                             If DS.Tables("Stock_W").Rows.Count = 0 Then
                                 SNSN = Read_SCode_Stock("Stock_W")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                                Data_UpDate("Stock_W", "[Code] = '" & SNSN & "', [Name] = '" & .Item(1, N).Value & "'", " Where [Number] = " & T_NumRec)
+                                Data_UpDate("Stock_W", "[Code] = '" & SNSN & "', [Name] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "'", " Where [Number] = " & T_NumRec)
                             Else
                                 SNSN = DS.Tables("Stock_W").Rows(0)("Code").ToString
                                 T_NumRec = DS.Tables("Stock_W").Rows(0)("Number").ToString
@@ -267,29 +267,29 @@ Partial Public Class FrmVELLANO3
                             DS.Tables("Stock_W").Clear()
                             tNumInv = Add_Rec_Empty(1, "Stock_A")
                             If Users_Check(11) = True Then
-                                Data_UpDate("Stock_A", "[Code] = '" & .Item(2, N).Value & "', " &
-                                                       "[NameA] = '" & .Item(3, N).Value & "', " &
-                                                       "[SGroup] = '" & .Item(1, N).Value & "', " &
-                                                       "[Mensure] = '" & .Item(6, N).Value & "', " &
-                                                       "[Color] = '" & .Item(7, N).Value & "', " &
+                                Data_UpDate("Stock_A", "[Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "', " &
+                                                       "[NameA] = '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                                                       "[SGroup] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                                                       "[Mensure] = '" & Replace(.Item(6, N).Value & "", "'", "''") & "', " &
+                                                       "[Color] = '" & Replace(.Item(7, N).Value & "", "'", "''") & "', " &
                                                        "[Money] = '" & Users_Money & "', " &
                                                        "[RMoney] = '" & Users_RmzMoney & "', " &
-                                                       "[Type1] = '" & .Item(9, N).Value & "', " &
-                                                       "[Serial1] = '" & .Item(4, N).Value & "'",
+                                                       "[Type1] = '" & Replace(.Item(9, N).Value & "", "'", "''") & "', " &
+                                                       "[Serial1] = '" & Replace(.Item(4, N).Value & "", "'", "''") & "'",
                                                        " Where [Number] = " & tNumInv)
                             Else
-                                Data_UpDate("Stock_A", "[Code] = '" & .Item(2, N).Value & "', " &
-                                                       "[NameA] = '" & .Item(3, N).Value & "', " &
-                                                       "[SGroup] = '" & .Item(1, N).Value & "', " &
-                                                       "[Mensure] = '" & .Item(5, N).Value & "', " &
-                                                       "[Color] = '" & .Item(6, N).Value & "', " &
+                                Data_UpDate("Stock_A", "[Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "', " &
+                                                       "[NameA] = '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                                                       "[SGroup] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                                                       "[Mensure] = '" & Replace(.Item(5, N).Value & "", "'", "''") & "', " &
+                                                       "[Color] = '" & Replace(.Item(6, N).Value & "", "'", "''") & "', " &
                                                        "[Money] = '" & Users_Money & "', " &
                                                        "[RMoney] = '" & Users_RmzMoney & "', " &
-                                                       "[Serial1] = '" & .Item(4, N).Value & "'",
+                                                       "[Serial1] = '" & Replace(.Item(4, N).Value & "", "'", "''") & "'",
                                                        " Where [Number] = " & tNumInv)
                             End If
 
-                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, N).Value & "'", "Stock_A", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "'", "Stock_A", DS)
                         End If
                         If .Item(13, N).Value = "" Then
                             SNSN = Format(SDate.Value, S_Date)
@@ -326,20 +326,20 @@ Partial Public Class FrmVELLANO3
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', " &
-                            "'" & .Item(5, N).Value & "', '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(6, N).Value & "'" &
-                            ", '" & .Item(7, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & .Item(9, N).Value & "'," &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                            "'" & Replace(.Item(5, N).Value & "", "'", "''") & "', '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(6, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(7, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Replace(.Item(9, N).Value & "", "'", "''") & "'," &
                             " '', 0, 1, " & Val(.Item(8, N).Value) & ", " & Val(.Item(10, N).Value) & ", " & Val(.Item(11, N).Value) & ", 0, 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
                         Else
                             Data_Insert("Stock_G",
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', '" &
-                            Val(.Item(7, N).Value) & "'," & " '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(5, N).Value & "'" &
-                            ", '" & .Item(6, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', '" &
+                            Val(.Item(7, N).Value) & "'," & " '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(5, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(6, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
                             "'', 0, 1, " & Val(.Item(9, N).Value) & ", " & Val(.Item(10, N).Value) & ", " & Val(.Item(11, N).Value) & ", 0, 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
                         End If
                         DS.Tables("Stock_A").Clear()
@@ -358,21 +358,21 @@ Partial Public Class FrmVELLANO3
             With DG3
                 For N = 0 To .RowCount - 1
                     If .Item(2, N).Value <> "" Then
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, N).Value & "'", "Stock_A", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             DS.Tables("Stock_A").Clear()
-                            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, N).Value & "'", "Stock_V", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(.Item(0, N).Value & "", "'", "''") & "'", "Stock_V", DS)
                             If DS.Tables("Stock_V").Rows.Count = 0 Then
                                 SNSN = Read_SCode_Stock("Stock_V")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                                Data_UpDate("Stock_V", "[Code] = '" & SNSN & "', [Name] = '" & .Item(0, N).Value & "'", " Where [Number] = " & T_NumRec)
+                                Data_UpDate("Stock_V", "[Code] = '" & SNSN & "', [Name] = '" & Replace(.Item(0, N).Value & "", "'", "''") & "'", " Where [Number] = " & T_NumRec)
                             End If
                             DS.Tables("Stock_V").Clear()
-                            Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, N).Value & "'", "Stock_W", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "'", "Stock_W", DS)
                             If DS.Tables("Stock_W").Rows.Count = 0 Then
                                 SNSN = Read_SCode_Stock("Stock_W")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                                Data_UpDate("Stock_W", "[Code] = '" & SNSN & "', [Name] = '" & .Item(1, N).Value & "'", " Where [Number] = " & T_NumRec)
+                                Data_UpDate("Stock_W", "[Code] = '" & SNSN & "', [Name] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "'", " Where [Number] = " & T_NumRec)
                             Else
                                 SNSN = DS.Tables("Stock_W").Rows(0)("Code").ToString
                                 T_NumRec = DS.Tables("Stock_W").Rows(0)("Number").ToString
@@ -380,29 +380,29 @@ Partial Public Class FrmVELLANO3
                             DS.Tables("Stock_W").Clear()
                             tNumInv = Add_Rec_Empty(1, "Stock_A")
                             If Users_Check(11) = True Then
-                                Data_UpDate("Stock_A", "[Code] = '" & .Item(2, N).Value & "', " &
-                                                       "[NameA] = '" & .Item(3, N).Value & "', " &
-                                                       "[SGroup] = '" & .Item(1, N).Value & "', " &
-                                                       "[Mensure] = '" & .Item(6, N).Value & "', " &
-                                                       "[Color] = '" & .Item(7, N).Value & "', " &
+                                Data_UpDate("Stock_A", "[Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "', " &
+                                                       "[NameA] = '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                                                       "[SGroup] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                                                       "[Mensure] = '" & Replace(.Item(6, N).Value & "", "'", "''") & "', " &
+                                                       "[Color] = '" & Replace(.Item(7, N).Value & "", "'", "''") & "', " &
                                                        "[Money] = '" & Users_Money & "', " &
                                                        "[RMoney] = '" & Users_RmzMoney & "', " &
-                                                       "[Type1] = '" & .Item(9, N).Value & "', " &
-                                                       "[Serial1] = '" & .Item(4, N).Value & "'",
+                                                       "[Type1] = '" & Replace(.Item(9, N).Value & "", "'", "''") & "', " &
+                                                       "[Serial1] = '" & Replace(.Item(4, N).Value & "", "'", "''") & "'",
                                                        " Where [Number] = " & tNumInv)
                             Else
-                                Data_UpDate("Stock_A", "[Code] = '" & .Item(2, N).Value & "', " &
-                                                       "[NameA] = '" & .Item(3, N).Value & "', " &
-                                                       "[SGroup] = '" & .Item(1, N).Value & "', " &
-                                                       "[Mensure] = '" & .Item(5, N).Value & "', " &
-                                                       "[Color] = '" & .Item(6, N).Value & "', " &
+                                Data_UpDate("Stock_A", "[Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "', " &
+                                                       "[NameA] = '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                                                       "[SGroup] = '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                                                       "[Mensure] = '" & Replace(.Item(5, N).Value & "", "'", "''") & "', " &
+                                                       "[Color] = '" & Replace(.Item(6, N).Value & "", "'", "''") & "', " &
                                                        "[Money] = '" & Users_Money & "', " &
                                                        "[RMoney] = '" & Users_RmzMoney & "', " &
-                                                       "[Serial1] = '" & .Item(4, N).Value & "'",
+                                                       "[Serial1] = '" & Replace(.Item(4, N).Value & "", "'", "''") & "'",
                                                        " Where [Number] = " & tNumInv)
                             End If
 
-                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, N).Value & "'", "Stock_A", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, N).Value & "", "'", "''") & "'", "Stock_A", DS)
                         End If
                         If .Item(13, N).Value = "" Then
                             SNSN = Format(SDate.Value, S_Date)
@@ -434,20 +434,20 @@ Partial Public Class FrmVELLANO3
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', " &
-                            "'" & .Item(5, N).Value & "', '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(6, N).Value & "'" &
-                            ", '" & .Item(7, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & .Item(9, N).Value & "'," &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', " &
+                            "'" & Replace(.Item(5, N).Value & "", "'", "''") & "', '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(6, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(7, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Replace(.Item(9, N).Value & "", "'", "''") & "'," &
                             " '', 0, 2, " & Val(.Item(8, N).Value) & ", " & Val(.Item(10, N).Value) & ", " & Val(.Item(11, N).Value) & ", " & DS.Tables("Stock_A").Rows(0)("NumType").ToString & ", 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
                         Else
                             Data_Insert("Stock_G",
                             "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note]," &
                             " [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total]," &
                             " [TVAT], [SolRet], [Gather]",
-                            "" & NumRec & ", " & NumP & ", '" & .Item(0, N).Value & "', '" & .Item(1, N).Value & "', " &
-                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, N).Value & "', '" & .Item(3, N).Value & "', '" &
-                            Val(.Item(7, N).Value) & "'," & " '" & .Item(4, N).Value & "', '" & .Item(12, N).Value & "', '" & .Item(5, N).Value & "'" &
-                            ", '" & .Item(6, N).Value & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
+                            "" & NumRec & ", " & NumP & ", '" & Replace(.Item(0, N).Value & "", "'", "''") & "', '" & Replace(.Item(1, N).Value & "", "'", "''") & "', " &
+                            DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & Replace(.Item(2, N).Value & "", "'", "''") & "', '" & Replace(.Item(3, N).Value & "", "'", "''") & "', '" &
+                            Val(.Item(7, N).Value) & "'," & " '" & Replace(.Item(4, N).Value & "", "'", "''") & "', '" & Replace(.Item(12, N).Value & "", "'", "''") & "', '" & Replace(.Item(5, N).Value & "", "'", "''") & "'" &
+                            ", '" & Replace(.Item(6, N).Value & "", "'", "''") & "', '" & SNSN & "', '" & SNSN1 & "', '" & Val(.Item(8, N).Value) & "', " &
                             "'', 0, 2, " & Val(.Item(9, N).Value) & ", " & Val(.Item(10, N).Value) & ", " & Val(.Item(11, N).Value) & ", 0, 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
                         End If
                         DS.Tables("Stock_A").Clear()
@@ -473,9 +473,9 @@ Partial Public Class FrmVELLANO3
             Total1.Text = Total3.Text
         End If
         Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 6, [Date] = '" & Format(SDate.Value, S_Date) & "', " &
-                    "[NumInv] = '" & NumInv.Text & "', [NoInvE] = '" & NoInv.Text & "', [NoInv] = '" & To_Arabic(NoInv.Text) & "', [Total] = " & Val(Total1.Text) & ", " &
-                    "[SolNet] = " & Val(Total2.Text) & ", [SolOther] = " & Val(SolOther.Text) & ", [TSaleE] = '" & TSale.Text & "', " &
-                    "[TSale] = '" & To_Arabic(TSale.Text) & "', [Note] = '" & Note.Text & "', " &
+                    "[NumInv] = '" & NumInv.Text.Replace("'", "''") & "', [NoInvE] = '" & NoInv.Text.Replace("'", "''") & "', [NoInv] = '" & To_Arabic(NoInv.Text).Replace("'", "''") & "', [Total] = " & Val(Total1.Text) & ", " &
+                    "[SolNet] = " & Val(Total2.Text) & ", [SolOther] = " & Val(SolOther.Text) & ", [TSaleE] = '" & TSale.Text.Replace("'", "''") & "', " &
+                    "[TSale] = '" & To_Arabic(TSale.Text).Replace("'", "''") & "', [Note] = '" & Note.Text.Replace("'", "''") & "', " &
                     "[CPay] = 0, [Money] = '" & Users_Money & "', [SolM] = " & Users_SolM & ", [Audit] = " & Change_To_String(Audit.Checked) & ", [SP] = " & Change_To_String(SP.Checked) & ", " &
                     "[Send] = " & Change_To_String(Send) & ", [SSend] = '" & SNSN & "', [Pay] = 'Valid', " &
                     "[SSendE] = '" & To_English(SNSN) & "', [UserName] = '" & Users_UserName & "', " &
