@@ -163,6 +163,7 @@ Partial Public Class FrmVELLANO41
                 ElseIf Col = 7 And Users_Check(11) = True Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
+                    ACombo1.Text = DG.Item(Col, Row).Value
                 ElseIf Col = 5 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Mensure")
                     Activation_Item(1)
@@ -170,7 +171,6 @@ Partial Public Class FrmVELLANO41
                 ElseIf Col = 6 And Users_Check(11) = False Then
                     Read_Text(ACombo1, "Stock_B", "Color")
                     Activation_Item(1)
-                    ACombo1.Text = DG.Item(Col, Row).Value
                     ACombo1.Text = DG.Item(Col, Row).Value
                 ElseIf Col = 9 And Users_Check(11) = True Then
                     Read_Type(ACombo1, DG.Item(2, Row).Value)
@@ -367,5 +367,6 @@ Partial Public Class FrmVELLANO41
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class
