@@ -9,9 +9,9 @@ Partial Public Class FrmVELLANO42
     End Function
 
     Private Sub SS_Save()
-        ' Any failing statement is skipped and execution continues with the next one, so a failed
-        ' insert or update does not stop the remaining rows or the header update.
-        On Error Resume Next
+        ' Any failing statement stops the save before the header update, and the error is shown
+        ' to the user.
+        On Error GoTo SaveFailed
 
         Me.Cursor = Cursors.WaitCursor
         ' NumP numbers the ledger lines of this document. Each saved grid row takes two numbers,
@@ -158,5 +158,9 @@ Partial Public Class FrmVELLANO42
         Majed()
         Me.Cursor = Cursors.Default
         Me.Text = NoInv & " Document / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveFailed:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 End Class
