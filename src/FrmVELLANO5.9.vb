@@ -2,9 +2,9 @@ Partial Public Class FrmVELLANO5
     Inherits System.Windows.Forms.Form
 
     Private Sub CmdInv_Click(sender As Object, e As EventArgs) Handles CmdInv.Click
-        ' With On Error Resume Next, any statement that fails is skipped and the procedure carries
-        ' on, so later steps can still run after an earlier insert or update has failed.
-        On Error Resume Next
+        ' Any statement that fails stops the procedure and jumps to the handler at the end, so
+        ' later steps do not run after an earlier insert or update has failed.
+        On Error GoTo CmdInv_Error
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
         ' Only a record whose CodeInv is 4 is converted. The update after the loop sets CodeInv to
         ' CodeBB (0 or 2), so the same record cannot pass this check again.
@@ -265,6 +265,12 @@ Partial Public Class FrmVELLANO5
             ' Any CodeInv other than 4 only disables the buttons, and nothing is written.
             DS.Clear() : CmdInv.Enabled = False : CmdSave.Enabled = False : New_Edit(17) = False
         End If
+
+        Exit Sub
+
+CmdInv_Error:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
     End Sub
 
