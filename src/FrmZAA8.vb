@@ -18,9 +18,9 @@ Public Class FrmZAA8
     End Function
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' Any statement that fails is skipped and the rest still run, so the success message and
-        ' Close are reached even if an update failed.
-        On Error Resume Next
+        ' A statement that fails stops the remaining updates and reports the error instead of the
+        ' success message.
+        On Error GoTo UpdateFailed
 
         If MsgBox(LMessage(35), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
 
@@ -62,6 +62,10 @@ Public Class FrmZAA8
             Me.Close()
         End If
 
+        Exit Sub
+UpdateFailed:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
