@@ -23,9 +23,9 @@ Public Class FrmZAE8
     End Sub
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' With Resume Next, a failed update does not stop the ones after it, and the success
-        ' message is still shown.
-        On Error Resume Next
+        ' A failed update stops the ones after it, and the error is shown instead of the success
+        ' message.
+        On Error GoTo UpdateFailed
         If MsgBox(LMessage(35), vbQuestion + vbYesNo, STitle) = vbYes Then
             Me.Cursor = Cursors.WaitCursor
 
@@ -85,6 +85,10 @@ Public Class FrmZAE8
             MessageBox.Show("The moving process was successful, Re-Order the arrangement", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()
         End If
+        Exit Sub
+UpdateFailed:
+        Me.Cursor = Cursors.Default
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
@@ -154,6 +158,7 @@ Public Class FrmZAE8
                 ' TextChanged, which fills the name and number.
                 F_Code.Text = ShowEmp.DG.Item(1, ShowEmp.DG.CurrentRow.Index).Value
             End If
+            ShowEmp.Dispose()
         End If
     End Sub
 
@@ -168,6 +173,7 @@ Public Class FrmZAE8
             If result = DialogResult.OK Or result = DialogResult.Yes Then
                 T_Code.Text = ShowEmp.DG.Item(1, ShowEmp.DG.CurrentRow.Index).Value
             End If
+            ShowEmp.Dispose()
         End If
     End Sub
 
