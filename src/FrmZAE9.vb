@@ -43,9 +43,7 @@ Public Class FrmZAE9
                 ' OK is enabled only once both codes have matched a Stock_A row with a nonzero
                 ' Number. Val gives 0 for a Number of "0" or non-numeric text, so such an item can
                 ' never be moved.
-                If TNumCode <> 0 Then
-                    CmdOk.Enabled = True
-                End If
+                CmdOk.Enabled = (FNumCode <> 0 And TNumCode <> 0)
             Else
                 F_Name.Text = ""
                 FNumCode = 0
@@ -71,9 +69,7 @@ Public Class FrmZAE9
                 ' Kept for CmdOk_Click, which writes the target's group into the moved Stock_G
                 ' rows.
                 SGroup = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
-                If FNumCode <> 0 Then
-                    CmdOk.Enabled = True
-                End If
+                CmdOk.Enabled = (FNumCode <> 0 And TNumCode <> 0)
             Else
                 T_Name.Text = ""
                 TNumCode = 0
@@ -101,6 +97,7 @@ Public Class FrmZAE9
                 ' chosen code.
                 F_Code.Text = X.DG.Item(1, X.DG.CurrentRow.Index).Value
             End If
+            X.Dispose()
         End If
     End Sub
 
@@ -115,6 +112,7 @@ Public Class FrmZAE9
             If N = Windows.Forms.DialogResult.OK Or N = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = X.DG.Item(1, X.DG.CurrentRow.Index).Value
             End If
+            X.Dispose()
         End If
     End Sub
 End Class
