@@ -98,7 +98,11 @@ Module Module2
                 If DS.Tables(STable).Rows.Count > 0 Then
                     DS.Clear()
                     Call Read_To_DataSet("SELECT * FROM [" & STable & "] Order By [Code] DESC", STable, DS)
-                    Read_SCode = DS.Tables(STable).Rows(0).Item("Code").ToString + 1
+                    Dim MaxCode As Double = 0
+                    For X As Integer = 0 To DS.Tables(STable).Rows.Count - 1
+                        If Val(DS.Tables(STable).Rows(X).Item("Code").ToString) > MaxCode Then MaxCode = Val(DS.Tables(STable).Rows(X).Item("Code").ToString)
+                    Next X
+                    Read_SCode = MaxCode + 1
                 End If
             Else
                 If xLang = 0 Then
