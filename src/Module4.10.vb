@@ -7,7 +7,7 @@ Partial Module Module4
     ''' plain counters and Rased change only when Send is True.
     ''' </summary>
     Public Sub Remove_Gather_Items(ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Total As Double, ByVal Gather As Boolean, ByVal Money As String, ByVal SolM As Double, ByVal NumInv As Integer, ByVal BPay As String)
-        On Error Resume Next
+        On Error GoTo Remove_Gather_Failed
         ' Doubling quotes keeps a code containing an apostrophe inside the SQL literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -89,6 +89,10 @@ Partial Module Module4
             UpDate_Stock_A_B(BCode, BPay, Stock, Mensure, SColor)
         End If
         ' DS is shared by the whole module and is cleared so the next call starts empty.
+        DS.Clear()
+        Exit Sub
+Remove_Gather_Failed:
+        ' Nothing is written once a step fails; only the shared DS is emptied.
         DS.Clear()
     End Sub
 
