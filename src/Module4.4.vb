@@ -4,11 +4,11 @@ Imports SALES.Module1
 Partial Module Module4
     ''' <summary>
     ''' Reverses one invoice line in the item totals and the per-store totals. Any runtime error is
-    ''' skipped and the next statement runs.
+    ''' passed to the caller after the shared DataSet is cleared.
     ''' </summary>
     Public Sub Remove_Items_Balance(ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal TTotal As Double, ByVal SolOther As Double, ByVal SolH As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Total As Double, ByVal SolRet As Double, ByVal NumInv As Integer, ByVal BPay As String)
-        On Error Resume Next
         Dim SNet As Double = 0
+        Try
         ' Single quotes in the code are doubled so the value stays inside the SQL string literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -173,7 +173,9 @@ Partial Module Module4
             ' recomputations.
             UpDate_Stock_A_B(BCode, BPay, Stock, Mensure, SColor)
         End If
+        Finally
         ' Clears every table in the shared DataSet, so the next call starts without stale rows.
         DS.Clear()
+        End Try
     End Sub
 End Module
