@@ -10,7 +10,7 @@ Partial Module Module4
     ''' Rased figures, while the U counters always change.
     ''' </summary>
     Public Sub Remove_Items_Gather(ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Total As Double, ByVal Gather As Boolean, ByVal NumInv As Integer, ByVal BPay As String)
-        On Error Resume Next
+        Try
         ' Quotes in the code are doubled so an apostrophe stays inside the SQL literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         ' An unknown item code changes nothing; only the shared DataSet is cleared.
@@ -155,7 +155,9 @@ Partial Module Module4
         End If
         ' DS is module-level and shared across calls, so it is emptied before the next item is
         ' read.
-        DS.Clear()
+        Finally
+            DS.Clear()
+        End Try
     End Sub
 
 End Module
