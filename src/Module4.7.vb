@@ -5,14 +5,17 @@ Imports System.Data.OleDb
 Partial Module Module4
 
     Public Sub Add_Balance_Items(ByVal CodeInv As Byte, ByVal R As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal UPrice As Double, ByVal Total As Double, ByVal Money As String, ByVal SolM As Double, ByVal NumInv As Integer, ByVal SDate As Date, ByVal BPay As String)
-        ' Any runtime error skips only the failing statement, so the remaining counters are still
-        ' updated and saved.
+        ' Any runtime error other than in the row-count check skips only the failing statement, so
+        ' the remaining counters are still updated and saved.
         On Error Resume Next
         Dim UPriceM As Double = 0
         ' Doubling single quotes keeps a code containing an apostrophe inside the SQL string
         ' literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
-        If DS.Tables("Stock_A").Rows.Count > 0 Then
+        On Error GoTo 0
+        Dim HasRows As Boolean = DS.Tables("Stock_A").Rows.Count > 0
+        On Error Resume Next
+        If HasRows Then
             Read_Stock_A()
             ' This starts equal to the invoice rate, so the ratio below is 1 when the item uses
             ' the invoice's own currency.
