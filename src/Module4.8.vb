@@ -10,8 +10,8 @@ Imports Microsoft.VisualBasic.Compatibility
 Imports Microsoft.VisualBasic.Compatibility.VB6
 Partial Module Module4
     Public Sub Remove_Balance_Items(ByVal CodeInv As Byte, ByVal TTotal2 As Double, ByVal SolOther As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Total As Double, ByVal Money As String, ByVal SolM As Double, ByVal NumInv As Integer, ByVal BPay As String)
-        ' Any statement that raises an error is skipped and execution continues with the next one.
-        On Error Resume Next
+        ' Any statement that raises an error stops the procedure and the error passes to the caller.
+        On Error GoTo 0
         Dim XXX As Double
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         ' If no item has this code, no balance is touched.
