@@ -13,9 +13,9 @@ Partial Module Module4
     ''' no ACC_A row.
     ''' </summary>
     Function Make_HR(ByVal Soler As Double, ByVal SolM As Double, ByVal Money As String, ByVal Cod As Boolean, ByVal SCode As String, ByVal NumRec As Integer, ByVal SDate As Date) As Double
-        ' Errors do not stop the walk, so an account can be left half updated while its parents
-        ' are still posted.
-        On Error Resume Next
+        ' An error stops the walk and is passed to the caller. Accounts already posted keep their
+        ' updates.
+        On Error GoTo Make_HR_Error
 
         Dim NewSol, MyDebit, MyCredit, MyRased, Solf As Double
         Dim SRased, SRasedE, MyCode As String
@@ -124,13 +124,17 @@ Partial Module Module4
                 Exit While
             End If
         End While
+        Exit Function
+Make_HR_Error:
+        DS.Clear()
+        Throw Err.GetException()
     End Function
     ''' <summary>
     ''' Adds or removes a payment on a document and converts Amount into the document's currency
     ''' first. SType 0 uses invoices, 1 and 3 use Stock_L, and 2 uses vouchers in ACC_K.
     ''' </summary>
     Sub Ins_To_Pay(ByVal Amount As Double, ByVal SType As Byte, ByVal NumDoc As Integer, ByVal Cod As Boolean, ByVal SolM As Double, ByVal NumRec As Integer, ByVal PDate As String, ByVal SCode As String, ByVal SName As String, ByVal NumCode As Integer)
-        On Error Resume Next
+        On Error GoTo Ins_To_Pay_Error
 
         ' A zero document number or a zero amount records nothing.
         If NumDoc <> 0 And Amount <> 0 Then 'تسجيل العملية
@@ -278,5 +282,9 @@ Partial Module Module4
             End If
             DS.Clear()
         End If
+        Exit Sub
+Ins_To_Pay_Error:
+        DS.Clear()
+        Throw Err.GetException()
     End Sub
 End Module
