@@ -71,6 +71,7 @@ Partial Module Module5
     ''' </summary>
     Private Sub Add_To_Temp2(ByVal X As Integer, ByVal S As String)
         On Error Resume Next
+        If S <> "Stock_D" OrElse Not DS.Tables.Contains(S) OrElse X < 0 OrElse X >= DS.Tables(S).Rows.Count Then Exit Sub
         TDataRc2.AddNew()
         Select Case S
             Case "Stock_D"
