@@ -2,9 +2,9 @@ Imports System.IO
 Partial Module Module5
 
     Sub BackUp_Database_Access()
-        ' Any runtime error from here on moves on to the next statement, so a failing step does
-        ' not stop the remaining tables, the cursor reset or the closing message.
-        On Error Resume Next
+        ' Any runtime error from here on jumps to BackupFailed, which resets the cursor, bar and
+        ' status text and reports the error instead of the closing message.
+        On Error GoTo BackupFailed
 
         FrmMain.SaveFileDialog1.Filter = "Microsoft Office Access Files (*.MDB) | *.MDB"
         ' Clearing the name first means a cancelled dialog leaves it empty, and the check below
@@ -510,6 +510,13 @@ Partial Module Module5
             MessageBox.Show(LMessage(12), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
+        Exit Sub
+BackupFailed:
+        If dbTemp.State = 1 Then dbTemp.Close()
+        FrmMain.Cursor = Cursors.Default
+        FrmMain.Bar1.Visible = False
+        FrmMain.SP7.Text = NameData
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
 
