@@ -2,8 +2,9 @@ Imports VB = Microsoft.VisualBasic
 Imports ADODB
 Partial Module Module5
     ''' <summary>
-    ''' Copies each selected ACC_D header, its ACC_E lines and its linked Stock_D rows. The three
-    ''' recordsets must already be open, and ACC_D must be loaded in DS.
+    ''' Copies each selected ACC_D header, its ACC_E lines and its linked Stock_D rows, and marks
+    ''' the header audited. The three recordsets must already be open, and ACC_D must be loaded
+    ''' in DS.
     ''' </summary>
     Private Sub Export_ACC_D()
         On Error Resume Next
@@ -26,6 +27,7 @@ Partial Module Module5
                 Add_To_Temp2(y, "Stock_D")
             Next
             DS.Tables("Stock_D").Clear()
+            Data_Execute("UPDATE [ACC_D] SET [Audit] = " & Change_To_String(True) & " WHERE [Number] = @P0", DS.Tables("ACC_D").Rows(i).Item("Number"))
 
             ' Value reaches Maximum on the last row, e.g. 40 rows end at 40.
             FrmMain.Bar1.Value = i + 1
@@ -40,8 +42,8 @@ Partial Module Module5
         DS.Clear()
     End Sub
     ''' <summary>
-    ''' Copies each selected Stock_F header, its Stock_G lines in Num order and its Stock_D rows. It
-    ''' has the same preconditions as Export_ACC_D.
+    ''' Copies each selected Stock_F header, its Stock_G lines in Num order and its Stock_D rows,
+    ''' and sets the header's CPay to -1. It has the same preconditions as Export_ACC_D.
     ''' </summary>
     Private Sub Export_Stock_F()
         On Error Resume Next
@@ -60,6 +62,7 @@ Partial Module Module5
                 Add_To_Temp2(y, "Stock_D")
             Next
             DS.Tables("Stock_D").Clear()
+            Data_Execute("UPDATE [Stock_F] SET [CPay] = -1 WHERE [Number] = @P0", DS.Tables("Stock_F").Rows(i).Item("Number"))
             FrmMain.Bar1.Value = i + 1
             Application.DoEvents()
         Next
@@ -95,7 +98,7 @@ Partial Module Module5
 
         ' Appends the extension when the name does not end in ".MDB", e.g. "C:\Out\Shop" becomes
         ' "C:\Out\Shop.MDB".
-        If Mid(FrmMain.SaveFileDialog1.FileName, Len(FrmMain.SaveFileDialog1.FileName) - 3, 4) <> ".MDB" Then
+        If UCase(Mid(FrmMain.SaveFileDialog1.FileName, Len(FrmMain.SaveFileDialog1.FileName) - 3, 4)) <> ".MDB" Then
             FrmMain.SaveFileDialog1.FileName = FrmMain.SaveFileDialog1.FileName & ".MDB"
         End If
         ' Deleting here lets the compaction below create the file fresh. Choosing an existing file
@@ -115,6 +118,11 @@ Partial Module Module5
         ' new file.
         If dbTemp.State = 1 Then dbTemp.Close()
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FrmMain.SaveFileDialog1.FileName)
+        If dbTemp.State <> 1 Then
+            FrmMain.Cursor = Cursors.Default
+            MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
 
         FrmMain.Bar1.Visible = True
         If Check1 = True Then
@@ -247,8 +255,8 @@ Partial Module Module5
             Open_Rec(dbTemp, TDataRc, "Select * From Stock_F")
             Open_Rec(dbTemp, TDataRc1, "Select * From Stock_G")
             Open_Rec(dbTemp, TDataRc2, "Select * From Stock_D")
-            ' Only rows with CPay other than -1 are read, and the update after the copy sets CPay
-            ' to -1. Each document therefore goes into one export file.
+            ' Only rows with CPay other than -1 are read, and Export_Stock_F sets CPay to -1 on each
+            ' row it copies. Each document therefore goes into one export file.
             Read_To_DataSet("SELECT * FROM [Stock_F] Where [CPay] <> -1 And ([CodeInv] = 0 Or [CodeInv] = 8) Order By [Date], [NumB]", "Stock_F", DS)
             ' Needs TDataRc, TDataRc1 and TDataRc2 opened on the target tables beforehand.
             ' Export_Stock_F closes all three and clears DS.
@@ -263,9 +271,6 @@ Partial Module Module5
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where ([Code] = 5 Or [Code] = 8) And [Audit] = False", "ACC_D", DS)
             End If
             Export_ACC_D()
-            ' The filter leaves out CPay, so rows already at -1 are just set to -1 again.
-            Data_UpDate("Stock_F", "[CPay] = -1", " Where [CodeInv] = 0 Or [CodeInv] = 8")
-            Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(True), " Where [Code] = 5 Or [Code] = 8")
         End If
 
         If Check4 = True Then
@@ -290,8 +295,6 @@ Partial Module Module5
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where ([NoInv] = 'إخراج' Or [NoInv] = 'مر.إخراج') And [Audit] = False", "ACC_D", DS)
             End If
             Export_ACC_D()
-            Data_UpDate("Stock_F", "[CPay] = -1", " Where [NoInv] = 'إخراج' Or [NoInv] = 'مر.إخراج'")
-            Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(True), " Where [NoInv] = 'إخراج' Or [NoInv] = 'مر.إخراج'")
         End If
 
         If Check5 = True Then
@@ -315,8 +318,6 @@ Partial Module Module5
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where [NoInv] = 'إدخال' And [Audit] = False", "ACC_D", DS)
             End If
             Export_ACC_D()
-            Data_UpDate("Stock_F", "[CPay] = -1", " Where [NoInv] = 'إدخال'")
-            Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(True), " Where [NoInv] = 'إدخال'")
         End If
 
         If Check6 = True Then
@@ -331,7 +332,6 @@ Partial Module Module5
             Read_To_DataSet("SELECT * FROM [Stock_F] Where [CPay] <> -1 And [CodeInv] = 7 Order By [Date], [NumB]", "Stock_F", DS)
             ' Transfers and assemblies have no ACC_D part, so only Stock_F is marked.
             Export_Stock_F()
-            Data_UpDate("Stock_F", "[CPay] = -1", " Where [CodeInv] = 7")
         End If
 
         If Check7 = True Then
@@ -345,7 +345,6 @@ Partial Module Module5
             Open_Rec(dbTemp, TDataRc2, "Select * From Stock_D")
             Read_To_DataSet("SELECT * FROM [Stock_F] Where [CPay] <> -1 And [CodeInv] = 6 Order By [Date], [NumB]", "Stock_F", DS)
             Export_Stock_F()
-            Data_UpDate("Stock_F", "[CPay] = -1", " Where [CodeInv] = 6")
         End If
 
         ' Either option exports the same receipt section, and it runs once even when both are set.
@@ -364,7 +363,6 @@ Partial Module Module5
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And [Audit] = False", "ACC_D", DS)
             End If
             Export_ACC_D()
-            Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(True), " Where [Code] = 2")
         End If
         ' Closes the export file before it is offered for e-mail, so the attachment is complete.
         dbTemp.Close()
