@@ -342,7 +342,7 @@ Module Module7
         '=================================================================================
         ' Delete Transfer  Items From StocksBalance  And accounts Balances..
         '=================================================================================
-        On Error Resume Next
+        On Error GoTo ErrHandler
         ' Numbers of zero or below mean there is no saved transfer, so nothing is read or deleted.
         If NumRec <= 0 Then Exit Sub 'If Not Available.
         '---------------------
@@ -374,6 +374,10 @@ Module Module7
         ' DS is shared by every routine in this module and is emptied so the next call starts with
         ' no leftover tables.
         DS.Clear()
+        Exit Sub
+ErrHandler:
+        DS.Clear()
+        Throw Err.GetException()
     End Sub
     ''' <summary>
     ''' Reverses every posted entry of the voucher and deletes its account and stock rows. Only
@@ -428,7 +432,7 @@ Module Module7
         '======================================================================
         ' Delete Invoice From StocksBalance  And Accounts Balances..
         '======================================================================
-        On Error Resume Next
+        On Error GoTo ErrHandler
         ' A missing invoice returns SolPay unchanged and leaves NumQ and ACC_D_NumB untouched.
         If NumRec <= 0 Then Return SolPay  'If Not Available.
         '----------------------
@@ -485,6 +489,7 @@ Module Module7
             Next
             DS.Tables("ACC_E").Clear()
         End If
+        On Error Resume Next
         ' With no ACC_D header the caller gets NumQ = 0. Otherwise the header's NumB is handed
         ' back through ACC_D_NumB.
         If DS.Tables("ACC_D").Rows.Count = 0 Then NumQ = 0 Else ACC_D_NumB = DS.Tables("ACC_D").Rows(0)("NumB").ToString
@@ -496,5 +501,8 @@ Module Module7
         ' Delete Account Transaction From Moving File
         Data_Delete("ACC_E", " Where [Number] = " & NumQ)
         Return SolPay
+ErrHandler:
+        DS.Clear()
+        Throw Err.GetException()
     End Function
 End Module
