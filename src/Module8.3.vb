@@ -2,9 +2,9 @@ Partial Module Module8
 
     Public Sub Remove_Items_Balance11(ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal TTotal As Double, ByVal SolOther As Double, ByVal SolH As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal Serial As Double, ByVal Qty As Double, ByVal Total As Double, ByVal SolRet As Double, ByVal NumInv As Integer, ByVal BPay As String)
 
-        ' A failing statement is skipped and the rest still runs, so later steps can use values an
-        ' earlier failed step never set.
-        On Error Resume Next
+        ' A failing statement stops the routine and the error is passed to the caller, so no
+        ' balance is changed with values a failed step never set.
+        On Error GoTo 0
         Dim Added As Double = 0
         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
