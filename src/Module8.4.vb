@@ -71,10 +71,10 @@ Partial Module Module8
                     Dim UPrice As Double = Get_Price(DS.Tables("Stock_A").Rows(0).Item("Code").ToString, "", DS.Tables("Stock_C").Rows(i).Item("TPrice").ToString, SolM, Money, False)
                     ' The component Qty and Type are both scaled by Serial. With Qty 2, Type 1 and
                     ' Serial 3, this gives NumOut1 6, NumOut2 3 and SolRet 2. A Type of 0 makes
-                    ' NumOut2 0, so SolRet is a Double division by zero.
+                    ' NumOut2 0, and then SolRet is set to 0 instead of a division.
                     Dim NumOut1 As Double = Math.Round(Val(DS.Tables("Stock_C").Rows(i).Item("Qty").ToString) * Serial, Users_Digits)
                     Dim NumOut2 As Double = Math.Round(Val(DS.Tables("Stock_C").Rows(i).Item("Type").ToString) * Serial, Users_Digits)
-                    Dim SolRet As Double = Math.Round(NumOut1 / NumOut2, Users_Digits)
+                    Dim SolRet As Double = If(NumOut2 <> 0, Math.Round(NumOut1 / NumOut2, Users_Digits), 0.0)
                     ' The total is in the invoice currency. MSolM converts it only when it is
                     ' added to Rased2 below.
                     Dim Total As Double = Math.Round(UPrice * NumOut1, Users_Digits)
