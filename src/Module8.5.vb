@@ -6,7 +6,7 @@ Partial Module Module8
     ''' subtract, and returns add back. Nothing happens when the code is not in Stock_A.
     ''' </summary>
     Public Sub Remove_Items_Gather11(ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal Serial As Double, ByVal Qty As Double, ByVal Total As Double, ByVal Gather As Boolean, ByVal NumInv As Integer, ByVal BPay As String)
-        On Error Resume Next
+        On Error GoTo Remove_Items_Fail
         ' Single quotes are doubled so a code containing an apostrophe stays inside the literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -111,6 +111,10 @@ Partial Module Module8
         End If
         ' Drops every table, so the next call reads fresh rows.
         DS.Clear()
+        Exit Sub
+Remove_Items_Fail:
+        DS.Clear()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
     ''' <summary>
     ''' Applies one invoice line to the item totals and the warehouse totals. CodeInv 1 adds on the
