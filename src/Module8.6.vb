@@ -14,8 +14,8 @@ Partial Module Module8
                                      ByVal SolM As Double, _
                                      ByVal NumInv As Integer, _
                                      ByVal BPay As String)
-        On Error Resume Next
         Dim TotSuoj As Double = 0
+        Try
         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
             Call Read_Stock_A()
@@ -91,8 +91,10 @@ Partial Module Module8
 
             Call UpDate_Stock_A_B(BCode, BPay, Stock, Mensure, SColor)
         End If
-        ' DS is shared by the module, so it is emptied for the next call.
-        DS.Clear()
+        Finally
+            ' DS is shared by the module, so it is emptied for the next call.
+            DS.Clear()
+        End Try
     End Sub
 
 End Module
