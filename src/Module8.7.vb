@@ -8,10 +8,9 @@ Partial Module Module8
     '«««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««««
     'Insert Collection
     Public Sub Add_Gather_Items11(ByVal NumRec As Integer, ByVal Send As Boolean, ByVal NumCode As Integer, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal Serial As Double, ByVal SType As Double, ByVal Qty As Double, ByVal Gather As Boolean, ByRef TTotal As Double, ByVal Ok As Boolean, ByVal Money As String, ByVal SolM As Double, ByVal SDate As Date, ByVal BPay As String)
-        ' Any runtime error moves on to the next statement, so a failed step leaves its variables
-        ' as they were and the rest still runs. For example, if NumCode has no Stock_A row,
-        ' ItemName$ stays empty.
-        On Error Resume Next
+        ' Any runtime error is passed to the caller, so no later step runs after a failed one.
+        ' If NumCode has no Stock_A row, ItemName$ stays empty.
+        On Error GoTo 0
         Dim ItemName$
         Dim NewQty As Double 'Stock_C Field
         Dim NewSerial As Double 'Stock_C Field
@@ -27,7 +26,7 @@ Partial Module Module8
         If Not Gather And Ok Then
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumCode, "Stock_A", DS)
             Call Read_To_DataSet("SELECT * FROM [Stock_C] Where [Number] = " & NumCode & " And [NumCode] <> 0", "Stock_C", DS)
-            ItemName$ = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
+            If DS.Tables("Stock_A").Rows.Count > 0 Then ItemName$ = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
             ' TTotal is ByRef. After this branch the caller holds the sum of all component line
             ' totals, priced at SolM in Money.
             TTotal = 0
@@ -107,7 +106,7 @@ Partial Module Module8
                 ' Both tables are emptied each pass so no earlier row sits ahead of the next
                 ' component's row 0.
                 DS.Tables("Stock_A").Clear()
-                DS.Tables("Stock_B").Clear()
+                If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
             Next
 
         ElseIf Not Gather And Not Ok Then
@@ -153,7 +152,7 @@ Partial Module Module8
                 Call UpDate_Stock_A_B(DS.Tables("Stock_A").Rows(0).Item("Code").ToString, BPay, Stock, Mensure, SColor)
             End If
             DS.Tables("Stock_A").Clear()
-            DS.Tables("Stock_B").Clear()
+            If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
         ElseIf Gather Then
             ' Books the item in with the caller's Qty and Serial, then updates the purchase cost
             ' statistics.
