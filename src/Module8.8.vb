@@ -124,7 +124,14 @@ Partial Module Module8
             End If
             Stock_B_UNumNow1 = Math.Round((Stock_B_UNumIn1 + Stock_B_UFNum1) - Stock_B_UNumOut1, Users_Digits)
             Stock_B_UNumNow2 = Math.Round((Stock_B_UNumIn2 + Stock_B_UFNum2) - Stock_B_UNumOut2, Users_Digits)
+            Err.Clear()
             UpDate_Stock_A_B(BCode, BPay, FStock, Mensure, SColor)
+            If Err.Number <> 0 Then
+                Dim FErr As Exception = Err.GetException()
+                DS.Clear()
+                On Error GoTo 0
+                Throw FErr
+            End If
 
             ' Open_Stock_B reloads the shared Stock_B_ values for the target store, so the source
             ' store's changes must be written by the update above before this call.
@@ -192,7 +199,14 @@ Partial Module Module8
             End If
             Stock_B_UNumNow1 = Math.Round((Stock_B_UNumIn1 + Stock_B_UFNum1) - Stock_B_UNumOut1, Users_Digits)
             Stock_B_UNumNow2 = Math.Round((Stock_B_UNumIn2 + Stock_B_UFNum2) - Stock_B_UNumOut2, Users_Digits)
+            Err.Clear()
             UpDate_Stock_A_B(BCode, BPay, FStock, Mensure, SColor)
+            If Err.Number <> 0 Then
+                Dim FErr As Exception = Err.GetException()
+                DS.Clear()
+                On Error GoTo 0
+                Throw FErr
+            End If
 
             ' As in Add_Moving_Items11, the source store must be saved before the target store is
             ' opened, since both use the same Stock_B_ values.
