@@ -157,7 +157,7 @@ Partial Module Module8
                 End If
                 If UPrice <> 0 Then
                     If UPrice >= NumT Then
-                        UPrice = UPrice \ NumT
+                        UPrice = Math.Floor(UPrice / NumT)
                         Update_Gift = False
                         If DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = G_Type1 Then
                             UPrice = Math.Round(UPrice * G_Qty - Qty1_B, Users_Digits)
@@ -175,7 +175,7 @@ Partial Module Module8
                 Else
                     If IncNumType <> 0 Then
                         If IncNumType >= NumT Then
-                            IncNumType = IncNumType \ NumT
+                            IncNumType = Math.Floor(IncNumType / NumT)
                             Update_Gift = False
                             If DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = G_Type1 Then
                                 UPrice = Math.Round(IncNumType * G_Qty - Qty1_B, Users_Digits)
