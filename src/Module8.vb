@@ -8,9 +8,9 @@ Partial Module Module8
     ''' module-level variables and DS, which must be filled for this item before the call.
     ''' </summary>
     Private Sub UpDate_Stock_A_B(ByVal BCode As String, ByVal BPay As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String)
-        ' Any runtime error is skipped and the next statement runs, so Stock_B is still written
-        ' even if the Stock_A step fails.
-        On Error Resume Next
+        ' Any runtime error stops the routine and is passed to the caller, so Stock_B is not
+        ' written after a failed step.
+        On Error GoTo 0
 
         Dim UpDate_Data As String = "Stock_A"
         Dim UpDate_SubWhere As String = "[SolRet] = " & Stock_A_SolRet & ", [FNum1] = " & Stock_A_FNum1 & ", " & _
