@@ -12,11 +12,11 @@ Public Class OptionsA
                 TDate.Value = Days_In_Month(CardG_Date1) & "/" & t_NumInv & "/" & CardG_Date1.Year
             Else
                 ' Week mode. The start is the first day of the year plus t_NumInv - 1 weeks. FDate
-                ' is one day after that and TDate six days after FDate, so the span is seven days.
-                ' With t_NumInv = 1 this gives day 2 through day 8 of the year.
+                ' is that day and TDate six days after FDate, so the span is seven days.
+                ' With t_NumInv = 1 this gives day 1 through day 7 of the year.
                 CardG_Date1 = "01/01/" & CardG_Date1.Year
                 CardG_Date1 = DateAdd(DateInterval.WeekOfYear, t_NumInv - 1, CardG_Date1)
-                FDate.Value = DateAdd("D", 1, CardG_Date1)
+                FDate.Value = CardG_Date1
                 TDate.Value = DateAdd("D", 6, FDate.Value)
             End If
             Me.Text = "حدد الفترة الزمنية ..."
@@ -79,8 +79,8 @@ Public Class OptionsA
     End Sub
 
     Private Sub BtnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOK.Click
-        ' Errors are skipped from here on, so a failed query still ends in OK.
-        On Error Resume Next
+        ' An error shows its message and leaves the dialog open.
+        On Error GoTo ChqErr
         If Me.Tag = 1 Then
             SStock = SStock2.Text
         ElseIf Me.Tag = 2 Then
@@ -112,6 +112,9 @@ Public Class OptionsA
         End If
         Me.DialogResult = DialogResult.OK
         Me.Close()
+        Exit Sub
+ChqErr:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancel.Click
