@@ -14,11 +14,11 @@ Public Class OptionsE
                 TDate.Value = CStr(Days_In_Month(CardG_Date1)) & "/" & t_NumInv & "/" & CardG_Date1.Year
             Else
                 CardG_Date1 = CDate("01/01/" & CardG_Date1.Year)
-                ' Week mode: Jan 1 plus (t_NumInv - 1) weeks, then FDate is the next day and TDate
-                ' six days later. Example: t_NumInv = 2 gives Jan 8, so the range is Jan 9 to Jan
-                ' 15.
+                ' Week mode: Jan 1 plus (t_NumInv - 1) weeks, then FDate is that day and TDate
+                ' six days later. Example: t_NumInv = 2 gives Jan 8, so the range is Jan 8 to Jan
+                ' 14.
                 CardG_Date1 = DateAdd(DateInterval.WeekOfYear, t_NumInv - 1, CardG_Date1)
-                FDate.Value = DateAdd("D", 1, CardG_Date1)
+                FDate.Value = CardG_Date1
                 TDate.Value = DateAdd("D", 6, FDate.Value)
             End If
             Me.Text = "Select The Time Period ..."
@@ -81,8 +81,8 @@ Public Class OptionsE
         Me.AcceptButton = BtnOK
     End Sub
     Private Sub BtnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnOK.Click
-        ' Any error, such as a failed query, moves on to the next statement instead of stopping.
-        On Error Resume Next
+        ' Any error, such as a failed query, shows its message and leaves the dialog open.
+        On Error GoTo ErrHandler
         If Me.Tag = 1 Then
             SStock = SStock2.Text
         ElseIf Me.Tag = 2 Then
@@ -120,6 +120,9 @@ Public Class OptionsE
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
+        Exit Sub
+ErrHandler:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub BtnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnCancel.Click
