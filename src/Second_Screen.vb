@@ -120,7 +120,7 @@ Public Class Second_Screen
             If Img < EachFileInMydirectory.Length Then
                 Img = Img + 1
             Else
-                Img = 0
+                Img = 1
             End If
             Timer1.Interval = 60000
             ' The first tick comes after the designer's 1000 ms; from then on each image stays up
