@@ -230,6 +230,7 @@ Partial Public Class FrmVELLANO41
             ElseIf Col = 11 And TextValue <> "" And TextValue.IndexOf("*") <> -1 And Val(.Item(8, Row).Value) = 0 And Users_Check(11) = True Then
                 .Item(Col, Row).Value = TextValue
                 .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), Users_Digits)
+                Call Sum_Qty(8, Row)
             Else
                 ' Every other column takes the typed text unchecked.
                 .Item(Col, Row).Value = TextValue
