@@ -223,6 +223,7 @@ Partial Public Class FrmQUABELIX41
                 ' Remove keeps the text after the first "*", so "2*3*4" gives 2 × Val("3*4") = 2 ×
                 ' 3 = 6.
                 .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), Users_Digits)
+                Call Sum_Qty(8, Row)
             Else
                 .Item(Col, Row).Value = TextValue
             End If
