@@ -220,6 +220,7 @@ Partial Public Class FrmQUABELIX42
             ElseIf Col = 9 And TextValue <> "" And Not TextValue.IndexOf("*") = -1 And Val(.Item(7, Row).Value) = 0 And Users_Check(11) Then
                 .Item(Col, Row).Value = TextValue
                 .Item(7, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), Users_Digits)
+                Call Sum_Qty(7, Row)
             Else
                 ' Every other column and case stores the text as typed, with no lookup.
                 .Item(Col, Row).Value = TextValue
