@@ -3,7 +3,7 @@ Partial Public Class FrmQUABELIX42
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Cursor = Cursors.WaitCursor
         NumP = 1
         RemoveTransferItemsBalance(NumRec)
@@ -65,6 +65,10 @@ Partial Public Class FrmQUABELIX42
         Call Majed()
         Cursor = Cursors.Default
         Me.Text = "مذكرة " & NoInv & " / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description)
     End Sub
 
     Private Function SqlStr(ByVal V As Object) As String
