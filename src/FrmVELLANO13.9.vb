@@ -332,6 +332,7 @@ Partial Public Class FrmVELLANO13
                 f.Tag = "CodeR"
                 i = f.ShowDialog(Me)
                 If i = 1 Or i = 6 Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+                f.Dispose()
             End If
             SendKeys.Send("{TAB}")
         ElseIf (e.KeyCode = Keys.F4 Or e.KeyCode = Keys.Enter And NumCode = 0) And Users_EmpChk(11) Then
@@ -340,6 +341,7 @@ Partial Public Class FrmVELLANO13
             tName = SName.Text
             i = f.ShowDialog(Me)
             If i = 1 Or i = 6 Then SCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            f.Dispose()
         End If
     End Sub
 
@@ -353,6 +355,7 @@ Partial Public Class FrmVELLANO13
             tName = Customer.Text
             i = f.ShowDialog(Me)
             If i = 1 Or i = 6 Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            f.Dispose()
         End If
     End Sub
 
@@ -367,6 +370,7 @@ Partial Public Class FrmVELLANO13
             tName = Customer.Text
             i = f.ShowDialog(Me)
             If i = 1 Or i = 6 Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            f.Dispose()
         End If
     End Sub
 
