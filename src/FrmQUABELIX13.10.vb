@@ -311,6 +311,7 @@ Partial Public Class FrmQUABELIX13
                 TFrm.Tag = "CodeR"
                 i = TFrm.ShowDialog(Me)
                 If i = 1 Or i = 6 Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+                TFrm.Dispose()
             End If
             SendKeys.Send("{TAB}")
         ElseIf (e.KeyCode = Keys.F4 Or (e.KeyCode = Keys.Enter And NumCode = 0)) And Users_EmpChk(11) Then
@@ -319,6 +320,7 @@ Partial Public Class FrmQUABELIX13
             tName = SName.Text
             i = TFrm.ShowDialog(Me)
             If i = 1 Or i = 6 Then SCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            TFrm.Dispose()
         End If
     End Sub
 
@@ -332,6 +334,7 @@ Partial Public Class FrmQUABELIX13
             tName = Customer.Text
             i = TFrm.ShowDialog(Me)
             If i = 1 Or i = 6 Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            TFrm.Dispose()
         End If
     End Sub
 
@@ -345,6 +348,7 @@ Partial Public Class FrmQUABELIX13
             tName = Customer.Text
             i = TFrm.ShowDialog(Me)
             If i = 1 Or i = 6 Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            TFrm.Dispose()
         End If
     End Sub
 
