@@ -391,7 +391,7 @@ Partial Public Class FrmVELLANO14
             Exit Sub
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("Enter entry note no. ...", STitle, SFind)
-            If Not CDbl(SFind) = 0 Then
+            If SFind <> "" Then
                 If DatabaseType = 0 Then
                     ' Only invoices of this form's type (NoInv) match, and the first match is
                     ' taken. The three branches issue the same query, each on its own database
@@ -451,6 +451,7 @@ Partial Public Class FrmVELLANO14
             If i = 1 Or i = 6 Then
                 SCode.Text = oForm.DG.Item(1, oForm.DG.CurrentRow.Index).Value
             End If
+            oForm.Dispose()
         End If
     End Sub
 End Class
