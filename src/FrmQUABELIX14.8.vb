@@ -453,6 +453,7 @@ Partial Public Class FrmQUABELIX14
                 ' Column 1 of the chosen row is the code, and setting it runs the customer lookup.
                 SCode.Text = FrmALA1.DG.Item(1, FrmALA1.DG.CurrentRow.Index).Value
             End If
+            FrmALA1.Dispose()
         End If
     End Sub
 
