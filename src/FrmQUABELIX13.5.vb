@@ -132,7 +132,7 @@ Partial Public Class FrmQUABELIX13
             If Not Audit.Checked Then
                 .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
             Else
-                .Item(1, 1).Value = Math.Round(Val(Total.Text) + MVAT + Val(SolOther.Text), Users_Digits)
+                .Item(1, 1).Value = Math.Round(Val(Total.Text) + If(DG.Columns(11).Visible, 0, MVAT) + Val(SolOther.Text), Users_Digits)
             End If
             ' When CH is False, an account the user already chose in rows 1, 2, 4 and 6 is kept,
             ' and only empty cells take the default. CH True resets all of them.
@@ -204,8 +204,8 @@ Partial Public Class FrmQUABELIX13
                 .Item(2, 6).Value = Users_Code12
                 .Item(3, 6).Value = Users_Name12
             End If
-            ' The VAT row carries MVAT only while grid column 11 is visible. Rows 0 and 1 include
-            ' MVAT whenever Audit is checked.
+            ' The VAT row carries MVAT only while grid column 11 is visible. Row 0 includes MVAT
+            ' whenever Audit is checked, and row 1 when the VAT row does not.
             If DG.Columns(11).Visible = True Then
                 .Item(0, 6).Value = ""
                 .Item(1, 6).Value = MVAT
