@@ -188,8 +188,8 @@ Partial Public Class FrmQUABELIX13
                             "[UPrice], " &
                             "[Money], [SolM], " &
                             "[Type]", _
-                                  NumRec & ", '" & SCode.Text & "', '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " &
-                                  Val(.Item(12, y).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & Replace(CStr(.Item(9, y).Value), "'", "''") & "'"
+                                  NumRec & ", '" & Replace(SCode.Text, "'", "''") & "', '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " &
+                                  Val(.Item(12, y).Value) & ", '" & Replace(SMoney.Text, "'", "''") & "', " & Val(SolM.Text) & ", '" & Replace(CStr(.Item(9, y).Value), "'", "''") & "'"
                             )
                         End If
                     Else
@@ -218,8 +218,8 @@ Partial Public Class FrmQUABELIX13
                             "[UPrice], " &
                             "[Money], [SolM], " &
                             "[Type]", _
-                                  NumRec & ", '" & SCode.Text & "', '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " &
-                                  Val(.Item(12, y).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0).Item("Type1").ToString & "'"
+                                  NumRec & ", '" & Replace(SCode.Text, "'", "''") & "', '" & Replace(CStr(.Item(2, y).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " &
+                                  Val(.Item(12, y).Value) & ", '" & Replace(SMoney.Text, "'", "''") & "', " & Val(SolM.Text) & ", '" & Replace(DS.Tables("Stock_A").Rows(0).Item("Type1").ToString, "'", "''") & "'"
                             )
                         End If
                     End If
