@@ -2,6 +2,7 @@ Partial Public Class FrmQUABELIX13
     Inherits System.Windows.Forms.Form
 
     Private Sub MoveFirst_Click(sender As System.Object, e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Text follows the selection, so the record number must be read after SelectedIndex is
