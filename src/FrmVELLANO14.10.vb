@@ -143,6 +143,7 @@ Partial Public Class FrmVELLANO14
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0 : ShowPosition()
         ' Text follows the new SelectedIndex, so the index must be set before NumRec is read.
         NumRec = Id_Number.Text : Fill_Card(True)
