@@ -133,6 +133,7 @@ Partial Public Class FrmQUABELIX14
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' The selected item's text is converted to the Integer record number.
