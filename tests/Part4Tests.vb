@@ -197,6 +197,21 @@ Public Class Part4Tests
         Flow(If(Lang = 0, New FrmSAA14, CType(New FrmSAE14, Form)), "NumIn1", 1, "2101")
     End Sub
 
+    ''' <summary>An English goods-in note whose item name holds an apostrophe is saved with its line.</summary>
+    <Fact>
+    Public Sub GoodsInNote_Apostrophe_IsSaved()
+        Fixture("GoodsInNote_Apostrophe_IsSaved") : xLang = 1
+        Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
+        Dim L As New FrmSAE14
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "2101"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Click(F, "CmdSave")
+        F.Close() : L.Close()
+        Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub ReturnOutNote(ByVal Lang As Byte)
         Fixture("p4_i15_" & Lang) : xLang = Lang
