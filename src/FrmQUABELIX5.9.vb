@@ -3,7 +3,9 @@ Partial Public Class FrmQUABELIX5
     Inherits System.Windows.Forms.Form
 
     Private Sub CmdInv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdInv.Click
-        On Error Resume Next
+        ' Any statement that fails stops the procedure and jumps to the handler at the end, so
+        ' later steps do not run after an earlier insert or update has failed.
+        On Error GoTo CmdInv_Error
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
         If DS.Tables("Stock_F").Rows(0).Item("CodeInv").ToString = 4 Then
             DS.Clear()
@@ -201,6 +203,13 @@ Partial Public Class FrmQUABELIX5
             CmdSave.Enabled = False
             New_Edit(17) = False
         End If
+
+        Exit Sub
+
+CmdInv_Error:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+
     End Sub
 
     ''' <summary>
