@@ -241,7 +241,9 @@ Partial Public Class FrmVELLANO5
         If e.KeyCode = Keys.F4 Then
             ' SFind is shared with the F11 grid search, so the number typed here also becomes the
             ' next search text.
-            SFind = InputBox("Enter order no. ...", STitle, SFind)
+            Dim SNo As String = InputBox("Enter order no. ...", STitle, SFind)
+            If SNo = "" Then Exit Sub
+            SFind = SNo
             If SFind = 0 Then Exit Sub
             If DatabaseType = DBType.SqlServer Then
                 ' The match is limited to entries whose NoInvE equals this form's NoInv.
@@ -293,6 +295,7 @@ Partial Public Class FrmVELLANO5
             tCode = SCode.Text : tName = SName.Text
             i = frmU.ShowDialog(Me)
             If i = DialogResult.OK Or i = DialogResult.Yes Then SCode.Text = frmU.DG.Item(1, frmU.DG.CurrentRow.Index).Value
+            frmU.Dispose()
         End If
 
     End Sub
@@ -308,6 +311,7 @@ Partial Public Class FrmVELLANO5
                 tCode = SCode.Text : frmU.Tag = "CodeR"
                 i = frmU.ShowDialog(Me)
                 If i = DialogResult.OK Or i = DialogResult.Yes Then CCode.Text = frmU.DG.Item(1, frmU.DG.CurrentRow.Index).Value
+                frmU.Dispose()
             End If
             SendKeys.Send("{TAB}") : Exit Sub
         End If
@@ -319,6 +323,7 @@ Partial Public Class FrmVELLANO5
             tCode = SCode.Text : tName = SName.Text
             i = frmU.ShowDialog(Me)
             If i = DialogResult.OK Or i = DialogResult.Yes Then SCode.Text = frmU.DG.Item(1, frmU.DG.CurrentRow.Index).Value
+            frmU.Dispose()
         End If
     End Sub
 
@@ -330,6 +335,7 @@ Partial Public Class FrmVELLANO5
             tCode = CCode.Text : tName = Customer.Text
             i = frmU.ShowDialog(Me)
             If i = DialogResult.OK Or i = DialogResult.Yes Then CCode.Text = frmU.DG.Item(1, frmU.DG.CurrentRow.Index).Value
+            frmU.Dispose()
         End If
 
     End Sub
@@ -343,6 +349,7 @@ Partial Public Class FrmVELLANO5
             tCode = CCode.Text : tName = Customer.Text
             i = frmU.ShowDialog(Me)
             If i = DialogResult.OK Or i = DialogResult.Yes Then CCode.Text = frmU.DG.Item(1, frmU.DG.CurrentRow.Index).Value
+            frmU.Dispose()
         End If
 
     End Sub
