@@ -225,10 +225,11 @@ Partial Public Class FrmQUABELIX5
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 Then
             ' The value entered is also kept in SFind for the F11 grid search.
-            SFind = InputBox("... أدخل رقم الطلب", STitle, SFind)
+            Dim SNo As String = InputBox("... أدخل رقم الطلب", STitle, SFind)
             ' A cancelled or empty input box returns "", which compares equal to Nothing, so no
             ' search runs.
-            If SFind = Nothing Then Exit Sub
+            If SNo = Nothing Then Exit Sub
+            SFind = SNo
             If DatabaseType = 0 Then
                 ' The order is matched by its number within the current document type (NoInv).
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & Replace(NoInv, "'", "''") & "'"
@@ -283,6 +284,7 @@ Partial Public Class FrmQUABELIX5
             ' The chosen code is read from column 1 of the picker's current row. Assigning it to
             ' SCode starts the account lookup.
             If i = System.Windows.Forms.DialogResult.OK Or i = System.Windows.Forms.DialogResult.Yes Then SCode.Text = M.DG(1, M.DG.CurrentRow.Index).Value
+            M.Dispose()
         End If
     End Sub
 
@@ -296,6 +298,7 @@ Partial Public Class FrmQUABELIX5
                 tCode = SCode.Text : M.Tag = "CodeR"
                 i = M.ShowDialog(Me)
                 If i = System.Windows.Forms.DialogResult.OK Or i = System.Windows.Forms.DialogResult.Yes Then CCode.Text = M.DG(1, M.DG.CurrentRow.Index).Value
+                M.Dispose()
             End If
             SendKeys.Send("{TAB}")
         ElseIf (e.KeyCode = Keys.F4 Or (e.KeyCode = Keys.Enter And NumCode = 0)) And Users_EmpChk(11) = True Then
@@ -303,6 +306,7 @@ Partial Public Class FrmQUABELIX5
             tCode = SCode.Text : tName = SName.Text
             i = M.ShowDialog(Me)
             If i = System.Windows.Forms.DialogResult.OK Or i = System.Windows.Forms.DialogResult.Yes Then SCode.Text = M.DG(1, M.DG.CurrentRow.Index).Value
+            M.Dispose()
         End If
     End Sub
 
@@ -315,6 +319,7 @@ Partial Public Class FrmQUABELIX5
             tCode = CCode.Text : tName = Customer.Text
             i = M.ShowDialog(Me)
             If i = System.Windows.Forms.DialogResult.OK Or i = System.Windows.Forms.DialogResult.Yes Then CCode.Text = M.DG(1, M.DG.CurrentRow.Index).Value
+            M.Dispose()
         End If
     End Sub
 
@@ -327,6 +332,7 @@ Partial Public Class FrmQUABELIX5
             tCode = CCode.Text : tName = Customer.Text
             i = M.ShowDialog(Me)
             If i = System.Windows.Forms.DialogResult.OK Or i = System.Windows.Forms.DialogResult.Yes Then CCode.Text = M.DG(1, M.DG.CurrentRow.Index).Value
+            M.Dispose()
         End If
     End Sub
     Private Sub PayTime_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PayTime.KeyDown
