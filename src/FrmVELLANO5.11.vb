@@ -352,6 +352,7 @@ Partial Public Class FrmVELLANO5
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0 : ShowPosition()
         NumRec = Id_Number.Text : Fill_Card(True)
     End Sub
@@ -372,6 +373,7 @@ Partial Public Class FrmVELLANO5
     End Sub
 
     Private Sub MoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveLast.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1 : ShowPosition()
         NumRec = Id_Number.Text : Fill_Card(True)
     End Sub
