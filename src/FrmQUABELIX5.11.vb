@@ -409,6 +409,7 @@ Partial Public Class FrmQUABELIX5
     End Sub
 
     Private Sub MoveFirst_Click(sender As System.Object, e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' ListBox.Text is the selected record number, converted here to Integer.
@@ -435,6 +436,7 @@ Partial Public Class FrmQUABELIX5
     End Sub
 
     Private Sub MoveLast_Click(sender As System.Object, e As System.EventArgs) Handles MoveLast.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1
         ShowPosition()
         NumRec = Id_Number.Text
