@@ -181,6 +181,7 @@ Proxima:
         Dim i As Integer
         On Error Resume Next
         If MsgBox(LMessage(22), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) <> MsgBoxResult.Yes Then Exit Sub
+        If Val(SolM.Text) = 0 Or MSolM = 0 Then Exit Sub
         With DG
             For i = 0 To .RowCount - 1
                 If Users_Check(33) = True Then
