@@ -166,6 +166,7 @@ Partial Public Class FrmQUABELIX5
     Private Sub CmdCMoney_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCMoney.Click
         On Error Resume Next
         If MsgBox(LMessage(22), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
+            If Val(SolM.Text) = 0 Or MSolM = 0 Then Exit Sub
             Dim i As Integer
             With DG
                 For i = 0 To .RowCount - 1
