@@ -627,6 +627,21 @@ Public Class Part4Tests
         F.Close() : L.Close()
     End Sub
 
+    ''' <summary>Converting a sales order's prices to a blank rate keeps them: 10, not infinite or 0.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub SalesOrder_ConvertingToABlankRate_KeepsThePrices(ByVal Lang As Byte)
+        Fixture("i5_rate_" & Lang) : xLang = Lang
+        Dim L As FrmSList = If(Lang = 0, New FrmSAA5, CType(New FrmSAE5, FrmSList))
+        L.Show()
+        L.P(0).PerformClick()
+        Dim F As Form = Opened()
+        Type(F, 2, 0, "I1") : Type(F, 12, 0, "10")
+        Ctl(F, "SolM").Text = ""
+        Click(F, "CmdCMoney", "Yes")
+        Assert.Equal(10.0, Val(CType(Member(F, "DG"), DataGridView)(12, 0).Value))
+        F.Close() : L.Close()
+    End Sub
+
     ''' <summary>
     ''' The price list (F4 on a line's price) of an item in a currency whose rate is 1500 times the
     ''' document's, either way round of option 33, shows its consumer price 3000 converted: 2, not 0.
