@@ -27,7 +27,9 @@ Partial Public Class FrmQUABELIX3
             TSale.Text = Users_PurPrice
         End If
 
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0)("NumB").ToString()
             CPay = DS.Tables("Stock_F").Rows(0)("CPay").ToString()
