@@ -262,6 +262,7 @@ Public Class Part4Tests
     <Theory, InlineData(0), InlineData(1)>
     Public Sub AssemblyVoucher(ByVal Lang As Byte)
         Fixture("p4_i3_" & Lang) : xLang = Lang
+        Data_Execute("UPDATE [Stock_A] SET [NameA] = @P0 WHERE [Code] = 'I1'", "Ali's item")      ' a name with a quote
         Dim L As FrmSList = If(Lang = 0, New FrmSAA3, CType(New FrmSAE3, FrmSList))
         L.Show()
         L.P(0).PerformClick()
@@ -272,6 +273,7 @@ Public Class Part4Tests
         F.Close() : L.P(4).PerformClick()
         Assert.Equal(1, L.DG.RowCount)
         Assert.Equal(1.0, CDbl(Scalar("SELECT [NumOut1] FROM [Stock_A] WHERE [Code] = 'I2'")))
+        Assert.Equal(2L, CLng(Scalar("SELECT COUNT(*) FROM [Stock_G]")))
         Assert.Equal(2.0, CDbl(Scalar("SELECT [NumIn1] FROM [Stock_A] WHERE [Code] = 'I1'")))
         L.P(1).PerformClick()
         F = Opened()
