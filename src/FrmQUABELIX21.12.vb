@@ -78,6 +78,7 @@ Partial Public Class FrmQUABELIX21
                 End If
                 DS1.Clear()
             End If
+            frm.Dispose()
         End If
     End Sub
     '///////////////////////////////////////////////////////
