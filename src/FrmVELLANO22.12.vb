@@ -97,6 +97,7 @@ Partial Public Class FrmVELLANO22
                     End If
                     dds.Clear()
                 End If
+                F.Dispose()
             End If
         End If
     End Sub
