@@ -102,6 +102,7 @@ Partial Public Class FrmQUABELIX22
                 End If
                 DS1.Clear()
             End If
+            FRM.Dispose()
         End If
     End Sub
 
