@@ -176,9 +176,9 @@ Partial Public Class FrmQUABELIX21
                 If z.Label2.Text = "" Then SolH.Text = Val(z.Text1.Text) Else SolH.Text = -Val(z.Text1.Text)
             Else
                 If z.Label2.Text = "" Then Discount = Val(z.Text1.Text) Else Discount = -Val(z.Text1.Text)
-                ' A zero percentage leaves SolH unchanged. Example: Total 250 and 10% give 25,
+                ' A zero percentage sets SolH to 0. Example: Total 250 and 10% give 25,
                 ' rounded to Users_Digits places.
-                If Discount <> 0 Then SolH.Text = Math.Round(Val(Total.Text) * Discount / 100, Users_Digits)
+                If Discount <> 0 Then SolH.Text = Math.Round(Val(Total.Text) * Discount / 100, Users_Digits) Else SolH.Text = 0
             End If
         End If
         BBarCode.Focus()
