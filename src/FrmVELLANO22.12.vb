@@ -468,8 +468,8 @@ Partial Public Class FrmVELLANO22
                 End If
                 ' The amount is rounded to Users_Digits, with Total 250 and Discount 10 giving 25.
                 ' Math.Round rounds a midpoint to even, so Total 12.5 at 1% with 2 digits gives
-                ' 0.12. A zero percentage leaves SolH as it was.
-                If Discount <> 0 Then SolH.Text = Math.Round(Val(Total.Text) * Discount / 100, Users_Digits)
+                ' 0.12. A zero percentage sets SolH to 0.
+                If Discount <> 0 Then SolH.Text = Math.Round(Val(Total.Text) * Discount / 100, Users_Digits) Else SolH.Text = 0
             End If
         End If
         BBarCode.Focus()
