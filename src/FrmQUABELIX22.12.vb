@@ -428,8 +428,8 @@ Partial Public Class FrmQUABELIX22
             Else
                 If FRM.Label2.Text = "" Then Discount = Val(FRM.Text1.Text) Else Discount = -Val(FRM.Text1.Text)
                 ' The discount is a percentage of Total, rounded to Users_Digits. For example,
-                ' Total 250 at 10 gives 25. A zero percentage leaves SolH unchanged.
-                If Not Discount = 0 Then SolH.Text = Round(Val(Total.Text) * Discount / 100, Users_Digits)
+                ' Total 250 at 10 gives 25. A zero percentage sets SolH to 0.
+                If Not Discount = 0 Then SolH.Text = Round(Val(Total.Text) * Discount / 100, Users_Digits) Else SolH.Text = 0
             End If
         End If
         BBarCode.Focus()
