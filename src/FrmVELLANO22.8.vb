@@ -110,6 +110,7 @@ Partial Public Class FrmVELLANO22
                             Maden += (Val(DG2.Item(0, I).Value) * A)
                             Daen += (Val(DG2.Item(1, I).Value) * A)
                         Else
+                            If A = 0 Then A = Val(SolM.Text)
                             Maden += (Val(DG2.Item(0, I).Value) / A)
                             Daen += (Val(DG2.Item(1, I).Value) / A)
                         End If
