@@ -91,6 +91,7 @@ Partial Public Class FrmQUABELIX22
                             DG2.Item(8, I).Value = RMoney.Text
                         Else
                             Cash = Val(DG2.Item(7, I).Value)
+                            If Cash = 0 And Not Users_Check(33) Then Cash = Val(SolM.Text)
                         End If
                         ' The flag sets the rate direction. Rows are converted with their own rate
                         ' and then brought back with SolM: debit 300 at rate 3 with SolM 1 gives
