@@ -138,6 +138,7 @@ Partial Public Class FrmVELLANO21
                 Call SS_Save()
             End If
             Call Open_Pole()
+            FrmSEE2.Dispose()
         ElseIf Ok = True And Send = True And PayE = "Credit" Then
             Dim FrmSEE5 As New FrmSEE5
             tColor = SolNet.Text
@@ -170,6 +171,7 @@ Partial Public Class FrmVELLANO21
                 Call SS_Save()
             End If
             Call Open_Pole()
+            FrmSEE5.Dispose()
         ElseIf Ok = True And Send = True And PayE = "Debit" Then
             Dim FrmSEE6 As New FrmSEE6
             tColor = SolNet.Text
@@ -262,6 +264,7 @@ Partial Public Class FrmVELLANO21
                 Call SS_Save()
             End If
             Call Open_Pole()
+            FrmSEE6.Dispose()
         End If
         BBarCode.Focus()
     End Sub
