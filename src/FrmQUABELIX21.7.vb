@@ -182,6 +182,7 @@ Partial Public Class FrmQUABELIX21
             End If
 
             Call Open_Pole()
+            FrmSEA21.Dispose()
 
         ElseIf Ok And Send And PayE = "Credit" Then
             Dim FrmSEA51 As New FrmSEA5
@@ -231,6 +232,7 @@ Partial Public Class FrmQUABELIX21
             End If
 
             Call Open_Pole()
+            FrmSEA51.Dispose()
 
         ElseIf Ok And Send And PayE = "Debit" Then
 
@@ -359,6 +361,7 @@ Partial Public Class FrmQUABELIX21
             End If
 
             Call Open_Pole()
+            FrmSEA61.Dispose()
 
         End If
 
