@@ -134,6 +134,7 @@ S_Save_End:
                 Send = False : Ok = False : SS_Save()
             End If
             Open_Pole()
+            SEA2.Dispose()
         ElseIf Ok = True And Send = True And PayE = "Credit" Then
             Dim SEA5 As New FrmSEA5
             tColor = SolNet.Text : Close_Pole()
@@ -159,6 +160,7 @@ S_Save_End:
                 Send = False : Ok = False : SS_Save()
             End If
             Open_Pole()
+            SEA5.Dispose()
         ElseIf Ok = True And Send = True And PayE = "Debit" Then
             Dim SEA6 As New FrmSEA6
             tColor = SolNet.Text : Close_Pole()
@@ -218,6 +220,7 @@ S_Save_End:
                 Ins_To_Flex2() : Send = False : Ok = False : SS_Save()
             End If
             Open_Pole()
+            SEA6.Dispose()
         End If
         BBarCode.Focus()
     End Sub
