@@ -467,7 +467,7 @@ Partial Public Class FrmVELLANO21
     End Sub
     ''' <summary>
     ''' Sets Ok to True when NumInv is unused or belongs to the record being edited (NumRec). It
-    ''' sets Ok to False when another record already holds it. Only the first matching row is read.
+    ''' sets Ok to False when another record already holds it, or when the query fails. Every matching row is read.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
@@ -497,6 +497,9 @@ Partial Public Class FrmVELLANO21
             ElseIf GDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
+            Do While Ok AndAlso GDR.Read()
+                If GDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             GDR.Close()
 
         ElseIf DatabaseType = 1 Then
@@ -521,6 +524,9 @@ Partial Public Class FrmVELLANO21
             ElseIf AccessDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
+            Do While Ok AndAlso AccessDR.Read()
+                If AccessDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             AccessDR.Close()
 
         ElseIf DatabaseType = 2 Then
@@ -543,8 +549,12 @@ Partial Public Class FrmVELLANO21
             ElseIf MyDR.Item("Number") <> NumRec Then
                 Ok = False
             End If
+            Do While Ok AndAlso MyDR.Read()
+                If MyDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
