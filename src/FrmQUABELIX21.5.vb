@@ -451,7 +451,7 @@ Partial Public Class FrmQUABELIX21
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             GDR = GSQLCmd.ExecuteReader
-            ' Only the first returned row is compared with NumRec. HasRows answers regardless of
+            ' Every returned row is compared with NumRec. HasRows answers regardless of
             ' whether Read found a row.
             GDR.Read()
             Ok = False
@@ -464,6 +464,9 @@ Partial Public Class FrmQUABELIX21
                     Ok = False
                 End If
             End If
+            Do While Ok AndAlso GDR.Read()
+                If GDR("Number") <> NumRec Then Ok = False
+            Loop
             GDR.Close()
             ' Parameters are cleared after closing the reader because the shared command is reused
             ' elsewhere.
@@ -490,6 +493,9 @@ Partial Public Class FrmQUABELIX21
                     Ok = False
                 End If
             End If
+            Do While Ok AndAlso AccessDR.Read()
+                If AccessDR("Number") <> NumRec Then Ok = False
+            Loop
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -512,8 +518,12 @@ Partial Public Class FrmQUABELIX21
                     Ok = False
                 End If
             End If
+            Do While Ok AndAlso MyDR.Read()
+                If MyDR("Number") <> NumRec Then Ok = False
+            Loop
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class
