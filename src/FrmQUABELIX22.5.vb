@@ -176,7 +176,7 @@ Partial Public Class FrmQUABELIX22
             If GDR.HasRows = False Then
                 Ok = Not GDR.HasRows
             Else
-                ' Only the first returned row is compared with NumRec.
+                ' Every returned row is compared with NumRec.
                 If GDR.Item("Number") = NumRec Then
                     Ok = (GDR.Item("Number") = NumRec)
                 ElseIf GDR.Item("Number") <> NumRec Then
@@ -184,6 +184,9 @@ Partial Public Class FrmQUABELIX22
                 End If
             End If
 
+            Do While Ok AndAlso GDR.Read()
+                If GDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
@@ -213,6 +216,9 @@ Partial Public Class FrmQUABELIX22
                 End If
             End If
 
+            Do While Ok AndAlso AccessDR.Read()
+                If AccessDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
@@ -240,9 +246,13 @@ Partial Public Class FrmQUABELIX22
                 End If
             End If
 
+            Do While Ok AndAlso MyDR.Read()
+                If MyDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
