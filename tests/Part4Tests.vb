@@ -306,6 +306,8 @@ Public Class Part4Tests
         For Each Code As String In {"I1", "I1", "I2"}
             Ctl(F, "BBarCode").Text = Code
         Next
+        Answer("5", "OK") : Call_(F, "Label20_Click", Ctl(F, "Label20"), EventArgs.Empty)
+        Answer("C", "%", "0", "OK") : Call_(F, "Label20_Click", Ctl(F, "Label20"), EventArgs.Empty)      ' 0 % clears the discount
         Click(F, "CmdCash", "Yes", If(Lang = 0, "طباعة", "Print"))
         F.Close() : List(L, 4)
         Assert.Equal(1, CType(Member(L, "DG"), DataGridView).RowCount)
