@@ -17,7 +17,7 @@ Partial Public Class FrmQUABELIX11
             ' for it. An unknown name leaves the cell unchanged.
             If Col = 0 And TextValue <> "" Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_V", DS)
-                If DS.Tables("Stock_V").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_V") AndAlso DS.Tables("Stock_V").Rows.Count > 0 Then
                     .Item(0, Row).Value = TextValue
                     If Users_Check(11) = True Then
                         If Users_CheckL(16) Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(6, Row).Value, .Item(7, Row).Value, .Item(9, Row).Value, Pay.Text)
@@ -30,13 +30,13 @@ Partial Public Class FrmQUABELIX11
                 DS.Clear()
             ElseIf Col = 1 And TextValue <> "" And .Item(2, Row).Value = "" Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_W", DS)
-                If DS.Tables("Stock_W").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_W") AndAlso DS.Tables("Stock_W").Rows.Count > 0 Then
                     .Item(1, Row).Value = TextValue
                 End If
                 DS.Clear()
             ElseIf Col = 1 And TextValue <> "" And .Item(2, Row).Value <> "" Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                 End If
                 DS.Clear()
@@ -44,7 +44,7 @@ Partial Public Class FrmQUABELIX11
                 ' The partial match can return several items, and only a single match fills the
                 ' line. Zero or several matches send the typed text to Activation_FrmAL6 instead.
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] like '%" & Replace(TextValue, "'", "''") & "%'" & SSP(1), "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     ' The user's default warehouse is applied only when the line has none.
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
@@ -99,7 +99,7 @@ Partial Public Class FrmQUABELIX11
                 ' The text is matched against both the Arabic and the English name. Exactly one
                 ' match is required, as with the code search.
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where ([NameA] like '%" & Replace(TextValue, "'", "''") & "%' Or [NameE] like '%" & Replace(TextValue, "'", "''") & "%')" & SSP(1), "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 1 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
@@ -147,9 +147,9 @@ Partial Public Class FrmQUABELIX11
                 ' Stock_C Type of "1" makes Type2 the unit when the typed text matches neither
                 ' serial.
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where ([Serial1] = '" & Replace(TextValue, "'", "''") & "' Or [Serial2] = '" & Replace(TextValue, "'", "''") & "')" & SSP(1), "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count = 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count = 0 Then
                     Call Read_To_DataSet("SELECT * FROM [Stock_C] Where [Color] = '" & Replace(TextValue, "'", "''") & "'", "Stock_C", DS)
-                    If DS.Tables("Stock_C").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_C") AndAlso DS.Tables("Stock_C").Rows.Count > 0 Then
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DS.Tables("Stock_C").Rows(0)("Code").ToString, "'", "''") & "'" & SSP(1), "Stock_A", DS)
                         If DS.Tables("Stock_C").Rows(0)("Type").ToString = "1" Then
                             _Def = False
@@ -158,7 +158,7 @@ Partial Public Class FrmQUABELIX11
                 End If
                 ' Any number of matches is accepted here and the first row is used, unlike the
                 ' code and name branches, which need exactly one match.
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
@@ -212,7 +212,7 @@ Partial Public Class FrmQUABELIX11
                 Call Read_To_DataSet("SELECT * FROM [Stock_G] Where [Serial] like '%" & Replace(TextValue, "'", "''") & "%'", "Stock_G", DS)
                 ' Only an exact single Stock_G match fills the line. This branch exists only in
                 ' the Users_Check(11) layout; otherwise column 5 text is written as typed.
-                If DS.Tables("Stock_G").Rows.Count = 1 Then
+                If DS.Tables.Contains("Stock_G") AndAlso DS.Tables("Stock_G").Rows.Count = 1 Then
                     If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Users_Stock
                     .Item(1, Row).Value = DS.Tables("Stock_G").Rows(0)("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_G").Rows(0)("Code").ToString
@@ -229,7 +229,7 @@ Partial Public Class FrmQUABELIX11
                     ' Stock_G. If that Code is missing there, those cells keep their old values,
                     ' but price and balance are still refreshed.
                     Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                    If DS.Tables("Stock_A").Rows.Count > 0 Then
+                    If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                         .Item(10, Row).Value = DS.Tables("Stock_A").Rows(0)("NH").ToString
                         If Users_ACC_T_VAT <> 0 Then .Item(11, Row).Value = Users_ACC_T_VAT Else .Item(11, Row).Value = DS.Tables("Stock_A").Rows(0)("VAT").ToString
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
@@ -242,7 +242,7 @@ Partial Public Class FrmQUABELIX11
                 DS.Clear()
             ElseIf Col = 9 And TextValue <> "" And .Item(2, Row).Value <> "" And Users_Check(11) = True Then
                 Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
-                If DS.Tables("Stock_A").Rows.Count > 0 Then
+                If DS.Tables.Contains("Stock_A") AndAlso DS.Tables("Stock_A").Rows.Count > 0 Then
                     ' A typed unit is accepted only if it equals Type1 or Type2; anything else
                     ' resets the cell to the DefType default.
                     If TextValue = DS.Tables("Stock_A").Rows(0)("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
