@@ -189,6 +189,7 @@ Partial Public Class FrmQUABELIX11
                                     Price2 = SolM.Text : DG2.Item(8, x).Value = Me.RMoney.Text
                                 Else
                                     Price2 = Val(DG2.Item(7, x).Value)
+                                    If Price2 = 0 Then Price2 = Val(SolM.Text)
                                 End If
                                 If Users_Check(33) = True Then
                                     ' With right 33, each row is multiplied by its rate and the
