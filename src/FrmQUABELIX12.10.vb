@@ -241,7 +241,7 @@ Partial Public Class FrmQUABELIX12
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("... أدخل رقم الفاتورة", STitle, SFind)
-            If SFind = 0 Then Exit Sub
+            If SFind = "" Then Exit Sub
             If DatabaseType = 0 Then
                 ' Only the first matching row is used. NoInv limits the match to this invoice
                 ' type.
