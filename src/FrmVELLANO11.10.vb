@@ -217,7 +217,7 @@ Partial Public Class FrmVELLANO11
         ElseIf e.KeyCode = Keys.F4 Then
             ' The entered invoice number also becomes the F11 find text.
             SFind = InputBox("Enter invoice no. ...", STitle, SFind)
-            If SFind = 0 Then Exit Sub
+            If SFind = "" Then Exit Sub
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInvE] = @NoInvE"
                 GSQLCmd.Parameters.Clear()
