@@ -242,7 +242,7 @@ ExitFor1:
         ElseIf e.KeyCode = Keys.F4 Then
             ' The number entered stays in SFind, which F11 also uses as the grid search text.
             SFind = InputBox("... أدخل رقم الفاتورة", STitle, SFind)
-            If SFind = 0 Then Exit Sub
+            If SFind = "" Then Exit Sub
             ' DatabaseType picks the back end: 0 uses GSQLCmd with bracketed names, 1 uses
             ' AccessCmd, and 2 uses MySQL without brackets.
             If DatabaseType = 0 Then
