@@ -296,6 +296,7 @@ Partial Public Class FrmQUABELIX12
             ' 1 and 6 are DialogResult OK and Yes. Column 1 of the picker's current row holds the
             ' code.
             If i = 1 Or i = 6 Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            F.Dispose()
         End If
     End Sub
 
