@@ -311,7 +311,9 @@ Partial Public Class FrmVELLANO12
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = SDate.Value
                     Else
-                        TDate.Value = DG.Item(Col, Row).Value
+                        Dim D As Date
+                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
+                        TDate.Value = D
                     End If
                 Else
                     Activation_Item(2) : Text1.Text = DG.Item(Col, Row).Value
@@ -355,7 +357,9 @@ Partial Public Class FrmVELLANO12
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = SDate.Value
                     Else
-                        TDate.Value = DG.Item(Col, Row).Value
+                        Dim D As Date
+                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
+                        TDate.Value = D
                     End If
                 Else
                     Activation_Item(2) : Text1.Text = ""
