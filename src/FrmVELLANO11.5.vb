@@ -60,7 +60,9 @@ Partial Public Class FrmVELLANO11
                         ' An empty date cell starts from the invoice date in SDate.
                         TDate.Value = SDate.Value
                     Else
-                        TDate.Value = DG.Item(Col, Row).Value
+                        Dim D As Date
+                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
+                        TDate.Value = D
                     End If
 
                 Else
@@ -128,7 +130,9 @@ Partial Public Class FrmVELLANO11
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = SDate.Value
                     Else
-                        TDate.Value = DG.Item(Col, Row).Value
+                        Dim D As Date
+                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
+                        TDate.Value = D
                     End If
 
                 Else
