@@ -150,6 +150,22 @@ Public Class Part4Tests
         Flow(If(Lang = 0, New FrmSAA12, CType(New FrmSAE12, Form)), "NumOut1", -1)
     End Sub
 
+    ''' <summary>An English sales return whose note and item name hold an apostrophe is saved with its note and its line.</summary>
+    <Fact>
+    Public Sub SalesReturn_Apostrophe_IsSaved()
+        Fixture("i12_quote") : xLang = 1
+        Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
+        Dim L As New FrmSAE12
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = "1101" : Ctl(F, "Note").Text = "it's"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Click(F, "CmdSave")
+        F.Close() : L.Close()
+        Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_F]")))
+        Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub DeliveryNote(ByVal Lang As Byte)
         Fixture("p4_i13_" & Lang) : xLang = Lang
