@@ -11,6 +11,7 @@ Partial Public Class FrmVELLANO12
         If NumCode = 0 Then
             MsgBox("You cannot save, without the customer entry", MsgBoxStyle.Exclamation, STitle)
             Ok = False : SCode.Focus()
+            Call Close_Net()
             Exit Sub
         End If
         If Not Trim(NumInv.Text) = "" Then
@@ -21,6 +22,7 @@ Partial Public Class FrmVELLANO12
                 MsgBox("Invoice number entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
                 Call Read_NumB_Stock_F("0", NumB, NumInv.Text)
                 NumInv.Focus() : Ok = False
+                Call Close_Net()
                 Exit Sub
             End If
         Else
@@ -42,7 +44,7 @@ Partial Public Class FrmVELLANO12
         If Ok Then
             If Users_Check(15) Then
                 Ok = Is_Paid(NoInv, SCode.Text)
-                If Not Ok Then Exit Sub
+                If Not Ok Then Call Close_Net() : Exit Sub
             End If
             Call SS_Save()
             Call Majed()
