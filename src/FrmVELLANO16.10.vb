@@ -29,7 +29,7 @@ Partial Public Class FrmVELLANO16
             End If
             If OptionsE.DialogResult = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
             If MsgBox(LMessage(22), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.No Then Exit Sub
-            If NoInv = "Purchase Quote" And OptionsA.RadioButton9.Checked = True Then
+            If NoInv = "Purchase Quote" And OptionsE.RadioButton9.Checked = True Then
                 NoInv = "Purchase Order"
                 Call S_Save(True)
                 Exit Sub

@@ -41,7 +41,7 @@ Partial Public Class FrmVELLANO5
 
             ' This option saves the quote as a draft order and stops, without numbering or
             ' posting.
-            If NoInv = "Quote" And OptionsA.RadioButton7.Checked = True Then
+            If NoInv = "Quote" And OptionsE.RadioButton7.Checked = True Then
                 NoInv = "Draft Order"
                 S_Save(True)
                 Exit Sub
