@@ -60,7 +60,9 @@ Public Class FrmANA1
 
         ' When no row has this Number, as with NumRec 0 for a new card, the Else branch generates
         ' a fresh code.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM ACC_A Where [Number] = " & NumRec, "ACC_A", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_A").Rows.Count > 0 Then
 
             LCode = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
