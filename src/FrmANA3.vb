@@ -44,7 +44,9 @@ Public Class FrmANA3
         A_Times.Text = "" : A_LastDate.Text = ""
         A_UserName.Text = "" : A_Note.Text = ""
 
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM ACC_B Where [Number] = " & NumRec, "ACC_B", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_B").Rows.Count > 0 Then
 
             ' Mos 1 selects Option1 and any other value selects Option2. This matches S_Save,
