@@ -334,7 +334,9 @@ Partial Public Class FrmANA6
         ' the previous item's picture.
         Picx1.ImageLocation = ""
         Picx1.Refresh()
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumRec, "Stock_A", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_A").Rows.Count > 0 Then
             ' The L-prefixed variables hold the values as read from the table, kept apart from the
             ' editable boxes. On a new card they keep the cleared values set above.
