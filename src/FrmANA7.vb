@@ -17,7 +17,9 @@ Public Class FrmANA7
         CCode.Text = ""
         LastDate.Value = Now.Date
         Note.Text = ""
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Emp_A] Where [Number] = " & NumRec, "Emp_A", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Emp_A").Rows.Count > 0 Then
             LCode = DS.Tables("Emp_A").Rows(0)("CCode").ToString
             CCode.Text = DS.Tables("Emp_A").Rows(0)("CCode").ToString
