@@ -34,7 +34,9 @@ Public Class FrmANE1
         SCode.Text = "" : SName.Text = "" : LCode = "" : Addr1.Text = "" : Addr2.Text = ""
         Addr3.Text = "" : Addr6.Text = "" : Fax.Text = "" : Phone1.Text = "" : Phone2.Text = ""
         Phone3.Text = "" : Note.Text = "" : Maden.Text = 0 : SRasedE.Text = "" : Daen.Text = 0 : Rased.Text = 0 : NameKhE.Text = "" : LName = ""
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM ACC_A Where [Number] = " & NumRec, "ACC_A", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_A").Rows.Count > 0 Then
             LCode = DS.Tables("ACC_A").Rows(0).Item("Code").ToString : LName = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
             SName.Text = DS.Tables("ACC_A").Rows(0).Item("Name").ToString : SCode.Text = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
