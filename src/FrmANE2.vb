@@ -64,7 +64,9 @@ Public Class FrmANE2
         NameKhE.Text = ""
         LName = ""
         ' NumRec = 0 matches no row, so the Else branch runs and a new code is generated.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM ACC_A Where [Number] = " & NumRec, "ACC_A", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_A").Rows.Count > 0 Then
             LCode = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
             LName = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
