@@ -30,7 +30,9 @@ Public Class FrmANE3
         A_SDate.Text = "" : A_Times.Text = "" : A_LastDate.Text = ""
         A_UserName.Text = "" : A_Note.Text = ""
 
+        Err.Clear()
         Call Read_To_DataSet("SELECT * FROM ACC_B Where " & "[Number] = " & NumRec, "ACC_B", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_B").Rows.Count > 0 Then
             If DS.Tables("ACC_B").Rows(0)("Mos").ToString = 1 Then
                 Option1.Checked = True
