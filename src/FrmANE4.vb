@@ -25,8 +25,10 @@ Public Class FrmANE4
 
         Me.Text = SCard & SNew
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec : GDR = GSQLCmd.ExecuteReader : GDR.Read()
+            If Err.Number <> 0 Then SCode.Text = "" : Me.Text = SCard : Exit Sub
 
             If GDR.HasRows = True Then
                 LCode = GDR.Item("Code") : LName = GDR.Item("Name")
@@ -46,6 +48,7 @@ Public Class FrmANE4
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+            If Err.Number <> 0 Then SCode.Text = "" : Me.Text = SCard : Exit Sub
 
             If AccessDR.HasRows = True Then
                 LCode = AccessDR.Item("Code") : LName = AccessDR.Item("Name")
@@ -63,6 +66,7 @@ Public Class FrmANE4
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_W Where Number = " & NumRec : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+            If Err.Number <> 0 Then SCode.Text = "" : Me.Text = SCard : Exit Sub
 
             If MyDR.HasRows = True Then
                 LCode = MyDR.Item("Code") : LName = MyDR.Item("Name")
