@@ -217,7 +217,9 @@ Partial Public Class FrmANE6
         ' These values from the stored record are held apart from the editable boxes, so later
         ' code can compare them with the edited values.
         LCode = "" : LNameA = "" : LGroup = "" : LType1 = "" : LType2 = "" : LRased1 = 0 : LPurF22 = 0 : Picx1.ImageLocation = "" : Picx1.Refresh()
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumRec, "Stock_A", DS)
+        If Err.Number <> 0 Then Exit Sub
 
         ' No row means a new product. The title then shows New, and a code is generated from the
         ' group in SGroup.
