@@ -19,7 +19,9 @@ Public Class FrmANE7
         Me.CCode.Text = ""
         Me.LastDate.Value = Now.Date
         Note.Text = ""
+        Err.Clear()
         Call Read_To_DataSet("SELECT * FROM [Emp_A] Where [Number] = " & NumRec, "Emp_A", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Emp_A").Rows.Count > 0 Then
             LCode = DS.Tables("Emp_A").Rows(0).Item("CCode").ToString
             Me.CCode.Text = DS.Tables("Emp_A").Rows(0).Item("CCode").ToString
