@@ -26,7 +26,9 @@ Public Class FrmBNA7
         PDate.Value = CDate(FDate.Value & " 8:0") : RDate.Value = CDate(FDate.Value & " 8:0")
         UserName.Text = "" : FDate.Value = Now.Date : Code1.Text = "" : Name1.Text = "" : NumCode1 = 0
         STime.Text = "" : NumDoc.Text = "" : Amount.Text = "" : NoInv.Text = "" : Note.Text = "" : SPay = "" : SPayE = ""
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM ACC_K Where [Number] = " & NumRec, "ACC_K", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_K").Rows.Count > 0 Then
             SPay = DS.Tables("ACC_K").Rows(0).Item("SPay").ToString
             SPayE = DS.Tables("ACC_K").Rows(0).Item("SPayE").ToString
