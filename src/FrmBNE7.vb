@@ -15,7 +15,9 @@ Public Class FrmBNE7
 
         Code1.Text = "" : Name1.Text = "" : NumCode1 = Nothing : STime.Text = "" : NumDoc.Text = "" : Amount.Text = "" : NoInv.Text = "" : Note.Text = "" : SPay = "" : SPayE = ""
 
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM ACC_K Where [Number] = " & NumRec, "ACC_K", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_K").Rows.Count > 0 Then
             SPay = DS.Tables("ACC_K").Rows(0)("SPay").ToString
             SPayE = DS.Tables("ACC_K").Rows(0)("SPayE").ToString
