@@ -50,7 +50,9 @@ Public Class FrmQNA1
 
         Amount.Text = 0
         '============================================== (Make query,fill the dataset)
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [ACC_D_E] Where [Number] = " & NumRec, "ACC_D_E", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_D_E").Rows.Count > 0 Then    '============= (There's Older)
 
             CodeD = DS.Tables("ACC_D_E").Rows(0).Item("CodeD").ToString
