@@ -114,7 +114,9 @@ Public Class FrmQNA2
         SP.Checked = False
         NameD = ""
 
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [ACC_D_E] Where [Number] = " & NumRec, "ACC_D_E", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_D_E").Rows.Count > 0 Then
             NumB = DS.Tables("ACC_D_E").Rows(0).Item("NumB").ToString
             NoInv = DS.Tables("ACC_D_E").Rows(0).Item("NoInv").ToString
