@@ -58,7 +58,9 @@ Public Class FrmQNE1
         Amount.Text = 0
 
         ' For a new card NumRec is 0, so no row is found and the Else branch numbers the voucher.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [ACC_D_E] Where [Number] = " & NumRec, "ACC_D_E", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_D_E").Rows.Count > 0 Then
             CodeD = DS.Tables("ACC_D_E").Rows(0).Item("CodeD").ToString
             NameD = DS.Tables("ACC_D_E").Rows(0).Item("NameD").ToString
