@@ -88,7 +88,9 @@ Public Class FrmQNE2
         Note.Text = "" : Notes.Text = "" : Customer.Text = ""
         NCustomer.Text = 0 : CCode.Value = Now.Date : NumB = 0
         Audit = False : SP.Checked = False : NameD = ""
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [ACC_D_E] Where [Number] = " & NumRec, "ACC_D_E", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("ACC_D_E").Rows.Count > 0 Then
             NumB = DS.Tables("ACC_D_E").Rows(0).Item("NumB").ToString
             NoInv = DS.Tables("ACC_D_E").Rows(0).Item("NoInv").ToString()
