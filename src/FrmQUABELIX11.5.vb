@@ -316,7 +316,9 @@ Partial Public Class FrmQUABELIX11
             SName.Text = ""
             TSale.Text = Users_SalePrice
         End If
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             ' These rely on implicit conversion from text. Under On Error Resume Next, a column
             ' that fails to convert leaves the value set above.
