@@ -262,7 +262,9 @@ Partial Public Class FrmQUABELIX13
         End If
 
         ' NumRec is an Integer, so concatenating it keeps the query numeric.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             ' A NULL column gives "" here. Converting "" to a number fails, the line is skipped,
             ' and the default set above remains.
