@@ -353,7 +353,9 @@ Partial Public Class FrmQUABELIX21
             RMoney.Text = Users_RmzMoney1
         End If
         '------------------------------------
+        Err.Clear()
         Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         ' These assignments convert text to Integer, Double, Boolean or Date. A null column gives
         ' "", the conversion throws, and On Error Resume Next skips the line, leaving the reset
         ' value in place.
