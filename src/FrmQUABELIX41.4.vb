@@ -375,7 +375,9 @@ Partial Public Class FrmQUABELIX41
         Note.Text = ""
         Audit.Checked = False
 
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
 
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString
