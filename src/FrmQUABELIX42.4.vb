@@ -279,7 +279,9 @@ Partial Public Class FrmQUABELIX42
         End If
         ' The resets above are the values left in place when no Stock_F row matches NumRec, or
         ' when a field fails to convert under Resume Next.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString
             CPay = DS.Tables("Stock_F").Rows(0).Item("CPay").ToString
