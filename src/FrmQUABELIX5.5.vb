@@ -163,7 +163,9 @@ Partial Public Class FrmQUABELIX5
         End If
         ' NumRec is an Integer, so it is concatenated without quotes. A record that does not exist
         ' sends the code to the new-invoice branch.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec & "", "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString
             MSolM = DS.Tables("Stock_F").Rows(0).Item("SolM").ToString
