@@ -288,7 +288,9 @@ Partial Public Class FrmVELLANO11
         End If
         ' NumRec selects the saved invoice. When no row matches, the form is set up as a new
         ' invoice and the next NumB and NumInv are fetched instead.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString
             CPay = DS.Tables("Stock_F").Rows(0).Item("CPay").ToString
