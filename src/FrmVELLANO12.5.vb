@@ -95,7 +95,9 @@ Partial Public Class FrmVELLANO12
         End If
         ' Each value is read as text and converted on assignment. A null column gives "", the
         ' conversion fails, and Resume Next leaves the default set above.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString : CPay = DS.Tables("Stock_F").Rows(0).Item("CPay").ToString
             PayE = DS.Tables("Stock_F").Rows(0).Item("PayE").ToString : MSolM = DS.Tables("Stock_F").Rows(0).Item("SolM").ToString
