@@ -263,7 +263,9 @@ Partial Public Class FrmVELLANO13
             TSale.Text = Users_SalePriceE
         End If
         ' NumRec is an Integer, so concatenating it cannot alter the query text.
+        Err.Clear()
         Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString
             CPay = DS.Tables("Stock_F").Rows(0).Item("CPay").ToString
