@@ -378,7 +378,9 @@ Partial Public Class FrmVELLANO21
 
         ' NumRec selects the invoice to reload. With no matching row the form stays a new invoice,
         ' titled with the NumB that Read_NumB_Stock_F supplies.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
 
         ' Row values are converted implicitly from text. A null column becomes an empty string,
         ' its numeric conversion fails, and under On Error Resume Next that field keeps the reset
