@@ -52,7 +52,9 @@ Partial Public Class FrmVELLANO22
         End If
 
         ' A NumRec with no matching row takes the new-invoice branch below.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString
             CPay = DS.Tables("Stock_F").Rows(0).Item("CPay").ToString
