@@ -282,9 +282,11 @@ Partial Public Class FrmVELLANO41
         SP.Checked = False
         Note.Text = ""
         Audit.Checked = False
+        Err.Clear()
         Read_To_DataSet("SELECT * " & _
                              "FROM [Stock_F] " & _
                              "Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0).Item("NumB").ToString
             CPay = DS.Tables("Stock_F").Rows(0).Item("CPay").ToString
