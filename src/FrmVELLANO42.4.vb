@@ -258,7 +258,9 @@ Partial Public Class FrmVELLANO42
         ' mode the user's stock is the source (SName) and the customer is empty. Otherwise the
         ' user's stock is the destination (Customer).
         If MR = True Then SalesMan.Text = "" : If NoInv = "Loading" Then SName.Text = Users_Stock : Customer.Text = "" Else SName.Text = "" : Customer.Text = Users_Stock
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = CInt(DS.Tables("Stock_F").Rows(0)("NumB").ToString)
             CPay = CInt(DS.Tables("Stock_F").Rows(0)("CPay").ToString)
