@@ -172,7 +172,9 @@ Partial Public Class FrmVELLANO5
         End If
 
         Sql = "SELECT * FROM [Stock_F] Where [Number] = " & NumRec
+        Err.Clear()
         Read_To_DataSet(Sql, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             ' Numeric fields are filled from strings by implicit conversion. If a conversion
             ' fails, On Error Resume Next skips that line and the field keeps its previous value.
