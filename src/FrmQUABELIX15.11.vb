@@ -196,11 +196,12 @@ Partial Public Class FrmQUABELIX15
             ' ContextMenuStrip.Show returns at once, so the lookup below finishes before the user
             ' can pick a menu item.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG.Item(2, DG.CurrentRow.Index).Value & "", "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no Stock_A row matches, T_NumRec keeps whatever value it held before.
+                ' When no Stock_A row matches, T_NumRec stays 0.
                 If GDR.HasRows = True Then
                     T_NumRec = GDR.Item("Number")
                 End If
