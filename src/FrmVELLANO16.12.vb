@@ -187,6 +187,7 @@ Partial Public Class FrmVELLANO16
             ' The menu opens without waiting for a choice, so the lookup below finishes and fills
             ' T_NumRec, tCode and tGroup before any menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If MdlConnection.DatabaseType = DBType.SqlServer Then
                 ' SQL Server and Access take bracketed names. The MySQL text uses plain names.
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
@@ -194,7 +195,7 @@ Partial Public Class FrmVELLANO16
                 GSQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value.ToString())
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                ' If no item has this code, T_NumRec keeps whatever value it held before.
+                ' If no item has this code, T_NumRec stays 0.
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
                 ' The shared command is cleared again so later users of it do not inherit @Code.
