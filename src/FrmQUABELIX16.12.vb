@@ -181,6 +181,7 @@ Partial Public Class FrmQUABELIX16
 
             ' Show the context Menu at current mouse position
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType 0 uses the SQL Server command, 1 the Access command and 2 the MySQL
             ' command. Each one needs its own quoting and placeholder syntax.
             If DatabaseType = 0 Then
@@ -189,7 +190,7 @@ Partial Public Class FrmQUABELIX16
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no stock row matches, T_NumRec keeps its previous value.
+                ' If no stock row matches, T_NumRec stays 0.
                 If GDR.HasRows Then
                     T_NumRec = GDR("Number")
                 End If
