@@ -2,7 +2,7 @@ Partial Public Class FrmQUABELIX15
     Inherits System.Windows.Forms.Form
 
     Private Sub MoveFirst_Click(sender As Object, e As EventArgs) Handles MoveFirst.Click
-        ' Requires at least one id in the list.
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Text follows the new selection, so the index must change first; each item must be
@@ -31,6 +31,7 @@ Partial Public Class FrmQUABELIX15
     End Sub
 
     Private Sub MoveLast_Click(sender As Object, e As EventArgs) Handles MoveLast.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1
         ShowPosition()
         NumRec = CInt(Id_Number.Text)
