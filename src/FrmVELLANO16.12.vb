@@ -367,6 +367,7 @@ Partial Public Class FrmVELLANO16
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' The selected list text is converted back to the Integer record number that Fill_Card
@@ -392,6 +393,7 @@ Partial Public Class FrmVELLANO16
     End Sub
 
     Private Sub MoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveLast.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1
         ShowPosition()
         NumRec = Id_Number.Text
