@@ -376,6 +376,7 @@ Partial Public Class FrmQUABELIX16
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' The list text is the record number as a string, converted to NumRec before the card is
@@ -404,6 +405,7 @@ Partial Public Class FrmQUABELIX16
     End Sub
 
     Private Sub MoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveLast.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1
         ShowPosition()
         NumRec = Id_Number.Text
