@@ -369,7 +369,9 @@ Partial Public Class FrmVELLANO16
                         If DG.Item(Col, Row).Value = "" Then
                             TDate.Value = SDate.Value
                         Else
-                            TDate.Value = DG.Item(Col, Row).Value
+                            Dim D As Date
+                            If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
+                            TDate.Value = D
                         End If
                     Else
                         Activation_Item(2)
@@ -436,7 +438,9 @@ Partial Public Class FrmVELLANO16
                         If DG.Item(Col, Row).Value = "" Then
                             TDate.Value = SDate.Value
                         Else
-                            TDate.Value = DG.Item(Col, Row).Value
+                            Dim D As Date
+                            If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
+                            TDate.Value = D
                         End If
                     Else
                         Activation_Item(2)
