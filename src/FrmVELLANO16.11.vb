@@ -176,7 +176,6 @@ Partial Public Class FrmVELLANO16
             ' SFind is also the text F11 looks for in the grid.
             SFind = InputBox("Enter order no. ...", STitle, SFind)
             If SFind = "" Then Exit Sub
-            If SFind = 0 Then Exit Sub
             If DatabaseType = 0 Then
                 ' Quotes are doubled so the order number cannot end the SQL string. Matches are
                 ' limited to the current NoInv series.
