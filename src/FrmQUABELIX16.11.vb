@@ -209,7 +209,6 @@ X:              Next
             ' DatabaseType picks the provider: 0 SqlClient, 1 OleDb, 2 MySQL. Each branch runs the
             ' same query.
             If SFind = "" Then Exit Sub
-            If SFind = 0 Then Exit Sub
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInv] = @NoInv"
                 GSQLCmd.Parameters.Clear()
