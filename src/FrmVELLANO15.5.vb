@@ -109,7 +109,9 @@ Partial Public Class FrmVELLANO15
             SMoney.Text = Users_Money1 : RMoney.Text = Users_RmzMoney1 : NumCode = 0
             SCode.Text = "" : SName.Text = "" : TSale.Text = Users_SalePriceE
         End If
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             ' Columns are read through ToString and converted implicitly. A null column gives "",
             ' the conversion fails, and the field keeps the reset value set above.
