@@ -40,7 +40,9 @@ Partial Public Class FrmVELLANO16
             Customer.Text = ""
         End If
 
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0)("NumB").ToString
             MSolM = DS.Tables("Stock_F").Rows(0)("SolM").ToString
