@@ -151,7 +151,9 @@ Partial Public Class FrmQUABELIX15
         End If
         ' NumRec is joined straight into the SQL text, and DS must hold no earlier Stock_F rows
         ' for Rows(0) to be this record.
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             NumB = DS.Tables("Stock_F").Rows(0)("NumB").ToString
             CPay = DS.Tables("Stock_F").Rows(0)("CPay").ToString
