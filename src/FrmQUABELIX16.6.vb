@@ -40,7 +40,9 @@ Partial Public Class FrmQUABELIX16
             TSale.Text = Users_SalePrice
             Customer.Text = ""
         End If
+        Err.Clear()
         Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & NumRec, "Stock_F", DS)
+        If Err.Number <> 0 Then Exit Sub
         If DS.Tables("Stock_F").Rows.Count > 0 Then
             ' Text is converted implicitly to the numeric fields. If a column is empty the
             ' conversion fails, the line is skipped and the earlier value remains, e.g. NumB stays
