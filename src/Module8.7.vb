@@ -63,10 +63,10 @@ Partial Module Module8
                     t_NumInv = NumRec 'Stock_C field
                     UPrice = Get_Price(DS.Tables("Stock_A").Rows(0).Item("Code").ToString, "", DS.Tables("Stock_C").Rows(i).Item("TPrice").ToString, SolM, Money, False)
                     ' Component amounts scale by Serial, not Qty. Example: component Qty 2, Type
-                    ' 1, Serial 3 gives NewQty 6, NewSerial 3, NewType 2.
+                    ' 1, Serial 3 gives NewQty 6, NewSerial 3, NewType 2. A Type of 0 gives NewType 0.
                     NewQty = Round(Val(DS.Tables("Stock_C").Rows(i).Item("Qty").ToString) * Serial, Users_Digits)
                     NewSerial = Round(Val(DS.Tables("Stock_C").Rows(i).Item("Type").ToString) * Serial, Users_Digits)
-                    NewType = Round(NewQty / NewSerial, Users_Digits)
+                    NewType = If(NewSerial <> 0, Round(NewQty / NewSerial, Users_Digits), 0.0)
                     Total = Round(UPrice * NewQty, Users_Digits)
                     TTotal = Round(TTotal + Total, Users_Digits)
                     ' Each component line carries the bundle name in Note and Gather false. It is
