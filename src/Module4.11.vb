@@ -208,19 +208,18 @@ Partial Module Module4
                     Read_To_DataSet("Select Sum([Qty]) AS Exp1 FROM Stock_F_G Where [Code] = '" & Replace(SCode, "'", "''") & "' And [G_Code] = '" & DS.Tables("Stock_A").Rows(0).Item("Code").ToString & "' And " & Shap & " And [Type] = '" & SType & "' And [UPrice] = 0 And [Number] <> " & NumRec, "Stock_F_G", DS)
                     If DS.Tables("Stock_F_G").Rows.Count > 0 Then Gift1 = Val(DS.Tables("Stock_F_G").Rows(0).Item("Exp1").ToString)
                     DS.Tables("Stock_F_G").Clear()
-                    ' The \ operator rounds both values to whole numbers before dividing, so 27.6
-                    ' \ 10 becomes 28 \ 10 = 2.
-                    NewQT = NewQT \ NumT
+                    ' Only whole multiples of NumT count, so 27.6 of 10 gives 2.
+                    NewQT = Math.Floor(NewQT / NumT)
                     ' With NumT 10 and SGift 1, suppose 7 units are sold now and 18 before, 5 were
-                    ' returned and 1 was already given. Then 20 \ 10 = 2, and 2 * 1 - 1 = 1 free
+                    ' returned and 1 was already given. Then 20 / 10 = 2, and 2 * 1 - 1 = 1 free
                     ' unit.
                     NewQT = Math.Round(NewQT * SGift - Gift1, Users_Digits)
                     If NewQT > 0 Then Gift = True
                 Else
                     ' Without the customer flag, only this line counts. For example, 25 units with
-                    ' NumT 10 and SGift 2 give 25 \ 10 * 2 = 4.
+                    ' NumT 10 and SGift 2 give Floor(25 / 10) * 2 = 4.
                     If Val(.Item(8, CurRow).Value) >= NumT And .Item(9, CurRow).Value = SType2 Then
-                        NewQT = Val(.Item(8, CurRow).Value) \ NumT
+                        NewQT = Math.Floor(Val(.Item(8, CurRow).Value) / NumT)
                         NewQT = Math.Round(NewQT * SGift, Users_Digits)
                         Gift = True
                     End If
