@@ -51,9 +51,7 @@ Public Class FrmZAA9
                 FNumCode = Val(DS.Tables("Stock_A").Rows(0).Item("Number").ToString)
                 ' Each handler checks the other side, so OK turns on whichever code is resolved
                 ' last.
-                If TNumCode <> 0 Then
-                    CmdOk.Enabled = True
-                End If
+                CmdOk.Enabled = (FNumCode <> 0 And TNumCode <> 0)
             Else
                 F_Name.Text = ""
                 FNumCode = 0
@@ -79,9 +77,7 @@ Public Class FrmZAA9
                 ' SGroup always comes from the target item and is written into the moved group
                 ' rows.
                 SGroup = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
-                If FNumCode <> 0 Then
-                    CmdOk.Enabled = True
-                End If
+                CmdOk.Enabled = (FNumCode <> 0 And TNumCode <> 0)
             Else
                 T_Name.Text = ""
                 TNumCode = 0
@@ -107,6 +103,7 @@ Public Class FrmZAA9
                     ' number again.
                     F_Code.Text = FRM.DG.Rows(FRM.DG.CurrentRow.Index).Cells(1).Value
             End Select
+            FRM.Dispose()
         End If
     End Sub
     '*********************************************************************************************************************************
@@ -120,6 +117,7 @@ Public Class FrmZAA9
                 Case Windows.Forms.DialogResult.Yes, Windows.Forms.DialogResult.OK
                     T_Code.Text = FRM.DG.Rows(FRM.DG.CurrentRow.Index).Cells(1).Value
             End Select
+            FRM.Dispose()
         End If
     End Sub
 End Class
