@@ -136,6 +136,7 @@ UpdateFailed:
                 ' Setting Text raises F_Code_TextChanged, which looks up the name and number.
                 F_Code.Text = F1.DG.Item(1, F1.DG.CurrentRow.Index).Value
             End If
+            F1.Dispose()
         End If
 
     End Sub
@@ -153,6 +154,7 @@ UpdateFailed:
             If X = 1 Or X = 6 Then
                 T_Code.Text = F1.DG.Item(1, F1.DG.CurrentRow.Index).Value
             End If
+            F1.Dispose()
         End If
 
     End Sub
