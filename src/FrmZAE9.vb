@@ -13,7 +13,7 @@ Public Class FrmZAE9
         T_Name.Text = ""
     End Sub
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo UpdateFailed
         If MsgBox(LMessage(35), vbQuestion + vbYesNo, STitle) = vbYes Then
             Me.Cursor = Cursors.WaitCursor
             ' Both updates match on F_Code.Text, so the source code must stay unchanged until they
@@ -26,6 +26,10 @@ Public Class FrmZAE9
             MessageBox.Show("The moving process was successful, Re-Order the arrangement", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()
         End If
+        Exit Sub
+UpdateFailed:
+        Me.Cursor = Cursors.Default
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
