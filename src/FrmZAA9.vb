@@ -18,7 +18,7 @@ Public Class FrmZAA9
     End Sub
     '*********************************************************************************************************************************
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo UpdateFailed
         If MsgBox(LMessage(35), MsgBoxStyle.YesNo + (MsgBoxStyle.Question + MsgBoxStyle.DefaultButton1), STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
 
@@ -34,6 +34,10 @@ Public Class FrmZAA9
 
             Me.Close()
         End If
+        Exit Sub
+UpdateFailed:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '*********************************************************************************************************************************
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
