@@ -7,9 +7,9 @@ Partial Module Module4
     ''' </summary>
     Private Sub UpDate_Stock_A_B(ByVal BCode As String, ByVal BPay As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String)
 
-        ' Errors do not stop the routine: a failing step is skipped and the later steps still run,
-        ' so the Stock_B write can happen even if the Stock_A write failed.
-        On Error Resume Next
+        ' Any runtime error stops the routine and is passed to the caller, so Stock_B is not
+        ' written after a failed step.
+        On Error GoTo 0
         Dim SSQL As String
         Dim SExporter As String
         ' Every value is inserted without quotes, so each must convert to a plain SQL number.
