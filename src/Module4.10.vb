@@ -156,7 +156,14 @@ Remove_Gather_Failed:
             Stock_B_UNumNow2 = Math.Round(Stock_B_UNumIn2 + Stock_B_UFNum2 - Stock_B_UNumOut2, Users_Digits)
             ' The source store is written here, before Open_Stock_B is called for TStock, so its
             ' changes are saved before the Stock_B_ values are used for the target.
+            Err.Clear()
             UpDate_Stock_A_B(BCode, BPay, FStock, Mensure, SColor)
+            If Err.Number <> 0 Then
+                Dim FErr As Exception = Err.GetException()
+                DS.Clear()
+                On Error GoTo 0
+                Throw FErr
+            End If
             ' Same item number, code, BPay, Mensure and colour; only the store differs.
             Open_Stock_B(CInt(DS.Tables("Stock_A").Rows(0)("Number").ToString), BCode, BPay, TStock, Mensure, SColor)
             ' Mirrors the subtraction above with the same price choice, so the target gains what
