@@ -150,22 +150,6 @@ Public Class Part4Tests
         Flow(If(Lang = 0, New FrmSAA12, CType(New FrmSAE12, Form)), "NumOut1", -1)
     End Sub
 
-    ''' <summary>An English sales return whose note and item name hold an apostrophe is saved with its note and its line.</summary>
-    <Fact>
-    Public Sub SalesReturn_Apostrophe_IsSaved()
-        Fixture("i12_quote") : xLang = 1
-        Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
-        Dim L As New FrmSAE12
-        L.Show() : List(L, 0)
-        Dim F As Form = Opened()
-        Ctl(F, "SCode").Text = "1101" : Ctl(F, "Note").Text = "it's"
-        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
-        Click(F, "CmdSave")
-        F.Close() : L.Close()
-        Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_F]")))
-        Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
-    End Sub
-
     <Theory, InlineData(0), InlineData(1)>
     Public Sub DeliveryNote(ByVal Lang As Byte)
         Fixture("p4_i13_" & Lang) : xLang = Lang
@@ -191,15 +175,18 @@ Public Class Part4Tests
         F.Close() : L.Close()
     End Sub
 
-    ''' <summary>An Arabic delivery note whose note text and item name hold an apostrophe is saved with its header and its line.</summary>
-    <Fact>
-    Public Sub DeliveryNote_Apostrophe_IsSaved()
-        Fixture("DeliveryNote_Apostrophe_IsSaved") : xLang = 0
+    ''' <summary>
+    ''' A statement whose note and item name hold an apostrophe is saved with its note and its line:
+    ''' the Arabic delivery note, and the English sales invoice, sales return and goods-in note.
+    ''' </summary>
+    <Theory, InlineData(13, 0, "1101"), InlineData(11, 1, "1101"), InlineData(12, 1, "1101"), InlineData(14, 1, "2101")>
+    Public Sub Statement_Apostrophe_IsSaved(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
+        Fixture("apostrophe" & Kind & "_" & Lang) : xLang = Lang
         Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
-        Dim L As New FrmSAA13
+        Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
         L.Show() : List(L, 0)
         Dim F As Form = Opened()
-        Ctl(F, "SCode").Text = "1101" : Ctl(F, "Note").Text = "it's"
+        Ctl(F, "SCode").Text = Account : Ctl(F, "Note").Text = "it's"
         Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
         Click(F, "CmdSave")
         F.Close() : L.Close()
@@ -211,21 +198,6 @@ Public Class Part4Tests
     Public Sub GoodsInNote(ByVal Lang As Byte)
         Fixture("p4_i14_" & Lang) : xLang = Lang
         Flow(If(Lang = 0, New FrmSAA14, CType(New FrmSAE14, Form)), "NumIn1", 1, "2101")
-    End Sub
-
-    ''' <summary>An English goods-in note whose item name holds an apostrophe is saved with its line.</summary>
-    <Fact>
-    Public Sub GoodsInNote_Apostrophe_IsSaved()
-        Fixture("GoodsInNote_Apostrophe_IsSaved") : xLang = 1
-        Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
-        Dim L As New FrmSAE14
-        L.Show() : List(L, 0)
-        Dim F As Form = Opened()
-        Ctl(F, "SCode").Text = "2101"
-        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
-        Click(F, "CmdSave")
-        F.Close() : L.Close()
-        Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
     End Sub
 
     <Theory, InlineData(0), InlineData(1)>
