@@ -225,6 +225,7 @@ Partial Public Class FrmQUABELIX3
             ' Show does not wait for a menu choice. T_NumRec, tCode and tGroup are set below
             ' before any menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType 0, 1 or 2 picks the command and reader. For any other value no lookup
             ' runs, but tCode and tGroup are still set.
             If DatabaseType = 0 Then
@@ -232,7 +233,7 @@ Partial Public Class FrmQUABELIX3
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
-                ' If no row matches, T_NumRec keeps its earlier value. If several match, the first
+                ' If no row matches, T_NumRec stays 0. If several match, the first
                 ' one read is used.
                 GDR.Read()
                 If GDR.HasRows Then
