@@ -175,6 +175,7 @@ Partial Public Class FrmQUABELIX3
             ' The menu is shown before the lookup, so T_NumRec, tCode and tGroup are set only
             ' after it is already open.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' The three branches run the same lookup. SQL Server uses a named @Code parameter.
             ' OleDb binds ? by position, so the parameter name there is not used. MySQL uses @Code
             ' without brackets.
@@ -188,7 +189,7 @@ Partial Public Class FrmQUABELIX3
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no stock record matches, T_NumRec keeps its earlier value; tCode and tGroup
+                ' When no stock record matches, T_NumRec stays 0; tCode and tGroup
                 ' below are still overwritten.
                 If GDR.HasRows = True Then
 
