@@ -147,6 +147,7 @@ Partial Public Class FrmQUABELIX3
             ' The menu opens before the lookup. T_NumRec, tCode and tGroup are set afterwards for
             ' the menu items to read.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
@@ -155,7 +156,7 @@ Partial Public Class FrmQUABELIX3
                 GSQLCmd.Parameters.AddWithValue("@Code", DG3.Item(2, DG3.CurrentRow.Index).Value & "")
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no Stock_A row matches the code, T_NumRec keeps its earlier value.
+                ' If no Stock_A row matches the code, T_NumRec stays 0.
                 If GDR.HasRows Then
                     T_NumRec = GDR("Number")
                 End If
