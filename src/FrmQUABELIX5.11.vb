@@ -201,6 +201,7 @@ Partial Public Class FrmQUABELIX5
             ' ContextMenuStrip.Show returns at once. The menu item handlers run on a later click,
             ' so the values set below are ready before they run.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -209,7 +210,7 @@ Partial Public Class FrmQUABELIX5
                 GSQLCmd.Parameters.AddWithValue("@Code", "" & DG.Item(2, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no stock row matches, T_NumRec keeps whatever value it had before.
+                ' If no stock row matches, T_NumRec stays 0.
                 If GDR.HasRows() Then
                     T_NumRec = GDR("Number")
                 End If
