@@ -197,6 +197,7 @@ Partial Public Class FrmQUABELIX11
             ' Show returns at once, so the lookup below finishes before any menu item can be
             ' clicked. The click handlers rely on T_NumRec, tCode and tGroup set here.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' Each DatabaseType has its own command object. Type 2 (MySQL) uses names without
             ' brackets.
             If DatabaseType = 0 Then
@@ -205,7 +206,7 @@ Partial Public Class FrmQUABELIX11
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                ' When no stock row matches the code, T_NumRec keeps its previous value.
+                ' When no stock row matches the code, T_NumRec stays 0.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
