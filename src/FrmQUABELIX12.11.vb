@@ -252,6 +252,7 @@ Partial Public Class FrmQUABELIX12
             MoveAC.Visible = False
 
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
 
             If DatabaseType = 0 Then
                 ' These command objects are shared, so parameters are cleared both before and
@@ -261,8 +262,7 @@ Partial Public Class FrmQUABELIX12
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' HasRows stays True after Read. When no stock row matches, T_NumRec keeps
-                ' whatever value it held before.
+                ' HasRows stays True after Read. When no stock row matches, T_NumRec stays 0.
                 If GDR.HasRows Then
                     T_NumRec = GDR!Number
                 End If
