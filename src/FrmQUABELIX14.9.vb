@@ -288,6 +288,7 @@ Partial Public Class FrmQUABELIX14
             Me.ToolStripMenuItem1.Visible = False : Me.ToolStripSeparator12.Visible = False
             Me.Edit_E.Visible = True : Me.Move_E.Visible = True : Me.EditAC.Visible = False : Me.MoveAC.Visible = False
             Me.PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -295,7 +296,7 @@ Partial Public Class FrmQUABELIX14
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 ' Read is called before HasRows is checked. When no Stock_A row matches the code,
-                ' T_NumRec keeps whatever value it held before.
+                ' T_NumRec stays 0.
                 If GDR.HasRows = True Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 ' The command is shared, so its parameters are cleared after use as well as
