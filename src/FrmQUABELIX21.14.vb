@@ -25,7 +25,7 @@ Partial Public Class FrmQUABELIX21
         BTotal.Text = "القيمة الإجمالية : " & Val(DG1.Item(13, DG1.CurrentRow.Index).Value)
     End Sub
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
-        ' Errors are skipped here, so a failed lookup leaves T_NumRec at its previous value.
+        ' Errors are skipped here, so a failed lookup leaves T_NumRec at 0.
         On Error Resume Next
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim hit As System.Windows.Forms.DataGridView.HitTestInfo = DG1.HitTest(e.X, e.Y)
@@ -46,8 +46,8 @@ Partial Public Class FrmQUABELIX21
             ' returns. T_NumRec and tCode, set below, are therefore ready before any menu handler
             ' reads them.
             PopMnu.Show(System.Windows.Forms.Control.MousePosition.X, System.Windows.Forms.Control.MousePosition.Y)
-            ' 0 is SQL Server, 1 is Access and 2 is MySQL. Any other value leaves T_NumRec
-            ' unchanged.
+            T_NumRec = 0
+            ' 0 is SQL Server, 1 is Access and 2 is MySQL. Any other value leaves T_NumRec at 0.
             If DatabaseType = 0 Then
                 'Using SQL Server Database
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "'", "''") & "'"
