@@ -306,10 +306,11 @@ Partial Public Class FrmQUABELIX22
             ' The menu is shown first. T_NumRec and tCode are then set for the Edit_E and Move_E
             ' handlers.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value, "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
-                ' T_NumRec keeps its previous value when the code has no row.
+                ' T_NumRec stays 0 when the code has no row.
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
