@@ -292,13 +292,14 @@ Partial Class FrmQUABELIX41
             ' The menu is shown first. Show does not block, so the lookup below still fills
             ' T_NumRec and tCode before a menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no Stock_A row matches, T_NumRec keeps whatever value it held before.
+                ' If no Stock_A row matches, T_NumRec stays 0.
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
