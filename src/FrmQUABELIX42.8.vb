@@ -308,6 +308,7 @@ Partial Public Class FrmQUABELIX42
             ' MousePosition is in screen coordinates, which is what this Show overload takes. Show
             ' returns at once, so the lookup below finishes before a menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             '------------------------------------------------------------------------
             If DatabaseType = 0 Then
 
@@ -316,8 +317,8 @@ Partial Public Class FrmQUABELIX42
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG(1, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no Stock_A row matches, T_NumRec keeps the value from the previous
-                ' right-click. When several rows match, the first one read is used.
+                ' When no Stock_A row matches, T_NumRec stays 0. When several rows match, the
+                ' first one read is used.
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If
