@@ -252,6 +252,7 @@ Partial Public Class FrmVELLANO3
             ' The menu opens before the lookup. Show does not wait for a choice, so T_NumRec
             ' is filled before any menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType picks which shared command and reader are used. Types 0 and 1
             ' bracket the names, and type 2 (MySQL) leaves them plain.
             If DatabaseType = 0 Then
@@ -265,7 +266,7 @@ Partial Public Class FrmVELLANO3
                 GDR = GSQLCmd.ExecuteReader
                 ' Only the first matching row is read.
                 GDR.Read()
-                ' When no stock row matches, T_NumRec keeps whatever value it held before.
+                ' When no stock row matches, T_NumRec stays 0.
                 If GDR.HasRows Then
                     T_NumRec = GDR("Number")
                 End If
