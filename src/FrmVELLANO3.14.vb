@@ -169,6 +169,7 @@ Partial Public Class FrmVELLANO3
 
             ' Show context menu.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
 
             If (DatabaseType = 0) Then
 
@@ -177,7 +178,7 @@ Partial Public Class FrmVELLANO3
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
 
                 GDR = GSQLCmd.ExecuteReader
-                ' If no row matches, T_NumRec keeps whatever value it held before, while tCode and
+                ' If no row matches, T_NumRec stays 0, while tCode and
                 ' tGroup below are still overwritten.
                 GDR.Read()
                 If GDR.HasRows Then
