@@ -122,12 +122,13 @@ Partial Public Class FrmVELLANO3
             ' ContextMenuStrip.Show returns at once, so the lookup below runs while the menu is
             ' still open, before any item is picked.
             PopMnu.Show(point.X, point.Y)
+            T_NumRec = 0
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG3.Item(2, DG3.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader() : GDR.Read()
-                ' If no row matches, T_NumRec keeps its earlier value, while tCode and tGroup are
+                ' If no row matches, T_NumRec stays 0, while tCode and tGroup are
                 ' still overwritten.
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
