@@ -204,13 +204,13 @@ Partial Public Class FrmVELLANO5
             Edit_E.Visible = True : Move_E.Visible = True
             EditAC.Visible = False : MoveAC.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             'Read Records Check
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value & "")
                 GDR = GSQLCmd.ExecuteReader() : GDR.Read()
-                ' T_NumRec only changes when the code is found. Otherwise it keeps its earlier
-                ' value.
+                ' T_NumRec only changes when the code is found. Otherwise it stays 0.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close() : GSQLCmd.Parameters.Clear()
             ElseIf DatabaseType = 1 Then
