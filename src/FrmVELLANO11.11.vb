@@ -167,12 +167,13 @@ Partial Public Class FrmVELLANO11
             ' ContextMenuStrip.Show does not block, so T_NumRec, tCode and tGroup below are filled
             ' before any menu item's Click handler runs.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
-                ' If no stock row has this code, T_NumRec keeps whatever value it already held.
+                ' If no stock row has this code, T_NumRec stays 0.
                 If GDR.HasRows Then T_NumRec = GDR!Number
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
