@@ -184,10 +184,10 @@ Partial Public Class FrmVELLANO12
             ' ContextMenuStrip.Show returns at once, so T_NumRec, tCode and tGroup below are still
             ' set before the user can pick a menu item.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType picks the command set: 0 uses the SqlClient command with named
             ' parameters, 1 uses positional "?" placeholders, so only the order of the added
-            ' parameters counts, and 2 uses MySQL. If no stock row matches, T_NumRec keeps its
-            ' earlier value.
+            ' parameters counts, and 2 uses MySQL. If no stock row matches, T_NumRec stays 0.
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
