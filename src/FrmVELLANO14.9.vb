@@ -311,6 +311,7 @@ Partial Public Class FrmVELLANO14
             EditAC.Visible = False
             MoveAC.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType picks which command and reader pair runs the same lookup of Stock_A by
             ' item code.
             If DatabaseType = 0 Then
@@ -319,7 +320,7 @@ Partial Public Class FrmVELLANO14
                 GSQLCmd.Parameters.AddWithValue("@Code", DG(2, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no record matches, T_NumRec keeps its earlier value.
+                ' When no record matches, T_NumRec stays 0.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
