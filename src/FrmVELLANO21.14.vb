@@ -43,12 +43,13 @@ Partial Public Class FrmVELLANO21
             ' ContextMenuStrip.Show returns at once. T_NumRec, tCode and tGroup are filled in
             ' below, before the user can pick a menu item.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no stock row matches the code, T_NumRec keeps whatever value it held before.
+                ' If no stock row matches the code, T_NumRec stays 0.
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If
