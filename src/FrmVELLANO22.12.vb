@@ -306,12 +306,13 @@ Partial Public Class FrmVELLANO22
             EditAC.Visible = False
             MoveAC.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 ' The product's Number is stored in T_NumRec for the Edit_E and Move_E menu items.
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG1.Item(2, DG1.CurrentRow.Index).Value), "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no row matches, T_NumRec keeps whatever value it held before this click.
+                ' If no row matches, T_NumRec stays 0.
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If
