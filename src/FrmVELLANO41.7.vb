@@ -285,6 +285,7 @@ Partial Public Class FrmVELLANO41
             ' ContextMenuStrip.Show does not wait for a choice, so the lookup below still runs and
             ' sets T_NumRec, tCode and tGroup before any menu item's Click handler can read them.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType picks which shared command runs the same item-code query on Stock_A.
             If DatabaseType = 0 Then
                 GSQLCmd.Parameters.Clear()
@@ -292,8 +293,7 @@ Partial Public Class FrmVELLANO41
                 GSQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
-                ' T_NumRec changes only when a Stock_A row matches the code. With no match it
-                ' keeps the value from the last item that did match.
+                ' T_NumRec changes only when a Stock_A row matches the code; otherwise it stays 0.
                 If GDR.HasRows = True Then T_NumRec = CInt(GDR.Item("Number"))
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
