@@ -246,9 +246,10 @@ Partial Public Class FrmVELLANO42
         End If
         If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            ' The menu is shown before the lookup runs. If no stock row matches the code, T_NumRec
-            ' keeps the value it held before.
+            ' The menu is shown before the lookup runs. If no stock row matches the code,
+            ' T_NumRec stays 0.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType selects which shared command and reader run the same query: 0, 1 or 2.
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
