@@ -212,7 +212,8 @@ Partial Public Class FrmQUABELIX12
     End Sub
     ''' <summary>
     ''' Sets Ok to True when NumInv is unused by any invoice with CodeInv 0 or 8, or is used only by
-    ''' this record (NumRec). Ok is not reset first, so a failed query leaves its earlier value.
+    ''' this record (NumRec). Ok is not reset first, so an unknown DatabaseType leaves its earlier
+    ''' value. A failed query sets Ok to False.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next

@@ -102,8 +102,8 @@ Partial Public Class FrmQUABELIX16
 
     ''' <summary>
     ''' Sets Ok True when no invoice with CodeInv 4 uses this NumInv, or when the one found is the
-    ''' record being edited. Sets it False when another record holds it. Ok is not reset first, so a
-    ''' failed query leaves its previous value.
+    ''' record being edited. Sets it False when another record holds it. Ok is not reset first, so an
+    ''' unknown DatabaseType leaves its previous value. A failed query sets Ok to False.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next

@@ -144,7 +144,7 @@ Partial Public Class FrmVELLANO12
     ''' Sets Ok to False when another invoice of CodeInv 0 or 8 already uses this NumInv. A row for
     ''' the same record (Number = NumRec) does not count as a clash. Only the first returned row is
     ''' read, so with several matches the result depends on that row. Ok is assigned only on these
-    ''' paths, so a failed query leaves its earlier value.
+    ''' paths, so an unknown DatabaseType leaves its earlier value. A failed query sets Ok to False.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next

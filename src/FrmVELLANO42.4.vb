@@ -308,7 +308,7 @@ Partial Public Class FrmVELLANO42
     ''' <summary>
     ''' Sets Ok to True when no kind 7 document uses NumInv, or when the one that does is this
     ''' record (NumRec), as when re-saving an edit. Only the first matching row is compared. For an
-    ''' unknown DatabaseType, or when a step fails under Resume Next, Ok keeps its previous value.
+    ''' unknown DatabaseType Ok keeps its previous value. A failed query sets Ok to False.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next

@@ -237,8 +237,8 @@ Partial Public Class FrmVELLANO5
 
     ''' <summary>
     ''' Sets Ok to True when no code-4 invoice uses this NumInv, or when the one found is this
-    ''' record (NumRec), and to False otherwise. For any other DatabaseType, or when a step fails
-    ''' under On Error Resume Next, Ok keeps its previous value.
+    ''' record (NumRec), and to False otherwise. For any other DatabaseType Ok keeps its previous
+    ''' value. A failed query sets Ok to False.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
