@@ -94,6 +94,7 @@ Partial Public Class FrmQUABELIX21
                             DG2.Item(8, H2).Value = RMoney.Text
                         Else
                             Rate = Val(DG2.Item(7, H2).Value)
+                            If Rate = 0 And Not Users_Check(33) Then Rate = Val(SolM.Text)
                         End If
                         ' Users_Check(33) picks whether a rate multiplies or divides an amount.
                         ' The totals are then turned back by SolM, e.g. 100 at rate 3.75 with SolM
@@ -101,7 +102,7 @@ Partial Public Class FrmQUABELIX21
                         If Users_Check(33) = True Then
                             Maden = Maden + Val(DG2.Item(0, H2).Value) * Rate
                             Daen = Daen + Val(DG2.Item(1, H2).Value) * Rate
-                        ElseIf Rate <> 0 Then
+                        Else
                             Maden = Maden + Val(DG2.Item(0, H2).Value) / Rate
                             Daen = Daen + Val(DG2.Item(1, H2).Value) / Rate
                         End If
