@@ -60,9 +60,7 @@ Partial Public Class FrmVELLANO11
                         ' An empty date cell starts from the invoice date in SDate.
                         TDate.Value = SDate.Value
                     Else
-                        Dim D As Date
-                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                        TDate.Value = D
+                        TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                     End If
 
                 Else
@@ -130,9 +128,7 @@ Partial Public Class FrmVELLANO11
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = SDate.Value
                     Else
-                        Dim D As Date
-                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                        TDate.Value = D
+                        TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                     End If
 
                 Else

@@ -311,9 +311,7 @@ Partial Public Class FrmVELLANO12
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = SDate.Value
                     Else
-                        Dim D As Date
-                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                        TDate.Value = D
+                        TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                     End If
                 Else
                     Activation_Item(2) : Text1.Text = DG.Item(Col, Row).Value
@@ -357,9 +355,7 @@ Partial Public Class FrmVELLANO12
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = SDate.Value
                     Else
-                        Dim D As Date
-                        If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                        TDate.Value = D
+                        TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                     End If
                 Else
                     Activation_Item(2) : Text1.Text = ""

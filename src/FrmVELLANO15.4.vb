@@ -332,9 +332,7 @@ Partial Public Class FrmVELLANO15
                         If DG.Item(Col, Row).Value = "" Then
                             TDate.Value = SDate.Value
                         Else
-                            Dim D As Date
-                            If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                            TDate.Value = D
+                            TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                         End If
                     Else
                         Activation_Item(2)
@@ -405,9 +403,7 @@ Partial Public Class FrmVELLANO15
                         If DG.Item(Col, Row).Value = "" Then
                             TDate.Value = SDate.Value
                         Else
-                            Dim D As Date
-                            If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                            TDate.Value = D
+                            TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                         End If
                     Else
                         Activation_Item(2)

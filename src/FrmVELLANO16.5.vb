@@ -369,9 +369,7 @@ Partial Public Class FrmVELLANO16
                         If DG.Item(Col, Row).Value = "" Then
                             TDate.Value = SDate.Value
                         Else
-                            Dim D As Date
-                            If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                            TDate.Value = D
+                            TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                         End If
                     Else
                         Activation_Item(2)
@@ -438,9 +436,7 @@ Partial Public Class FrmVELLANO16
                         If DG.Item(Col, Row).Value = "" Then
                             TDate.Value = SDate.Value
                         Else
-                            Dim D As Date
-                            If Not Date.TryParseExact(DG.Item(Col, Row).Value, "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then D = DG.Item(Col, Row).Value
-                            TDate.Value = D
+                            TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                         End If
                     Else
                         Activation_Item(2)

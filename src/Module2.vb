@@ -19,6 +19,15 @@ Module Module2
         Return C.ToString
     End Function
     ''' <summary>
+    ''' A grid's date cell as the forms write it (dd/MM/yyyy), or any other date text it holds, such
+    ''' as an imported "25/12/2026 00:00:00".
+    ''' </summary>
+    Public Function Cell_Date(ByVal Value As Object) As Date
+        Dim D As Date
+        If Date.TryParseExact(Value & "", "dd/MM/yyyy", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, D) Then Return D
+        Return CDate(Value)
+    End Function
+    ''' <summary>
     ''' Returns the next Code in STable: the highest plus 1, sorted DESC so Rows(0) is the top.
     ''' Returns "1001" when the table is empty; e.g. a top of 1050 gives "1051".
     ''' </summary>
