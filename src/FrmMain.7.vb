@@ -150,7 +150,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub MenuC1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuC1.Click
         If (xLang = 0) Then
-            FrmDORLEZO1.ShowDialog(Me)
+            FrmCNA1.ShowDialog(Me)
         Else
             FrmCNE1.ShowDialog(Me)
         End If
@@ -158,7 +158,7 @@ Partial Public Class FrmMain
 
     Private Sub MenuC2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuC2.Click
         If (xLang = 0) Then
-            FrmDORLEZO2.ShowDialog(Me)
+            FrmCNA2.ShowDialog(Me)
         Else
             FrmCNE2.ShowDialog(Me)
         End If

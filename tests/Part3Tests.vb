@@ -390,7 +390,7 @@ Public Class Part3Tests
                       Assert.True(Key.Handled)                                 ' a quote is not typed
                       Click(C, "CmdSave")
                   End Sub
-        If Lang = 0 Then Modal(Of FrmDORLEZO1)(F.MenuC1, Act) Else Modal(Of FrmCNE1)(F.MenuC1, Act)
+        If Lang = 0 Then Modal(Of FrmCNA1)(F.MenuC1, Act) Else Modal(Of FrmCNE1)(F.MenuC1, Act)
         Assert.Equal("My Shop", Scalar("SELECT [Title1] FROM [Constants] WHERE [Number] = 1"))
         Assert.True(CBool(Scalar("SELECT [Check10] FROM [Constants] WHERE [Number] = 1")))
         F.Close()
@@ -406,7 +406,7 @@ Public Class Part3Tests
                       CType(M(C, "UserName"), Control).Text = "Sara" : CType(M(C, "NewPass"), Control).Text = "123"
                       Click(C, "CmdSave")
                   End Sub
-        If Lang = 0 Then Modal(Of FrmDORLEZO2)(F.MenuC2, Act) Else Modal(Of FrmCNE2)(F.MenuC2, Act)
+        If Lang = 0 Then Modal(Of FrmCNA2)(F.MenuC2, Act) Else Modal(Of FrmCNE2)(F.MenuC2, Act)
         Assert.Equal(1L, Count("[Users] WHERE [UserName] = 'Sara' AND [PassWord] = '123'"))
         Assert.Equal(2L, Count("[Emp_Users]"))
         Assert.Equal(0L, Count("[Emp_Users] WHERE [U99] = " & Change_To_String(False)))  ' a new user gets every right

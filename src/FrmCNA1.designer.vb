@@ -1,4 +1,4 @@
-Partial Class FrmDORLEZO1
+Partial Class FrmCNA1
     Inherits System.Windows.Forms.Form
 
     'NOTE: The following procedure is required by the Windows Form Designer
@@ -6,7 +6,7 @@ Partial Class FrmDORLEZO1
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmDORLEZO1))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmCNA1))
         Me.CmdExit = New System.Windows.Forms.Button
         Me.CmdSave = New System.Windows.Forms.Button
         Me.lblColumnsToPrint = New System.Windows.Forms.Label
@@ -2167,7 +2167,7 @@ Partial Class FrmDORLEZO1
         Me.Button1.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
         Me.Button1.UseVisualStyleBackColor = True
         '
-        'FrmDORLEZO1
+        'FrmCNA1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -2184,7 +2184,7 @@ Partial Class FrmDORLEZO1
         Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "FrmDORLEZO1"
+        Me.Name = "FrmCNA1"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.Yes
         Me.RightToLeftLayout = True
         Me.ShowInTaskbar = False

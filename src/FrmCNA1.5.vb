@@ -1,7 +1,7 @@
 Imports MySql.Data.MySqlClient
 Imports System.Data.SqlClient
 
-Partial Public Class FrmDORLEZO1
+Partial Public Class FrmCNA1
     Inherits System.Windows.Forms.Form
 
     Private Sub Users_List_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Users_List.SelectedIndexChanged
@@ -68,7 +68,7 @@ Partial Public Class FrmDORLEZO1
         Else : Me.Close()
         End If
     End Sub
-    Private Sub FrmDORLEZO1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub FrmCNA1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             ' Escape goes through CmdExit, so the save prompt still runs. F10 does nothing while
             ' saving is disabled.
@@ -79,7 +79,7 @@ Partial Public Class FrmDORLEZO1
             SendKeys.Send("{Enter}")
         End If
     End Sub
-    Private Sub FrmDORLEZO1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmCNA1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Read_SGroup(SGroup)
         Read_Stock(Stock)
         Read_SMoney(Money)

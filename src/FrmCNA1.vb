@@ -8,7 +8,7 @@ Imports System.Security.Cryptography
 Imports SALES.BasicFunctions
 Imports SALES.PublicClass
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Public Class FrmDORLEZO1
+Partial Public Class FrmCNA1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

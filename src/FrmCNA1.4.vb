@@ -2,7 +2,7 @@ Imports System.Drawing.Printing
 Imports Microsoft.VisualBasic.Compatibility
 Imports System.Management
 
-Partial Public Class FrmDORLEZO1
+Partial Public Class FrmCNA1
     Inherits System.Windows.Forms.Form
 
     Private Sub Read_Card()

@@ -1,4 +1,4 @@
-Public Class FrmDORLEZO2
+Public Class FrmCNA2
 
     Dim NumRec As Long = 0, PassW As String = ""
     Dim List_Id As New System.Windows.Forms.ListBox
@@ -1094,14 +1094,14 @@ Public Class FrmDORLEZO2
         Else : Me.Close()
         End If
     End Sub
-    Private Sub FrmDORLEZO2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub FrmCNA2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             CmdExit.Focus() : SendKeys.Send("{Enter}")
         ElseIf e.KeyCode = Keys.F10 And CmdSave.Enabled Then
             CmdSave.Focus() : SendKeys.Send("{Enter}")
         End If
     End Sub
-    Private Sub FrmDORLEZO2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmCNA2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call Read_Users() : Users_List.SelectedIndex = 0
     End Sub
     Private Sub OldPass_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OldPass.TextChanged

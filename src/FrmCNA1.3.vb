@@ -1,4 +1,4 @@
-Partial Public Class FrmDORLEZO1
+Partial Public Class FrmCNA1
     Inherits System.Windows.Forms.Form
 
     Private Sub S_Save()

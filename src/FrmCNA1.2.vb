@@ -4,7 +4,7 @@ Option Explicit On
 Imports MySql.Data.MySqlClient
 Imports ADODB
 
-Partial Public Class FrmDORLEZO1
+Partial Public Class FrmCNA1
     Inherits System.Windows.Forms.Form
 
 #Region "Methods"

@@ -1,4 +1,4 @@
-Partial Class FrmDORLEZO1
+Partial Class FrmCNA1
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents CmdExit As System.Windows.Forms.Button
