@@ -671,35 +671,35 @@ Public Class FrmBAE41
         Select Case tNumInv
             Case 0
                 If tNoInv = "Sales" Then
-                    Dim F As New FrmVELLANO11 : New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
+                    Dim F As New FrmSNE11 : New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 ElseIf tNoInv = "Returned Sales" Then
-                    Dim F As New FrmVELLANO12 : New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
+                    Dim F As New FrmSNE12 : New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 End If
                 Exit Select
             Case 2
                 If tNoInv = "Products Out" Then
-                    Dim F As New FrmVELLANO13 : New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
+                    Dim F As New FrmSNE13 : New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 ElseIf tNoInv = "Products In" Then
-                    Dim F As New FrmVELLANO14 : New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
+                    Dim F As New FrmSNE14 : New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 ElseIf tNoInv = "Returned Out" Then
-                    Dim F As New FrmVELLANO15 : New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
+                    Dim F As New FrmSNE15 : New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 End If
                 Exit Select
             Case 6
-                Dim F As New FrmVELLANO3 : Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
+                Dim F As New FrmSNE3 : Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 Exit Select
             Case 7
                 If tNoInv = "Transfers Of Items" Then
-                    Dim F As New FrmVELLANO41 : Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
+                    Dim F As New FrmSNE41 : Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 Else
-                    Dim F As New FrmVELLANO42 : Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
+                    Dim F As New FrmSNE42 : Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 End If
                 Exit Select
@@ -707,10 +707,10 @@ Public Class FrmBAE41
             Case 8
                 New_Edit(18) = Users_CheckL(102)
                 If Not Users_EmpChk(100) Then
-                    Dim F As New FrmVELLANO21
+                    Dim F As New FrmSNE21
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 Else
-                    Dim F As New FrmVELLANO22
+                    Dim F As New FrmSNE22
                     If Users_Check(10) Then F.Show(Me) Else F.ShowDialog(Me)
                 End If
                 Exit Select

@@ -664,7 +664,7 @@ Public Class FrmBAE42
         Select Case tNumInv
             Case 0
                 If tNoInv = "Sales" Then
-                    Dim FrmS As New FrmVELLANO11
+                    Dim FrmS As New FrmSNE11
                     New_Edit(9) = Users_CheckL(62)
                     Is_Save(9) = False
                     GSearch(3) = ""
@@ -674,7 +674,7 @@ Public Class FrmBAE42
                         FrmS.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "Returned Sales" Then
-                    Dim FrmS As New FrmVELLANO12
+                    Dim FrmS As New FrmSNE12
                     New_Edit(10) = Users_CheckL(62)
                     Is_Save(10) = False
                     GSearch(3) = ""
@@ -686,7 +686,7 @@ Public Class FrmBAE42
                 End If
             Case 2
                 If tNoInv = "Products Out" Then
-                    Dim FrmS As New FrmVELLANO13
+                    Dim FrmS As New FrmSNE13
                     New_Edit(11) = Users_CheckL(72)
                     Is_Save(11) = False
                     GSearch(3) = ""
@@ -696,7 +696,7 @@ Public Class FrmBAE42
                         FrmS.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "Products In" Then
-                    Dim FrmS As New FrmVELLANO14
+                    Dim FrmS As New FrmSNE14
                     New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False
                     GSearch(3) = ""
@@ -706,7 +706,7 @@ Public Class FrmBAE42
                         FrmS.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "Returned Out" Then
-                    Dim FrmS As New FrmVELLANO15
+                    Dim FrmS As New FrmSNE15
                     New_Edit(19) = Users_EmpChk(32)
                     Is_Save(19) = False
                     GSearch(3) = ""
@@ -717,7 +717,7 @@ Public Class FrmBAE42
                     End If
                 End If
             Case 6
-                Dim FrmS As New FrmVELLANO3
+                Dim FrmS As New FrmSNE3
                 Is_Save(15) = False
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) = True Then
@@ -727,7 +727,7 @@ Public Class FrmBAE42
                 End If
             Case 7
                 If tNoInv = "Transfers Of Items" Then
-                    Dim FrmS As New FrmVELLANO41
+                    Dim FrmS As New FrmSNE41
                     Is_Save(16) = False
                     New_Edit(16) = Users_CheckL(92)
                     If Users_Check(10) = True Then
@@ -736,7 +736,7 @@ Public Class FrmBAE42
                         FrmS.ShowDialog(Me)
                     End If
                 Else
-                    Dim FrmS As New FrmVELLANO42
+                    Dim FrmS As New FrmSNE42
                     Is_Save(20) = False
                     New_Edit(20) = Users_CheckL(122)
                     If Users_Check(10) = True Then
@@ -748,14 +748,14 @@ Public Class FrmBAE42
             Case 8
                 New_Edit(18) = Users_CheckL(102)
                 If Users_EmpChk(100) = False Then
-                    Dim FrmS As New FrmVELLANO21
+                    Dim FrmS As New FrmSNE21
                     If Users_Check(10) = True Then
                         FrmS.Show(Me)
                     Else
                         FrmS.ShowDialog(Me)
                     End If
                 Else
-                    Dim FrmS As New FrmVELLANO22
+                    Dim FrmS As New FrmSNE22
                     If Users_Check(10) = True Then
                         FrmS.Show(Me)
                     Else

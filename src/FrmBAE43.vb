@@ -505,13 +505,13 @@ Public Class FrmBAE43
         Select Case tNumInv
             Case 0
                 If tNoInv = "Sales" Then
-                    Dim FrmChild As New FrmVELLANO11
+                    Dim FrmChild As New FrmSNE11
                     New_Edit(9) = Users_CheckL(62)
                     Is_Save(9) = False
                     GSearch(3) = ""
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
                 ElseIf tNoInv = "Returned Sales" Then
-                    Dim FrmChild As New FrmVELLANO12
+                    Dim FrmChild As New FrmSNE12
                     New_Edit(10) = Users_CheckL(62)
                     Is_Save(10) = False
                     GSearch(3) = ""
@@ -519,37 +519,37 @@ Public Class FrmBAE43
                 End If
             Case 2
                 If tNoInv = "Products Out" Then
-                    Dim FrmChild As New FrmVELLANO13
+                    Dim FrmChild As New FrmSNE13
                     New_Edit(11) = Users_CheckL(72)
                     Is_Save(11) = False
                     GSearch(3) = ""
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
                 ElseIf tNoInv = "Products In" Then
-                    Dim FrmChild As New FrmVELLANO14
+                    Dim FrmChild As New FrmSNE14
                     New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False
                     GSearch(3) = ""
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
                 ElseIf tNoInv = "Returned Out" Then
-                    Dim FrmChild As New FrmVELLANO15
+                    Dim FrmChild As New FrmSNE15
                     New_Edit(19) = Users_EmpChk(32)
                     Is_Save(19) = False
                     GSearch(3) = ""
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
                 End If
             Case 6
-                Dim FrmChild As New FrmVELLANO3
+                Dim FrmChild As New FrmSNE3
                 Is_Save(15) = False
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
             Case 7
                 If tNoInv = "Transfers Of Items" Then
-                    Dim FrmChild As New FrmVELLANO41
+                    Dim FrmChild As New FrmSNE41
                     Is_Save(16) = False
                     New_Edit(16) = Users_CheckL(92)
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
                 Else
-                    Dim FrmChild As New FrmVELLANO42
+                    Dim FrmChild As New FrmSNE42
                     Is_Save(20) = False
                     New_Edit(20) = Users_CheckL(122)
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
@@ -557,10 +557,10 @@ Public Class FrmBAE43
             Case 8
                 New_Edit(18) = Users_CheckL(102)
                 If Not Users_EmpChk(100) Then
-                    Dim FrmChild As New FrmVELLANO21
+                    Dim FrmChild As New FrmSNE21
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
                 Else
-                    Dim FrmChild As New FrmVELLANO22
+                    Dim FrmChild As New FrmSNE22
                     If Users_Check(10) Then FrmChild.Show(Me) Else FrmChild.ShowDialog(Me)
                 End If
         End Select

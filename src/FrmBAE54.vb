@@ -430,64 +430,64 @@ Public Class FrmBAE54
             Case "Sales"
                 ' Is_Save is cleared before the editor opens and checked after it. Show returns at
                 ' once, so when Users_Check(10) is set, the check runs before any save can happen.
-                Dim FrmVELLANO11 As FrmVELLANO11 = New FrmVELLANO11
+                Dim FrmSNE11 As FrmSNE11 = New FrmSNE11
                 Is_Save(9) = False
                 New_Edit(9) = Users_CheckL(62)
                 If Users_Check(10) Then
-                    FrmVELLANO11.Show(Me)
+                    FrmSNE11.Show(Me)
                 Else
-                    FrmVELLANO11.ShowDialog(Me)
+                    FrmSNE11.ShowDialog(Me)
                 End If
                 If Is_Save(9) Then Flex_Ref()
 
             Case "Returned Sales"
-                Dim FrmVELLANO12 As FrmVELLANO12 = New FrmVELLANO12
+                Dim FrmSNE12 As FrmSNE12 = New FrmSNE12
                 Is_Save(10) = False
                 New_Edit(10) = Users_CheckL(62)
                 If Users_Check(10) Then
-                    FrmVELLANO12.Show(Me)
+                    FrmSNE12.Show(Me)
                 Else
-                    FrmVELLANO12.ShowDialog(Me)
+                    FrmSNE12.ShowDialog(Me)
                 End If
                 If Is_Save(10) Then Flex_Ref()
 
             Case "Products Out"
-                Dim FrmVELLANO13 As FrmVELLANO13 = New FrmVELLANO13
+                Dim FrmSNE13 As FrmSNE13 = New FrmSNE13
                 Is_Save(11) = False
                 New_Edit(11) = Users_CheckL(72)
                 If Users_Check(10) Then
-                    FrmVELLANO13.Show(Me)
+                    FrmSNE13.Show(Me)
                 Else
-                    FrmVELLANO13.ShowDialog(Me)
+                    FrmSNE13.ShowDialog(Me)
                 End If
                 If Is_Save(11) Then Flex_Ref()
 
             Case "Returned Out"
-                Dim FrmVELLANO15 As FrmVELLANO15 = New FrmVELLANO15
+                Dim FrmSNE15 As FrmSNE15 = New FrmSNE15
                 Is_Save(19) = False
                 New_Edit(19) = Users_EmpChk(32)
                 If Users_Check(10) Then
-                    FrmVELLANO15.Show(Me)
+                    FrmSNE15.Show(Me)
                 Else
-                    FrmVELLANO15.ShowDialog(Me)
+                    FrmSNE15.ShowDialog(Me)
                 End If
                 If Is_Save(19) Then Flex_Ref()
             Case "POS Cash"
                 Is_Save(18) = False
                 New_Edit(18) = Users_CheckL(102)
                 If Not Users_EmpChk(100) Then
-                    Dim FrmVELLANO21 As FrmVELLANO21 = New FrmVELLANO21
+                    Dim FrmSNE21 As FrmSNE21 = New FrmSNE21
                     If Users_Check(10) Then
-                        FrmVELLANO21.Show(Me)
+                        FrmSNE21.Show(Me)
                     Else
-                        FrmVELLANO21.ShowDialog(Me)
+                        FrmSNE21.ShowDialog(Me)
                     End If
                 Else
-                    Dim FrmVELLANO22 As FrmVELLANO22 = New FrmVELLANO22
+                    Dim FrmSNE22 As FrmSNE22 = New FrmSNE22
                     If Users_Check(10) Then
-                        FrmVELLANO22.Show(Me)
+                        FrmSNE22.Show(Me)
                     Else
-                        FrmVELLANO22.ShowDialog(Me)
+                        FrmSNE22.ShowDialog(Me)
                     End If
                 End If
                 If Is_Save(18) Then Flex_Ref()
@@ -576,64 +576,64 @@ Public Class FrmBAE54
             '---------------------------------------
             Select Case tNoInv
                 Case "Sales"
-                    Dim FrmVELLANO11 As FrmVELLANO11 = New FrmVELLANO11
+                    Dim FrmSNE11 As FrmSNE11 = New FrmSNE11
                     Is_Save(9) = False
                     New_Edit(9) = Users_CheckL(62)
                     If Users_Check(10) Then
-                        FrmVELLANO11.Show(Me)
+                        FrmSNE11.Show(Me)
                     Else
-                        FrmVELLANO11.ShowDialog(Me)
+                        FrmSNE11.ShowDialog(Me)
                     End If
                     If Is_Save(9) Then Flex_Ref()
 
                 Case "Returned Sales"
-                    Dim FrmVELLANO12 As FrmVELLANO12 = New FrmVELLANO12
+                    Dim FrmSNE12 As FrmSNE12 = New FrmSNE12
                     Is_Save(10) = False
                     New_Edit(10) = Users_CheckL(62)
                     If Users_Check(10) Then
-                        FrmVELLANO12.Show(Me)
+                        FrmSNE12.Show(Me)
                     Else
-                        FrmVELLANO12.ShowDialog(Me)
+                        FrmSNE12.ShowDialog(Me)
                     End If
                     If Is_Save(10) Then Flex_Ref()
 
                 Case "Products Out"
-                    Dim FrmVELLANO13 As FrmVELLANO13 = New FrmVELLANO13
+                    Dim FrmSNE13 As FrmSNE13 = New FrmSNE13
                     Is_Save(11) = False
                     New_Edit(11) = Users_CheckL(72)
                     If Users_Check(10) Then
-                        FrmVELLANO13.Show(Me)
+                        FrmSNE13.Show(Me)
                     Else
-                        FrmVELLANO13.ShowDialog(Me)
+                        FrmSNE13.ShowDialog(Me)
                     End If
                     If Is_Save(11) Then Flex_Ref()
 
                 Case "Returned Out"
-                    Dim FrmVELLANO15 As FrmVELLANO15 = New FrmVELLANO15
+                    Dim FrmSNE15 As FrmSNE15 = New FrmSNE15
                     Is_Save(19) = False
                     New_Edit(19) = Users_EmpChk(32)
                     If Users_Check(10) Then
-                        FrmVELLANO15.Show(Me)
+                        FrmSNE15.Show(Me)
                     Else
-                        FrmVELLANO15.ShowDialog(Me)
+                        FrmSNE15.ShowDialog(Me)
                     End If
                     If Is_Save(19) Then Flex_Ref()
                 Case "POS Cash"
                     Is_Save(18) = False
                     New_Edit(18) = Users_CheckL(102)
                     If Not Users_EmpChk(100) Then
-                        Dim FrmVELLANO21 As FrmVELLANO21 = New FrmVELLANO21
+                        Dim FrmSNE21 As FrmSNE21 = New FrmSNE21
                         If Users_Check(10) Then
-                            FrmVELLANO21.Show(Me)
+                            FrmSNE21.Show(Me)
                         Else
-                            FrmVELLANO21.ShowDialog(Me)
+                            FrmSNE21.ShowDialog(Me)
                         End If
                     Else
-                        Dim FrmVELLANO22 As FrmVELLANO22 = New FrmVELLANO22
+                        Dim FrmSNE22 As FrmSNE22 = New FrmSNE22
                         If Users_Check(10) Then
-                            FrmVELLANO22.Show(Me)
+                            FrmSNE22.Show(Me)
                         Else
-                            FrmVELLANO22.ShowDialog(Me)
+                            FrmSNE22.ShowDialog(Me)
                         End If
                     End If
                     If Is_Save(18) Then Flex_Ref()

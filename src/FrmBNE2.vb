@@ -365,7 +365,7 @@ Public Class FrmBNE2
         GSearch(3) = ""
         If Ok Then
             ' The document form opens modally, and this form closes only after it returns.
-            Dim frm As New FrmVELLANO14 : tNoInv = "Products In" : New_Edit(13) = CmdSave.Enabled : frm.ShowDialog(Me) : Me.Close()
+            Dim frm As New FrmSNE14 : tNoInv = "Products In" : New_Edit(13) = CmdSave.Enabled : frm.ShowDialog(Me) : Me.Close()
         End If
     End Sub
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click

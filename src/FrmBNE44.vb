@@ -556,7 +556,7 @@ Public Class FrmBNE44
             Case 0
                 If tNoInv = "Sales" Then
 
-                    Dim Form1 As New FrmVELLANO11
+                    Dim Form1 As New FrmSNE11
 
                     New_Edit(9) = Users_CheckL(62)
 
@@ -572,7 +572,7 @@ Public Class FrmBNE44
 
                 ElseIf tNoInv = "Returned Sales" Then
 
-                    Dim Form1 As New FrmVELLANO12
+                    Dim Form1 As New FrmSNE12
 
                     New_Edit(10) = Users_CheckL(62)
 
@@ -591,7 +591,7 @@ Public Class FrmBNE44
             Case 2
                 If tNoInv = "Products Out" Then
 
-                    Dim Form1 As New FrmVELLANO13
+                    Dim Form1 As New FrmSNE13
 
                     New_Edit(11) = Users_CheckL(72)
 
@@ -606,7 +606,7 @@ Public Class FrmBNE44
 
                 ElseIf tNoInv = "Products In" Then
 
-                    Dim Form1 As New FrmVELLANO14
+                    Dim Form1 As New FrmSNE14
 
                     New_Edit(13) = Users_CheckL(52)
 
@@ -621,7 +621,7 @@ Public Class FrmBNE44
 
                 ElseIf tNoInv = "Returned Out" Then
 
-                    Dim Form1 As New FrmVELLANO15
+                    Dim Form1 As New FrmSNE15
 
                     New_Edit(19) = Users_EmpChk(32)
 
@@ -637,7 +637,7 @@ Public Class FrmBNE44
                 End If
 
             Case 6
-                Dim Form1 As New FrmVELLANO3
+                Dim Form1 As New FrmSNE3
 
                 Is_Save(15) = False
 
@@ -652,7 +652,7 @@ Public Class FrmBNE44
             Case 7
                 If tNoInv = "Transfers Of Items" Then
 
-                    Dim Form1 As New FrmVELLANO41
+                    Dim Form1 As New FrmSNE41
 
                     Is_Save(16) = False
 
@@ -665,7 +665,7 @@ Public Class FrmBNE44
                     End If
 
                 Else
-                    Dim Form1 As New FrmVELLANO42
+                    Dim Form1 As New FrmSNE42
 
                     Is_Save(20) = False
 
@@ -681,14 +681,14 @@ Public Class FrmBNE44
                 New_Edit(18) = Users_CheckL(102)
 
                 If Not Users_EmpChk(100) Then
-                    Dim Form1 As New FrmVELLANO21
+                    Dim Form1 As New FrmSNE21
                     If Users_Check(10) Then
                         Form1.Show(Me)
                     Else
                         Form1.ShowDialog(Me)
                     End If
                 Else
-                    Dim Form1 As New FrmVELLANO22
+                    Dim Form1 As New FrmSNE22
                     If Users_Check(10) Then
                         Form1.Show(Me)
                     Else

@@ -221,29 +221,29 @@ Public Class FrmBNE45
         Select Case tNumInv
             Case 0
                 If tNoInv = "Sales" Then
-                    ID = New FrmVELLANO11 : New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
+                    ID = New FrmSNE11 : New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
                 ElseIf tNoInv = "Returned Sales" Then
-                    ID = New FrmVELLANO12 : New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
+                    ID = New FrmSNE12 : New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
                 End If
             Case 2
                 If tNoInv = "Products Out" Then
-                    ID = New FrmVELLANO13 : New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
+                    ID = New FrmSNE13 : New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
                 ElseIf tNoInv = "Products In" Then
-                    ID = New FrmVELLANO14 : New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
+                    ID = New FrmSNE14 : New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
                 ElseIf tNoInv = "Returned Out" Then
-                    ID = New FrmVELLANO15 : New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
+                    ID = New FrmSNE15 : New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
                 End If
             Case 6
-                ID = New FrmVELLANO3 : Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
+                ID = New FrmSNE3 : Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
             Case 7
                 If tNoInv = "Transfers Of Items" Then
-                    ID = New FrmVELLANO41 : Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
+                    ID = New FrmSNE41 : Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
                 Else
-                    ID = New FrmVELLANO42 : Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
+                    ID = New FrmSNE42 : Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
                 End If
             Case 8
                 New_Edit(18) = Users_CheckL(102)
-                If Not Users_EmpChk(100) Then ID = New FrmVELLANO21 Else ID = New FrmVELLANO22
+                If Not Users_EmpChk(100) Then ID = New FrmSNE21 Else ID = New FrmSNE22
         End Select
         If ID Is Nothing Then Exit Sub
         If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)

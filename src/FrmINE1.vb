@@ -588,7 +588,7 @@ Public Class FrmINE1
                 End If
             Case 7
                 If tNoInv = "Products In" Then
-                    Dim PP As New FrmVELLANO14
+                    Dim PP As New FrmSNE14
                     New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False
                     GSearch(3) = ""

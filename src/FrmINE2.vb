@@ -808,53 +808,53 @@ P10_Fail:
 
             Case 5
                 If tNoInv = "Sales" Then
-                    Dim FrmVELLANO As New FrmVELLANO11
+                    Dim FrmSNE As New FrmSNE11
                     New_Edit(9) = Users_CheckL(62)
                     Is_Save(9) = False : GSearch(3) = ""
 
-                    If Users_Check(10) = True Then FrmVELLANO.Show(Me) Else FrmVELLANO.ShowDialog(Me)
+                    If Users_Check(10) = True Then FrmSNE.Show(Me) Else FrmSNE.ShowDialog(Me)
 
                 ElseIf tNoInv = "Returned Sales" Then
-                    Dim FrmVELLANO As New FrmVELLANO12
+                    Dim FrmSNE As New FrmSNE12
                     New_Edit(10) = Users_CheckL(62)
                     Is_Save(10) = False : GSearch(3) = ""
 
-                    If Users_Check(10) = True Then FrmVELLANO.Show(Me) Else FrmVELLANO.ShowDialog(Me)
+                    If Users_Check(10) = True Then FrmSNE.Show(Me) Else FrmSNE.ShowDialog(Me)
                 End If
 
             Case 7
                 If tNoInv = "Products Out" Then
-                    Dim FrmVELLANO As New FrmVELLANO13
+                    Dim FrmSNE As New FrmSNE13
                     New_Edit(11) = Users_CheckL(72)
                     Is_Save(11) = False : GSearch(3) = ""
 
-                    If Users_Check(10) = True Then FrmVELLANO.Show(Me) Else FrmVELLANO.ShowDialog(Me)
+                    If Users_Check(10) = True Then FrmSNE.Show(Me) Else FrmSNE.ShowDialog(Me)
 
                 ElseIf tNoInv = "Products In" Then
-                    Dim FrmVELLANO As New FrmVELLANO14
+                    Dim FrmSNE As New FrmSNE14
                     New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False : GSearch(3) = ""
 
-                    If Users_Check(10) = True Then FrmVELLANO.Show(Me) Else FrmVELLANO.ShowDialog(Me)
+                    If Users_Check(10) = True Then FrmSNE.Show(Me) Else FrmSNE.ShowDialog(Me)
 
                 ElseIf tNoInv = "Returned Out" Then
-                    Dim FrmVELLANO As New FrmVELLANO15
+                    Dim FrmSNE As New FrmSNE15
                     New_Edit(19) = Users_EmpChk(32)
                     Is_Save(19) = False : GSearch(3) = ""
 
-                    If Users_Check(10) = True Then FrmVELLANO.Show(Me) Else FrmVELLANO.ShowDialog(Me)
+                    If Users_Check(10) = True Then FrmSNE.Show(Me) Else FrmSNE.ShowDialog(Me)
                 End If
 
             Case 8
                 New_Edit(18) = Users_CheckL(102)
 
                 If Users_EmpChk(100) = False Then
-                    Dim FrmVELLANO As New FrmVELLANO21
-                    If Users_Check(10) = True Then FrmVELLANO.Show(Me) Else FrmVELLANO.ShowDialog(Me)
+                    Dim FrmSNE As New FrmSNE21
+                    If Users_Check(10) = True Then FrmSNE.Show(Me) Else FrmSNE.ShowDialog(Me)
 
                 Else
-                    Dim FrmVELLANO As New FrmVELLANO22
-                    If Users_Check(10) = True Then FrmVELLANO.Show(Me) Else FrmVELLANO.ShowDialog(Me)
+                    Dim FrmSNE As New FrmSNE22
+                    If Users_Check(10) = True Then FrmSNE.Show(Me) Else FrmSNE.ShowDialog(Me)
                 End If
         End Select
     End Sub

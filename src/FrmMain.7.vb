@@ -236,7 +236,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO11
+                Dim FrmNEItem As New FrmSNE11
                 New_Edit(9) = Users_CheckL(63)
                 If Users_Check(10) = True Then
                     FrmNEItem.Show(Me)
@@ -281,7 +281,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO12
+                Dim FrmNEItem As New FrmSNE12
                 New_Edit(10) = Users_CheckL(63)
                 If Users_Check(10) = True Then
                     FrmNEItem.Show(Me)
@@ -328,7 +328,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO13
+                Dim FrmNEItem As New FrmSNE13
                 New_Edit(11) = Users_CheckL(73)
                 If Users_Check(10) = True Then
                     FrmNEItem.Show(Me)
@@ -373,7 +373,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO14
+                Dim FrmNEItem As New FrmSNE14
                 New_Edit(13) = Users_CheckL(73)
                 If Users_Check(10) = True Then
                     FrmNEItem.Show(Me)
@@ -420,7 +420,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO15
+                Dim FrmNEItem As New FrmSNE15
                 New_Edit(19) = Users_EmpChk(33)
                 If Users_Check(10) = True Then
                     FrmNEItem.Show(Me)
@@ -468,7 +468,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO16
+                Dim FrmNEItem As New FrmSNE16
                 T_NumRec = 0
                 tNoInv = "Purchase Order"
                 New_Edit(4) = Users_CheckL(113)
@@ -532,14 +532,14 @@ Partial Public Class FrmMain
                 tNoInv = "POS Cash"
                 New_Edit(18) = Users_CheckL(103)
                 If Users_EmpChk(100) = False Then
-                    Dim FrmNEItemW As New FrmVELLANO21
+                    Dim FrmNEItemW As New FrmSNE21
                     If Users_Check(10) = True Then
                         FrmNEItemW.Show(Me)
                     Else
                         FrmNEItemW.ShowDialog(Me)
                     End If
                 Else
-                    Dim FrmNEItemW As New FrmVELLANO22
+                    Dim FrmNEItemW As New FrmSNE22
                     If Users_Check(10) = True Then
                         FrmNEItemW.Show(Me)
                     Else
@@ -580,7 +580,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO3
+                Dim FrmNEItem As New FrmSNE3
                 T_NumRec = 0
                 tNoInv = "Collection Of Items"
                 New_Edit(15) = Users_CheckL(83)
@@ -625,7 +625,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO41
+                Dim FrmNEItem As New FrmSNE41
                 T_NumRec = 0
                 New_Edit(16) = Users_CheckL(93)
                 If Users_Check(10) = True Then
@@ -667,7 +667,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO42
+                Dim FrmNEItem As New FrmSNE42
                 T_NumRec = 0
                 tNoInv = "Loading"
                 New_Edit(20) = Users_CheckL(123)
@@ -710,7 +710,7 @@ Partial Public Class FrmMain
                     FrmNAType.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNEItem As New FrmVELLANO5
+                Dim FrmNEItem As New FrmSNE5
                 T_NumRec = 0
                 tNoInv = "Draft Order"
                 New_Edit(17) = Users_CheckL(113)

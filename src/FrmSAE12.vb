@@ -202,16 +202,16 @@ Query_Err:
     Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim NewFrmVELLANO12 As New FrmVELLANO12()
+        Dim NewFrmSNE12 As New FrmSNE12()
         DG.Focus() : New_Edit(10) = P04.Enabled : Is_Save(10) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-        If Users_Check(10) Then NewFrmVELLANO12.Show(Me) Else NewFrmVELLANO12.ShowDialog(Me)
+        If Users_Check(10) Then NewFrmSNE12.Show(Me) Else NewFrmSNE12.ShowDialog(Me)
         If Is_Save(10) Then Flex_Ref()
     End Sub
     'New
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim NewFrmVELLANO12 As New FrmVELLANO12()
-        Is_Save(10) = False : New_Edit(10) = True : T_NumRec = 0 : If Users_Check(10) Then NewFrmVELLANO12.Show(Me) Else NewFrmVELLANO12.ShowDialog(Me)
+        Dim NewFrmSNE12 As New FrmSNE12()
+        Is_Save(10) = False : New_Edit(10) = True : T_NumRec = 0 : If Users_Check(10) Then NewFrmSNE12.Show(Me) Else NewFrmSNE12.ShowDialog(Me)
         If Is_Save(10) Then Flex_Ref()
     End Sub
     'Print
@@ -278,9 +278,9 @@ Renum_Err:
     Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
         On Error Resume Next
         If e.KeyCode = 13 And DG.RowCount > 0 Then
-            e.SuppressKeyPress = True : Dim NewFrmVELLANO12 As New FrmVELLANO12()
+            e.SuppressKeyPress = True : Dim NewFrmSNE12 As New FrmSNE12()
             New_Edit(10) = P04.Enabled : Is_Save(10) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-            If Users_Check(10) Then NewFrmVELLANO12.Show(Me) Else NewFrmVELLANO12.ShowDialog(Me)
+            If Users_Check(10) Then NewFrmSNE12.Show(Me) Else NewFrmSNE12.ShowDialog(Me)
             If Is_Save(10) Then Flex_Ref()
         End If
     End Sub

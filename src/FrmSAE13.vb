@@ -314,7 +314,7 @@ Query_Err:
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim FN As New FrmVELLANO13
+        Dim FN As New FrmSNE13
         DG.Focus() : New_Edit(11) = P04.Enabled : Is_Save(11) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then FN.Show(Me) Else FN.ShowDialog(Me)
@@ -324,7 +324,7 @@ Query_Err:
     End Sub
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim FN As New FrmVELLANO13
+        Dim FN As New FrmSNE13
         Is_Save(11) = False : New_Edit(11) = True : T_NumRec = 0
         If Users_Check(10) Then FN.Show(Me) Else FN.ShowDialog(Me)
         If Is_Save(11) Then
@@ -419,7 +419,7 @@ Renum_Err:
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim FN As New FrmVELLANO13
+            Dim FN As New FrmSNE13
             New_Edit(11) = P04.Enabled : Is_Save(11) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then FN.Show(Me) Else FN.ShowDialog(Me)

@@ -344,7 +344,7 @@ Flex_Err:
 
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim Fm As New FrmVELLANO14
+        Dim Fm As New FrmSNE14
         DG.Focus()
         New_Edit(13) = P04.Enabled
         Is_Save(13) = False
@@ -363,7 +363,7 @@ Flex_Err:
 
         On Error Resume Next
 
-        Dim Fm As New FrmVELLANO14
+        Dim Fm As New FrmSNE14
 
         Is_Save(13) = False
 
@@ -483,7 +483,7 @@ Renum_Err:
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
 
-            Dim Fm As New FrmVELLANO14
+            Dim Fm As New FrmSNE14
             New_Edit(13) = P04.Enabled
             Is_Save(13) = False
 

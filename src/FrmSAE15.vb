@@ -438,7 +438,7 @@ Flex_Err:
 
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim NewFrmVELLANO15 = New FrmVELLANO15
+        Dim NewFrmSNE15 = New FrmSNE15
 
         DG.Focus()
 
@@ -448,9 +448,9 @@ Flex_Err:
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
-            NewFrmVELLANO15.Show(Me)
+            NewFrmSNE15.Show(Me)
         Else
-            NewFrmVELLANO15.ShowDialog(Me)
+            NewFrmSNE15.ShowDialog(Me)
         End If
 
         If Is_Save(19) Then Flex_Ref()
@@ -461,7 +461,7 @@ Flex_Err:
 
         On Error Resume Next
 
-        Dim NewFrmVELLANO15 = New FrmVELLANO15
+        Dim NewFrmSNE15 = New FrmSNE15
 
         Is_Save(19) = False
         New_Edit(19) = True
@@ -469,9 +469,9 @@ Flex_Err:
         T_NumRec = 0
 
         If Users_Check(10) Then
-            NewFrmVELLANO15.Show(Me)
+            NewFrmSNE15.Show(Me)
         Else
-            NewFrmVELLANO15.ShowDialog(Me)
+            NewFrmSNE15.ShowDialog(Me)
         End If
 
         If Is_Save(19) Then Flex_Ref()
@@ -625,7 +625,7 @@ Renum_Err:
 
             e.SuppressKeyPress = True
 
-            Dim NewFrmVELLANO15 = New FrmVELLANO15
+            Dim NewFrmSNE15 = New FrmSNE15
 
             New_Edit(19) = P04.Enabled
             Is_Save(19) = False
@@ -633,9 +633,9 @@ Renum_Err:
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
             If Users_Check(10) Then
-                NewFrmVELLANO15.Show(Me)
+                NewFrmSNE15.Show(Me)
             Else
-                NewFrmVELLANO15.ShowDialog(Me)
+                NewFrmSNE15.ShowDialog(Me)
             End If
 
             If Is_Save(19) Then Flex_Ref()

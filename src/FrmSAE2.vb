@@ -264,10 +264,10 @@ Public Class FrmSAE2
         DG.Focus() : New_Edit(18) = P04.Enabled : tTPay = TPay.Text
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_EmpChk(100) = False Then
-            Dim Obj As New FrmVELLANO21
+            Dim Obj As New FrmSNE21
             If Users_Check(10) = True Then Obj.Show(Me) Else Obj.ShowDialog(Me)
         Else
-            Dim Obj As New FrmVELLANO22
+            Dim Obj As New FrmSNE22
             If Users_Check(10) = True Then Obj.Show(Me) Else Obj.ShowDialog(Me)
         End If
         If Is_Save(18) = True Then Call Flex_Ref()
@@ -277,10 +277,10 @@ Public Class FrmSAE2
         On Error Resume Next
         tTPay = TPay.Text : New_Edit(18) = True : T_NumRec = 0 : Is_Save(18) = False : tNoInv = "POS Cash"
         If Users_EmpChk(100) = False Then
-            Dim Obj As New FrmVELLANO21
+            Dim Obj As New FrmSNE21
             If Users_Check(10) = True Then Obj.Show(Me) Else Obj.ShowDialog(Me)
         Else
-            Dim Obj As New FrmVELLANO22
+            Dim Obj As New FrmSNE22
             If Users_Check(10) = True Then Obj.Show(Me) Else Obj.ShowDialog(Me)
         End If
         If Is_Save(18) = True Then Call Flex_Ref()
@@ -385,10 +385,10 @@ Public Class FrmSAE2
             e.SuppressKeyPress = True : New_Edit(18) = P04.Enabled : tTPay = TPay.Text : Is_Save(18) = False : tNoInv = "POS Cash"
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_EmpChk(100) = False Then
-                Dim Obj As New FrmVELLANO21
+                Dim Obj As New FrmSNE21
                 If Users_Check(10) = True Then Obj.Show(Me) Else Obj.ShowDialog(Me)
             Else
-                Dim Obj As New FrmVELLANO22
+                Dim Obj As New FrmSNE22
                 If Users_Check(10) = True Then Obj.Show(Me) Else Obj.ShowDialog(Me)
             End If
             If Is_Save(18) = True Then Call Flex_Ref()

@@ -491,7 +491,7 @@ Flex_Ref_Error:
 
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim F As New FrmVELLANO42
+        Dim F As New FrmSNE42
         Is_Save(20) = False
         tNoInv = NoInv.Text
         DG.Focus()
@@ -508,7 +508,7 @@ Flex_Ref_Error:
     End Sub
     Private Sub P05_Click(sender As Object, e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim F As New FrmVELLANO42
+        Dim F As New FrmSNE42
         Is_Save(20) = False
         tNoInv = NoInv.Text
         New_Edit(20) = True
@@ -634,7 +634,7 @@ Renum_Err:
             ' Stops Enter from moving to the next row, so CurrentRow is still the row the user was
             ' on.
             e.SuppressKeyPress = True
-            Dim F As New FrmVELLANO42
+            Dim F As New FrmSNE42
             New_Edit(20) = P04.Enabled
             Is_Save(20) = False
             tNoInv = NoInv.Text

@@ -11,7 +11,7 @@ Public Class FrmSList
     Private ReadOnly FDate As New DateTimePicker, TDate As New DateTimePicker
     Friend ReadOnly P(5) As Button
 
-    ''' <summary>Kind is the statement's number (3, 5, 11, 16 or 41: FrmQUABELIXn / FrmVELLANOn).</summary>
+    ''' <summary>Kind is the statement's number (3, 5, 11, 16 or 41: FrmQUABELIXn / FrmSNEn).</summary>
     Public Sub New(ByVal Kind As Integer, ByVal Arabic As Boolean)
         Me.Kind = Kind : Me.Arabic = Arabic
         Select Case Kind
@@ -72,11 +72,11 @@ Public Class FrmSList
     Private Sub Open_Statement(ByVal Number As Integer)
         Dim F As Form
         Select Case Kind
-            Case 11 : F = If(Arabic, New FrmQUABELIX11, CType(New FrmVELLANO11, Form)) : tNoInv = If(Arabic, "مبيعات", "Sales")
-            Case 3 : F = If(Arabic, New FrmQUABELIX3, CType(New FrmVELLANO3, Form)) : tNoInv = If(Arabic, "تجميع", "Collection Of Items")
-            Case 41 : F = If(Arabic, New FrmQUABELIX41, CType(New FrmVELLANO41, Form))
-            Case 5 : F = If(Arabic, New FrmQUABELIX5, CType(New FrmVELLANO5, Form)) : tNoInv = If(Arabic, "طلب بيع", "Draft Order")
-            Case Else : F = If(Arabic, New FrmQUABELIX16, CType(New FrmVELLANO16, Form)) : tNoInv = If(Arabic, "طلب شراء", "Purchase Order")
+            Case 11 : F = If(Arabic, New FrmQUABELIX11, CType(New FrmSNE11, Form)) : tNoInv = If(Arabic, "مبيعات", "Sales")
+            Case 3 : F = If(Arabic, New FrmQUABELIX3, CType(New FrmSNE3, Form)) : tNoInv = If(Arabic, "تجميع", "Collection Of Items")
+            Case 41 : F = If(Arabic, New FrmQUABELIX41, CType(New FrmSNE41, Form))
+            Case 5 : F = If(Arabic, New FrmQUABELIX5, CType(New FrmSNE5, Form)) : tNoInv = If(Arabic, "طلب بيع", "Draft Order")
+            Case Else : F = If(Arabic, New FrmQUABELIX16, CType(New FrmSNE16, Form)) : tNoInv = If(Arabic, "طلب شراء", "Purchase Order")
         End Select
         New_Edit(Slot) = Number = 0 Or Users_CheckL(B + 2)
         Is_Save(Slot) = False : T_NumRec = Number : GSearch(3) = ""

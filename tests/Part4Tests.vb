@@ -170,7 +170,7 @@ Public Class Part4Tests
         Click(F, "CmdFind", "1")
         Dim Found As DataGridViewCell = G.CurrentCell
         Assert.NotSame(G(0, 0), Found)
-        Call_(F, If(Lang = 0, "FrmQUABELIX13_KeyDown", "FrmVELLANO13_KeyDown"), F, New KeyEventArgs(Keys.F11))
+        Call_(F, If(Lang = 0, "FrmQUABELIX13_KeyDown", "FrmSNE13_KeyDown"), F, New KeyEventArgs(Keys.F11))
         Assert.NotSame(Found, G.CurrentCell)
         F.Close() : L.Close()
     End Sub
@@ -348,7 +348,7 @@ Public Class Part4Tests
         Fixture("p4_menu_" & Lang)
         Dim M As New FrmMain
         M.Show() : Call_(M, "UnMajeda") : xLang = Lang
-        Dim A As String = If(Lang = 0, "FrmQUABELIX", "FrmVELLANO"), S As String = If(Lang = 0, "FrmSAA", "FrmSAE")
+        Dim A As String = If(Lang = 0, "FrmQUABELIX", "FrmSNE"), S As String = If(Lang = 0, "FrmSAA", "FrmSAE")
         For Each Job As String() In {New String() {"11", "69"}, New String() {"12", "69"}, New String() {"13", "79"}, New String() {"14", "79"}, New String() {"15", "-39"},
                                      New String() {"16", "117"}, New String() {"2", "109"}, New String() {"3", "89"}, New String() {"41", "99"}, New String() {"42", "129"}, New String() {"5", "117"}}
             For Each ListFirst As Boolean In {True, False}

@@ -1,0 +1,65 @@
+Partial Class FrmSNE15
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents NumOrder As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TPay As System.Windows.Forms.ComboBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents CCode As System.Windows.Forms.TextBox
+    Friend WithEvents Customer As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents PayTime As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Discount As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents SolH As System.Windows.Forms.TextBox
+    Friend WithEvents SolOther As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents SolD As System.Windows.Forms.TextBox
+    Friend WithEvents SolPay As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
+    Friend WithEvents CmdCDiscount As System.Windows.Forms.Button
+    Friend WithEvents CmdNew As System.Windows.Forms.Button
+    Friend WithEvents SolNet As System.Windows.Forms.Label
+    Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents SFindText As System.Windows.Forms.TextBox
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Balance As System.Windows.Forms.TextBox
+    Friend WithEvents SumLines As System.Windows.Forms.TextBox
+    Friend WithEvents CmdRef As System.Windows.Forms.Button
+    Friend WithEvents DGStock As DataGridViewTextBoxColumn
+    Friend WithEvents DGGroup As DataGridViewTextBoxColumn
+    Friend WithEvents DGCode As DataGridViewTextBoxColumn
+    Friend WithEvents DGName As DataGridViewTextBoxColumn
+    Friend WithEvents DGBarCode As DataGridViewTextBoxColumn
+    Friend WithEvents DGSerial As DataGridViewTextBoxColumn
+    Friend WithEvents DGMensure As DataGridViewTextBoxColumn
+    Friend WithEvents DGColor As DataGridViewTextBoxColumn
+    Friend WithEvents DGQty As DataGridViewTextBoxColumn
+    Friend WithEvents DGType As DataGridViewTextBoxColumn
+    Friend WithEvents DGDiscount As DataGridViewTextBoxColumn
+    Friend WithEvents DGVAT As DataGridViewTextBoxColumn
+    Friend WithEvents DGUPrice As DataGridViewTextBoxColumn
+    Friend WithEvents DGTotal As DataGridViewTextBoxColumn
+    Friend WithEvents DGMVAT As DataGridViewTextBoxColumn
+    Friend WithEvents DGNote As DataGridViewTextBoxColumn
+    Friend WithEvents DGDate1 As DataGridViewTextBoxColumn
+    Friend WithEvents DGDate2 As DataGridViewTextBoxColumn
+    Friend WithEvents Column4 As DataGridViewTextBoxColumn
+    Friend WithEvents Column5 As DataGridViewTextBoxColumn
+    Friend WithEvents Column1 As DataGridViewTextBoxColumn
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+
+End Class

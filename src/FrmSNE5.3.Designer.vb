@@ -1,0 +1,59 @@
+Partial Class FrmSNE5
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Pay As System.Windows.Forms.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents TPay As System.Windows.Forms.ComboBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents CCode As System.Windows.Forms.TextBox
+    Friend WithEvents Customer As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Discount As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents SolH As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
+    Friend WithEvents CmdCDiscount As System.Windows.Forms.Button
+    Friend WithEvents CmdNew As System.Windows.Forms.Button
+    Friend WithEvents SolNet As System.Windows.Forms.Label
+    Friend WithEvents CmdRef As System.Windows.Forms.Button
+    Friend WithEvents SumLines As System.Windows.Forms.TextBox
+    Friend WithEvents DGStock As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGGroup As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGCode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGBarCode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGSerial As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGMensure As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGColor As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGQty As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGType As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDiscount As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGVAT As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGUPrice As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGTotal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGMVAT As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGNote As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDate1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDate2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents SFindText As System.Windows.Forms.TextBox
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents PayTime As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents SumKg As System.Windows.Forms.TextBox
+
+End Class
