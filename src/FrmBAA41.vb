@@ -826,7 +826,7 @@ Public Class FrmBAA41
         Select Case tNumInv
             Case 0
                 If tNoInv = "مبيعات" Then
-                    Dim Obj As New FrmQUABELIX11
+                    Dim Obj As New FrmSNA11
                     New_Edit(9) = Users_CheckL(62)
                     Is_Save(9) = False
                     GSearch(3) = ""
@@ -836,7 +836,7 @@ Public Class FrmBAA41
                         Obj.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "مر.مبيعات" Then
-                    Dim Obj As New FrmQUABELIX12
+                    Dim Obj As New FrmSNA12
                     New_Edit(10) = Users_CheckL(62)
                     Is_Save(10) = False
                     GSearch(3) = ""
@@ -848,7 +848,7 @@ Public Class FrmBAA41
                 End If
             Case 2
                 If tNoInv = "إخراج" Then
-                    Dim Obj As New FrmQUABELIX13
+                    Dim Obj As New FrmSNA13
                     New_Edit(11) = Users_CheckL(72)
                     Is_Save(11) = False
                     GSearch(3) = ""
@@ -858,7 +858,7 @@ Public Class FrmBAA41
                         Obj.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "إدخال" Then
-                    Dim Obj As New FrmQUABELIX14
+                    Dim Obj As New FrmSNA14
                     New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False
                     GSearch(3) = ""
@@ -868,7 +868,7 @@ Public Class FrmBAA41
                         Obj.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "مر.إخراج" Then
-                    Dim Obj As New FrmQUABELIX15
+                    Dim Obj As New FrmSNA15
                     New_Edit(19) = Users_EmpChk(32)
                     Is_Save(19) = False
                     GSearch(3) = ""
@@ -879,7 +879,7 @@ Public Class FrmBAA41
                     End If
                 End If
             Case 6
-                Dim Obj As New FrmQUABELIX3
+                Dim Obj As New FrmSNA3
                 Is_Save(15) = False
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) Then
@@ -887,10 +887,10 @@ Public Class FrmBAA41
                 Else
                     Obj.ShowDialog(Me)
                 End If
-            ' With CodeInv 7, any NoInv other than 'مناقلة' opens FrmQUABELIX42.
+            ' With CodeInv 7, any NoInv other than 'مناقلة' opens FrmSNA42.
             Case 7
                 If tNoInv = "مناقلة" Then
-                    Dim Obj As New FrmQUABELIX41
+                    Dim Obj As New FrmSNA41
                     Is_Save(16) = False
                     New_Edit(16) = Users_CheckL(92)
                     If Users_Check(10) Then
@@ -899,7 +899,7 @@ Public Class FrmBAA41
                         Obj.ShowDialog(Me)
                     End If
                 Else
-                    Dim Obj As New FrmQUABELIX42
+                    Dim Obj As New FrmSNA42
                     Is_Save(20) = False
                     New_Edit(20) = Users_CheckL(122)
                     If Users_Check(10) Then
@@ -912,14 +912,14 @@ Public Class FrmBAA41
             Case 8
                 New_Edit(18) = Users_CheckL(102)
                 If Users_EmpChk(100) = False Then
-                    Dim Obj As New FrmQUABELIX21
+                    Dim Obj As New FrmSNA21
                     If Users_Check(10) Then
                         Obj.Show(Me)
                     Else
                         Obj.ShowDialog(Me)
                     End If
                 Else
-                    Dim Obj As New FrmQUABELIX22
+                    Dim Obj As New FrmSNA22
                     If Users_Check(10) Then
                         Obj.Show(Me)
                     Else

@@ -606,59 +606,59 @@ Public Class FrmBAA42
         Select Case tNumInv
             Case 0 'مبيعات
                 If tNoInv = "مبيعات" Then
-                    Dim QUABELIX_11 As New FrmQUABELIX11
+                    Dim SNA_11 As New FrmSNA11
                     New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
                     ' Users_Check(10) selects a modeless Show instead of a modal ShowDialog.
-                    If Users_Check(10) Then QUABELIX_11.Show(Me) Else QUABELIX_11.ShowDialog(Me)
+                    If Users_Check(10) Then SNA_11.Show(Me) Else SNA_11.ShowDialog(Me)
 
                 ElseIf tNoInv = "مر.مبيعات" Then
-                    Dim QUABELIX_12 As New FrmQUABELIX12
+                    Dim SNA_12 As New FrmSNA12
                     New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
-                    If Users_Check(10) Then QUABELIX_12.Show(Me) Else QUABELIX_12.ShowDialog(Me)
+                    If Users_Check(10) Then SNA_12.Show(Me) Else SNA_12.ShowDialog(Me)
 
                 End If
 
             Case 2 'إخراج
                 If tNoInv = "إخراج" Then
-                    Dim QUABELIX_13 As New FrmQUABELIX13
+                    Dim SNA_13 As New FrmSNA13
                     New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
-                    If Users_Check(10) Then QUABELIX_13.Show(Me) Else QUABELIX_13.ShowDialog(Me)
+                    If Users_Check(10) Then SNA_13.Show(Me) Else SNA_13.ShowDialog(Me)
 
                 ElseIf tNoInv = "إدخال" Then
-                    Dim QUABELIX_14 As New FrmQUABELIX14
+                    Dim SNA_14 As New FrmSNA14
                     New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
-                    If Users_Check(10) Then QUABELIX_14.Show(Me) Else QUABELIX_14.ShowDialog(Me)
+                    If Users_Check(10) Then SNA_14.Show(Me) Else SNA_14.ShowDialog(Me)
 
                 ElseIf tNoInv = "مر.إخراج" Then
-                    Dim QUABELIX_15 As New FrmQUABELIX15
+                    Dim SNA_15 As New FrmSNA15
                     New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
-                    If Users_Check(10) Then QUABELIX_15.Show(Me) Else QUABELIX_15.ShowDialog(Me)
+                    If Users_Check(10) Then SNA_15.Show(Me) Else SNA_15.ShowDialog(Me)
 
                 End If
 
             Case 6 'تصحيح
-                Dim QUABELIX_3 As New FrmQUABELIX3
+                Dim SNA_3 As New FrmSNA3
                 Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
-                If Users_Check(10) Then QUABELIX_3.Show(Me) Else QUABELIX_3.ShowDialog(Me)
+                If Users_Check(10) Then SNA_3.Show(Me) Else SNA_3.ShowDialog(Me)
 
             Case 7 'مناقلة
                 If tNoInv = "مناقلة" Then
-                    Dim QUABELIX_41 As New FrmQUABELIX41
+                    Dim SNA_41 As New FrmSNA41
                     Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
-                    If Users_Check(10) Then QUABELIX_41.Show(Me) Else QUABELIX_41.ShowDialog(Me)
+                    If Users_Check(10) Then SNA_41.Show(Me) Else SNA_41.ShowDialog(Me)
                 Else
-                    Dim QUABELIX_42 As New FrmQUABELIX42
+                    Dim SNA_42 As New FrmSNA42
                     Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
-                    If Users_Check(10) Then QUABELIX_42.Show(Me) Else QUABELIX_42.ShowDialog(Me)
+                    If Users_Check(10) Then SNA_42.Show(Me) Else SNA_42.ShowDialog(Me)
                 End If
             Case 8 'نقاط البيع
                 New_Edit(18) = Users_CheckL(102)
                 If Not Users_EmpChk(100) Then
-                    Dim QUABELIX_21 As New FrmQUABELIX21
-                    If Users_Check(10) Then QUABELIX_21.Show(Me) Else QUABELIX_21.ShowDialog(Me)
+                    Dim SNA_21 As New FrmSNA21
+                    If Users_Check(10) Then SNA_21.Show(Me) Else SNA_21.ShowDialog(Me)
                 Else
-                    Dim QUABELIX_22 As New FrmQUABELIX22
-                    If Users_Check(10) Then QUABELIX_22.Show(Me) Else QUABELIX_22.ShowDialog(Me)
+                    Dim SNA_22 As New FrmSNA22
+                    If Users_Check(10) Then SNA_22.Show(Me) Else SNA_22.ShowDialog(Me)
                 End If
         End Select
     End Sub

@@ -541,7 +541,7 @@ Public Class FrmBAA43
         Select Case tNumInv
             Case 0
                 If tNoInv = "مبيعات" Then
-                    Dim Tag9 As New FrmQUABELIX11() : New_Edit(9) = Users_CheckL(62)
+                    Dim Tag9 As New FrmSNA11() : New_Edit(9) = Users_CheckL(62)
                     Is_Save(9) = False : GSearch(3) = ""
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
@@ -550,7 +550,7 @@ Public Class FrmBAA43
                         Tag9.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "مر.مبيعات" Then
-                    Dim Tag10 As New FrmQUABELIX12() : New_Edit(10) = Users_CheckL(62)
+                    Dim Tag10 As New FrmSNA12() : New_Edit(10) = Users_CheckL(62)
                     Is_Save(10) = False : GSearch(3) = ""
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
@@ -561,7 +561,7 @@ Public Class FrmBAA43
                 End If
             Case 2
                 If tNoInv = "إخراج" Then
-                    Dim Tag11 As New FrmQUABELIX13() : New_Edit(11) = Users_CheckL(72)
+                    Dim Tag11 As New FrmSNA13() : New_Edit(11) = Users_CheckL(72)
                     Is_Save(11) = False : GSearch(3) = ""
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
@@ -570,7 +570,7 @@ Public Class FrmBAA43
                         Tag11.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "إدخال" Then
-                    Dim Tag13 As New FrmQUABELIX14() : New_Edit(13) = Users_CheckL(52)
+                    Dim Tag13 As New FrmSNA14() : New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False : GSearch(3) = ""
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
@@ -579,7 +579,7 @@ Public Class FrmBAA43
                         Tag13.ShowDialog(Me)
                     End If
                 ElseIf tNoInv = "مر.إخراج" Then
-                    Dim Tag19 As New FrmQUABELIX15() : New_Edit(19) = Users_EmpChk(32)
+                    Dim Tag19 As New FrmSNA15() : New_Edit(19) = Users_EmpChk(32)
                     Is_Save(19) = False : GSearch(3) = ""
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
@@ -589,7 +589,7 @@ Public Class FrmBAA43
                     End If
                 End If
             Case 6
-                Dim Tag16 As New FrmQUABELIX3() : Is_Save(15) = False
+                Dim Tag16 As New FrmSNA3() : Is_Save(15) = False
                 New_Edit(15) = Users_CheckL(82)
                 ' ////////////////////////////////////////////////////////////////////////////////////
                 If Users_Check(10) Then
@@ -599,7 +599,7 @@ Public Class FrmBAA43
                 End If
             Case 7
                 If tNoInv = "مناقلة" Then
-                    Dim Tag17 As New FrmQUABELIX41() : Is_Save(16) = False
+                    Dim Tag17 As New FrmSNA41() : Is_Save(16) = False
                     New_Edit(16) = Users_CheckL(92)
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
@@ -608,7 +608,7 @@ Public Class FrmBAA43
                         Tag17.ShowDialog(Me)
                     End If
                 Else
-                    Dim Tag21 As New FrmQUABELIX42() : Is_Save(20) = False
+                    Dim Tag21 As New FrmSNA42() : Is_Save(20) = False
                     New_Edit(20) = Users_CheckL(122)
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
@@ -621,7 +621,7 @@ Public Class FrmBAA43
                 New_Edit(18) = Users_CheckL(102)
                 ' ////////////////////////////////////////////////////////////////////////////////////
                 If Users_EmpChk(100) = False Then
-                    Dim Tag23 As New FrmQUABELIX21()
+                    Dim Tag23 As New FrmSNA21()
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
                         Tag23.Show(Me)
@@ -629,7 +629,7 @@ Public Class FrmBAA43
                         Tag23.ShowDialog(Me)
                     End If
                 Else
-                    Dim Tag23 As New FrmQUABELIX22()
+                    Dim Tag23 As New FrmSNA22()
                     ' ////////////////////////////////////////////////////////////////////////////////////
                     If Users_Check(10) Then
                         Tag23.Show(Me)

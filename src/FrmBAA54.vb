@@ -434,50 +434,50 @@ Public Class FrmBAA54
 
         Select Case tNoInv
             Case "مبيعات"
-                Dim FrmQUABELIX11 As New FrmQUABELIX11
+                Dim FrmSNA11 As New FrmSNA11
                 Is_Save(9) = False
                 New_Edit(9) = Users_CheckL(62)
 
                 If Users_Check(10) Then
-                    FrmQUABELIX11.Show(Me)
+                    FrmSNA11.Show(Me)
                 Else
-                    FrmQUABELIX11.ShowDialog(Me)
+                    FrmSNA11.ShowDialog(Me)
                 End If
 
                 If Is_Save(9) Then Call Flex_Ref()
             Case "مر.مبيعات"
-                Dim FrmQUABELIX12 As New FrmQUABELIX12
+                Dim FrmSNA12 As New FrmSNA12
                 Is_Save(10) = False
                 New_Edit(10) = Users_CheckL(62)
 
                 If Users_Check(10) Then
-                    FrmQUABELIX12.Show(Me)
+                    FrmSNA12.Show(Me)
                 Else
-                    FrmQUABELIX12.ShowDialog(Me)
+                    FrmSNA12.ShowDialog(Me)
                 End If
 
                 If Is_Save(10) Then Call Flex_Ref()
             Case "إخراج"
-                Dim FrmQUABELIX13 As New FrmQUABELIX13
+                Dim FrmSNA13 As New FrmSNA13
                 Is_Save(11) = False
                 New_Edit(11) = Users_CheckL(72)
 
                 If Users_Check(10) Then
-                    FrmQUABELIX13.Show(Me)
+                    FrmSNA13.Show(Me)
                 Else
-                    FrmQUABELIX13.ShowDialog(Me)
+                    FrmSNA13.ShowDialog(Me)
                 End If
 
                 If Is_Save(11) Then Call Flex_Ref()
             Case "مر.إخراج"
-                Dim FrmQUABELIX15 As New FrmQUABELIX15
+                Dim FrmSNA15 As New FrmSNA15
                 Is_Save(19) = False
                 New_Edit(19) = Users_EmpChk(32)
 
                 If Users_Check(10) Then
-                    FrmQUABELIX15.Show(Me)
+                    FrmSNA15.Show(Me)
                 Else
-                    FrmQUABELIX15.ShowDialog(Me)
+                    FrmSNA15.ShowDialog(Me)
                 End If
 
                 If Is_Save(19) Then Call Flex_Ref()
@@ -486,18 +486,18 @@ Public Class FrmBAA54
                 New_Edit(18) = Users_CheckL(102)
 
                 If Not Users_EmpChk(100) Then
-                    Dim FrmQUABELIX21 As New FrmQUABELIX21
+                    Dim FrmSNA21 As New FrmSNA21
                     If Users_Check(10) Then
-                        FrmQUABELIX21.Show(Me)
+                        FrmSNA21.Show(Me)
                     Else
-                        FrmQUABELIX21.ShowDialog(Me)
+                        FrmSNA21.ShowDialog(Me)
                     End If
                 Else
-                    Dim FrmQUABELIX22 As New FrmQUABELIX22
+                    Dim FrmSNA22 As New FrmSNA22
                     If Users_Check(10) Then
-                        FrmQUABELIX22.Show(Me)
+                        FrmSNA22.Show(Me)
                     Else
-                        FrmQUABELIX22.ShowDialog(Me)
+                        FrmSNA22.ShowDialog(Me)
                     End If
                 End If
 
@@ -586,50 +586,50 @@ Public Class FrmBAA54
 
             Select Case tNoInv
                 Case "مبيعات"
-                    Dim FrmQUABELIX11 As New FrmQUABELIX11
+                    Dim FrmSNA11 As New FrmSNA11
                     Is_Save(9) = False
                     New_Edit(9) = Users_CheckL(62)
 
                     If Users_Check(10) Then
-                        FrmQUABELIX11.Show(Me)
+                        FrmSNA11.Show(Me)
                     Else
-                        FrmQUABELIX11.ShowDialog(Me)
+                        FrmSNA11.ShowDialog(Me)
                     End If
 
                     If Is_Save(9) Then Call Flex_Ref()
                 Case "مر.مبيعات"
-                    Dim FrmQUABELIX12 As New FrmQUABELIX12
+                    Dim FrmSNA12 As New FrmSNA12
                     Is_Save(10) = False
                     New_Edit(10) = Users_CheckL(62)
 
                     If Users_Check(10) Then
-                        FrmQUABELIX12.Show(Me)
+                        FrmSNA12.Show(Me)
                     Else
-                        FrmQUABELIX12.ShowDialog(Me)
+                        FrmSNA12.ShowDialog(Me)
                     End If
 
                     If Is_Save(10) Then Call Flex_Ref()
                 Case "إخراج"
-                    Dim FrmQUABELIX13 As New FrmQUABELIX13
+                    Dim FrmSNA13 As New FrmSNA13
                     Is_Save(11) = False
                     New_Edit(11) = Users_CheckL(72)
 
                     If Users_Check(10) Then
-                        FrmQUABELIX13.Show(Me)
+                        FrmSNA13.Show(Me)
                     Else
-                        FrmQUABELIX13.ShowDialog(Me)
+                        FrmSNA13.ShowDialog(Me)
                     End If
 
                     If Is_Save(11) Then Call Flex_Ref()
                 Case "مر.إخراج"
-                    Dim FrmQUABELIX15 As New FrmQUABELIX15
+                    Dim FrmSNA15 As New FrmSNA15
                     Is_Save(19) = False
                     New_Edit(19) = Users_EmpChk(32)
 
                     If Users_Check(10) Then
-                        FrmQUABELIX15.Show(Me)
+                        FrmSNA15.Show(Me)
                     Else
-                        FrmQUABELIX15.ShowDialog(Me)
+                        FrmSNA15.ShowDialog(Me)
                     End If
 
                     If Is_Save(19) Then Call Flex_Ref()
@@ -638,18 +638,18 @@ Public Class FrmBAA54
                     New_Edit(18) = Users_CheckL(102)
 
                     If Not Users_EmpChk(100) Then
-                        Dim FrmQUABELIX21 As New FrmQUABELIX21
+                        Dim FrmSNA21 As New FrmSNA21
                         If Users_Check(10) Then
-                            FrmQUABELIX21.Show(Me)
+                            FrmSNA21.Show(Me)
                         Else
-                            FrmQUABELIX21.ShowDialog(Me)
+                            FrmSNA21.ShowDialog(Me)
                         End If
                     Else
-                        Dim FrmQUABELIX22 As New FrmQUABELIX22
+                        Dim FrmSNA22 As New FrmSNA22
                         If Users_Check(10) Then
-                            FrmQUABELIX22.Show(Me)
+                            FrmSNA22.Show(Me)
                         Else
-                            FrmQUABELIX22.ShowDialog(Me)
+                            FrmSNA22.ShowDialog(Me)
                         End If
                     End If
 

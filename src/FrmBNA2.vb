@@ -393,7 +393,7 @@ Public Class FrmBNA2
         S_Save()
         GSearch(3) = ""
         If Ok = True Then
-            Dim FrmI As New FrmQUABELIX14
+            Dim FrmI As New FrmSNA14
             tNoInv = "إدخال"
             New_Edit(13) = CmdSave.Enabled
             FrmI.ShowDialog(Me)

@@ -507,39 +507,39 @@ Public Class FrmBNA44
         Select Case tNumInv
             Case 0
                 If tNoInv = "مبيعات" Then
-                    Dim ID As New FrmQUABELIX11
+                    Dim ID As New FrmSNA11
                     New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 ElseIf tNoInv = "مر.مبيعات" Then
-                    Dim ID As New FrmQUABELIX12
+                    Dim ID As New FrmSNA12
                     New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 End If
             Case 2
                 If tNoInv = "إخراج" Then
-                    Dim ID As New FrmQUABELIX13
+                    Dim ID As New FrmSNA13
                     New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 ElseIf tNoInv = "إدخال" Then
-                    Dim ID As New FrmQUABELIX14
+                    Dim ID As New FrmSNA14
                     New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 ElseIf tNoInv = "مر.إخراج" Then
-                    Dim ID As New FrmQUABELIX15
+                    Dim ID As New FrmSNA15
                     New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 End If
             Case 6
-                Dim ID As New FrmQUABELIX3
+                Dim ID As New FrmSNA3
                 Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
             Case 7
                 If tNoInv = "مناقلة" Then
-                    Dim ID As New FrmQUABELIX41
+                    Dim ID As New FrmSNA41
                     Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 Else
-                    Dim ID As New FrmQUABELIX42
+                    Dim ID As New FrmSNA42
                     Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 End If
@@ -548,10 +548,10 @@ Public Class FrmBNA44
             Case 8
                 New_Edit(18) = Users_CheckL(102)
                 If Not Users_EmpChk(100) Then
-                    Dim ID As New FrmQUABELIX21
+                    Dim ID As New FrmSNA21
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 Else
-                    Dim ID As New FrmQUABELIX22
+                    Dim ID As New FrmSNA22
                     If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)
                 End If
         End Select

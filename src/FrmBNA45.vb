@@ -223,29 +223,29 @@ Public Class FrmBNA45
         Select Case tNumInv
             Case 0
                 If tNoInv = "مبيعات" Then
-                    ID = New FrmQUABELIX11 : New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
+                    ID = New FrmSNA11 : New_Edit(9) = Users_CheckL(62) : Is_Save(9) = False : GSearch(3) = ""
                 ElseIf tNoInv = "مر.مبيعات" Then
-                    ID = New FrmQUABELIX12 : New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
+                    ID = New FrmSNA12 : New_Edit(10) = Users_CheckL(62) : Is_Save(10) = False : GSearch(3) = ""
                 End If
             Case 2
                 If tNoInv = "إخراج" Then
-                    ID = New FrmQUABELIX13 : New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
+                    ID = New FrmSNA13 : New_Edit(11) = Users_CheckL(72) : Is_Save(11) = False : GSearch(3) = ""
                 ElseIf tNoInv = "إدخال" Then
-                    ID = New FrmQUABELIX14 : New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
+                    ID = New FrmSNA14 : New_Edit(13) = Users_CheckL(52) : Is_Save(13) = False : GSearch(3) = ""
                 ElseIf tNoInv = "مر.إخراج" Then
-                    ID = New FrmQUABELIX15 : New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
+                    ID = New FrmSNA15 : New_Edit(19) = Users_EmpChk(32) : Is_Save(19) = False : GSearch(3) = ""
                 End If
             Case 6
-                ID = New FrmQUABELIX3 : Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
+                ID = New FrmSNA3 : Is_Save(15) = False : New_Edit(15) = Users_CheckL(82)
             Case 7
                 If tNoInv = "مناقلة" Then
-                    ID = New FrmQUABELIX41 : Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
+                    ID = New FrmSNA41 : Is_Save(16) = False : New_Edit(16) = Users_CheckL(92)
                 Else
-                    ID = New FrmQUABELIX42 : Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
+                    ID = New FrmSNA42 : Is_Save(20) = False : New_Edit(20) = Users_CheckL(122)
                 End If
             Case 8
                 New_Edit(18) = Users_CheckL(102)
-                If Not Users_EmpChk(100) Then ID = New FrmQUABELIX21 Else ID = New FrmQUABELIX22
+                If Not Users_EmpChk(100) Then ID = New FrmSNA21 Else ID = New FrmSNA22
         End Select
         If ID Is Nothing Then Exit Sub
         If Users_Check(10) Then ID.Show(Me) Else ID.ShowDialog(Me)

@@ -655,7 +655,7 @@ Public Class FrmINA1
                 End If
             Case 7
                 If tNoInv = "إدخال" Then
-                    Dim FrmS14 As New FrmQUABELIX14
+                    Dim FrmS14 As New FrmSNA14
                     New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False
                     GSearch(3) = ""

@@ -512,35 +512,35 @@ P10_Fail:
                 End If
             Case 5
                 If tNoInv = "مبيعات" Then
-                    Dim Frm As New FrmQUABELIX11 : New_Edit(9) = Users_CheckL(62)
+                    Dim Frm As New FrmSNA11 : New_Edit(9) = Users_CheckL(62)
                     Is_Save(9) = False : GSearch(3) = ""
                     If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
                 ElseIf tNoInv = "مر.مبيعات" Then
-                    Dim Frm As New FrmQUABELIX12 : New_Edit(10) = Users_CheckL(62)
+                    Dim Frm As New FrmSNA12 : New_Edit(10) = Users_CheckL(62)
                     Is_Save(10) = False : GSearch(3) = ""
                     If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
                 End If
             Case 7
                 If tNoInv = "إخراج" Then
-                    Dim Frm As New FrmQUABELIX13 : New_Edit(11) = Users_CheckL(72)
+                    Dim Frm As New FrmSNA13 : New_Edit(11) = Users_CheckL(72)
                     Is_Save(11) = False : GSearch(3) = ""
                     If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
                 ElseIf tNoInv = "إدخال" Then
-                    Dim Frm As New FrmQUABELIX14 : New_Edit(13) = Users_CheckL(52)
+                    Dim Frm As New FrmSNA14 : New_Edit(13) = Users_CheckL(52)
                     Is_Save(13) = False : GSearch(3) = ""
                     If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
                 ElseIf tNoInv = "مر.إخراج" Then
-                    Dim Frm As New FrmQUABELIX15 : New_Edit(19) = Users_EmpChk(32)
+                    Dim Frm As New FrmSNA15 : New_Edit(19) = Users_EmpChk(32)
                     Is_Save(19) = False : GSearch(3) = ""
                     If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
                 End If
             Case 8
                 New_Edit(18) = Users_CheckL(102)
                 If Users_EmpChk(100) = False Then
-                    Dim Frm As New FrmQUABELIX21
+                    Dim Frm As New FrmSNA21
                     If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
                 Else
-                    Dim Frm As New FrmQUABELIX22
+                    Dim Frm As New FrmSNA22
                     If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
                 End If
         End Select

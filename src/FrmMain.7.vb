@@ -201,7 +201,7 @@ Partial Public Class FrmMain
 
             tNoInv = "مبيعات"
 
-            ' Users_CheckL(69) True opens FrmSAA11 and leaves New_Edit alone. False opens FrmQUABELIX11
+            ' Users_CheckL(69) True opens FrmSAA11 and leaves New_Edit alone. False opens FrmSNA11
             ' after New_Edit(9) is set. The invoice handlers pair a gate with an edit flag in the
             ' same tens: 69/63, 79/73, 89/83, 99/93, 109/103, 113 with 117, and 123/129.
             If Users_CheckL(69) = True Then
@@ -212,7 +212,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX11
+                Dim FrmNAItem As New FrmSNA11
                 ' New_Edit(9) is filled before Show or ShowDialog, so the value is in place when
                 ' the form opens. Each invoice handler here writes its own slot: 9, 10, 11, 13,
                 ' 19, 4, 18, 15, 16, 20 and 17.
@@ -260,7 +260,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX12
+                Dim FrmNAItem As New FrmSNA12
                 New_Edit(10) = Users_CheckL(63)
                 If Users_Check(10) = True Then
                     FrmNAItem.Show(Me)
@@ -307,7 +307,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX13
+                Dim FrmNAItem As New FrmSNA13
                 New_Edit(11) = Users_CheckL(73)
                 If Users_Check(10) = True Then
                     FrmNAItem.Show(Me)
@@ -352,7 +352,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX14
+                Dim FrmNAItem As New FrmSNA14
                 New_Edit(13) = Users_CheckL(73)
                 If Users_Check(10) = True Then
                     FrmNAItem.Show(Me)
@@ -399,7 +399,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX15
+                Dim FrmNAItem As New FrmSNA15
                 New_Edit(19) = Users_EmpChk(33)
                 If Users_Check(10) = True Then
                     FrmNAItem.Show(Me)
@@ -444,8 +444,8 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX16
-                ' These assignments come after New FrmQUABELIX16 has run. Only code that runs once the
+                Dim FrmNAItem As New FrmSNA16
+                ' These assignments come after New FrmSNA16 has run. Only code that runs once the
                 ' form is shown, not its constructor, sees the new values.
                 T_NumRec = 0
                 tNoInv = "طلب شراء"
@@ -497,20 +497,20 @@ Partial Public Class FrmMain
                 T_NumRec = 0
                 tNoInv = "نقاط البيع"
 
-                ' New_Edit(18) is set before the choice between FrmQUABELIX21 and FrmQUABELIX22, so both
+                ' New_Edit(18) is set before the choice between FrmSNA21 and FrmSNA22, so both
                 ' variants open with the same value.
                 New_Edit(18) = Users_CheckL(103)
-                ' Users_EmpChk(100) False opens FrmQUABELIX21, and True opens FrmQUABELIX22. MenuI2 is the
+                ' Users_EmpChk(100) False opens FrmSNA21, and True opens FrmSNA22. MenuI2 is the
                 ' only invoice handler that chooses between two entry forms.
                 If Users_EmpChk(100) = False Then
-                    Dim FrmNAItemW As New FrmQUABELIX21
+                    Dim FrmNAItemW As New FrmSNA21
                     If Users_Check(10) = True Then
                         FrmNAItemW.Show(Me)
                     Else
                         FrmNAItemW.ShowDialog(Me)
                     End If
                 Else
-                    Dim FrmNAItemW As New FrmQUABELIX22
+                    Dim FrmNAItemW As New FrmSNA22
                     If Users_Check(10) = True Then
                         FrmNAItemW.Show(Me)
                     Else
@@ -560,7 +560,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX3
+                Dim FrmNAItem As New FrmSNA3
                 T_NumRec = 0
                 tNoInv = "تجميع"
                 New_Edit(15) = Users_CheckL(83)
@@ -604,7 +604,7 @@ Partial Public Class FrmMain
                 End If
             Else
                 ' MenuI41 and MenuI42 have no toolbar twin; only the menu item reaches them.
-                Dim FrmNAItem As New FrmQUABELIX41
+                Dim FrmNAItem As New FrmSNA41
                 ' This path resets T_NumRec but assigns no tNoInv, so tNoInv keeps whatever label
                 ' an earlier handler set last.
                 T_NumRec = 0
@@ -647,7 +647,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX42
+                Dim FrmNAItem As New FrmSNA42
                 T_NumRec = 0
                 tNoInv = "تحميل"
                 New_Edit(20) = Users_CheckL(123)
@@ -690,7 +690,7 @@ Partial Public Class FrmMain
                     FrmNArcat.ShowDialog(Me)
                 End If
             Else
-                Dim FrmNAItem As New FrmQUABELIX5
+                Dim FrmNAItem As New FrmSNA5
                 T_NumRec = 0
                 tNoInv = "طلب بيع"
                 New_Edit(17) = Users_CheckL(113)

@@ -378,29 +378,29 @@ Query_Err:
     Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim FrmQUABELIX As New FrmQUABELIX12
+        Dim FrmSNA As New FrmSNA12
         DG.Focus()
         New_Edit(10) = P04.Enabled
         Is_Save(10) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
-            FrmQUABELIX.Show(Me)
+            FrmSNA.Show(Me)
         Else
-            FrmQUABELIX.ShowDialog(Me)
+            FrmSNA.ShowDialog(Me)
         End If
         If Is_Save(10) = True Then Flex_Ref()
     End Sub
 
     Private Sub P05_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim FrmQUABELIX As New FrmQUABELIX12
+        Dim FrmSNA As New FrmSNA12
         Is_Save(10) = False
         New_Edit(10) = True
         T_NumRec = 0
         If Users_Check(10) = True Then
-            FrmQUABELIX.Show(Me)
+            FrmSNA.Show(Me)
         Else
-            FrmQUABELIX.ShowDialog(Me)
+            FrmSNA.ShowDialog(Me)
         End If
         If Is_Save(10) = True Then Flex_Ref()
     End Sub
@@ -524,15 +524,15 @@ Renum_Err:
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
 
-            Dim FrmQUABELIX As New FrmQUABELIX12
+            Dim FrmSNA As New FrmSNA12
             New_Edit(10) = P04.Enabled
             Is_Save(10) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
             If Users_Check(10) = True Then
-                FrmQUABELIX.Show(Me)
+                FrmSNA.Show(Me)
             Else
-                FrmQUABELIX.ShowDialog(Me)
+                FrmSNA.ShowDialog(Me)
             End If
             If Is_Save(10) = True Then Flex_Ref()
         End If

@@ -254,7 +254,7 @@ Query_Err:
     Private Sub P04_Click(sender As Object, e As EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim InvForm As New FrmQUABELIX13
+        Dim InvForm As New FrmSNA13
         DG.Focus() : New_Edit(11) = P04.Enabled : Is_Save(11) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value())
         If Users_Check(10) = True Then
@@ -267,7 +267,7 @@ Query_Err:
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Sub P05_Click(sender As Object, e As EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim InvForm As New FrmQUABELIX13
+        Dim InvForm As New FrmSNA13
         Is_Save(11) = False : New_Edit(11) = True : T_NumRec = 0
         If Users_Check(10) = True Then
             InvForm.Show(Me)
@@ -373,7 +373,7 @@ Renum_Err:
         On Error Resume Next
         If e.KeyCode = Keys.Enter And Not DG.RowCount = 0 Then
             e.SuppressKeyPress = True
-            Dim InvForm As New FrmQUABELIX13 : DG.Focus()
+            Dim InvForm As New FrmSNA13 : DG.Focus()
             New_Edit(11) = P04.Enabled : Is_Save(11) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value())
             If Users_Check(10) = True Then

@@ -375,7 +375,7 @@ Flex_Err:
     Private Sub P04_Click(sender As Object, e As EventArgs) Handles DG.MouseDoubleClick, P04.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim Frm As New FrmQUABELIX14
+        Dim Frm As New FrmSNA14
         DG.Focus()
         ' The edit form opens editable only when P04 is enabled. T_NumRec hands it the note Number
         ' from hidden column 0.
@@ -389,10 +389,10 @@ Flex_Err:
     End Sub
     Private Sub P05_Click(sender As Object, e As EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim Frm As New FrmQUABELIX14
+        Dim Frm As New FrmSNA14
         Is_Save(13) = False
         New_Edit(13) = True
-        ' T_NumRec 0 tells FrmQUABELIX14 to start a new note.
+        ' T_NumRec 0 tells FrmSNA14 to start a new note.
         T_NumRec = 0
         If Users_Check(10) = True Then Frm.Show(Me) Else Frm.ShowDialog(Me)
         If Is_Save(13) = True Then Flex_Ref()
@@ -512,7 +512,7 @@ Renum_Err:
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim Frm As New FrmQUABELIX14
+            Dim Frm As New FrmSNA14
             New_Edit(13) = P04.Enabled
             Is_Save(13) = False
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)

@@ -372,7 +372,7 @@ Flex_Err:
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim FrmQUABELIX15 As New FrmQUABELIX15
+        Dim FrmSNA15 As New FrmSNA15
 
         DG.Focus()
         New_Edit(19) = P04.Enabled
@@ -380,9 +380,9 @@ Flex_Err:
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
-            FrmQUABELIX15.Show(Me)
+            FrmSNA15.Show(Me)
         Else
-            FrmQUABELIX15.ShowDialog(Me)
+            FrmSNA15.ShowDialog(Me)
         End If
 
         If Is_Save(19) Then Flex_Ref()
@@ -390,15 +390,15 @@ Flex_Err:
 
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim FrmQUABELIX15 As New FrmQUABELIX15
+        Dim FrmSNA15 As New FrmSNA15
         Is_Save(19) = False
         New_Edit(19) = True
         T_NumRec = 0
 
         If Users_Check(10) Then
-            FrmQUABELIX15.Show(Me)
+            FrmSNA15.Show(Me)
         Else
-            FrmQUABELIX15.ShowDialog(Me)
+            FrmSNA15.ShowDialog(Me)
         End If
         If Is_Save(19) Then Flex_Ref()
     End Sub
@@ -511,16 +511,16 @@ Renum_Err:
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim FrmQUABELIX15 As New FrmQUABELIX15
+            Dim FrmSNA15 As New FrmSNA15
 
             New_Edit(19) = P04.Enabled
             Is_Save(19) = False
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
             If Users_Check(10) Then
-                FrmQUABELIX15.Show(Me)
+                FrmSNA15.Show(Me)
             Else
-                FrmQUABELIX15.ShowDialog(Me)
+                FrmSNA15.ShowDialog(Me)
             End If
 
             If Is_Save(19) Then Flex_Ref()

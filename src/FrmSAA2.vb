@@ -454,7 +454,7 @@ Public Class FrmSAA2
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         ' Users_EmpChk(100) chooses which invoice form opens.
         If Users_EmpChk(100) = False Then
-            Dim F As New FrmQUABELIX21
+            Dim F As New FrmSNA21
 
             ' With Show the call returns at once, so Is_Save(18) is still False at the check below
             ' and the list is not refreshed then.
@@ -464,7 +464,7 @@ Public Class FrmSAA2
                 F.ShowDialog(Me)
             End If
         Else
-            Dim F As New FrmQUABELIX22
+            Dim F As New FrmSNA22
 
             If Users_Check(10) = True Then
                 F.Show(Me)
@@ -487,7 +487,7 @@ Public Class FrmSAA2
         tNoInv = "نقاط البيع"
 
         If Users_EmpChk(100) = False Then
-            Dim F As New FrmQUABELIX21
+            Dim F As New FrmSNA21
 
             If Users_Check(10) = True Then
                 F.Show(Me)
@@ -495,7 +495,7 @@ Public Class FrmSAA2
                 F.ShowDialog(Me)
             End If
         Else
-            Dim F As New FrmQUABELIX22
+            Dim F As New FrmSNA22
 
             If Users_Check(10) = True Then
                 F.Show(Me)
@@ -648,7 +648,7 @@ Public Class FrmSAA2
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
             If Users_EmpChk(100) = False Then
-                Dim F As New FrmQUABELIX21
+                Dim F As New FrmSNA21
 
                 If Users_Check(10) = True Then
                     F.Show(Me)
@@ -656,7 +656,7 @@ Public Class FrmSAA2
                     F.ShowDialog(Me)
                 End If
             Else
-                Dim F As New FrmQUABELIX22
+                Dim F As New FrmSNA22
 
                 If Users_Check(10) = True Then
                     F.Show(Me)

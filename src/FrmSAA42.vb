@@ -371,7 +371,7 @@ Flex_Ref_Error:
 
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim NewFrm As New FrmQUABELIX42
+        Dim NewFrm As New FrmSNA42
         Is_Save(20) = False
         tNoInv = NoInv.Text
         DG.Focus()
@@ -385,7 +385,7 @@ Flex_Ref_Error:
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
 
-        Dim NewFrm As New FrmQUABELIX42
+        Dim NewFrm As New FrmSNA42
         Is_Save(20) = False
         tNoInv = NoInv.Text
         New_Edit(20) = True
@@ -501,7 +501,7 @@ Renum_Err:
 
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim NewFrm As New FrmQUABELIX42
+            Dim NewFrm As New FrmSNA42
             New_Edit(20) = P04.Enabled
             Is_Save(20) = False
             tNoInv = NoInv.Text

@@ -11,7 +11,7 @@ Public Class FrmSList
     Private ReadOnly FDate As New DateTimePicker, TDate As New DateTimePicker
     Friend ReadOnly P(5) As Button
 
-    ''' <summary>Kind is the statement's number (3, 5, 11, 16 or 41: FrmQUABELIXn / FrmSNEn).</summary>
+    ''' <summary>Kind is the statement's number (3, 5, 11, 16 or 41: FrmSNAn / FrmSNEn).</summary>
     Public Sub New(ByVal Kind As Integer, ByVal Arabic As Boolean)
         Me.Kind = Kind : Me.Arabic = Arabic
         Select Case Kind
@@ -72,11 +72,11 @@ Public Class FrmSList
     Private Sub Open_Statement(ByVal Number As Integer)
         Dim F As Form
         Select Case Kind
-            Case 11 : F = If(Arabic, New FrmQUABELIX11, CType(New FrmSNE11, Form)) : tNoInv = If(Arabic, "مبيعات", "Sales")
-            Case 3 : F = If(Arabic, New FrmQUABELIX3, CType(New FrmSNE3, Form)) : tNoInv = If(Arabic, "تجميع", "Collection Of Items")
-            Case 41 : F = If(Arabic, New FrmQUABELIX41, CType(New FrmSNE41, Form))
-            Case 5 : F = If(Arabic, New FrmQUABELIX5, CType(New FrmSNE5, Form)) : tNoInv = If(Arabic, "طلب بيع", "Draft Order")
-            Case Else : F = If(Arabic, New FrmQUABELIX16, CType(New FrmSNE16, Form)) : tNoInv = If(Arabic, "طلب شراء", "Purchase Order")
+            Case 11 : F = If(Arabic, New FrmSNA11, CType(New FrmSNE11, Form)) : tNoInv = If(Arabic, "مبيعات", "Sales")
+            Case 3 : F = If(Arabic, New FrmSNA3, CType(New FrmSNE3, Form)) : tNoInv = If(Arabic, "تجميع", "Collection Of Items")
+            Case 41 : F = If(Arabic, New FrmSNA41, CType(New FrmSNE41, Form))
+            Case 5 : F = If(Arabic, New FrmSNA5, CType(New FrmSNE5, Form)) : tNoInv = If(Arabic, "طلب بيع", "Draft Order")
+            Case Else : F = If(Arabic, New FrmSNA16, CType(New FrmSNE16, Form)) : tNoInv = If(Arabic, "طلب شراء", "Purchase Order")
         End Select
         New_Edit(Slot) = Number = 0 Or Users_CheckL(B + 2)
         Is_Save(Slot) = False : T_NumRec = Number : GSearch(3) = ""
@@ -115,7 +115,7 @@ Public Class FrmSList
         Flex_Ref()
     End Sub
 
-    ''' <summary>Undoes an assembly voucher's lines in the stock, as FrmQUABELIX3 does before it saves again.</summary>
+    ''' <summary>Undoes an assembly voucher's lines in the stock, as FrmSNA3 does before it saves again.</summary>
     Private Sub Remove_Assembly_Lines(ByVal H As DataRow)
         Dim N As Integer = H("Number"), Send As Boolean = CBool(H("Send")), Money As String = H("Money").ToString, SolM As Double = Val(H("SolM").ToString), Pay As String = H("Pay").ToString
         For Each G As DataRow In Stock_Query("SELECT * FROM [Stock_G] WHERE [Number] = @P0 ORDER BY [Num]", N).Rows

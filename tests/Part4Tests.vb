@@ -170,7 +170,7 @@ Public Class Part4Tests
         Click(F, "CmdFind", "1")
         Dim Found As DataGridViewCell = G.CurrentCell
         Assert.NotSame(G(0, 0), Found)
-        Call_(F, If(Lang = 0, "FrmQUABELIX13_KeyDown", "FrmSNE13_KeyDown"), F, New KeyEventArgs(Keys.F11))
+        Call_(F, If(Lang = 0, "FrmSNA13_KeyDown", "FrmSNE13_KeyDown"), F, New KeyEventArgs(Keys.F11))
         Assert.NotSame(Found, G.CurrentCell)
         F.Close() : L.Close()
     End Sub
@@ -278,8 +278,8 @@ Public Class Part4Tests
     End Sub
 
     ''' <summary>
-    ''' The cash point of sale from its list, on the plain screen (FrmQUABELIX21) or the touch
-    ''' screen (FrmQUABELIX22, right 100): items scanned by barcode, paid in cash, found, another
+    ''' The cash point of sale from its list, on the plain screen (FrmSNA21) or the touch
+    ''' screen (FrmSNA22, right 100): items scanned by barcode, paid in cash, found, another
     ''' item scanned, printed, deleted.
     ''' </summary>
     <Theory, InlineData(0, False), InlineData(1, False), InlineData(0, True), InlineData(1, True)>
@@ -348,7 +348,7 @@ Public Class Part4Tests
         Fixture("p4_menu_" & Lang)
         Dim M As New FrmMain
         M.Show() : Call_(M, "UnMajeda") : xLang = Lang
-        Dim A As String = If(Lang = 0, "FrmQUABELIX", "FrmSNE"), S As String = If(Lang = 0, "FrmSAA", "FrmSAE")
+        Dim A As String = If(Lang = 0, "FrmSNA", "FrmSNE"), S As String = If(Lang = 0, "FrmSAA", "FrmSAE")
         For Each Job As String() In {New String() {"11", "69"}, New String() {"12", "69"}, New String() {"13", "79"}, New String() {"14", "79"}, New String() {"15", "-39"},
                                      New String() {"16", "117"}, New String() {"2", "109"}, New String() {"3", "89"}, New String() {"41", "99"}, New String() {"42", "129"}, New String() {"5", "117"}}
             For Each ListFirst As Boolean In {True, False}
@@ -367,7 +367,7 @@ Public Class Part4Tests
     Public Sub SalesInvoice_UnknownItemAndNoCustomer_SaveNothing()
         Fixture("p4_err") : xLang = 0
         T_NumRec = 0 : New_Edit(9) = True
-        Dim F As New FrmQUABELIX11
+        Dim F As New FrmSNA11
         F.Show()
         Answer("")
         Type(F, 2, 0, "ZZ")
@@ -399,7 +399,7 @@ Public Class Part4Tests
     <Fact>
     Public Sub PointOfSale_ScaleLabelAndPercentDiscount()
         ScaleLabels("p4_scale", True)
-        Dim F As New FrmQUABELIX22
+        Dim F As New FrmSNA22
         F.Show()
         F.BBarCode.Text = "2112345012505"
         Call_(F, "BBarCode_KeyDown", F.BBarCode, New KeyEventArgs(Keys.Enter))
@@ -418,7 +418,7 @@ Public Class Part4Tests
     <Theory, InlineData(False), InlineData(True)>
     Public Sub PointOfSale_ScaleLabelTyped(ByVal Touch As Boolean)
         ScaleLabels("p4_scalet" & Touch, False)
-        Dim F As Form = If(Touch, New FrmQUABELIX22, CType(New FrmQUABELIX21, Form))
+        Dim F As Form = If(Touch, New FrmSNA22, CType(New FrmSNA21, Form))
         F.Show()
         Ctl(F, "BBarCode").Text = "2112345012505"
         Assert.Equal(12.5, Val(Ctl(F, "SolNet").Text))
@@ -446,7 +446,7 @@ Public Class Part4Tests
         Data_UpDate("Constants", "[Check12] = False, [Check37] = True", " Where [Number] = " & Users_Number)
         Users_Login("Admin", "")
         T_NumRec = 0 : New_Edit(9) = True
-        Dim F As New FrmQUABELIX11
+        Dim F As New FrmSNA11
         F.Show()
         F.SCode.Text = "1101"
         Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
@@ -470,7 +470,7 @@ Public Class Part4Tests
         Data_UpDate("Emp_Users", "[U94] = True", " Where [Number] = " & Users_Number)
         Users_Login("Admin", "")
         T_NumRec = 0 : New_Edit(9) = True
-        Dim F As New FrmQUABELIX11
+        Dim F As New FrmSNA11
         F.Show()
         F.SCode.Text = "1101"
         Answer("")

@@ -1,0 +1,71 @@
+Partial Class FrmSNA14
+
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Discount As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents SolH As System.Windows.Forms.TextBox
+    Friend WithEvents SolOther As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents SolD As System.Windows.Forms.TextBox
+    Friend WithEvents SolPay As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
+    Friend WithEvents CmdCDiscount As System.Windows.Forms.Button
+    Friend WithEvents CmdNew As System.Windows.Forms.Button
+    Friend WithEvents SolNet As System.Windows.Forms.Label
+    Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents SFindText As System.Windows.Forms.TextBox
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Balance As System.Windows.Forms.TextBox
+    Friend WithEvents CmdRef As System.Windows.Forms.Button
+    Friend WithEvents SumLines As System.Windows.Forms.TextBox
+    Friend WithEvents DGStock As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGGroup As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGCode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGBarCode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGSerial As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGMensure As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGColor As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGQty As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGType As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDiscount As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGVAT As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGUPrice As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGTotal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGMVAT As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGNote As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDate1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDate2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents EditAC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MoveAC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Edit_E As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Move_E As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PopMnu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Pay As System.Windows.Forms.ComboBox
+    Friend WithEvents DG2 As System.Windows.Forms.DataGridView
+    Friend WithEvents DGMaden As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDaen As System.Windows.Forms.DataGridViewTextBoxColumn
+
+End Class

@@ -1,0 +1,176 @@
+Partial Public Class FrmSNA15
+    Inherits Form
+
+    Private Sub SS_Save()
+        On Error Resume Next
+        Me.Cursor = Cursors.WaitCursor
+        Dim T1, T4 As String
+        Dim R As String = ""
+        Dim SRMoney As String = ""
+        T1 = "" : T4 = ""
+        SolPay.Text = RemoveItemsAndAccountsBalance(NumRec, NumQ, ACC_D_NumB, Val(SolPay.Text))
+        SolPay.Text = Val(SolPay.Text) + Val(SolD.Text)
+        Dim SHR, SHI, XC As Double
+        Dim J, I, IC As Integer
+        If NumRec = 0 Then Read_NumB_Stock_F(NoInv, NumB, "") : NumRec = Add_Rec_Empty(13, "Stock_F")
+        If NumQ = 0 Then Read_NumB_ACC_D(NoInv, ACC_D_NumB, T4) : NumQ = Add_Rec_Empty(12, "ACC_D")
+        XC = 0
+        NumP = 1
+        With DG
+            For I = 0 To .RowCount - 1
+                If .Item(2, I).Value <> "" Then
+                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                    If DS.Tables("Stock_A").Rows.Count = 0 Then
+                        DS.Tables("Stock_A").Clear()
+                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                        If DS.Tables("Stock_V").Rows.Count = 0 Then
+                            T1 = Read_SCode_Stock("Stock_V")
+                            T_NumRec = Add_Rec_Empty(17, "Stock_V")
+                            Data_UpDate("Stock_V", "[Code] = '" & T1 & "', [Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                        End If
+                        DS.Tables("Stock_V").Clear()
+                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                        If DS.Tables("Stock_W").Rows.Count = 0 Then
+                            T1 = Read_SCode_Stock("Stock_W")
+                            T_NumRec = Add_Rec_Empty(17, "Stock_W")
+                            Data_UpDate("Stock_W", "[Code] = '" & T1 & "', [Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                        Else
+                            T1 = DS.Tables("Stock_W").Rows(0)("Code").ToString
+                            T_NumRec = DS.Tables("Stock_W").Rows(0)("Number").ToString
+                        End If
+                        DS.Tables("Stock_W").Clear()
+                        tNumInv = Add_Rec_Empty(1, "Stock_A")
+                        If Users_Check(11) Then
+                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & "[NameA] = '" & .Item(3, I).Value & "', " & "[SGroup] = '" & .Item(1, I).Value & "', " & "[Mensure] = '" & .Item(6, I).Value & "', " & "[Color] = '" & .Item(7, I).Value & "', " & "[Money] = '" & SMoney.Text & "', " & "[RMoney] = '" & RMoney.Text & "', " & "[Type1] = '" & .Item(9, I).Value & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                        Else
+                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & "[NameA] = '" & .Item(3, I).Value & "', " & "[SGroup] = '" & .Item(1, I).Value & "', " & "[Mensure] = '" & .Item(5, I).Value & "', " & "[Color] = '" & .Item(6, I).Value & "', " & "[Money] = '" & SMoney.Text & "', " & "[RMoney] = '" & RMoney.Text & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                        End If
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                    End If
+                    If .Item(16, I).Value = "" Then
+                        T1 = Format(SDate.Value, S_Date)
+                    Else
+                        T1 = Format(CDate(.Item(16, I).Value), S_Date)
+                    End If
+                    If .Item(17, I).Value = "" Then
+                        T4 = Format(SDate.Value, S_Date)
+                    Else
+                        T4 = Format(CDate(.Item(17, I).Value), S_Date)
+                    End If
+                    If Val(Total.Text) <> 0 Then
+                        SHR = Math.Round(Val(.Item(13, I).Value) * (Val(SolOther.Text) - Val(SolH.Text)) / Val(Total.Text), Users_Digits)
+                    Else
+                        SHR = 0
+                    End If
+                    If .Item(1, I).Value <> "*" Then .Item(3, I).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
+                    If DS.Tables("Stock_A").Rows(0)("Gather").ToString Then
+                        If Users_Check(11) Then
+                            Add_Items_Gather(NumRec, NoInv, SMoney.Text, Val(SolM.Text), Send, DS.Tables("Stock_A").Rows(0)("Number").ToString, .Item(0, I).Value, "", "", "", Val(.Item(8, I).Value), False, SHI, True, SDate.Value, Pay.Text)
+                        Else
+                            Add_Items_Gather11(NumRec, NoInv, SMoney.Text, Val(SolM.Text), Send, DS.Tables("Stock_A").Rows(0)("Number").ToString, .Item(0, I).Value, "", "", Val(.Item(7, I).Value), Val(.Item(8, I).Value), Val(.Item(9, I).Value), False, SHI, True, SDate.Value, Pay.Text)
+                        End If
+                        If Val(.Item(8, I).Value) <> 0 And Users_Check(11) Then
+                            SHI = Math.Round(SHI / Val(.Item(8, I).Value), Users_Digits)
+                        ElseIf Val(.Item(9, I).Value) <> 0 And Not Users_Check(11) Then
+                            SHI = Math.Round(SHI / Val(.Item(9, I).Value), Users_Digits)
+                        Else
+                            SHI = 0
+                        End If
+                        If Users_Check(11) Then
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & T1 & "', '" & T4 & "', '" & .Item(9, I).Value & "', 'X', 0, 0, " & Val(.Item(8, I).Value) & ", " & SHI & ", " & Math.Round(Val(.Item(8, I).Value) * SHI, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                        Else
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & T1 & "', '" & T4 & "', '" & Val(.Item(8, I).Value) & "', 'X', 0, 0, " & Val(.Item(9, I).Value) & ", " & SHI & ", " & Math.Round(Val(.Item(9, I).Value) * SHI, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                        End If
+                        If Users_Check(11) Then
+                            Add_Items_Gather(NumRec, NoInv, SMoney.Text, Val(SolM.Text), Send, DS.Tables("Stock_A").Rows(0)("Number").ToString, .Item(0, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, Val(.Item(8, I).Value), True, SHI, True, SDate.Value, Pay.Text)
+                        Else
+                            Add_Items_Gather11(NumRec, NoInv, SMoney.Text, Val(SolM.Text), Send, DS.Tables("Stock_A").Rows(0)("Number").ToString, .Item(0, I).Value, .Item(5, I).Value, .Item(6, I).Value, Val(.Item(7, I).Value), Val(.Item(8, I).Value), Val(.Item(9, I).Value), True, SHI, True, SDate.Value, Pay.Text)
+                        End If
+                        NumP += 1
+                    End If
+                    If Users_Check(11) Then
+                        Add_Items_Balance(NoInv, SMoney.Text, SolM.Text, SHR, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, Val(.Item(8, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), SHI, NumRec, SDate.Value, Pay.Text)
+                        XC = Math.Round(XC + SHI, Users_Digits)
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & T1 & "', '" & T4 & "', '" & .Item(9, I).Value & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SHI & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
+                        If Val(.Item(12, I).Value) <> 0 Then
+                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
+                        End If
+                    Else
+                        Add_Items_Balance11(NoInv, SMoney.Text, SolM.Text, SHR, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(5, I).Value, .Item(6, I).Value, Val(.Item(7, I).Value), Val(.Item(8, I).Value), Val(.Item(9, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), SHI, NumRec, SDate.Value, Pay.Text)
+                        XC = Math.Round(XC + SHI, Users_Digits)
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & T1 & "', '" & T4 & "', '" & Val(.Item(8, I).Value) & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & ", " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SHI & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
+                        If Val(.Item(12, I).Value) <> 0 Then
+                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0)("Type1").ToString & "'")
+                        End If
+                    End If
+                    DS.Tables("Stock_A").Clear()
+                    NumP += 1
+                    If PassGo Then MsgBox("كمية المادة " & .Item(2, I).Value & " - " & .Item(3, I).Value & " سالبة", MsgBoxStyle.Exclamation, STitle)
+                End If
+            Next
+        End With
+        J = 1
+        With DG2
+            For I = 0 To .RowCount - 1
+                If .Item(2, I).Value <> "" Then
+                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, I).Value & "'", "ACC_A", DS)
+                    If DS.Tables("ACC_A").Rows.Count > 0 Then
+                        .Item(11, I).Value = DS.Tables("ACC_A").Rows(0)("Number").ToString
+                    Else
+                        .Item(11, I).Value = 0
+                    End If
+
+                    If Trim(.Item(5, I).Value) = "" Then .Item(9, I).Value = 0
+                    If Trim(.Item(5, I).Value) <> "" Then .Item(9, I).Value = NumRec
+
+                    If .Item(6, I).Value = "" Or .Item(6, I).Value = SMoney.Text Then
+                        SHR = SolM.Text
+                        R = SMoney.Text
+                        SRMoney = RMoney.Text
+                        .Item(8, I).Value = SRMoney
+                    Else
+                        SHR = .Item(7, I).Value
+                        R = .Item(6, I).Value
+                        SRMoney = .Item(8, I).Value
+                    End If
+                    If SRMoney = "" Then
+                        Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & R & "'", "ACC_Y", DS)
+                        SRMoney = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
+                    End If
+                    Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & J & ", '" & R & "', '" & SRMoney & "', " & SHR & ", " & Val(.Item(11, I).Value) & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', " & Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", '" & .Item(4, I).Value & "', " & Change_To_String(False) & ", 'فواتير مواد', " & Val(.Item(10, I).Value) & ", '" & .Item(5, I).Value & "', " & Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
+                    If Send Then
+                        If Val(.Item(0, I).Value) <> 0 Then
+                            If Make_HR(Val(.Item(0, I).Value), SHR, R, True, .Item(2, I).Value, NumQ, SDate.Value) < 0 Then
+                                MsgBox("تجاوز الحساب " & .Item(2, I).Value & " - " & .Item(3, I).Value & " اعتماده المخصص", MsgBoxStyle.Exclamation, STitle)
+                            End If
+                        Else
+                            If Make_HR(Val(.Item(1, I).Value), SHR, R, False, .Item(2, I).Value, NumQ, SDate.Value) < 0 Then
+                                MsgBox("تجاوز الحساب " & .Item(2, I).Value & " - " & .Item(3, I).Value & " اعتماده المخصص", MsgBoxStyle.Exclamation, STitle)
+                            End If
+                        End If
+                    End If
+                    J += 1
+                    DS.Clear()
+                End If
+            Next
+        End With
+
+        R = ""
+        If Send Then
+            T4 = "مرحل"
+        Else
+            T4 = "غير مرحل"
+        End If
+        Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", [Code] = 7, [Date] = '" & Format(SDate.Value, S_Date) & "', [NumRec] = '" & NumInv.Text & "', [NumInv] = " & NumRec & ", [NoInv] = '" & NoInv & "', [NoInvE] = '" & To_English(NoInv) & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Betwen] = " & Betwen & ", [Money] = '" & SMoney.Text & "', [RMoney] = '" & RMoney.Text & "', " & "[SolM] = " & Val(SolM.Text) & ", " & "[Note] = '" & Note.Text & "', " & "[Audit] = " & Change_To_String(False) & ", " & "[SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & T4 & "', " & "[SSendE] = '" & To_English(T4) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ)
+        Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 2, [Date] = '" & Format(SDate.Value, S_Date) & "', [NumInv] = '" & NumInv.Text & "', [NumOrder] = '" & NumOrder.Text & "', [NumRec] = " & NumQ & ", [CPay] = 0, [NoInv] = '" & NoInv & "', [NoInvE] = '" & To_English(NoInv) & "', [Total] = " & Val(Total.Text) & ", [SolNet] = " & Val(SolNet.Text) & ", [SolH] = " & Val(SolH.Text) & ", [SolOther] = " & Val(SolOther.Text) & ", [SolD] = " & Val(SolD.Text) & ", [SolPay] = " & Val(SolPay.Text) & ", [SolRet] = " & XC & ", [MVAT] = " & MVAT & ", [Discount] = " & Val(Discount.Text) & ", " & "[Money] = '" & SMoney.Text & "', " & "[RMoney] = '" & RMoney.Text & "', " & "[SolM] = " & Val(SolM.Text) & ", " & "[NumCode] = " & NumCode & ", " & "[Code] = '" & SCode.Text & "', " & "[Name] = '" & SName.Text & "', " & "[NCustomer] = " & NCustomer & ", [CCode] = '" & CCode.Text & "', [Customer] = '" & Customer.Text & "', " & "[TSale] = '" & TSale.Text & "', " & "[TSaleE] = '" & To_English(TSale.Text) & "', " & "[Pay] = '" & Pay.Text & "', " & "[TPay] = '" & TPay.Text & "', " & "[TPayE] = '" & To_English(TPay.Text) & "', " & "[PayTime] = " & Val(PayTime.Text) & ", " & "[Note] = '" & Note.Text & "', " & "[SalesMan] = '" & SalesMan.Text & "', " & "[Audit] = " & Change_To_String(Audit.Checked) & ", " & "[SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & T4 & "', " & R & "[SSendE] = '" & To_English(T4) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+        Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", " & "[Code] = '" & SCode.Text & "', " & "[Name] = '" & SName.Text & "', " & "[SNumDoc] = '" & NumInv.Text & "'", " Where [NumDoc] = " & NumRec)
+        Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)
+        For IC = 0 To DS.Tables("ACC_E").Rows.Count - 1
+            Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(False), " Where [Number] = " & DS.Tables("ACC_E").Rows(IC)("Number").ToString)
+        Next
+        DS.Clear()
+        Majed()
+        Me.Cursor = Cursors.Default
+        Me.Text = "مذكرة مرتجع إخراج مواد / " & Users_UserName & " - " & NumB
+    End Sub
+End Class

@@ -1,0 +1,61 @@
+Partial Class FrmSNA21
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BSerial As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents BCode As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents BQty As System.Windows.Forms.Label
+    Friend WithEvents BStock As System.Windows.Forms.Label
+    Friend WithEvents BTotal As System.Windows.Forms.Label
+    Friend WithEvents BUPrice As System.Windows.Forms.Label
+    Friend WithEvents BName As System.Windows.Forms.Label
+    Friend WithEvents BGroup As System.Windows.Forms.Label
+    Friend WithEvents PayTime As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents CmdCashDrawer As System.Windows.Forms.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents SolOther As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents SalesMan As System.Windows.Forms.ComboBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents SolH As System.Windows.Forms.TextBox
+    Friend WithEvents Note As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents MVAT As System.Windows.Forms.TextBox
+    Friend WithEvents CmdExit As System.Windows.Forms.Button
+    Friend WithEvents CmdNew As System.Windows.Forms.Button
+    Friend WithEvents CmdPrint As System.Windows.Forms.Button
+    Friend WithEvents CmdDraftSave As System.Windows.Forms.Button
+    Friend WithEvents CmdBillPrint As System.Windows.Forms.Button
+    Friend WithEvents CmdAccount As System.Windows.Forms.Button
+    Friend WithEvents CmdCredit As System.Windows.Forms.Button
+    Friend WithEvents CmdCash As System.Windows.Forms.Button
+    Friend WithEvents CmdDraftList As System.Windows.Forms.Button
+    Friend WithEvents CmdInvList As System.Windows.Forms.Button
+    Friend WithEvents CmdAddOrder As System.Windows.Forms.Button
+    Friend WithEvents OldDG As System.Windows.Forms.DataGridView
+    Friend WithEvents CmdRef As System.Windows.Forms.Button
+    Friend WithEvents SumLines As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents TSale As System.Windows.Forms.ComboBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents TPay As System.Windows.Forms.ComboBox
+    Friend WithEvents CmdCustomer As System.Windows.Forms.Button
+    Friend WithEvents DGStock As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGGroup As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGCode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGBarCode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGSerial As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGMensure As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGColor As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGQty As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGType As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGDiscount As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGVAT As System.Windows.Forms.DataGridViewTextBoxColumn
+
+End Class
