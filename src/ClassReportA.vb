@@ -40,13 +40,13 @@ Public Class ClassReportA
                 Call Data_UpDate("Constants", "[Check39] = " & Change_To_String(Door.Preview_Header) & ", [Check38] = " & Change_To_String(Users_EmpChk(99)), " Where [Number] = " & Users_Number)
                 ' DatabaseType picks the backend: 0 SQL Server, 1 Access, 2 MySQL. Any other value
                 ' fills no Constants table.
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     AdoAdapter1 = New SqlDataAdapter("SELECT * FROM Constants Where [Number] = " & Users_Number, GSQLConnection)
                     AdoAdapter1.Fill(DataSet1, "Constants")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AdoAdapter = New OleDbDataAdapter("SELECT * FROM Constants Where [Number] = " & Users_Number, AccessConnection)
                     AdoAdapter.Fill(DataSet1, "Constants")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     ' The MySQL query drops the square brackets, which MySQL does not accept as
                     ' identifier quotes.
                     MySqlAdapter = New MySqlDataAdapter("SELECT * FROM Constants Where Number = " & Users_Number, MySQLConnection)
@@ -173,13 +173,13 @@ Public Class ClassReportA
             If Ok = True Then
                 ' Reads Users_EmpChk(95), where Print_Crystal reads index 99.
                 Call Data_UpDate("Constants", "[Check39] = " & Change_To_String(Door.Preview_Header) & ", [Check38] = " & Change_To_String(Users_EmpChk(95)), " Where [Number] = " & Users_Number)
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     AdoAdapter1 = New SqlDataAdapter("SELECT * FROM Constants Where [Number] = " & Users_Number, GSQLConnection)
                     AdoAdapter1.Fill(DataSet1, "Constants")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AdoAdapter = New OleDbDataAdapter("SELECT * FROM Constants Where [Number] = " & Users_Number, AccessConnection)
                     AdoAdapter.Fill(DataSet1, "Constants")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySqlAdapter = New MySqlDataAdapter("SELECT * FROM Constants Where Number = " & Users_Number, MySQLConnection)
                     MySqlAdapter.Fill(DataSet1, "Constants")
                 End If

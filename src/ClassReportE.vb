@@ -42,17 +42,17 @@ Public Class ClassReportE
                     ' reading it back, so the report sees the current choice.
                     Call Data_UpDate("Constants", "[Check39] = " & Change_To_String(_FrmReportE.Preview_Header) _
                     & ", [Check38] = " & Change_To_String(Users_EmpChk(99)), " Where [Number] = " & Users_Number)
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         sqlDA = New SqlDataAdapter("SELECT * FROM Constants Where [Number] = @Number", GSQLConnection)
                         sqlDA.SelectCommand.Parameters.AddWithValue("@Number", Users_Number)
                         sqlDA.Fill(DataSet1, "Constants")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         ' OLE DB matches parameters by position, not name, so the order of "?"
                         ' marks is what counts.
                         aDA = New OleDbDataAdapter("SELECT * FROM Constants Where [Number] = ?", AccessConnection)
                         aDA.SelectCommand.Parameters.AddWithValue("?", Users_Number)
                         aDA.Fill(DataSet1, "Constants")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySqlDataAdapter1 = New MySqlDataAdapter("SELECT * FROM Constants Where Number = @Number", MySQLConnection)
                         MySqlDataAdapter1.SelectCommand.Parameters.AddWithValue("@Number", Users_Number)
                         MySqlDataAdapter1.Fill(DataSet1, "Constants")
@@ -209,15 +209,15 @@ Public Class ClassReportE
                 If Ok = True Then
                     Call Data_UpDate("Constants", "[Check39] = " & Change_To_String(_FrmReportE.Preview_Header) _
                     & ", [Check38] = " & Change_To_String(Users_EmpChk(95)), " Where [Number] = " & Users_Number)
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         sqlDA = New SqlDataAdapter("SELECT * FROM Constants Where [Number] = @Number", GSQLConnection)
                         sqlDA.SelectCommand.Parameters.AddWithValue("@Number", Users_Number)
                         sqlDA.Fill(DataSet1, "Constants")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         aDA = New OleDbDataAdapter("SELECT * FROM Constants Where [Number] = ?", AccessConnection)
                         aDA.SelectCommand.Parameters.AddWithValue("?", Users_Number)
                         aDA.Fill(DataSet1, "Constants")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySqlDataAdapter1 = New MySqlDataAdapter("SELECT * FROM Constants Where Number = @Number", MySQLConnection)
                         MySqlDataAdapter1.SelectCommand.Parameters.AddWithValue("@Number", Users_Number)
                         MySqlDataAdapter1.Fill(DataSet1, "Constants")

@@ -14,7 +14,7 @@ Public Class FrmAAA2
 
     Private Function SqlText(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
@@ -27,18 +27,18 @@ Public Class FrmAAA2
             "[NameR] Like '%" & SqlText(NameR.Text) & "%' And [Kind] Like '%" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%' And [Addr4] Like '%" & SqlText(Addr4.Text) & "%' And [Mos] = 1"
 
         S1 = S1 & SSP(14)
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = True"
 
         If CheckBox2.Checked Then S1 = S1 & " And [Rased] <> 0"
         If CheckBox3.Checked Then S1 = S1 & " And [SSelect] = 'X'"
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [NoName] = 'True'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 = S1 & " And [NoName] = True"
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [NoName] = 'True'"
+        If CheckBox4.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [NoName] = True"
 
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -132,7 +132,7 @@ Public Class FrmAAA2
         DG.DataSource = Nothing
         DT = New DataTable
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader()
@@ -140,7 +140,7 @@ Public Class FrmAAA2
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader()
@@ -148,7 +148,7 @@ Public Class FrmAAA2
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             GSearch(2) = "SELECT Number FROM ACC_A" & SWhere & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader()
@@ -163,7 +163,7 @@ Public Class FrmAAA2
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الزبائن : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -174,7 +174,7 @@ Public Class FrmAAA2
                 GDR.Read()
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -185,7 +185,7 @@ Public Class FrmAAA2
                 AccessDR.Read()
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -277,19 +277,19 @@ Flex_Err:
             PassGo = True
             If PassGo Then
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & SqlText(DG(1, R.Index).Value & "") & "' OR E_Code = " & "'" & SqlText(DG(1, R.Index).Value & "") & "'"
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
                     If GDR.HasRows Then PassGo = False
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & SqlText(DG(1, R.Index).Value & "") & "' OR E_Code = " & "'" & SqlText(DG(1, R.Index).Value & "") & "'"
                     AccessDR = AccessCmd.ExecuteReader()
                     AccessDR.Read()
                     If AccessDR.HasRows Then PassGo = False
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where CodeD = '" & SqlText(DG(1, R.Index).Value & "") & "' OR E_Code = " & "'" & SqlText(DG(1, R.Index).Value & "") & "'"
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()
@@ -301,19 +301,19 @@ Flex_Err:
             If Err.Number <> 0 Then PassGo = False
 
             If PassGo Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & SqlText(DG(1, R.Index).Value & "") & "'"
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
                     If GDR.HasRows Then PassGo = False
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & SqlText(DG(1, R.Index).Value & "") & "'"
                     AccessDR = AccessCmd.ExecuteReader()
                     AccessDR.Read()
                     If AccessDR.HasRows Then PassGo = False
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & SqlText(DG(1, R.Index).Value & "") & "'"
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()
@@ -340,7 +340,7 @@ Flex_Err:
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الزبائن : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -351,7 +351,7 @@ Flex_Err:
                 GDR.Read()
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -362,7 +362,7 @@ Flex_Err:
                 AccessDR.Read()
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -456,19 +456,19 @@ Flex_Err:
             Dim xFrmIAA As New FrmIAA2
 
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
                 If GDR.HasRows Then tCode = GDR("Code")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
                 If AccessDR.HasRows Then tCode = AccessDR("Code")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()

@@ -22,7 +22,7 @@ Public Class FrmAAA7
         S = Replace(S, "'", "''")
         ' MySQL reads backslash as an escape inside string literals, so it is doubled there too.
         ' For example, a\b'c becomes a\\b''c on MySQL and a\b''c elsewhere.
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
@@ -36,7 +36,7 @@ Public Class FrmAAA7
         If Shift.Text <> "" Then S1 = S1 & " And [Shift] Like '%" & Sql_Text(Shift.Text) & "%'"
         ' While Is_SP is False, only rows with Number = 0 are matched.
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -116,21 +116,21 @@ Public Class FrmAAA7
 
         DT = New DataTable
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & " Order By [CCode]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & " Order By [CCode]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Emp_A" & SWhere & " Order By CCode", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)

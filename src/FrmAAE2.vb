@@ -32,7 +32,7 @@ Public Class FrmAAE2
     ''' other providers keep backslashes as typed.
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -64,20 +64,20 @@ Public Class FrmAAE2
 
         ' The SQL Server branch compares SP to the string 'True'; the other providers compare it
         ' to the literal True.
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 &= " And [SP] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 &= " And [SP] = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 &= " And [SP] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then S1 &= " And [SP] = True"
 
         If CheckBox2.Checked Then S1 &= " And [Rased] <> 0"
         If CheckBox3.Checked Then S1 &= " And [SSelect] = 'X'"
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 &= " And [NoName] = 'True'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 &= " And [NoName] = True"
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then S1 &= " And [NoName] = 'True'"
+        If CheckBox4.Checked And DatabaseType <> DBType.SqlServer Then S1 &= " And [NoName] = True"
 
         ' While Is_SP is False, the clause is limited to Number = 0.
         If Is_SP = False Then S1 &= " And [Number] = 0"
 
         ' Brackets are written for the other providers; on MySQL the finished string goes through
         ' Replace_MySql.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
 #End Region
 
@@ -236,7 +236,7 @@ Public Class FrmAAE2
 
         DT = New DataTable
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter &
                                    " Order By [Code]", GSQLConnection)
             ' GSearch(2) holds the Number-only form of the same query, using the same filter and
@@ -249,7 +249,7 @@ Public Class FrmAAE2
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter &
                                     " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
@@ -260,7 +260,7 @@ Public Class FrmAAE2
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM ACC_A" & SWhere & TSFilter &
                                    " Order By Code", MySQLConnection)
             GSearch(2) = "SELECT Number FROM ACC_A" & SWhere & TSFilter & " Order By Code"
@@ -278,7 +278,7 @@ Public Class FrmAAE2
         If DG.RowCount > 0 Then
             TQty.Text = "Customers Total : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Totals reuse the grid's filter and add the SRased side. TSFilter is appended
                 ' straight after SWhere, so it must be empty or begin with a connector such as "
                 ' And".
@@ -294,7 +294,7 @@ Public Class FrmAAE2
                 Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR.Item("SDaen")), 0, GDR.Item("SDaen")), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -307,7 +307,7 @@ Public Class FrmAAE2
                 Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR.Item("SDaen")), 0, AccessDR.Item("SDaen")), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -438,14 +438,14 @@ Flex_Err:
                 If PassGo Then
 
                     ' A customer used in ACC_D_E, as either CodeD or E_Code, is not deleted.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Replace(DG.Item(1, Row.Index).Value & "", "'", "''") & "' OR E_Code = " & "'" & Replace(DG.Item(1, Row.Index).Value & "", "'", "''") & "'"
                         GDR = GSQLCmd.ExecuteReader()
                         GDR.Read()
                         If GDR.HasRows Then PassGo = False
                         GDR.Close()
 
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Replace(DG.Item(1, Row.Index).Value & "", "'", "''") & "' OR E_Code = " & "'" & Replace(DG.Item(1, Row.Index).Value & "", "'", "''") & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
@@ -453,7 +453,7 @@ Flex_Err:
                         AccessDR.Close()
 
 
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where CodeD = '" & Sql_Text(DG.Item(1, Row.Index).Value & "") & "' OR E_Code = " & "'" & Sql_Text(DG.Item(1, Row.Index).Value & "") & "'"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()
@@ -467,21 +467,21 @@ Flex_Err:
                 If PassGo Then
 
                     ' A customer that other rows in ACC_A name as CodeR is not deleted.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Replace(DG.Item(1, Row.Index).Value & "", "'", "''") & "'"
                         GDR = GSQLCmd.ExecuteReader()
                         GDR.Read()
                         If GDR.HasRows Then PassGo = False
                         GDR.Close()
 
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Replace(DG.Item(1, Row.Index).Value & "", "'", "''") & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
                         If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close()
 
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & Sql_Text(DG.Item(1, Row.Index).Value & "") & "'"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()
@@ -518,7 +518,7 @@ Flex_Err:
             If DG.RowCount > 0 Then
                 TQty.Text = "Customers Total : " & DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -531,7 +531,7 @@ Flex_Err:
                     Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR.Item("SDaen")), 0, GDR.Item("SDaen")), Users_Digits)
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -544,7 +544,7 @@ Flex_Err:
                     Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR.Item("SDaen")), 0, AccessDR.Item("SDaen")), Users_Digits)
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
@@ -677,7 +677,7 @@ Flex_Err:
 
             Dim P As New FrmIAE2
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Looks up the customer code by Number and passes it to the info form through
                 ' tCode.
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
@@ -686,14 +686,14 @@ Flex_Err:
                 If GDR.HasRows Then tCode = GDR.Item("Code")
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then tCode = AccessDR.Item("Code")
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

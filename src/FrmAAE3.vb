@@ -29,7 +29,7 @@ Public Class FrmAAE3
     ''' other databases get doubled quotes.
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             Return MySqlHelper.EscapeString(S)
         End If
         Return Replace(S, "'", "''")
@@ -49,17 +49,17 @@ Public Class FrmAAE3
 
         ' DatabaseType 0 is the SqlClient path and compares SP with a quoted value; the other
         ' databases take a bare boolean literal.
-        If SP.Text = "Joining" And DatabaseType = 0 Then
+        If SP.Text = "Joining" And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And ACC_B.SP = 'False'"
         End If
-        If SP.Text = "Joining" And DatabaseType <> 0 Then
+        If SP.Text = "Joining" And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And ACC_B.SP = False"
         End If
 
-        If SP.Text = "Leaving" And DatabaseType = 0 Then
+        If SP.Text = "Leaving" And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And ACC_B.SP = 'True'"
         End If
-        If SP.Text = "Leaving" And DatabaseType <> 0 Then
+        If SP.Text = "Leaving" And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And ACC_B.SP = True"
         End If
 
@@ -199,7 +199,7 @@ Public Class FrmAAE3
         DG.DataSource = Nothing
         DT = New DataTable
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT ACC_B.Number, " & _
                                                     STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", GSQLConnection)
             ' GSearch(4) keeps the same filter and order but selects only Number.
@@ -213,7 +213,7 @@ Public Class FrmAAE3
             GDR.Close()
             Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_B.Number, " & _
                                                     STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", AccessConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code"
@@ -226,7 +226,7 @@ Public Class FrmAAE3
             AccessDR.Close()
             Call S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT ACC_B.Number, " & _
                                                     STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", MySQLConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code"

@@ -22,7 +22,7 @@ Public Class FrmAAE7
 
         ' While Is_SP is False, only rows whose Number is 0 are returned.
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
 
     ''' <summary>
@@ -132,7 +132,7 @@ Public Class FrmAAE7
         DG.DataSource = Nothing
         DT = New DataTable
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & " Order By [CCode]", GSQLConnection)
             Add_Filters(GSQLCmd)
             GDR = GSQLCmd.ExecuteReader
@@ -142,7 +142,7 @@ Public Class FrmAAE7
 
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & " Order By [CCode]", AccessConnection)
             Add_Filters(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
@@ -151,7 +151,7 @@ Public Class FrmAAE7
             AccessDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Emp_A" & SWhere & " Order By CCode", MySQLConnection)
             Add_Filters(MySQLCmd)
             MyDR = MySQLCmd.ExecuteReader

@@ -9,12 +9,12 @@ Public Class FrmALA1
     Private S1 As String
     Private Is_SP As Boolean = False
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then '------------------------------------------------SQl
+        If DatabaseType = DBType.SqlServer Then '------------------------------------------------SQl
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -30,7 +30,7 @@ Public Class FrmALA1
             GDR.Close()
             GoTo OKIREF
         End If
-        If DatabaseType = 1 Then '------------------------------------------------Access
+        If DatabaseType = DBType.Access Then '------------------------------------------------Access
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -46,7 +46,7 @@ Public Class FrmALA1
             AccessDR.Close()
             GoTo OKIREF
         End If
-        If DatabaseType = 2 Then '------------------------------------------------MySQL
+        If DatabaseType = DBType.MySQL Then '------------------------------------------------MySQL
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -85,10 +85,10 @@ OKIREF:
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If CheckBox1.Checked And Not DatabaseType = 0 Then S1 = S1 & " And SP = True"
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And SP = 'True'"
+        If CheckBox1.Checked And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And SP = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And SP = 'True'"
         If CheckBox2.Checked Then S1 = S1 & " And Rased <> 0"
-        If DatabaseType = 0 Then '------------------------------------------------SQl
+        If DatabaseType = DBType.SqlServer Then '------------------------------------------------SQl
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [Addr6], [NameKh], [Rased], [RMoney], [SRased], [Phone1], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(Me.SCode.Text) & "%' And [Name] Like '%" & SqlText(Me.SName.Text) & "%' And [NameKh] Like '" & SqlText(NameKh.Text) & "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & "%' And [Mos] = 2" & S1 & TSFilter _
                                                 & " Order By [Code]", GSQLConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(Me.SCode.Text) & "%' And [Name] Like '%" & SqlText(Me.SName.Text) & "%' And [NameKh] Like '" & SqlText(NameKh.Text) & "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & "%' And [Mos] = 2" & S1 & TSFilter _
@@ -101,7 +101,7 @@ OKIREF:
             S_Enabled()
             GoTo JATABL
         End If
-        If DatabaseType = 1 Then '------------------------------------------------Access
+        If DatabaseType = DBType.Access Then '------------------------------------------------Access
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [Name], [Addr6], [NameKh], [Rased], [RMoney], [SRased], [Phone1], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(Me.SCode.Text) & "%' And [Name] Like '%" & SqlText(Me.SName.Text) & "%' And [NameKh] Like '" & SqlText(NameKh.Text) & "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & "%' And [Mos] = 2" & S1 & TSFilter _
                                                 & " Order By [Code]", AccessConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(Me.SCode.Text) & "%' And [Name] Like '%" & SqlText(Me.SName.Text) & "%' And [NameKh] Like '" & SqlText(NameKh.Text) & "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & "%' And [Mos] = 2" & S1 & TSFilter _
@@ -114,7 +114,7 @@ OKIREF:
             S_Enabled()
             GoTo JATABL
         End If
-        If DatabaseType = 2 Then '------------------------------------------------MySQL
+        If DatabaseType = DBType.MySQL Then '------------------------------------------------MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, Addr6, NameKh, Rased, RMoney, SRased, Phone1, SSelect FROM ACC_A Where Code Like '%" & SqlText(Me.SCode.Text) & "%' And Name Like '%" & SqlText(Me.SName.Text) & "%' And NameKh Like '" & SqlText(NameKh.Text) & "%' And NameKhE Like '%" & SqlText(NameKhE.Text) & "%' And Mos = 2" & S1 & TSFilter _
                                                & " Order By Code", MySQLConnection)
             GSearch(0) = "SELECT Number FROM ACC_A Where Code Like '%" & SqlText(Me.SCode.Text) & "%' And Name Like '%" & SqlText(Me.SName.Text) & "%' And NameKh Like '" & SqlText(NameKh.Text) & "%' And NameKhE Like '%" & SqlText(NameKhE.Text) & "%' And Mos = 2" & S1 & TSFilter _

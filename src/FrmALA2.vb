@@ -11,14 +11,14 @@ Public Class FrmALA2
     Private TSFilter, S1, S2, SCodeR As String
 
     Private Function SqlText(ByVal Value As String) As String
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
     Private Sub Write_DG()
 
         On Error GoTo Write_Err
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
@@ -38,7 +38,7 @@ Public Class FrmALA2
 
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
@@ -59,7 +59,7 @@ Public Class FrmALA2
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader()
@@ -84,9 +84,9 @@ Public Class FrmALA2
         Exit Sub
 
 Write_Err:
-        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
         MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
     End Sub
@@ -117,15 +117,15 @@ Write_Err:
         DG.DataSource = Nothing
         DT.Clear()
 
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox1.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = True"
         If CheckBox2.Checked = True Then S1 = S1 & " And [Rased] <> 0"
-        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [NoName] = 'True'"
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [NoName] = True"
+        If CheckBox4.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [NoName] = 'True'"
+        If CheckBox4.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [NoName] = True"
 
         S1 = " Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Addr6] Like '%" & SqlText(Addr6.Text) & "%' And [KindR] Like '%" & SqlText(KindR.Text) & "%' And [NameKhE] Like '%" & SqlText(NameKhE.Text) & "%' And ([Phone1] Like '%" & SqlText(Phones.Text) & "%' Or [Phone2] Like '%" & SqlText(Phones.Text) & "%' Or [Phone3] Like '%" & SqlText(Phones.Text) & "%' Or [Fax] Like '%" & SqlText(Phones.Text) & "%') And [Kind] Like '%" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%' And [Addr4] Like '%" & SqlText(Addr4.Text) & "%' And [Mos] = 1" & S1 & S2
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [Addr6], [Kind], [NameKh], [KindR], [Rased], [Rmoney], [Srased], [Addr4], [SSelect] FROM [ACC_A]" & S1 & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & S1 & TSFilter & " Order By [Code]"
@@ -139,7 +139,7 @@ Write_Err:
 
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [Addr6], [Kind], [NameKh], [KindR], [Rased], [Rmoney], [Srased], [Addr4], [SSelect] FROM [ACC_A]" & S1 & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & S1 & TSFilter & " Order By [Code]"
@@ -153,7 +153,7 @@ Write_Err:
 
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             S1 = Replace_MySql(S1)
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, Addr6, Kind, NameKh, KindR, Rased, Rmoney, Srased, Addr4, SSelect FROM ACC_A" & S1 & TSFilter & " Order By Code", MySQLConnection)

@@ -6,7 +6,7 @@ Public Class FrmALA3
     Private SCodeR As String
     Private Sub Write_DG()
         On Error GoTo 1
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.JobType, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -19,7 +19,7 @@ Public Class FrmALA3
             DG.Item(7, DG.CurrentRow.Index).Value = GDR.Item("Note")
             DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("Sselect")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.JobType, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -32,7 +32,7 @@ Public Class FrmALA3
             DG.Item(7, DG.CurrentRow.Index).Value = AccessDR.Item("Note")
             DG.Item(8, DG.CurrentRow.Index).Value = AccessDR.Item("Sselect")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.JobType, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -47,9 +47,9 @@ Public Class FrmALA3
             MyDR.Close()
         End If
         Exit Sub
-1:      If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+1:      If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
         MsgBox(Err.Description)
     End Sub
     Private Sub S_Enabled()
@@ -67,7 +67,7 @@ Public Class FrmALA3
         End If
     End Sub
     Private Function SqlText(ByVal s As String) As String
-        If DatabaseType = 2 Then s = Replace(s, "\", "\\")
+        If DatabaseType = DBType.MySQL Then s = Replace(s, "\", "\\")
         Return Replace(s, "'", "''")
     End Function
     Private Sub Flex_Ref()
@@ -89,11 +89,11 @@ Public Class FrmALA3
             "%' And Employee.NameE Like '%" & SqlText(E_NameE.Text) &
             "%' And Employee.JobType Like '%" & SqlText(E_JobType.Text) &
             "%' And ACC_B.Allow = 1 And Employee.Mos = 0"
-        If SP.Text = "ملتحق" And DatabaseType = 0 Then S1 &= " And ACC_B.SP = 'False'"
-        If SP.Text = "ملتحق" And DatabaseType <> 0 Then S1 &= " And ACC_B.SP = False"
-        If SP.Text = "منقطع" And DatabaseType = 0 Then S1 &= " And ACC_B.SP = 'True'"
-        If SP.Text = "منقطع" And DatabaseType <> 0 Then S1 &= " And ACC_B.SP = True"
-        If DatabaseType = 0 Then
+        If SP.Text = "ملتحق" And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_B.SP = 'False'"
+        If SP.Text = "ملتحق" And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_B.SP = False"
+        If SP.Text = "منقطع" And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_B.SP = 'True'"
+        If SP.Text = "منقطع" And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_B.SP = True"
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT ACC_B.Number, ACC_B.Code, ACC_B.Name, Employee.JobType, " &
                                      "Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, " &
                                      "ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = " &
@@ -104,7 +104,7 @@ Public Class FrmALA3
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_B.Number, ACC_B.Code, ACC_B.Name, Employee.JobType, " &
                                                "Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, " &
                                                "ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = " &
@@ -115,7 +115,7 @@ Public Class FrmALA3
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_B.Number, ACC_B.Code, ACC_B.Name, Employee.JobType, " &
                                                "Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, " &
                                                "ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = " &

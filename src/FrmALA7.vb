@@ -185,9 +185,9 @@ Flex_End:
         Exit Sub
 Flex_Err:
         MsgBox(Err.Description, MsgBoxStyle.Exclamation)
-        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
         Call S_Enabled()
         Resume Flex_End
     End Sub

@@ -8,13 +8,13 @@ Public Class FrmALE1
 
     Private Function SqlText(ByVal s As String) As String
         SqlText = Replace(s, "'", "''")
-        If DatabaseType = 2 Then SqlText = Replace(SqlText, "\", "\\")
+        If DatabaseType = DBType.MySQL Then SqlText = Replace(SqlText, "\", "\\")
     End Function
 
     Private Sub Write_DG()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -28,7 +28,7 @@ Public Class FrmALE1
             DG(8, DG.CurrentRow.Index).Value = GDR("Phone1")
             DG(9, DG.CurrentRow.Index).Value = GDR("SSelect")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -42,7 +42,7 @@ Public Class FrmALE1
             DG(8, DG.CurrentRow.Index).Value = AccessDR("Phone1")
             DG(9, DG.CurrentRow.Index).Value = AccessDR("SSelect")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -85,12 +85,12 @@ Public Class FrmALE1
         DG.DataSource = Nothing
         DT.Clear()
 
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And SP = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And SP = True"
+        If CheckBox1.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And SP = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And SP = True"
         If CheckBox2.Checked = True Then S1 = S1 & " And Rased <> 0"
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [Addr6], " & _
                                                "[NameKh], [Rased], [RMoney], [SRasedE], " & _
                                                "[Phone1], [SSelect] " & _
@@ -112,7 +112,7 @@ Public Class FrmALE1
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [Addr6], " & _
                                          "[NameKh], [Rased], [RMoney], [SRasedE], " & _
                                          "[Phone1], [SSelect] " & _
@@ -134,7 +134,7 @@ Public Class FrmALE1
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, Addr6, " & _
                                         "NameKh, Rased, RMoney, SRasedE, " & _
                                         "Phone1, SSelect " & _

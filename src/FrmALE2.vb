@@ -7,14 +7,14 @@ Public Class FrmALE2
     Private SCodeR As String
 
     Private Function Sql_Text(ByVal Value As String) As String
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
     Private Sub Write_DG()
         On Error GoTo ErrH
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -33,7 +33,7 @@ Public Class FrmALE2
             GDR.Close()
             Return
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -52,7 +52,7 @@ Public Class FrmALE2
             AccessDR.Close()
             Return
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -74,9 +74,9 @@ Public Class FrmALE2
         Exit Sub
 ErrH:
         MsgBox("Unable to reload the edited record: " & Err.Description, MsgBoxStyle.Exclamation)
-        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
     End Sub
 
     Private Sub S_Enabled()
@@ -106,19 +106,19 @@ ErrH:
 
         DT.Clear()
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 &= " And [SP] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 &= " And [SP] = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 &= " And [SP] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then S1 &= " And [SP] = True"
 
         If CheckBox2.Checked Then S1 &= " And [Rased] <> 0"
 
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 &= " And [NoName] = 'True'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 &= " And [NoName] = True"
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then S1 &= " And [NoName] = 'True'"
+        If CheckBox4.Checked And DatabaseType <> DBType.SqlServer Then S1 &= " And [NoName] = True"
 
         S1 = " Where [Code] Like '%" & Sql_Text(SCode.Text) & "%' And [Name] Like '%" & Sql_Text(SName.Text) & "%' And [Addr6] Like '%" & Sql_Text(Addr6.Text) & "%' And [KindR] Like '%" & Sql_Text(KindR.Text) & "%' And [NameKhE] Like '%" & Sql_Text(NameKhE.Text) & _
              "%' And ([Phone1] Like '%" & Sql_Text(Phones.Text) & "%' Or [Phone2] Like '%" & Sql_Text(Phones.Text) & "%' Or [Phone3] Like '%" & Sql_Text(Phones.Text) & "%' Or [Fax] Like '%" & Sql_Text(Phones.Text) & "%') And [KindE] Like '%" & Sql_Text(KindE.Text) & _
              "%' And [NameKh] Like '%" & Sql_Text(NameKh.Text) & "%' And [Addr4] Like '%" & Sql_Text(Addr4.Text) & "%' And [Mos] = 1" & S1 & S2
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [Addr6], [KindE], [NameKh], [KindR], [Rased], [Rmoney], [SrasedE], [Addr4], [SSelect] FROM [ACC_A]" & S1 & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & S1 & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
@@ -127,7 +127,7 @@ ErrH:
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [Name], [Addr6], [KindE], [NameKh], [KindR], [Rased], [Rmoney], [SrasedE], [Addr4], [SSelect] FROM [ACC_A]" & S1 & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & S1 & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
@@ -136,7 +136,7 @@ ErrH:
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, Addr6, KindE, NameKh, KindR, Rased, Rmoney, SrasedE, Addr4, SSelect FROM ACC_A" & S1 & TSFilter & " Order By Code", MySQLConnection)
@@ -189,9 +189,9 @@ ErrH:
         Me.Cursor = Cursors.Default
         TQty.Text = "Customers Total : 0"
         MsgBox("Unable to load the customer list: " & Err.Description, MsgBoxStyle.Exclamation)
-        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
         S_Enabled()
     End Sub
 

@@ -9,7 +9,7 @@ Public Class FrmALE3
     Private SCodeR As String
     Private Sub Write_DG()
         On Error GoTo 1
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -22,7 +22,7 @@ Public Class FrmALE3
             DG(7, DG.CurrentRow.Index).Value = GDR("Note")
             DG(8, DG.CurrentRow.Index).Value = GDR("Sselect")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -35,7 +35,7 @@ Public Class FrmALE3
             DG(7, DG.CurrentRow.Index).Value = AccessDR("Note")
             DG(8, DG.CurrentRow.Index).Value = AccessDR("Sselect")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             MySQLCmd.CommandText = "SELECT ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code Where ACC_B.Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
@@ -51,9 +51,9 @@ Public Class FrmALE3
             MyDR.Close()
         End If
         Exit Sub
-1:      If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+1:      If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
         MsgBox(Err.Description)
     End Sub
     Private Sub S_Enabled()
@@ -72,7 +72,7 @@ Public Class FrmALE3
     End Sub
     Private Function Sql_Text(ByVal Value As String) As String
         Value = Replace(Value, "'", "''")
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             Value = Replace(Value, "\", "\\")
         End If
         Return Value
@@ -96,23 +96,23 @@ Public Class FrmALE3
              " And Employee.UserName Like '%" & Sql_Text(E_UserName.Text) & "%' And ACC_B.Allow = 1" &
              " And Employee.Mos = 0"
 
-        If SP.Text = "Joining" And DatabaseType = 0 Then                            'SQL Server
+        If SP.Text = "Joining" And DatabaseType = DBType.SqlServer Then                            'SQL Server
             S1 = S1 + " And ACC_B.SP = 'False'"
         End If
 
-        If SP.Text = "Joining" And DatabaseType <> 0 Then                           'Access,MySQL Server
+        If SP.Text = "Joining" And DatabaseType <> DBType.SqlServer Then                           'Access,MySQL Server
             S1 = S1 + " And ACC_B.SP = False"
         End If
 
-        If SP.Text = "Leaving" And DatabaseType = 0 Then                            'SQL Server
+        If SP.Text = "Leaving" And DatabaseType = DBType.SqlServer Then                            'SQL Server
             S1 = S1 + " And ACC_B.SP = 'True'"
         End If
 
-        If SP.Text = "Leaving" And DatabaseType <> 0 Then                           'Access,MySQL Server
+        If SP.Text = "Leaving" And DatabaseType <> DBType.SqlServer Then                           'Access,MySQL Server
             S1 = S1 + " And ACC_B.SP = True"
         End If
 
-        If DatabaseType = 0 Then                                                    'SQL Server
+        If DatabaseType = DBType.SqlServer Then                                                    'SQL Server
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_B.Number, ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & S1 & TSFilter & " Order By ACC_B.Code", GSQLConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & S1 & TSFilter & " Order By ACC_B.Code"
             GDR = GSQLCmd.ExecuteReader
@@ -120,7 +120,7 @@ Public Class FrmALE3
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_B.Number, ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & S1 & TSFilter & " Order By ACC_B.Code", AccessConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & S1 & TSFilter & " Order By ACC_B.Code"
             AccessDR = AccessCmd.ExecuteReader
@@ -128,7 +128,7 @@ Public Class FrmALE3
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_B.Number, ACC_B.Code, ACC_B.Name, Employee.UserName, Employee.NameA, Employee.NameE, ACC_B.NameR, ACC_B.Note, ACC_B.Sselect FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & S1 & TSFilter & " Order By ACC_B.Code", MySQLConnection)
             GSearch(4) = "SELECT ACC_B.Number FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & S1 & TSFilter & " Order By ACC_B.Code"
             MyDR = MySQLCmd.ExecuteReader

@@ -19,7 +19,7 @@ Public Class FrmALE7
     ''' </summary>
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Emp_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -32,7 +32,7 @@ Public Class FrmALE7
             DG.Item(7, DG.CurrentRow.Index).Value = GDR.Item("UserName")
             DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("Note")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Emp_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -45,7 +45,7 @@ Public Class FrmALE7
             DG.Item(7, DG.CurrentRow.Index).Value = AccessDR.Item("UserName")
             DG.Item(8, DG.CurrentRow.Index).Value = AccessDR.Item("Note")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Emp_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -84,7 +84,7 @@ Public Class FrmALE7
         ' DT is reused on every refresh and DataTable.Load adds to existing rows, so it is emptied
         ' first. The grid is detached beforehand so it does not react to the clear.
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName], [Note] FROM Emp_A Where [CCode] Like @CCode And [Customer] Like @Customer And [UserName] Like @UserName And [Note] Like @Note And [Shift] Like @Shift Order By [CCode]", GSQLConnection)
             ' Each filter is wrapped as %text%, so an empty box matches any non-null value. A row
             ' with NULL in any of the five filtered columns never matches LIKE and is never
@@ -102,7 +102,7 @@ Public Class FrmALE7
             ' cleared here to leave none behind.
             GSQLCmd.Parameters.Clear()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' OleDb parameters are matched by position, not by name. The five AddWithValue calls
             ' below must follow the order of the ? marks.
             AccessCmd = New OleDbCommand("SELECT [Number], [Ccode], [Customer], [Shift], [Date], [LastDate], [Times], [UserName], [Note] FROM Emp_A Where [CCode] Like ? And [Customer] Like ? And [UserName] Like ? And [Note] Like ? And [Shift] Like ? Order By [CCode]", AccessConnection)
@@ -117,7 +117,7 @@ Public Class FrmALE7
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, Ccode, Customer, Shift, Date, LastDate, Times, UserName, Note FROM Emp_A Where CCode Like @CCode And Customer Like @Customer And UserName Like @UserName And Note Like @Note And Shift Like @Shift Order By CCode", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", "%" & CCode.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@Customer", "%" & Customer.Text & "%")
@@ -163,9 +163,9 @@ Flex_End:
         Exit Sub
 Flex_Err:
         MsgBox(Err.Description, MsgBoxStyle.Exclamation)
-        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
         Call S_Enabled()
         Resume Flex_End
     End Sub

@@ -19,7 +19,7 @@ Public Class FrmANA1
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         Value = Replace(Value, "'", "''")
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Replace(Value, "\", "\\")
         Return Value
     End Function
 
@@ -133,7 +133,7 @@ Public Class FrmANA1
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "'"
 
             GDR = GSQLCmd.ExecuteReader
@@ -148,7 +148,7 @@ Public Class FrmANA1
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "'"
 
@@ -164,7 +164,7 @@ Public Class FrmANA1
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             MySQLCmd.CommandText = "Select Number From ACC_A Where Code = '" & SqlText(SCode.Text) & "'"
 

@@ -158,7 +158,7 @@ Public Class FrmANA2
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
 
@@ -172,7 +172,7 @@ Public Class FrmANA2
         On Error Resume Next
         Ok = True
         Oky1 = True
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -187,7 +187,7 @@ Public Class FrmANA2
             End If
             GDR.Close()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -202,7 +202,7 @@ Public Class FrmANA2
                 End If
                 AccessDR.Close()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Number From ACC_A Where Code = '" & SqlText(SCode.Text) & "'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
@@ -220,7 +220,7 @@ Public Class FrmANA2
             End If
         End If
         If Ok And Nationality.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Nationality] = '" & SqlText(Nationality.Text) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -235,7 +235,7 @@ Public Class FrmANA2
                 End If
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Nationality] = '" & SqlText(Nationality.Text) & "'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -250,7 +250,7 @@ Public Class FrmANA2
                     End If
                     AccessDR.Close()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "Select Number From ACC_A Where Nationality = '" & SqlText(Nationality.Text) & "'"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()
@@ -276,7 +276,7 @@ Public Class FrmANA2
         Dim No1yR As Boolean
         If SCode.Text.Trim = "" Then SCode.Text = Read_SCode("", "", "", "1", True, "ACC_A")
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' This check runs with the old code, before anything is written. No1yR is True when no
             ' other customer names this one as its main customer (CodeR). It decides whether those
             ' sub-customers are updated once the new code and name are saved.
@@ -285,13 +285,13 @@ Public Class FrmANA2
             GDR.Read()
             No1yR = Not GDR.HasRows
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & SqlText(LCode) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             No1yR = Not AccessDR.HasRows
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & SqlText(LCode) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

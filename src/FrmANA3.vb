@@ -100,7 +100,7 @@ Public Class FrmANA3
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
-        If DatabaseType = 2 Then Return MySqlHelper.EscapeString(Value)
+        If DatabaseType = DBType.MySQL Then Return MySqlHelper.EscapeString(Value)
         Return Value.Replace("'", "''")
     End Function
     Private Sub Majed()
@@ -118,7 +118,7 @@ Public Class FrmANA3
         On Error Resume Next
         Ok = True
         Oky1 = True
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -132,7 +132,7 @@ Public Class FrmANA3
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -146,7 +146,7 @@ Public Class FrmANA3
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' MySQL does not accept bracketed names, so this copy of the query omits them.
             MySQLCmd.CommandText = "Select Number From ACC_B Where Code = '" & SqlText(SCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
@@ -165,7 +165,7 @@ Public Class FrmANA3
         ' Name is checked only after Code passes and only when it is non-blank.
         If Ok = True And SName.Text <> "" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Name] = '" & SqlText(SName.Text) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -179,7 +179,7 @@ Public Class FrmANA3
                     End If
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Name] = '" & SqlText(SName.Text) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -193,7 +193,7 @@ Public Class FrmANA3
                     End If
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From ACC_B Where Name = '" & SqlText(SName.Text) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

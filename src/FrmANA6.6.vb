@@ -97,7 +97,7 @@ Partial Public Class FrmANA6
         On Error Resume Next
 
         Ok = True : Oky1 = True : Oky2 = True
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Code] = @Code"
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -110,7 +110,7 @@ Partial Public Class FrmANA6
             If GDR("Number") <> NumRec Then Ok = False : GoTo 1
 1:          GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Code] = ?"
             AccessCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -121,7 +121,7 @@ Partial Public Class FrmANA6
             If AccessDR("Number") <> NumRec Then Ok = False : GoTo 2
 2:          AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             ' MySQL takes no square brackets, so the names are written bare here.
             MySQLCmd.CommandText = "Select Number From Stock_A Where Code = @Code"
@@ -137,7 +137,7 @@ Partial Public Class FrmANA6
         '-------------------------------------------------
         If (Ok = True) And (Serial1.Text <> "") Then
             ' A blank Serial1 is never looked up, so any number of items may leave it empty.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.Parameters.Clear()
                 ' Searching both serial columns keeps a serial out of either column of any other
                 ' item. For example, this item's Serial1 matching another item's Serial2 fails.
@@ -150,7 +150,7 @@ Partial Public Class FrmANA6
                 If GDR("Number") <> NumRec Then Oky1 = False : GoTo 4
 4:              GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.Parameters.Clear()
                 ' The ? placeholders bind by position, not by name, so the same serial is added
                 ' once for each placeholder.
@@ -164,7 +164,7 @@ Partial Public Class FrmANA6
                 If AccessDR("Number") <> NumRec Then Oky1 = False : GoTo 5
 5:              AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial1.Text)
@@ -180,7 +180,7 @@ Partial Public Class FrmANA6
         ' Serial2 is only checked when the code and Serial1 both passed, so Oky2 stays True
         ' whenever Ok or Oky1 is False. Read Ok and Oky1 before Oky2.
         If (Ok = True) And (Oky1 = True) And (Serial2.Text <> "") Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = @Serial OR [Serial2] = @Serial"
                 GSQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)
@@ -191,7 +191,7 @@ Partial Public Class FrmANA6
                 If GDR("Number") <> NumRec Then Oky2 = False : GoTo 7
 7:              GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = ? OR [Serial2] = ?"
                 AccessCmd.Parameters.AddWithValue("@Serial1", Serial2.Text)
@@ -203,7 +203,7 @@ Partial Public Class FrmANA6
                 If AccessDR("Number") <> NumRec Then Oky2 = False : GoTo 8
 8:              AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)

@@ -275,7 +275,7 @@ Partial Public Class FrmANA6
             ' When DatabaseType is 0, Gather is compared to the text 'False'. For every other type
             ' it is compared to the unquoted literal. Only non-gathered items can be linked, and
             ' the first match is used.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CodeG.Text, "'", "''") & "' And [Gather] = '" & "False" & "'" & SSP(1), "Stock_A", DS1)
             Else
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CodeG.Text, "'", "''") & "' And [Gather] = " & "False" & "" & SSP(1), "Stock_A", DS1)
@@ -303,7 +303,7 @@ Partial Public Class FrmANA6
         ' The name is only looked up while CodeG is empty. Once a code is set, the code drives the
         ' link and typing in the name does not change it.
         If NameG.Text <> "" And CodeG.Text = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [NameA] = '" & Replace(NameG.Text, "'", "''") & "' And [Gather] = '" & "False" & "'" & SSP(1), "Stock_A", DS1)
             Else
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [NameA] = '" & Replace(NameG.Text, "'", "''") & "' And [Gather] = " & "False" & "" & SSP(1), "Stock_A", DS1)

@@ -51,7 +51,7 @@ Public Class FrmANA7
     End Sub
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [Emp_A] Where [CCode] = '" & Sql_Text(CCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -63,7 +63,7 @@ Public Class FrmANA7
                 Ok = False
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [Emp_A] Where [CCode] = '" & Sql_Text(CCode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -75,7 +75,7 @@ Public Class FrmANA7
                 Ok = False
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From Emp_A Where CCode = '" & Sql_Text(CCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -94,7 +94,7 @@ Public Class FrmANA7
         Sql_Text = Value
         ' Backslashes are doubled only for MySQL, which treats them as an escape character inside
         ' quoted strings; quotes are doubled for every database.
-        If DatabaseType = 2 Then Sql_Text = Sql_Text.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Text = Sql_Text.Replace("\", "\\")
         Sql_Text = Sql_Text.Replace("'", "''")
     End Function
     Private Sub S_Save()

@@ -76,7 +76,7 @@ Public Class FrmANE1
         On Error Resume Next
         ' Each branch runs the same lookup on a different connection; only the MySQL text drops
         ' the brackets.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If Not GDR.HasRows Then
                 Ok = True
@@ -85,7 +85,7 @@ Public Class FrmANE1
                 If GDR.Item("Number") <> NumRec Then Ok = False
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If Not AccessDR.HasRows Then
                 Ok = True
@@ -94,7 +94,7 @@ Public Class FrmANE1
                 If AccessDR.Item("Number") <> NumRec Then Ok = False
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From ACC_A Where Code = '" & SqlText(SCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Not MyDR.HasRows Then

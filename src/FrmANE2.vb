@@ -152,7 +152,7 @@ Public Class FrmANE2
         ' already has this Nationality value. Both start True, so a step that does not run leaves
         ' them True.
         Ok = True : Oky1 = True
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & Sql_Text(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -168,7 +168,7 @@ Public Class FrmANE2
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = '" & Sql_Text(SCode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -182,7 +182,7 @@ Public Class FrmANE2
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From ACC_A Where Code = '" & Sql_Text(SCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -200,7 +200,7 @@ Public Class FrmANE2
         ' The Nationality clash is checked only when the code is free, and an empty Nationality
         ' never counts as a clash.
         If Ok = True And Nationality.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Nationality] = '" & Sql_Text(Nationality.Text) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -214,7 +214,7 @@ Public Class FrmANE2
                     End If
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Nationality] = '" & Sql_Text(Nationality.Text) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -228,7 +228,7 @@ Public Class FrmANE2
                     End If
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From ACC_A Where Nationality = '" & Sql_Text(Nationality.Text) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -252,7 +252,7 @@ Public Class FrmANE2
         ' A blank code gets a generated one before the duplicate check, so that check always
         ' compares a real code.
         If SCode.Text.Trim = "" Then SCode.Text = Read_SCode("", "", "", "1", True, "ACC_A")
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & Sql_Text(LCode) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -260,13 +260,13 @@ Public Class FrmANE2
             ' least one record names this customer as its main customer.
             vExists = GDR.HasRows <> True
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & Sql_Text(LCode) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             vExists = AccessDR.HasRows <> True
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & Sql_Text(LCode) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -95,7 +95,7 @@ Public Class FrmANE3
     Private Sub Is_Older()
         On Error Resume Next
         Ok = True : Oky1 = True
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -109,7 +109,7 @@ Public Class FrmANE3
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -123,7 +123,7 @@ Public Class FrmANE3
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' MySQL does not accept bracket quoting, so this query leaves the column and table
             ' names bare.
             MySQLCmd.CommandText = "Select Number From ACC_B Where Code = '" & Replace(SCode.Text, "'", "''") & "'"
@@ -142,7 +142,7 @@ Public Class FrmANE3
         End If
         '************************* SName
         If Ok = True And SName.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Name] = '" & Replace(SName.Text, "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -156,7 +156,7 @@ Public Class FrmANE3
                     End If
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Name] = '" & Replace(SName.Text, "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -170,7 +170,7 @@ Public Class FrmANE3
                     End If
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From ACC_B Where Name = '" & Replace(SName.Text, "'", "''") & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

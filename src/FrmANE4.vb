@@ -26,7 +26,7 @@ Public Class FrmANE4
         Me.Text = SCard & SNew
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec : GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If Err.Number <> 0 Then SCode.Text = "" : Me.Text = SCard : Exit Sub
 
@@ -46,7 +46,7 @@ Public Class FrmANE4
                 Picx1.Load(Users_Text04 & FileName)
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If Err.Number <> 0 Then SCode.Text = "" : Me.Text = SCard : Exit Sub
 
@@ -64,7 +64,7 @@ Public Class FrmANE4
                 Picx1.Load(Users_Text04 & FileName)
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_W Where Number = " & NumRec : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Err.Number <> 0 Then SCode.Text = "" : Me.Text = SCard : Exit Sub
 
@@ -106,7 +106,7 @@ Public Class FrmANE4
     End Sub
     Private Sub Is_Older()
         On Error GoTo Is_OlderFailed
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.Parameters.Clear()
             ' Code and name are checked in one query that leaves out this record itself. Saving
             ' is allowed when there is no match.
@@ -124,7 +124,7 @@ Public Class FrmANE4
                 End If
             End If
             GDR.Close() : GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             AccessCmd.CommandText = "Select [Number] From [Stock_W] Where ([Code] = ? Or [Name] = ?) And [Number] <> ?"
             AccessCmd.Parameters.AddWithValue("@Code", SCode.Text) : AccessCmd.Parameters.AddWithValue("@Name", SName.Text) : AccessCmd.Parameters.AddWithValue("@Number", NumRec)
@@ -140,7 +140,7 @@ Public Class FrmANE4
                 End If
             End If
             AccessDR.Close() : AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number From Stock_W Where (Code = @Code Or Name = @Name) And Number <> @Number"
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text) : MySQLCmd.Parameters.AddWithValue("@Name", SName.Text) : MySQLCmd.Parameters.AddWithValue("@Number", NumRec)

@@ -142,7 +142,7 @@ Partial Public Class FrmANE6
         ' check leaves it True.
         Ok = True : Oky1 = True : Oky2 = True
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Code] = @Code"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -160,7 +160,7 @@ Partial Public Class FrmANE6
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Code] = ?"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -177,7 +177,7 @@ Partial Public Class FrmANE6
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From Stock_A Where Code = @Code"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -199,7 +199,7 @@ Partial Public Class FrmANE6
         ' The serial checks run only while the code is free, and an empty serial is not checked.
         ' So Oky1 and Oky2 mean something only when Ok is True.
         If Ok And Serial1.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Each serial is matched against both serial columns, so one item's Serial1 cannot
                 ' reuse another item's Serial2.
                 GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = @Serial OR [Serial2] = @Serial"
@@ -218,7 +218,7 @@ Partial Public Class FrmANE6
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Access binds "?" parameters by position, not by name, so the same serial is
                 ' added twice, once for each placeholder, in this order.
                 AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = ? OR [Serial2] = ?"
@@ -238,7 +238,7 @@ Partial Public Class FrmANE6
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial1.Text)
@@ -259,7 +259,7 @@ Partial Public Class FrmANE6
         End If
         ' Serial2 is checked only after the code and Serial1 have both passed.
         If Ok And Oky1 And Serial2.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = @Serial OR [Serial2] = @Serial"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)
@@ -276,7 +276,7 @@ Partial Public Class FrmANE6
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Two positional parameters are needed here too, both carrying Serial2.
                 AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = ? OR [Serial2] = ?"
                 AccessCmd.Parameters.Clear()
@@ -295,7 +295,7 @@ Partial Public Class FrmANE6
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)

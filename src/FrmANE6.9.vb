@@ -266,7 +266,7 @@ Partial Public Class FrmANE6
     Private Sub CodeG_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodeG.TextChanged
         On Error Resume Next
         If CodeG.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' With DatabaseType 0, Gather is compared as the text 'False'. Other databases
                 ' take the unquoted boolean literal. Both branches must stay in step.
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CodeG.Text, "'", "''") & "' And [Gather] = 'False'" & SSP(1), "Stock_A", DS1)
@@ -297,7 +297,7 @@ Partial Public Class FrmANE6
         ' A name lookup runs only while CodeG is empty, so a code already entered always takes
         ' priority over the name.
         If NameG.Text <> "" And CodeG.Text = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [NameA] = '" & Replace(NameG.Text, "'", "''") & "' And [Gather] = 'False'" & SSP(1), "Stock_A", DS1)
             Else
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [NameA] = '" & Replace(NameG.Text, "'", "''") & "' And [Gather] = False" & SSP(1), "Stock_A", DS1)

@@ -69,7 +69,7 @@ Public Class FrmANE7
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [Emp_A] Where [CCode] = '" & Replace(CCode.Text, "'", "''") & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -83,7 +83,7 @@ Public Class FrmANE7
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [Emp_A] Where [CCode] = '" & Replace(CCode.Text, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -97,7 +97,7 @@ Public Class FrmANE7
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From Emp_A Where CCode = '" & Replace(CCode.Text, "'", "''") & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -39,7 +39,7 @@ Public Class FrmBAA1
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
 
@@ -115,7 +115,7 @@ Public Class FrmBAA1
         DG.DataSource = Nothing
 
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader()
@@ -124,7 +124,7 @@ Public Class FrmBAA1
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader()
@@ -133,7 +133,7 @@ Public Class FrmBAA1
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             GSearch(2) = "SELECT Number FROM ACC_A" & SWhere & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader()
@@ -147,7 +147,7 @@ Public Class FrmBAA1
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الزبائن : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -158,7 +158,7 @@ Public Class FrmBAA1
                 GDR.Read()
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0.0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -169,7 +169,7 @@ Public Class FrmBAA1
                 AccessDR.Read()
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0.0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -313,34 +313,34 @@ Public Class FrmBAA1
             ElseIf Sam = 2 Then
                 'فواتير مواد
                 If Old Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd = New SqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X).Item("NumInv").ToString, OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader()
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X).Item("NumInv").ToString, OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X).Item("NumInv").ToString, OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader()
                         DT2.Load(OldMyDR)
                         OldMyDR.Close()
                     End If
                 Else
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd = New SqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X).Item("NumInv").ToString, GSQLConnection)
                         GDR = GSQLCmd.ExecuteReader()
                         DT2.Load(GDR)
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd = New OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X).Item("NumInv").ToString, AccessConnection)
                         AccessDR = AccessCmd.ExecuteReader()
                         DT2.Load(AccessDR)
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X).Item("NumInv").ToString, MySQLConnection)
                         MyDR = MySQLCmd.ExecuteReader()
                         DT2.Load(MyDR)
@@ -460,7 +460,7 @@ Public Class FrmBAA1
     End Sub
     Private Function Sql_Text(ByVal V As Object) As String
         Dim S As String = Convert.ToString(V)
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
     Private Sub MoveAC(ByVal Sel As Boolean)
@@ -495,17 +495,17 @@ Public Class FrmBAA1
                 SD = SD & ")"
                 Read_To_DataSet("SELECT * FROM ACC_A Where [Code] = '" & Sql_Text(DG(1, R).Value) & "'", "ACC_A", DS)
                 If LastPass Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(Me.FDate.Value, R_Date) & "' And E_Date <= '" & Format(Me.TDate.Value, R_Date) & "' And " & SD & S1 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader()
                         DT1.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & Format(Me.FDate.Value, R_Date) & "# And E_Date <= #" & Format(Me.TDate.Value, R_Date) & "# And " & SD & S1 & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         DT1.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(Me.FDate.Value, R_Date) & "' And E_Date <= '" & Format(Me.TDate.Value, R_Date) & "' And " & SD & S1 & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader()
                         DT1.Load(OldMyDR)
@@ -524,17 +524,17 @@ Public Class FrmBAA1
                     DT1.Clear()
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(Me.FDate.Value, R_Date) & "' And E_Date <= '" & Format(Me.TDate.Value, R_Date) & "' And " & SD & S1 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
                     GDR = GSQLCmd.ExecuteReader()
                     DT1.Load(GDR)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & Format(Me.FDate.Value, R_Date) & "# And E_Date <= #" & Format(Me.TDate.Value, R_Date) & "# And " & SD & S1 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
                     AccessDR = AccessCmd.ExecuteReader()
                     DT1.Load(AccessDR)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(Me.FDate.Value, R_Date) & "' And E_Date <= '" & Format(Me.TDate.Value, R_Date) & "' And " & SD & S1 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader()
                     DT1.Load(MyDR)

@@ -32,7 +32,7 @@ Public Class FrmBAA2
     ''' doubled too, so a\b is sent as a\\b and read back as a\b.
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -75,14 +75,14 @@ Public Class FrmBAA2
         ' SQL Server (DatabaseType 0) compares with the string 'True', the other engines with a
         ' boolean literal. Check2 and Check5 together ask for SP to be both true and false, which
         ' returns no rows.
-        If Check2.Checked = True And DatabaseType = 0 Then S1 &= " And [SP] = 'True'"
-        If Check2.Checked = True And DatabaseType <> 0 Then S1 &= " And [SP] = True"
+        If Check2.Checked = True And DatabaseType = DBType.SqlServer Then S1 &= " And [SP] = 'True'"
+        If Check2.Checked = True And DatabaseType <> DBType.SqlServer Then S1 &= " And [SP] = True"
 
-        If Check3.Checked = True And DatabaseType = 0 Then S1 &= " And [Gather] = 'True'"
-        If Check3.Checked = True And DatabaseType <> 0 Then S1 &= " And [Gather] = True"
+        If Check3.Checked = True And DatabaseType = DBType.SqlServer Then S1 &= " And [Gather] = 'True'"
+        If Check3.Checked = True And DatabaseType <> DBType.SqlServer Then S1 &= " And [Gather] = True"
 
-        If Check5.Checked = True And DatabaseType = 0 Then S1 &= " And [SP] = 'False'"
-        If Check5.Checked = True And DatabaseType <> 0 Then S1 &= " And [SP] = False"
+        If Check5.Checked = True And DatabaseType = DBType.SqlServer Then S1 &= " And [SP] = 'False'"
+        If Check5.Checked = True And DatabaseType <> DBType.SqlServer Then S1 &= " And [SP] = False"
 
         If SGroup.Text <> "" Then S1 &= " And [SGroup] = '" & Sql_Text(SGroup.Text) & "'"
 
@@ -96,7 +96,7 @@ Public Class FrmBAA2
         If Is_SP = False Then S1 &= " And [Number] = 0"
 
         ' Runs last so it sees every condition added above.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -184,7 +184,7 @@ Public Class FrmBAA2
 
 
         ' Runs after the loop so it covers every column expression.
-        If DatabaseType = 2 Then STable = Replace_MySql(STable)
+        If DatabaseType = DBType.MySQL Then STable = Replace_MySql(STable)
     End Sub
 
     Private Sub Get_Fields()
@@ -379,7 +379,7 @@ Public Class FrmBAA2
 
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT = New DataTable
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             If Option5.Checked = True Then
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             Else
@@ -400,7 +400,7 @@ Public Class FrmBAA2
 
             S_Enabled()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 If Option5.Checked = True Then
                     AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
                 Else
@@ -420,7 +420,7 @@ Public Class FrmBAA2
                 AccessDR.Close()
                 S_Enabled()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     If Option5.Checked = True Then
                         MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
                     Else
@@ -470,7 +470,7 @@ Public Class FrmBAA2
                 End If
             End If
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The command object is reused only after the grid reader has been closed above.
                 ' The totals reader must not open while that reader is still open on the
                 ' connection.
@@ -481,7 +481,7 @@ Public Class FrmBAA2
 
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = SSQL : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
 
                     TQty.Text = ("عدد المواد : ") & AccessDR("CNumber")
@@ -489,7 +489,7 @@ Public Class FrmBAA2
 
                     AccessDR.Close()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = Replace_MySql(SSQL) : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
 
                         TQty.Text = ("عدد المواد : ") & MyDR("CNumber")
@@ -628,7 +628,7 @@ Public Class FrmBAA2
 
         ' Looks up Code and SGroup for the selected Number in Stock_A. If no row is found, tCode
         ' and tGroup keep their previous values.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value : GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then
                 tCode = GDR("Code") : tGroup = GDR("SGroup")
@@ -636,7 +636,7 @@ Public Class FrmBAA2
 
             GDR.Close()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then
                     tCode = AccessDR("Code") : tGroup = AccessDR("SGroup")
@@ -644,7 +644,7 @@ Public Class FrmBAA2
 
                 AccessDR.Close()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                     If MyDR.HasRows Then
                         tCode = MyDR("Code") : tGroup = MyDR("SGroup")

@@ -34,7 +34,7 @@ Public Class FrmBAA31
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
@@ -48,11 +48,11 @@ Public Class FrmBAA31
 
         ' The date delimiters depend on the engine: quotes for types 0 and 2, # for the OleDb type
         ' 1. R_Date sets the date text format.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -90,7 +90,7 @@ Public Class FrmBAA31
         If Is_SP = False Then SS = SS & " And Stock_F_G.Number = 0"
 
         ' Applied last, so the whole clause, including the typed values, is converted once.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
 
     End Sub
 
@@ -245,7 +245,7 @@ Public Class FrmBAA31
         ' second unit columns sum SerialOut, and the type columns show both units as they are.
         If Users_Check(11) = True Then
 
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
 
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
@@ -267,7 +267,7 @@ Public Class FrmBAA31
                 ' neither aggregated nor grouped, so keep both lists matched.
                 SGroupBy = " Group By Employee.NameE, Employee.NameA, Stock_F_G.SalesMan, Stock_F_G.Date" & S1 & S3 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END, Employee.Salary, ACC_B.FRased, ACC_B.Mos"
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
@@ -288,7 +288,7 @@ Public Class FrmBAA31
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
 
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
 
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut2"
@@ -298,7 +298,7 @@ Public Class FrmBAA31
                 QtyEOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut1"
                 QtyEOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut2"
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
                 QtyROut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyROut1"
@@ -315,7 +315,7 @@ Public Class FrmBAA31
         ' Users_Check(33) chooses whether GG_Total is multiplied or divided by SolM. Example:
         ' GG_Total 100 with SolM 4 gives 400 or 25. SumOut takes only lines with QtyIn = 0.
         ' SumPaid takes only lines whose SolNet equals SolPay.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN GG_Total * Stock_F_G.SolM ELSE 0 END), " & Users_Digits & ") AS SSumOut"
                 SumPaid = ", Round(Sum(CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN GG_Total * Stock_F_G.SolM ELSE 0 END), " & Users_Digits & ") AS SSumPaid"
@@ -328,7 +328,7 @@ Public Class FrmBAA31
             ' of the same salesperson and date therefore form separate rows.
             SGroupBy = SGroupBy & ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'مسددة' ELSE '' END"
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                 SumPaid = ", Round(Sum(IIf(Stock_F_G.SolNet = Stock_F_G.SolPay, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumPaid"
@@ -348,7 +348,7 @@ Public Class FrmBAA31
                     S1 & QtyOut1 & QtyROut1 & QtyEOut1 & Type1 & QtyOut2 & QtyROut2 & QtyEOut2 & Type2 & SumOut & S2 & _
                     IsPaid & SumPaid & " , Employee.Salary AS E_Salary, ACC_B.FRased AS B_FRased, ACC_B.Mos AS B_Mos"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             ' The inner joins drop any Stock_F_G line whose salesperson has no ACC_B row with a
             ' matching Employee. They also drop any line whose G_NumCode has no Stock_A row.
@@ -369,7 +369,7 @@ Public Class FrmBAA31
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy _
                                     & " Order By Stock_F_G.SalesMan, Stock_F_G.Date", AccessConnection)
@@ -386,7 +386,7 @@ Public Class FrmBAA31
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             ' SWhere already went through Replace_MySql in Reading_Record, so only the select list
             ' and group-by still need it. P10 later reuses these converted strings.
@@ -528,7 +528,7 @@ Public Class FrmBAA31
         ' the same filters and rounding. When the grid is empty this is skipped and the zero texts
         ' set above remain.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' SQL Server and MySQL require the derived table alias; the OleDb form below has
                 ' none.
                 GSQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
@@ -549,7 +549,7 @@ Public Class FrmBAA31
                 If Math.Round(GDR.Item("SSQtyEOut2"), Users_Digits) <> 0 Then SQtyOut3.Text = SQtyOut3.Text & " / " & Math.Round(GDR.Item("SSQtyEOut2"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -566,7 +566,7 @@ Public Class FrmBAA31
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

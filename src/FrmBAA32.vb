@@ -33,7 +33,7 @@ Public Class FrmBAA32
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
         Sql_Text = S
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Text = Replace(Sql_Text, "\", "\\")
         Sql_Text = Replace(Sql_Text, "'", "''")
     End Function
     ''' <summary>
@@ -45,11 +45,11 @@ Public Class FrmBAA32
         Dim I As Integer, J As Integer
         ' The date literal syntax depends on the provider. Types 0 and 2 use quoted strings and
         ' type 1 uses # delimiters. Both ends use Between, so FDate and TDate are inclusive.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -97,7 +97,7 @@ Public Class FrmBAA32
 
         ' For MySQL the finished clause is passed through Replace_MySql, which is the same call
         ' Flex_Ref applies to STable and SGroupBy.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     ''' <summary>
     ''' Places the form 20 pixels in from the top-left and sizes it from FrmMain, leaving 40 pixels
@@ -240,7 +240,7 @@ Public Class FrmBAA32
         ' Type2 matches the row's Type. Otherwise column set 1 sums QtyOut and column set 2 sums
         ' SerialOut.
         If Users_Check(11) = True Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
                 ' Sold counts QtyOut > 0 with a non-zero price. Returned counts QtyOut < 0 with a
@@ -256,7 +256,7 @@ Public Class FrmBAA32
                 ' Each non-aggregated SELECT expression must appear again in the Group By, so
                 ' these CASE and IIf expressions have to match SType1 and SType2 exactly.
                 SGroupBy = " Group By Employee.NameE, Employee.NameA" & S5 & ", Stock_F_G.Date" & S1 & S3 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
                 QtyOut1 = ", Round(Sum(IIf(Stock_A.Type1 = Stock_F_G.Type And Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
@@ -273,14 +273,14 @@ Public Class FrmBAA32
             ' By below.
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut2"
                 QtyROut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyROut1"
                 QtyROut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyROut2"
                 QtyEOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut1"
                 QtyEOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut2"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
                 QtyROut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyROut1"
@@ -291,7 +291,7 @@ Public Class FrmBAA32
 
             SGroupBy = " Group By Employee.NameE, Employee.NameA" & S5 & ", Stock_F_G.Date" & S1 & S3 & ", Stock_A.Type1, Stock_A.Type2"
         End If
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             ' Users_Check(33) decides whether GG_Total is multiplied or divided by SolM, in both
             ' the sales value and the paid amount.
             If Users_Check(33) = True Then
@@ -307,7 +307,7 @@ Public Class FrmBAA32
             ' Group By.
             IsPaid = ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'مسددة' ELSE '' END AS IsPaid"
             SGroupBy = SGroupBy + ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'مسددة' ELSE '' END"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                 SumPaid = ", Round(Sum(IIf(Stock_F_G.SolNet = Stock_F_G.SolPay, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumPaid"
@@ -323,7 +323,7 @@ Public Class FrmBAA32
         ' always E_Salary, B_FRased and B_Mos, which Label12 and SSolRet read through ColumnCount
         ' - 3, - 2 and - 1.
         STable = "Employee.NameE AS E_NameE, Employee.NameA AS E_NameA" & S4 & ", Stock_F_G.Date" & S1 & QtyOut1 & QtyROut1 & QtyEOut1 & Type1 & QtyOut2 & QtyROut2 & QtyEOut2 & Type2 & SumOut & S2 & IsPaid & SumPaid & " , Max(Employee.Salary) AS E_Salary, Max(ACC_B.FRased) AS B_FRased, Max(ACC_B.Mos) AS B_Mos"
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Employee.NameA, Stock_F_G.Date", GSQLConnection)
             ' Both options run the same query. Only the target table differs, DT1 for Option1 and
             ' DT2 for Option2.
@@ -339,7 +339,7 @@ Public Class FrmBAA32
             GDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Employee.NameA, Stock_F_G.Date", AccessConnection)
             If Option1.Checked = True Then
                 AccessDR = AccessCmd.ExecuteReader
@@ -353,7 +353,7 @@ Public Class FrmBAA32
             AccessDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             STable = Replace_MySql(STable)
             SGroupBy = Replace_MySql(SGroupBy)
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Employee.NameA, Stock_F_G.Date", MySQLConnection)
@@ -540,7 +540,7 @@ Public Class FrmBAA32
         ' The totals query only runs when rows exist. Over an empty result, Sum() gives null and
         ' the zero texts above stay as they are.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The grid query is wrapped as a derived table and its aliases are summed. SQL
                 ' Server and MySQL need the AS STable alias. Order By is left out because SQL
                 ' Server rejects it inside a derived table.
@@ -569,7 +569,7 @@ Public Class FrmBAA32
                     SQtyOut3.Text = SQtyOut3.Text & " / " & Math.Round(GDR("SSQtyEOut2"), Users_Digits)
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Access accepts the derived table without an alias.
                 AccessCmd.CommandText = "Select" & " Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid" & " From (" & "SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ")"
                 AccessDR = AccessCmd.ExecuteReader
@@ -592,7 +592,7 @@ Public Class FrmBAA32
                     SQtyOut3.Text = SQtyOut3.Text & " / " & Math.Round(AccessDR("SSQtyEOut2"), Users_Digits)
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select" & " Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid" & " From (" & "SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -17,7 +17,7 @@ Public Class FrmBAA33
     ''' as an escape character by default.
     ''' </summary>
     Private Function Sql_Value(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -28,11 +28,11 @@ Public Class FrmBAA33
     ''' </summary>
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf (DatabaseType = 1) Then
+        ElseIf (DatabaseType = DBType.Access) Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -93,7 +93,7 @@ Public Class FrmBAA33
 
         ' The clause is written in one dialect for all three databases. For MySQL it goes through
         ' Replace_MySql once, after every filter has been appended.
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -249,7 +249,7 @@ Public Class FrmBAA33
         ' price. Returned means QtyOut < 0 with a price, so it sums to a negative figure. Free
         ' means QtyIn = 0 with a zero price.
         If Users_Check(11) = True Then 'الوحدات الفرعية
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END" & _
                             " AS SType1"
 
@@ -286,7 +286,7 @@ Public Class FrmBAA33
                         ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END" & _
                         ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END"
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
 
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
@@ -324,7 +324,7 @@ Public Class FrmBAA33
             ' raw Type1/Type2 columns are shown.
             Type1 = ", Stock_A.Type1 AS SType1" : Type2 = ", Stock_A.Type2 AS SType2"
 
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
 
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut" & _
                         " ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
@@ -344,7 +344,7 @@ Public Class FrmBAA33
                 QtyEOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.SerialOut" & _
                             " ELSE 0 END), " & Users_Digits & ") AS SQtyEOut2"
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & _
                         Users_Digits & ") AS SQtyOut1"
@@ -371,7 +371,7 @@ Public Class FrmBAA33
         ' Sales value counts only rows with QtyIn = 0. The amount paid counts only rows where
         ' SolNet equals SolPay. Users_Check(33) chooses between multiplying and dividing by SolM:
         ' GG_Total 200 with SolM 4 gives 800 or 50.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) = True Then ' عرض وحدات المواد بسعر المفرد
                 SumOut = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN GG_Total * Stock_F_G.SolM ELSE 0 END), " & _
                         Users_Digits & ") AS SSumOut"
@@ -392,7 +392,7 @@ Public Class FrmBAA33
 
             SGroupBy = SGroupBy & ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'مسددة' ELSE '' END"
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then ' عرض وحدات المواد بسعر المفرد
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0))" & _
                         ", " & Users_Digits & ") AS SSumOut"
@@ -422,7 +422,7 @@ Public Class FrmBAA33
         ' The joins link ACC_B to Employee by Code and to Stock_F_G by the account name matching
         ' SalesMan. Only sales by salespeople who have an ACC_B row appear.
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code)" & _
                         " INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A" & _
                         " ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Employee.NameE" & _
@@ -441,7 +441,7 @@ Public Class FrmBAA33
             GDR.Close()
             Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = " & _
                         "Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode" & _
                         " = Stock_A.Number" & SWhere & SGroupBy & " Order By Employee.NameE, Stock_F_G.Date", AccessConnection)
@@ -457,7 +457,7 @@ Public Class FrmBAA33
             AccessDR.Close()
             Call S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             ' SWhere was already converted in Reading_Record, so only the column list and grouping
             ' are converted here. STable and SGroupBy keep the converted text for the preview.
@@ -600,7 +600,7 @@ Public Class FrmBAA33
         ' to a negative figure. Unit-2 totals are appended after " / " only when non-zero.
         If DG.RowCount > 0 Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1)" & _
                             " AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, " & _
                              "Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From" & _
@@ -635,7 +635,7 @@ Public Class FrmBAA33
                 End If
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Access accepts this derived table without an alias. The SQL Server and MySQL
                 ' versions name it AS STable, which those databases require.
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1)" & _
@@ -672,7 +672,7 @@ Public Class FrmBAA33
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1)" & _
                             " AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, " & _
                              "Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From" & _

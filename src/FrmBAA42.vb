@@ -21,7 +21,7 @@ Public Class FrmBAA42
     Private Function SqlText(ByVal S As String) As String
         ' The backslash doubling applies only to DatabaseType 2, where a backslash in a string
         ' literal acts as an escape. Single quotes are doubled for every database type.
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
@@ -31,13 +31,13 @@ Public Class FrmBAA42
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim K, J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Date literals use quotes for SQL Server and MySQL but # delimiters for Access (Jet).
             ' Both ends use R_Date, and BETWEEN includes both end dates.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' An item unchecked in either List1 or List2 is excluded. List2 also holds types the user
@@ -78,9 +78,9 @@ Public Class FrmBAA42
         End If
         ' SQL Server compares SP with the string 'False', while Access and MySQL use the boolean
         ' literal. The check applies only when Users_Check(34) is false.
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
             SS = SS & " And [SP] = False"
         End If
         If SGroup.Text <> "" Then SS = SS & " And [SGroup] = '" & SqlText(SGroup.Text) & "'"
@@ -92,7 +92,7 @@ Public Class FrmBAA42
         ' 0.
         If Not Is_SP Then SS = SS & " And [Number] = 0"
         ' This runs last so that Replace_MySql receives the complete clause.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -236,7 +236,7 @@ Public Class FrmBAA42
         ' from the previous query.
         DG.DataBindings.Clear()
         DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT = New DataTable
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' TSFilter is a HAVING clause, so it must come after GROUP BY and before ORDER BY.
             ' SVAT carries VAT only for CodeInv 6 and is 0 for all other rows.
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & _
@@ -244,12 +244,12 @@ Public Class FrmBAA42
                                      TSFilter & " Order By [Date], [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" & _
                                                          SWhere & " Group By [Number], [Pay], [Rmoney], [Stock], [SGroup], [NoInv] , [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend] , [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & _
                                                          TSFilter & " Order By [Date], [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" & _
                                                          SWhere & " Group By Number, Pay, Rmoney, Stock, SGroup, NoInv , NumInv, Date, Code, Name, SalesMan, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & _
                                                          TSFilter & " Order By Date, Number", MySQLConnection)
@@ -267,7 +267,7 @@ Public Class FrmBAA42
         NH.Text = "نسبة الربح : 0"
         ' Totals are only queried when the grid has rows.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Users_Check(33) decides whether amounts are multiplied or divided by SolM. All
                 ' three database branches must keep the same choice.
                 If Users_Check(33) Then
@@ -295,7 +295,7 @@ Public Class FrmBAA42
                 End If
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (" & _
                                             "Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SG_SolRet, Sum(IIf ([QtyOut] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalOut, [Number], [Pay], [Rmoney], [Stock], SGroup , [NoInv], [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Pay], [Rmoney], [Stock], SGroup, [NoInv], [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & ")"
@@ -313,7 +313,7 @@ Public Class FrmBAA42
                     NH.Text = "نسبة الربح : 0"
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (" & _
                                            "Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SG_SolRet, Sum(CASE WHEN QtyOut = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalOut, Number, Pay, Rmoney, Stock, SGroup, NoInv, NumInv, Date, Code, Name, SalesMan, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And NoInv <> 'تصحيح' Group By Number, Pay, Rmoney, Stock, SGroup, NoInv, NumInv, Date, Code, Name, SalesMan, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & ") AS STable"
@@ -576,7 +576,7 @@ Public Class FrmBAA42
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Val turns the Number cell into a number, so no quoting is needed. A non-numeric cell
             ' becomes 0.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
@@ -586,14 +586,14 @@ Public Class FrmBAA42
                 tNoInv = GDR!NoInv : tNumInv = GDR!CodeInv : T_NumRec = GDR!Number
             End If
             GDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then
                 tNoInv = AccessDR!NoInv : tNumInv = AccessDR!CodeInv : T_NumRec = AccessDR!Number
             End If
             AccessDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then

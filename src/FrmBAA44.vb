@@ -28,7 +28,7 @@ Public Class FrmBAA44
     ''' </summary>
     Private Function SqlText(ByVal V As String) As String
         If V Is Nothing Then Return ""
-        If DatabaseType = 2 Then V = V.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then V = V.Replace("\", "\\")
         Return V.Replace("'", "''")
     End Function
 
@@ -253,9 +253,9 @@ Public Class FrmBAA44
 
         ' SQL Server compares SP with the string 'False'. Access and MySQL compare it with a
         ' boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [SP] = False"
         End If
 
@@ -281,7 +281,7 @@ Public Class FrmBAA44
         ' These rows are always excluded, whatever is ticked in the lists.
         S1 = S1 & " And [NoInv] <> 'نموذج صنع' And [CodeInv] <> 4"
         ' S1 is converted once here, then reused in every MySQL query below.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
 
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
 
@@ -291,14 +291,14 @@ Public Class FrmBAA44
              " And [NoInv] <> 'تصحيح'"
         If Users_Check(11) Then S2 = S2 & " And [Type] = '" & SqlText(SType.Items(0).ToString) & "'"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             ' With no matching rows the sum is NULL. Adding its empty text to a Double then fails,
             ' and On Error Resume Next skips the line, so the balance stays unchanged.
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' Access needs # around date literals. SQL Server and MySQL take quoted strings. All
             ' three use the R_Date format.
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#",
@@ -307,7 +307,7 @@ Public Class FrmBAA44
             DT1.Load(AccessDR)
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' S2 carries its own bracketed names, so it is converted before the unbracketed MySQL
             ' date clause is appended.
             S2 = Replace_MySql(S2)
@@ -326,19 +326,19 @@ Public Class FrmBAA44
             S2 = "Select Sum([QtyOut]) AS Rased1 From Stock_F_G WHERE [G_Code] = '" & SqlText(BCode.Text) & "'" & S1 &
                  " And [NoInv] = 'تصحيح' And [NNoInv] = -1"
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#",
                                              AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 S2 = Replace_MySql(S2)
                 MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
@@ -354,19 +354,19 @@ Public Class FrmBAA44
             S2 = "Select Sum([QtyIn]) AS Rased1 From Stock_F_G WHERE [G_Code] = '" & SqlText(BCode.Text) & "'" & S1 &
                  " And [NoInv] = 'تصحيح' And [NNoInv] = 1"
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#",
                                              AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 S2 = Replace_MySql(S2)
                 MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
@@ -387,19 +387,19 @@ Public Class FrmBAA44
                  "'" & S1 & " And [NoInv] <> 'تصحيح'"
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#",
                                          AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -420,19 +420,19 @@ Public Class FrmBAA44
                  " And [NoInv] = 'تصحيح' And [NNoInv] = -1"
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#",
                                          AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -451,19 +451,19 @@ Public Class FrmBAA44
                  " And [NoInv] = 'تصحيح' And [NNoInv] = 1"
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#",
                                          AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -481,7 +481,7 @@ Public Class FrmBAA44
             Add_To_Ti(0, 0)
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The running balance in Add_To_Ti depends on this sort order. Changing it changes
             ' every Rased value after the first row.
             GSQLCmd = New SqlCommand(
@@ -491,7 +491,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(
                 "Select * From Stock_F_G WHERE [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" &
                 Format(TDate.Value, R_Date) & "# And [G_Code] = '" & SqlText(BCode.Text) & "'" & S1 &
@@ -500,7 +500,7 @@ Public Class FrmBAA44
             DT2.Load(AccessDR)
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand(
                 "Select * From Stock_F_G WHERE Date >= '" & Format(FDate.Value, R_Date) & "' And Date <= '" &
                 Format(TDate.Value, R_Date) & "' And G_Code = '" & SqlText(BCode.Text) & "'" & S1 &
@@ -544,14 +544,14 @@ Public Class FrmBAA44
                     End If
 
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd = New SqlCommand(
                             "Select * From Stock_F_G WHERE [G_Code] = '" & SqlText(BCode.Text) & "'" & S1 &
                             " Order By [Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand(
                             "Select * From Stock_F_G WHERE [G_Code] = '" & SqlText(BCode.Text) & "'" & S1 &
                             " Order By [Date], [NumB], [Number], [Num]", OldAccessConnection)
@@ -559,7 +559,7 @@ Public Class FrmBAA44
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
 
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand(
                             "Select * From Stock_F_G WHERE G_Code = '" & SqlText(BCode.Text) & "'" & S1 &
                             " Order By Date, NumB, Number, Num", OldMySQLConnection)
@@ -574,17 +574,17 @@ Public Class FrmBAA44
 
                     J = J + 1
                     SS = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read() : SS = OldGDR.Item("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read() : SS = OldAccessDR.Item("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read() : SS = OldMyDR.Item("SDataBase")
@@ -746,17 +746,17 @@ Public Class FrmBAA44
         On Error Resume Next
         Serial.Items.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Adapt = New SqlDataAdapter(
                 "Select [Serial], [Code] FROM [Stock_G] GROUP BY [Serial], [Code] HAVING [Code] = '" & SqlText(BCode.Text) & "'",
                 GSQLConnection)
             Adapt.Fill(DS, "Stock_G")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AAdapt = New OleDbDataAdapter(
                 "Select [Serial], [Code] FROM [Stock_G] GROUP BY [Serial], [Code] HAVING [Code] = '" & SqlText(BCode.Text) & "'",
                 AccessConnection)
             AAdapt.Fill(DS, "Stock_G")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MAdapt = New MySqlDataAdapter(
                 "Select Serial, Code FROM Stock_G GROUP BY Serial, Code HAVING Code = '" & SqlText(BCode.Text) & "'",
                 MySQLConnection)
@@ -786,15 +786,15 @@ Public Class FrmBAA44
     Private Sub BCode_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BCode.TextChanged
         On Error Resume Next
         If BCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Adapt = New SqlDataAdapter(
                     "SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(BCode.Text) & "'" & SSP(1), GSQLConnection)
                 Adapt.Fill(DS, "Stock_A")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AAdapt = New OleDbDataAdapter(
                     "SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(BCode.Text) & "'" & SSP(1), AccessConnection)
                 AAdapt.Fill(DS, "Stock_A")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MAdapt = New MySqlDataAdapter(
                     "SELECT * FROM Stock_A Where Code = '" & SqlText(BCode.Text) & "'" & SSP(1), MySQLConnection)
                 MAdapt.Fill(DS, "Stock_A")

@@ -18,7 +18,7 @@ Public Class FrmBAA45
     ''' </summary>
     Private Function Sql_Text(ByVal Value As String) As String
         Sql_Text = Replace(Value, "'", "''")
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Text = Replace(Sql_Text, "\", "\\")
     End Function
 
     ''' <summary>
@@ -159,9 +159,9 @@ Public Class FrmBAA45
             If Not List2.GetItemChecked(i) Then S1 = S1 & " And [NoInv] <> '" & List2.Items(i) & "'"
         Next i
         '---------------------------------------------------
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And Not DatabaseType = 0 Then
+        ElseIf Not Users_Check(34) And Not DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = False"
         End If
 
@@ -185,10 +185,10 @@ Public Class FrmBAA45
         ' Rows with NoInv 'نموذج صنع' and rows with CodeInv 4 are always left out.
         S1 = S1 & " And [NoInv] <> 'نموذج صنع' And [CodeInv] <> 4"
         '-----------------------------------------------------------
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
         '-----------------------------------------------------------
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The three dialect queries must keep the same columns, aliases and GROUP BY.
             ' Add_To_Ti reads them by name. The SVAT expression is repeated in GROUP BY because it
             ' is not aggregated. Dates are quoted with '...' here and on MySQL, and with #...# on
@@ -213,7 +213,7 @@ Public Class FrmBAA45
             ' the same rows again.
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select [Number], [NumInv], [CodeInv]" & _
                                          ", [NoInv], [Date], [Money], [RMoney], [SolM]" & _
                                          ", [Code], [Name], [CCode], [Customer], [Note]" & _
@@ -235,7 +235,7 @@ Public Class FrmBAA45
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Number, NumInv, CodeInv" & _
                                                                ", NoInv , Date, Money, RMoney, SolM" & _
                                                                ", Code, Name, CCode, Customer, Note" & _
@@ -290,7 +290,7 @@ Public Class FrmBAA45
 
                     Err.Clear()
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' Older databases get no date-range filter. "[Number] > 0" is there so
                         ' that S1, whose clauses all start with " And", can follow it.
                         OldGSQLCmd = New SqlCommand("Select [Number], [NumInv], [CodeInv], [NoInv]" & _
@@ -311,7 +311,7 @@ Public Class FrmBAA45
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT1.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select [Number], [NumInv], [CodeInv]" & _
                                                         ", [NoInv], [Date], [Money], [RMoney], [SolM]" & _
                                                         ", [Code], [Name], [CCode], [Customer], [Note]" & _
@@ -332,7 +332,7 @@ Public Class FrmBAA45
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT1.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Number, NumInv, CodeInv" & _
                                                                               ", NoInv , Date, Money, RMoney, SolM" & _
                                                                               ", Code, Name, CCode, Customer, Note" & _
@@ -364,7 +364,7 @@ Public Class FrmBAA45
 
                     KK = KK + 1
                     DB = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' This reads the name of the next database in the chain from the current
                         ' database's Constants table.
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
@@ -372,13 +372,13 @@ Public Class FrmBAA45
                         OldGDR.Read()
                         DB = OldGDR.Item("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         OldAccessDR.Read()
                         DB = OldAccessDR.Item("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader()
                         OldMyDR.Read()

@@ -115,9 +115,9 @@ Public Class FrmBAA46
             If Not List2.GetItemChecked(I) Then S1 &= " And [NoInv] <> '" & List2.Items(I) & "'"
         Next
         ' SP is compared as text on SQL Server and as a Boolean on the other two database types.
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             S1 &= " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
             S1 &= " And [SP] = False"
         End If
         ' The third Pay choice adds no condition, so both item conditions are included.
@@ -139,10 +139,10 @@ Public Class FrmBAA46
         S1 &= " And [NoInv] <> 'نموذج صنع' And [CodeInv] <> 4"
         ' S1 is built with bracketed names. On MySQL it passes through Replace_MySql before being
         ' used with the bare-name MySQL queries below.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
         ' The recordset is opened before the query so that Add_To_Ti can append to it.
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("Select [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock]" _
                                      & S & ", [G_Note], Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([GG_Total]) AS SGG_Total, Sum([G_SolRet]) AS SG_SolRet, [SSend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT, [SalesMan], [Pay] From Stock_F_G" _
                                      & " WHERE [Date] >= '" & Format(FDate.Value, R_Date) & "'" _
@@ -152,7 +152,7 @@ Public Class FrmBAA46
             GDR = GSQLCmd.ExecuteReader()
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock]" _
                                          & S & ", [G_Note], Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([GG_Total]) AS SGG_Total, Sum([G_SolRet]) AS SG_SolRet, [SSend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT, [SalesMan], [Pay] From Stock_F_G" _
                                          & " WHERE [Date] >= #" & Format(FDate.Value, R_Date) & "#" _
@@ -162,7 +162,7 @@ Public Class FrmBAA46
             AccessDR = AccessCmd.ExecuteReader()
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select Number, NumInv, CodeInv, NoInv , Date, Money, RMoney, SolM, Code, Name, CCode, Customer, Note, Stock" _
                                         & S & ", G_Note, Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(GG_Total) AS SGG_Total, Sum(G_SolRet) AS SG_SolRet, SSend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT, SalesMan, Pay From Stock_F_G" _
                                         & " WHERE Date >= '" & Format(FDate.Value, R_Date) & "'" _
@@ -204,7 +204,7 @@ Public Class FrmBAA46
                     If TRecords = 0 Then TTi1 = Get_TableName() : Create_Tables(TTi1, 1)
                     Err.Clear()
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' Older databases get no date filter, so every row matching S1 is read.
                         ' "[Number] > 0" is there so that S1, which always starts with " And", has
                         ' a condition to follow.
@@ -215,7 +215,7 @@ Public Class FrmBAA46
                         OldGDR = OldGSQLCmd.ExecuteReader()
                         DT1.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock]" _
                                                          & S & ", [G_Note], Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([GG_Total]) AS SGG_Total, Sum([G_SolRet]) AS SG_SolRet, [SSend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT, [SalesMan], [Pay] From Stock_F_G" _
                                                          & " WHERE [Number] > 0" & S1 & " Group By [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock]" _
@@ -223,7 +223,7 @@ Public Class FrmBAA46
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         DT1.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand("Select Number, NumInv, CodeInv, NoInv , Date, Money, RMoney, SolM, Code, Name, CCode, Customer, Note, Stock" _
                                                            & S & ", G_Note, Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(GG_Total) AS SGG_Total, Sum(G_SolRet) AS SG_SolRet, SSend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT, SalesMan, Pay From Stock_F_G" _
                                                            & " WHERE Number > 0" & S1 & " Group By Number, NumInv, CodeInv, NoInv , Date, Money, RMoney, SolM, Code, Name, CCode, Customer, Note, Stock" _
@@ -241,7 +241,7 @@ Public Class FrmBAA46
                     TDataRc.Close()
                     TRecords = TRecords + 1
                     DataBaseName = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' This reuses the command and open connection from the query above, so it
                         ' has to run before the connections are closed further down.
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
@@ -249,13 +249,13 @@ Public Class FrmBAA46
                         OldGDR.Read()
                         DataBaseName = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         OldAccessDR.Read()
                         DataBaseName = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader()
                         OldMyDR.Read()

@@ -20,13 +20,13 @@ Public Class FrmBAA47
         Dim i As Integer
         ' Date literals differ by engine: SQL Server and MySQL take quoted strings, Access takes
         ' #-delimited dates. Both ends are inclusive.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
                 End If
             End If
@@ -71,10 +71,10 @@ Public Class FrmBAA47
             End If
         End If
         '-----------------------------------------------------------------------------------------------------------
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
         Else
-            If Users_Check(34) = False And DatabaseType <> 0 Then
+            If Users_Check(34) = False And DatabaseType <> DBType.SqlServer Then
                 SS = SS & " And [SP] = False"
             End If
         End If
@@ -96,7 +96,7 @@ Public Class FrmBAA47
             SS = SS & " And [G_NumCode] = 0"
         End If
         '-----------------------------------------------------------------------------------------------------------
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     ''' <summary>
     ''' Doubles single quotes so the text stays inside its literal, for example O'Neil becomes
@@ -104,7 +104,7 @@ Public Class FrmBAA47
     ''' becomes a\\b.
     ''' </summary>
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
@@ -307,7 +307,7 @@ Public Class FrmBAA47
         End If
         '---------------------------------------------
         Err.Clear()
-        If DatabaseType = 0 Then '------------------ÊÍãíá ÇáÈíÇäÇÊ ÝíSQL ÓÜÑÝÑ-----------------------
+        If DatabaseType = DBType.SqlServer Then '------------------ÊÍãíá ÇáÈíÇäÇÊ ÝíSQL ÓÜÑÝÑ-----------------------
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
@@ -316,7 +316,7 @@ Public Class FrmBAA47
             GDR.Close()
             S_Enabled()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
@@ -325,7 +325,7 @@ Public Class FrmBAA47
                 AccessDR.Close()
                 S_Enabled()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     S1 = Replace_MySql(S1)
                     S2 = Replace_MySql(S2)
                     MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
@@ -347,7 +347,7 @@ Public Class FrmBAA47
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         '---------------------------------------------
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The totals sum the grouped rows by wrapping S1 as a subquery. SQL Server and
                 ' MySQL need the alias on the derived table; the Access form below has none. This
                 ' runs only when the grid has rows, so the command object already exists from the
@@ -362,7 +362,7 @@ Public Class FrmBAA47
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR.Item("SSG_SolRet"), Users_Digits)
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -373,7 +373,7 @@ Public Class FrmBAA47
                     SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR.Item("SSG_SolRet"), Users_Digits)
                     AccessDR.Close()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()

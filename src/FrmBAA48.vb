@@ -25,7 +25,7 @@ Public Class FrmBAA48
         If Value Is Nothing Then Return ""
         ' MySQL treats backslash as an escape in string literals, so it is doubled there before
         ' quotes are doubled. Nothing becomes an empty string.
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
     Private Sub Reading_Record(ByRef SS As String)
@@ -33,11 +33,11 @@ Public Class FrmBAA48
 
         Dim I As Integer, j As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -77,9 +77,9 @@ Public Class FrmBAA48
 
         ' Without right 34, only rows with SP false are shown. SQL Server compares against the
         ' text 'False', and the other databases compare against a boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And Not DatabaseType = 0 Then
+        ElseIf Users_Check(34) = False And Not DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -91,7 +91,7 @@ Public Class FrmBAA48
         ' Is_SP is set True at the end of Load, so this clause only affects a refresh that runs
         ' before loading finishes.
         If Is_SP = False Then SS = SS & " And [Stock] = ''"
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -240,7 +240,7 @@ Public Class FrmBAA48
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -248,14 +248,14 @@ Public Class FrmBAA48
             GDR.Close()
             ' S_Enabled reads DG.RowCount, so it must run after the grid is bound.
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1) : S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -277,7 +277,7 @@ Public Class FrmBAA48
 
         ' Totals are queried only when rows exist, so Sum never runs over an empty set.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
 
                 ' Totals are summed over S1, including any HAVING filter, so they match the grid
                 ' rows. SQL Server and MySQL need the derived table alias. The Access query below
@@ -293,7 +293,7 @@ Public Class FrmBAA48
                 SumIn3.Text = "قيمة المتبقي : " & Math.Round(GDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -304,7 +304,7 @@ Public Class FrmBAA48
                 SumIn3.Text = "قيمة المتبقي : " & Math.Round(AccessDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -31,7 +31,7 @@ Public Class FrmBAA49
     Private Function SqlText(ByVal S As String) As String
 
         SqlText = Replace(S, "'", "''")
-        If DatabaseType = 2 Then SqlText = Replace(SqlText, "\", "\\")
+        If DatabaseType = DBType.MySQL Then SqlText = Replace(SqlText, "\", "\\")
 
     End Function
 
@@ -41,11 +41,11 @@ Public Class FrmBAA49
 
         Dim I As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -87,9 +87,9 @@ Public Class FrmBAA49
             SS = SS & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
 
-        If (Not Users_Check(34) And DatabaseType = 0) Then
+        If (Not Users_Check(34) And DatabaseType = DBType.SqlServer) Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf (Not Users_Check(34) And DatabaseType <> 0) Then
+        ElseIf (Not Users_Check(34) And DatabaseType <> DBType.SqlServer) Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -113,7 +113,7 @@ Public Class FrmBAA49
             SS = SS & " And [Stock] = ''"
         End If
 
-        If (DatabaseType = 2) Then SS = Replace_MySql(SS)
+        If (DatabaseType = DBType.MySQL) Then SS = Replace_MySql(SS)
 
     End Sub
 
@@ -274,7 +274,7 @@ Public Class FrmBAA49
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
 
@@ -284,7 +284,7 @@ Public Class FrmBAA49
             GDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
 
@@ -294,7 +294,7 @@ Public Class FrmBAA49
             AccessDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
@@ -318,7 +318,7 @@ Public Class FrmBAA49
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
 
@@ -330,7 +330,7 @@ Public Class FrmBAA49
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
 
@@ -342,7 +342,7 @@ Public Class FrmBAA49
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
 

@@ -21,7 +21,7 @@ Public Class FrmBAA54
     Private STable As String
 
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             S = Replace(S, "\", "\\")
         End If
         Return Replace(S, "'", "''")
@@ -31,11 +31,11 @@ Public Class FrmBAA54
         On Error Resume Next
         Dim K As Integer, Y As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -75,33 +75,33 @@ Public Class FrmBAA54
             S1 = S1 & " And [NoInv] <> 'مر.إخراج'"
         End If
 
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
-        ElseIf CheckBox1.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
-        ElseIf CheckBox2.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'True'"
-        ElseIf CheckBox3.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox3.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = True"
         End If
 
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'False'"
-        ElseIf CheckBox4.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox4.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = False"
         End If
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'True'"
-        ElseIf CheckBox5.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [SP] = True"
         End If
 
@@ -113,7 +113,7 @@ Public Class FrmBAA54
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -216,7 +216,7 @@ Public Class FrmBAA54
 
         DT = New DataTable
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -228,7 +228,7 @@ Public Class FrmBAA54
 
             Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -240,7 +240,7 @@ Public Class FrmBAA54
 
             Call S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -259,7 +259,7 @@ Public Class FrmBAA54
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum([SolNet] * (CASE WHEN [NoInv] IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) * [SolM]) AS STotal, Sum([SolRet] * [SolM]) AS SSolRet" & _
                                             " From [Stock_F]" & SWhere & TSFilter
@@ -273,7 +273,7 @@ Public Class FrmBAA54
                 STotal.Text = "صافي الفواتير : " & Math.Round(GDR("STotal"), Users_Digits)
                 SolRet.Text = "إجمالي الأرباح : " & Math.Round(GDR("SSolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) * [SolM]) AS STotal, Sum([SolRet] * [SolM]) AS SSolRet" & _
                                              " From [Stock_F]" & SWhere & TSFilter
@@ -287,7 +287,7 @@ Public Class FrmBAA54
                 STotal.Text = "صافي الفواتير : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 SolRet.Text = "إجمالي الأرباح : " & Math.Round(AccessDR("SSolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * (CASE WHEN NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) * SolM) AS STotal, Sum(SolRet * SolM) AS SSolRet" & _
                                            " From Stock_F" & SWhere & TSFilter
@@ -406,7 +406,7 @@ Public Class FrmBAA54
         GSearch(3) = ""
 
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -414,7 +414,7 @@ Public Class FrmBAA54
                 tNoInv = GDR("NoInv")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -422,7 +422,7 @@ Public Class FrmBAA54
                 tNoInv = AccessDR("NoInv")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -558,7 +558,7 @@ Public Class FrmBAA54
             GSearch(3) = ""
 
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -566,7 +566,7 @@ Public Class FrmBAA54
                     tNoInv = GDR("NoInv")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -574,7 +574,7 @@ Public Class FrmBAA54
                     tNoInv = AccessDR("NoInv")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

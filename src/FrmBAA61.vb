@@ -9,17 +9,17 @@ Public Class FrmBAA61
     Dim TSFilter As String, SWhere As String, STable As String, S1 As String, S2 As String
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim Shortxx As Integer, Longxx As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -58,9 +58,9 @@ Public Class FrmBAA61
         End If
 
 
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -81,7 +81,7 @@ Public Class FrmBAA61
             SS = SS & " And [G_NumCode] = 0"
         End If
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -250,7 +250,7 @@ Public Class FrmBAA61
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -258,7 +258,7 @@ Public Class FrmBAA61
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -266,7 +266,7 @@ Public Class FrmBAA61
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
@@ -285,7 +285,7 @@ Public Class FrmBAA61
 
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -295,7 +295,7 @@ Public Class FrmBAA61
                 SumIn3.Text = "قيمة المتبقي : " & Math.Round(GDR.Item("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR.Item("SSG_SolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -305,7 +305,7 @@ Public Class FrmBAA61
                 SumIn3.Text = "قيمة المتبقي : " & Math.Round(AccessDR.Item("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR.Item("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -8,7 +8,7 @@ Public Class FrmBAA62
 
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return S
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
 
@@ -16,11 +16,11 @@ Public Class FrmBAA62
         On Error Resume Next
         Dim I, J As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -58,11 +58,11 @@ Public Class FrmBAA62
 
         End If
 
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
 
             SS = SS + " And [SP] = 'False'"
 
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
 
             SS = SS + " And [SP] = False"
 
@@ -88,7 +88,7 @@ Public Class FrmBAA62
             SS = SS + " And [G_NumCode] = 0"
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
 
             SS = Replace_MySql(SS)
 
@@ -288,7 +288,7 @@ Public Class FrmBAA62
 
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd = New SqlClient.SqlCommand(S1 + S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -298,7 +298,7 @@ Public Class FrmBAA62
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd = New OleDb.OleDbCommand(S1 + S2, AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -308,7 +308,7 @@ Public Class FrmBAA62
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand(S1 + S2, MySQLConnection)
@@ -331,7 +331,7 @@ Public Class FrmBAA62
 
         If DG.RowCount > 0 Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
 
                 GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet " & _
                     "From (" & S1 & ") AS STable"
@@ -346,7 +346,7 @@ Public Class FrmBAA62
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet " & _
                     "From (" & S1 & ")"
@@ -361,7 +361,7 @@ Public Class FrmBAA62
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
 
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet " & _
                     "From (" & S1 & ") AS STable"

@@ -28,11 +28,11 @@ Public Class FrmBAA63
 
         ' Date literals differ by backend: quotes for SQL Server and MySQL, # for Access. Between
         ' includes both end dates, and a from-date after the to-date gives no rows.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -80,9 +80,9 @@ Public Class FrmBAA63
 
         ' Without permission 34, SP rows are dropped. SQL Server compares against the text
         ' 'False', and the other backends against a boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             SS = SS & " And Stock_F_G.SP = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DBType.SqlServer Then
             SS = SS & " And Stock_F_G.SP = False"
         End If
         If SGroup.Text <> "" Then
@@ -105,7 +105,7 @@ Public Class FrmBAA63
 
 
         ' Replace_MySql runs last so it sees every clause added above.
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -116,7 +116,7 @@ Public Class FrmBAA63
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             S = S.Replace("\", "\\")
         End If
         Return S.Replace("'", "''")
@@ -239,7 +239,7 @@ Public Class FrmBAA63
         End If
 
         If Users_Check(11) = True Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
 
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
@@ -252,7 +252,7 @@ Public Class FrmBAA63
                 ' Every non-aggregated select expression must appear here exactly as selected,
                 ' including the CASE forms from Type1 and Type2, or the server rejects the query.
                 SGroupBy = " Group By [G_NumCode]" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S4 & S2 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END, Stock_F_G.Code, Stock_F_G.Name, [NameE], NumCode"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
@@ -268,13 +268,13 @@ Public Class FrmBAA63
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
 
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
 
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 ' Without Users_Check(11), the second quantity sums SerialOut rather than QtyOut.
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut2"
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
@@ -284,7 +284,7 @@ Public Class FrmBAA63
             SGroupBy = " Group By [G_NumCode]" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S4 & S2 & ", Stock_A.Type1, Stock_A.Type2, Stock_F_G.Code, Stock_F_G.Name, [NameE], NumCode"
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             ' Users_Check(33) chooses whether values are multiplied or divided by SolM. A GG_Total
             ' of 100 with SolM 4 gives 400 when multiplied and 25 when divided. Keep all three
             ' expressions in a branch on the same operator.
@@ -303,7 +303,7 @@ Public Class FrmBAA63
                 SolRet = ", Round(Sum(G_SolRet / Stock_F_G.SolM), " & Users_Digits & ") AS SSolRet"
 
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then
 
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
@@ -329,7 +329,7 @@ Public Class FrmBAA63
 
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & _
                                                 SGroupBy & " Order By Stock_F_G.SGroup, [G_Code], Stock_F_G.Code", GSQLConnection)
@@ -351,7 +351,7 @@ Public Class FrmBAA63
             S_Enabled()
 
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & _
                                             SGroupBy & " Order By Stock_F_G.SGroup, [G_Code], Stock_F_G.Code", AccessConnection)
@@ -373,7 +373,7 @@ Public Class FrmBAA63
             S_Enabled()
 
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             ' STable and SGroupBy are converted in place, so the totals query and P10 reuse the
             ' converted strings. This Order By is written without brackets because it is not
@@ -542,7 +542,7 @@ Public Class FrmBAA63
         ' Only runs when rows exist. With no rows Sum returns NULL and Math.Round on DBNull would
         ' fail, so the labels keep the zero text set above.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
 
                 ' The totals rerun the same grouped query as a derived table and add up its
                 ' already-rounded columns, so the status bar matches the sum of the grid rows. SQL
@@ -567,7 +567,7 @@ Public Class FrmBAA63
                 GDR.Close()
 
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 ' Access takes the derived table without an alias.
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & _
@@ -587,7 +587,7 @@ Public Class FrmBAA63
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
 
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & _
                     SGroupBy & ") AS STable"

@@ -11,7 +11,7 @@ Public Class FrmBAA64
     ''' List2 are concatenated as they are.
     ''' </summary>
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -23,11 +23,11 @@ Public Class FrmBAA64
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -72,9 +72,9 @@ Public Class FrmBAA64
 
         ' The SqlClient branch compares SP with the literal 'False', and the other providers use a
         ' boolean.
-        If (Users_Check(34) = False) And (DatabaseType = 0) Then
+        If (Users_Check(34) = False) And (DatabaseType = DBType.SqlServer) Then
             SS = SS & " And Stock_F_G.SP = 'False'"
-        ElseIf (Users_Check(34) = False) And (DatabaseType <> 0) Then
+        ElseIf (Users_Check(34) = False) And (DatabaseType <> DBType.SqlServer) Then
             SS = SS & " And Stock_F_G.SP = False"
         End If
 
@@ -102,7 +102,7 @@ Public Class FrmBAA64
 
         ' The conversion runs after every clause is appended, so anything added to SS below this
         ' line would not be converted.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub Auto_Size()
@@ -240,7 +240,7 @@ Public Class FrmBAA64
         ' name.
         If Users_Check(11) = True Then
 
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_A.Type1 = Stock_F_G.Type And Stock_F_G.QtyIn = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
@@ -249,7 +249,7 @@ Public Class FrmBAA64
                 ' Every non-aggregate column in STable must also appear here, including S1, S4 and
                 ' S2.
                 SGroupBy = " Group By NumCode, Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S4 & S2 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END, [NameE], [G_NumCode]"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
                 QtyOut1 = ", Round(Sum(IIf(Stock_A.Type1 = Stock_F_G.Type And Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
@@ -263,10 +263,10 @@ Public Class FrmBAA64
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
 
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut2"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
             End If
@@ -277,7 +277,7 @@ Public Class FrmBAA64
         ' Users_Check(33) multiplies by SolM, and otherwise the code divides. For GG_Total 100 and
         ' SolM 4 that gives 400 or 25. Sales value and cost count only rows with QtyIn = 0, while
         ' SolRet sums every row.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN GG_Total * Stock_F_G.SolM ELSE 0 END), " & Users_Digits & ") AS SSumOut"
                 ' SSumIn2 is GG_Total less G_SolRet, e.g. 100 - 30 = 70. It feeds the cost total.
@@ -288,7 +288,7 @@ Public Class FrmBAA64
                 SumIn2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN (GG_Total - G_SolRet) / Stock_F_G.SolM ELSE 0 END), " & Users_Digits & ") AS SSumIn2"
                 SolRet = ", Round(Sum(G_SolRet / Stock_F_G.SolM), " & Users_Digits & ") AS SSolRet"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                 SumIn2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, (GG_Total - G_SolRet) * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumIn2"
@@ -304,7 +304,7 @@ Public Class FrmBAA64
         ' (P04).
         STable = "NumCode , Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & ", [NameE], [G_NumCode]"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", GSQLConnection)
             If Option1.Checked = True Then
                 GDR = GSQLCmd.ExecuteReader
@@ -322,7 +322,7 @@ Public Class FrmBAA64
 
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", AccessConnection)
 
             If Option1.Checked = True Then
@@ -341,7 +341,7 @@ Public Class FrmBAA64
 
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' The STable and SGroupBy converted here are also reused by the totals query and by
             ' P10.
             STable = Replace_MySql(STable)
@@ -448,7 +448,7 @@ Public Class FrmBAA64
         ' need the AS alias on a derived table. With no rows the labels keep the 0 texts set
         ' above.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -461,7 +461,7 @@ Public Class FrmBAA64
                 If Math.Round(GDR("SSQtyOut2"), Users_Digits) <> 0 Then SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(GDR("SSQtyOut2"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ")"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -473,7 +473,7 @@ Public Class FrmBAA64
                 If Math.Round(AccessDR("SSQtyOut2"), Users_Digits) <> 0 Then SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(AccessDR("SSQtyOut2"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()

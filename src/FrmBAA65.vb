@@ -36,7 +36,7 @@ Public Class FrmBAA65
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
     Private Sub Reading_Record(ByRef SS As String)
@@ -44,11 +44,11 @@ Public Class FrmBAA65
         Dim I As Integer, S As Integer
         ' The date range is inclusive. DatabaseType 1 wraps dates in #; types 0 and 2 use quoted
         ' strings in R_Date format.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' Each unchecked invoice type in either list adds an exclusion on NoInv. Types the user
@@ -87,9 +87,9 @@ Public Class FrmBAA65
         End If
         ' The SP literal differs by database: quoted text for DatabaseType 0, a bare boolean
         ' otherwise.
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS = SS & " And Stock_F_G.SP = 'False'"
-        ElseIf Not Users_Check(34) And Not DatabaseType = 0 Then
+        ElseIf Not Users_Check(34) And Not DatabaseType = DBType.SqlServer Then
             SS = SS & " And Stock_F_G.SP = False"
         End If
         If Not SGroup.Text = "" Then
@@ -109,7 +109,7 @@ Public Class FrmBAA65
         If Not Is_SP Then
             SS = SS & " And [G_NumCode] = 0"
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -199,7 +199,7 @@ Public Class FrmBAA65
             S2 = ", Stock_F_G.Mensure, Stock_F_G.Color"
         End If
         If Users_Check(11) Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
                 ' With Users_Check(11), a quantity is counted in slot 1 or slot 2 depending on
@@ -212,7 +212,7 @@ Public Class FrmBAA65
                 ' STable must be added here too.
                 SGroupBy = " Group By " & S1 & "Stock_F_G.SGroup" & S4 & S2 & _
                 ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END, Stock_F_G.Code, Stock_F_G.Name, NumCode"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' This is the same logic written with IIf for DatabaseType 1, because that branch
                 ' does not use CASE.
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
@@ -225,19 +225,19 @@ Public Class FrmBAA65
         Else
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 ' Without Users_Check(11), the second quantity is SerialOut instead of a
                 ' second-unit quantity. The type columns come straight from Stock_A.
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut2"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
             End If
             SGroupBy = " Group By " & S1 & "Stock_F_G.SGroup" & S4 & S2 & _
             ", Stock_A.Type1, Stock_A.Type2, Stock_F_G.Code, Stock_F_G.Name, NumCode"
         End If
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) Then
                 ' With Users_Check(33) the amounts are multiplied by SolM, otherwise divided.
                 ' Example: GG_Total 100, G_SolRet 30, SolM 2 gives SSumOut 200, SSumIn2 140 and
@@ -251,7 +251,7 @@ Public Class FrmBAA65
                 SumIn2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN (GG_Total - G_SolRet) / Stock_F_G.SolM ELSE 0 END), " & Users_Digits & ") AS SSumIn2" : _
                 SolRet = ", Round(Sum(G_SolRet / Stock_F_G.SolM), " & Users_Digits & ") AS SSolRet"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut" : _
                 SumIn2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, (GG_Total - G_SolRet) * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumIn2" : _
@@ -269,7 +269,7 @@ Public Class FrmBAA65
         STable = S1 & "Stock_F_G.SGroup" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & _
         " , Stock_F_G.Code, Stock_F_G.Name, NumCode"
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
             SWhere & SGroupBy & " Order By Stock_F_G.SGroup, Stock_F_G.Code", GSQLConnection)
             If Option1.Checked Then
@@ -284,7 +284,7 @@ Public Class FrmBAA65
             End If
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
             SWhere & SGroupBy & " Order By Stock_F_G.SGroup, Stock_F_G.Code", AccessConnection)
             If Option1.Checked Then
@@ -299,7 +299,7 @@ Public Class FrmBAA65
             End If
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' SWhere was already passed through Replace_MySql in Reading_Record. Only STable and
             ' SGroupBy are converted here, and they are converted in place, so the totals query
             ' and P10 reuse the converted text.
@@ -371,7 +371,7 @@ Public Class FrmBAA65
         SSumCost.Text = "كلفة المبيع : 0" : SSolRet.Text = "قيمة الربح : 0"
         Err.Clear()
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' This sums the grouped rows by running the same grouped query as a derived table.
                 ' SQL Server and MySQL require the STable alias; the DatabaseType 1 text below has
                 ' none.
@@ -391,7 +391,7 @@ Public Class FrmBAA65
                     SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(GDR("SSQtyOut2"), Users_Digits)
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2" + _
                 ", Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet" + _
                 " From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
@@ -406,7 +406,7 @@ Public Class FrmBAA65
                     SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(AccessDR("SSQtyOut2"), Users_Digits)
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2" + _
                 ", Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet" + _
                 " From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _

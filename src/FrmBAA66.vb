@@ -28,13 +28,13 @@ Public Class FrmBAA66
         Dim I, J As Integer
         ' Date delimiters differ by engine: quotes for 0 and 2, # for Access (1). For MySQL the
         ' finished clause is passed through Replace_MySql at the end.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
                 End If
             End If
@@ -79,10 +79,10 @@ Public Class FrmBAA66
         End If
         ' SQL Server compares SP with the text 'False', while the other engines use a boolean
         ' literal. Users with right 34 see SP rows too.
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS = SS & " And Stock_F_G.SP = 'False'"
         Else
-            If Not Users_Check(34) And Not DatabaseType = 0 Then
+            If Not Users_Check(34) And Not DatabaseType = DBType.SqlServer Then
                 SS = SS & " And Stock_F_G.SP = False"
             End If
         End If
@@ -92,7 +92,7 @@ Public Class FrmBAA66
         If SStock.Text <> "" Then SS = SS & " And [Stock] = '" & Replace(SStock.Text, "'", "''") & "'"
         ' While Is_SP is False, rows are limited to G_NumCode = 0.
         If Is_SP = False Then SS = SS & " And [G_NumCode] = 0"
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Auto_Size()
         On Error Resume Next
@@ -199,7 +199,7 @@ Public Class FrmBAA66
         End If
         '======================================
         If Users_Check(11) Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
                 ' QtyIn = 0 limits quantities and values to outgoing lines. Under Users_Check(11),
@@ -213,7 +213,7 @@ Public Class FrmBAA66
                 ' non-aggregated select expression must also appear in GROUP BY.
                 SGroupBy = " Group By NumCode, Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup" & S4 & S2 & _
                            ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
                 QtyOut1 = ", Round(Sum(IIf(Stock_A.Type1 = Stock_F_G.Type And Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & _
@@ -226,14 +226,14 @@ Public Class FrmBAA66
         Else
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & _
                            Users_Digits & ") AS SQtyOut1"
                 ' Without Users_Check(11), the second quantity column sums SerialOut rather than a
                 ' second unit's QtyOut.
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & _
                            Users_Digits & ") AS SQtyOut2"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & _
                            Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.SerialOut, 0)), " & _
@@ -242,7 +242,7 @@ Public Class FrmBAA66
             SGroupBy = " Group By NumCode, Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup" & S4 & S2 & _
                        ", Stock_A.Type1, Stock_A.Type2"
         End If
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) Then
                 ' Users_Check(33) picks whether line amounts are multiplied or divided by SolM.
                 ' For example, GG_Total 100 with SolM 4 gives 400 or 25.
@@ -263,7 +263,7 @@ Public Class FrmBAA66
                 SolRet = ", Round(Sum(G_SolRet / Stock_F_G.SolM), " & _
                          Users_Digits & ") AS SSolRet"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & _
                          Users_Digits & ") AS SSumOut"
@@ -287,7 +287,7 @@ Public Class FrmBAA66
         STable = "NumCode , Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup" & S3 & S2 & _
                  QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
                                       SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup", GSQLConnection)
             ' Each layout option loads into its own table. DataTable.Clear removes rows but keeps
@@ -309,7 +309,7 @@ Public Class FrmBAA66
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
                                           SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup", AccessConnection)
             If Option1.Checked Then
@@ -328,7 +328,7 @@ Public Class FrmBAA66
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             STable = Replace_MySql(STable)
             SGroupBy = Replace_MySql(SGroupBy)
 
@@ -441,7 +441,7 @@ Public Class FrmBAA66
         ' With no rows the totals query is skipped and the status labels keep the zeros set just
         ' above.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The totals re-run the same grouped query as a derived table, so they add up
                 ' exactly the rows in the grid. Each grid value is already rounded, so the total
                 ' is a sum of rounded values.
@@ -460,7 +460,7 @@ Public Class FrmBAA66
                     SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(GDR("SSQtyOut2"), Users_Digits)
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Unlike the SQL Server and MySQL forms, the derived table is left without an
                 ' alias here.
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet" & _
@@ -476,7 +476,7 @@ Public Class FrmBAA66
                     SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(AccessDR("SSQtyOut2"), Users_Digits)
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet" & _
                                         " From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & _
                                         SWhere & SGroupBy & ") AS STable"

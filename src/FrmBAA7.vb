@@ -10,16 +10,16 @@ Public Class FrmBAA7
     Dim SWhere As String
     Dim STable As String
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [FDate] Between '" & Format$(FDate.Value, R_Date) & "' And '" & Format$(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [FDate] Between #" & Format$(FDate.Value, R_Date) & "# And #" & Format$(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [FDate] Between '" & Format$(FDate.Value, R_Date) & "' And '" & Format$(TDate.Value, R_Date) & "'"
         End If
         SS = SS & " And (ACC_K.Name1 Like '%" & SqlText(Name1.Text) & "%' Or ACC_K.Code1 Like '%" & SqlText(Name1.Text) & "%') And ACC_K.Note Like '%" & SqlText(Note.Text) & "%' And ACC_K.NumDoc Like '%" & SqlText(NumDoc.Text) & "%'"
@@ -29,7 +29,7 @@ Public Class FrmBAA7
         If SalesMan.Text <> "" Then SS = SS & " And ACC_K.UserName = '" & SqlText(SalesMan.Text) & "'"
         If E_JobType.Text <> "" Then SS = SS & " And Employee.JobType = '" & SqlText(E_JobType.Text) & "'"
         If Is_SP = False Then SS = SS & " And ACC_K.Number = 0"
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -116,7 +116,7 @@ Public Class FrmBAA7
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -124,7 +124,7 @@ Public Class FrmBAA7
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -132,7 +132,7 @@ Public Class FrmBAA7
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -144,19 +144,19 @@ Public Class FrmBAA7
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             SQty.Text = "عدد الزيارات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
                 STotal.Text = "القيمة الإجمالية : " & Math.Round(If(IsDBNull(GDR("SAmount")), 0, GDR("SAmount")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
                 STotal.Text = "القيمة الإجمالية : " & Math.Round(If(IsDBNull(AccessDR("SAmount")), 0, AccessDR("SAmount")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -225,19 +225,19 @@ Public Class FrmBAA7
             S_Enabled()
             If DG.RowCount > 0 Then
                 SQty.Text = "عدد الزيارات : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
                     STotal.Text = "القيمة الإجمالية : " & Math.Round(GDR("SAmount"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader()
                     AccessDR.Read()
                     STotal.Text = "القيمة الإجمالية : " & Math.Round(AccessDR("SAmount"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()

@@ -28,7 +28,7 @@ Public Class FrmBAE1
                 SSP(14)
         If CheckBox2.Checked Then S1 &= " And [Rased] <> 0"
         If Not Is_SP Then S1 &= " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
     '-----------------------------------------------------------------------------------------------------------------------
     Private Sub Get_Fields()
@@ -70,17 +70,17 @@ Public Class FrmBAE1
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New Data.SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             GSearch(2) = "SELECT Number FROM ACC_A" & SWhere & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
@@ -89,17 +89,17 @@ Public Class FrmBAE1
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Customers Total : " & DG.Rows.Count : Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(GDR.Item("SMaden"), Users_Digits) : GDR.Close()
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "Credits Balance : " & Math.Round(GDR.Item("SDaen"), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits) : AccessDR.Close()
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Daen.Text = "Credits Balance : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(MyDR.Item("SMaden"), Users_Digits) : MyDR.Close()
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن'"
@@ -203,24 +203,24 @@ Public Class FrmBAE1
                 Me.Text = "Statements ..." & CN
             ElseIf Sam = 2 Then
                 If Old Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd = New Data.SqlClient.SqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader() : DT2.Load(OldGDR) : OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader() : DT2.Load(OldAccessDR) : OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader() : DT2.Load(OldMyDR) : OldMyDR.Close()
                     End If
                 Else
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd = New Data.SqlClient.SqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, GSQLConnection)
                         GDR = GSQLCmd.ExecuteReader() : DT2.Load(GDR) : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd = New OleDbCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, AccessConnection)
                         AccessDR = AccessCmd.ExecuteReader() : DT2.Load(AccessDR) : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd = New MySqlCommand("Select * From Stock_F WHERE Number = " & DT1.Rows(X)("NumInv").ToString, MySQLConnection)
                         MyDR = MySQLCmd.ExecuteReader() : DT2.Load(MyDR) : MyDR.Close()
                     End If
@@ -353,17 +353,17 @@ Public Class FrmBAE1
                 SW &= ")"
                 Read_To_DataSet("SELECT * FROM ACC_A Where [Code] = '" & RowCode & "'", "ACC_A", DS)
                 If LastPass Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd = New Data.SqlClient.SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & _
                                      Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & _
                                      SW & W & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader() : DT1.Load(OldGDR) : OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & _
                                       Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & _
                                       SW & W & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader() : DT1.Load(OldAccessDR) : OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & _
                                       Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & _
                                       SW & W & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
@@ -381,17 +381,17 @@ Public Class FrmBAE1
                     Next
                     DT1.Clear()
                 End If
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd = New Data.SqlClient.SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & _
                                     Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & _
                                     SW & W & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
                     GDR = GSQLCmd.ExecuteReader() : DT1.Load(GDR) : GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & _
                                   Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & _
                                   SW & W & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
                     AccessDR = AccessCmd.ExecuteReader() : DT1.Load(AccessDR) : AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & _
                                   Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & _
                                   SW & W & " Order By E_Date, NumB, Number, Num", MySQLConnection)

@@ -36,12 +36,12 @@ Public Class FrmBAE2
       End If
     End If
     '----------------------------------------------------------------------------------------------
-    If Check2.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-    If Check2.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
-    If Check3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Gather] = 'True'"
-    If Check3.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Gather] = True"
-    If Check5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'False'"
-    If Check5.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = False"
+    If Check2.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+    If Check2.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = True"
+    If Check3.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Gather] = 'True'"
+    If Check3.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Gather] = True"
+    If Check5.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'False'"
+    If Check5.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = False"
     '----------------------------------------------------------------------------------------------
     If SGroup.Text <> "" Then S1 = S1 & " And [SGroup] = '" & Fix_Quote(SGroup.Text) & "'"
     If SStock.Text <> "" And Not Option5.Checked Then S1 = S1 & " And [Stock] = '" & Fix_Quote(SStock.Text) & "'"
@@ -49,7 +49,7 @@ Public Class FrmBAE2
     If Mensure.Text <> "" And Option7.Checked Then S1 = S1 & " And [Mensure] = '" & Fix_Quote(Mensure.Text) & "'"
     If Not Is_SP Then S1 = S1 & " And [Number] = 0"
     '----------------------------------------------------------------------------------------------
-    If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+    If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
   End Sub
   '--------------------------------------------------------------------------------------------------------------------
   Private Sub Read_Table()
@@ -102,7 +102,7 @@ Public Class FrmBAE2
       '------------------------------------------------------ 
     Next
     '------------------------------------------------------
-    If DatabaseType = 2 Then STable = Replace_MySql(STable)
+    If DatabaseType = DBType.MySQL Then STable = Replace_MySql(STable)
     '------------------------------------------------------
   End Sub
   '--------------------------------------------------------------------------------------------------------------------
@@ -240,7 +240,7 @@ Public Class FrmBAE2
     DG.DataSource = Nothing
     DT = New DataTable
     '-------------------------------------------------------------------------------------
-    If DatabaseType = 0 Then
+    If DatabaseType = DBType.SqlServer Then
       If Option5.Checked Then
         GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
       ElseIf Option6.Checked Then
@@ -256,7 +256,7 @@ Public Class FrmBAE2
       '-------------------------------------------------------------------------------------
       S_Enabled()
       '-------------------------------------------------------------------------------------
-    ElseIf DatabaseType = 1 Then
+    ElseIf DatabaseType = DBType.Access Then
       If Option5.Checked Then
         AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
       ElseIf Option6.Checked Then
@@ -272,7 +272,7 @@ Public Class FrmBAE2
       '-------------------------------------------------------------------------------------
       S_Enabled()
       '-------------------------------------------------------------------------------------
-    ElseIf DatabaseType = 2 Then
+    ElseIf DatabaseType = DBType.MySQL Then
       If Option5.Checked Then
         MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
       ElseIf Option6.Checked Then
@@ -315,21 +315,21 @@ Public Class FrmBAE2
         End If
       End If
       '------------------------------------------------------------------------
-      If DatabaseType = 0 Then
+      If DatabaseType = DBType.SqlServer Then
         GSQLCmd.CommandText = SSGroup
         GDR = GSQLCmd.ExecuteReader
         GDR.Read()
         TQty.Text = "Products Total : " & GDR("CNumber")
         STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits) & " " & Users_Money
         GDR.Close()
-      ElseIf DatabaseType = 1 Then
+      ElseIf DatabaseType = DBType.Access Then
         AccessCmd.CommandText = SSGroup
         AccessDR = AccessCmd.ExecuteReader
         AccessDR.Read()
         TQty.Text = "Products Total : " & AccessDR("CNumber")
         STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits) & " " & Users_Money
         AccessDR.Close()
-      ElseIf DatabaseType = 2 Then
+      ElseIf DatabaseType = DBType.MySQL Then
         MySQLCmd.CommandText = Replace_MySql(SSGroup)
         MyDR = MySQLCmd.ExecuteReader
         MyDR.Read()
@@ -484,19 +484,19 @@ Public Class FrmBAE2
     '--------------------------------------------
     DG.Focus() : tMensure = "" : tColor = ""
     '--------------------------------------------
-    If DatabaseType = 0 Then
+    If DatabaseType = DBType.SqlServer Then
       GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
       GDR = GSQLCmd.ExecuteReader
       GDR.Read()
       If GDR.HasRows Then tCode = GDR("Code") : tGroup = GDR("SGroup")
       GDR.Close()
-    ElseIf DatabaseType = 1 Then
+    ElseIf DatabaseType = DBType.Access Then
       AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
       AccessDR = AccessCmd.ExecuteReader
       AccessDR.Read()
       If AccessDR.HasRows Then tCode = AccessDR("Code") : tGroup = AccessDR("SGroup")
       AccessDR.Close()
-    ElseIf DatabaseType = 2 Then
+    ElseIf DatabaseType = DBType.MySQL Then
       MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
       MyDR = MySQLCmd.ExecuteReader
       MyDR.Read()

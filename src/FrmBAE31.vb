@@ -59,11 +59,11 @@ Public Class FrmBAE31
         Dim i As Integer
         ' DatabaseType 1 takes Access date literals between # signs, while 0 and 2 take quoted
         ' strings. BETWEEN includes both end dates.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -95,7 +95,7 @@ Public Class FrmBAE31
 
         ' This runs after every clause is appended so the whole string passes through
         ' Replace_MySql.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
 
     End Sub
 
@@ -210,7 +210,7 @@ Public Class FrmBAE31
         End If
 
         If Users_Check(11) Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
                 ' A row counts toward the first or second unit only when its Type matches that
@@ -229,7 +229,7 @@ Public Class FrmBAE31
                 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END" _
                 & ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END" _
                 & ", Employee.Salary, ACC_B.FRased, ACC_B.Mos"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
                 QtyOut1 = ", Round(Sum(IIf(Stock_A.Type1 = Stock_F_G.Type And Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
@@ -246,7 +246,7 @@ Public Class FrmBAE31
         Else
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 ' In this branch the second-unit figures sum SerialOut rather than QtyOut, and the
                 ' type columns show both unit names on every row.
@@ -255,7 +255,7 @@ Public Class FrmBAE31
                 QtyROut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyROut2"
                 QtyEOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut1"
                 QtyEOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut2"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
                 QtyROut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyROut1"
@@ -266,7 +266,7 @@ Public Class FrmBAE31
             SGroupBy = " Group By Employee.NameE, Employee.NameA, Stock_F_G.SalesMan, Stock_F_G.Date" & S1 & S3 & ", Stock_A.Type1, Stock_A.Type2, Employee.Salary, ACC_B.FRased, ACC_B.Mos"
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) = True Then
                 ' Users_Check(33) chooses whether GG_Total is multiplied or divided by SolM. Only
                 ' rows with QtyIn = 0 count toward the sales value.
@@ -280,7 +280,7 @@ Public Class FrmBAE31
             ' the same test is appended to the GROUP BY.
             IsPaid = ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'Paid' ELSE '' END AS IsPaid"
             SGroupBy &= ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'Paid' ELSE '' END"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                 SumPaid = ", Round(Sum(IIf(Stock_F_G.SolNet = Stock_F_G.SolPay, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumPaid"
@@ -300,7 +300,7 @@ Public Class FrmBAE31
         & QtyOut2 & QtyROut2 & QtyEOut2 & Type2 _
         & SumOut & S2 & IsPaid & SumPaid _
         & " , Employee.Salary AS E_Salary, ACC_B.FRased AS B_FRased, ACC_B.Mos AS B_Mos"
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code)" _
             & " INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan)" _
@@ -318,7 +318,7 @@ Public Class FrmBAE31
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code)" _
             & " INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan)" _
             & " INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" _
@@ -335,7 +335,7 @@ Public Class FrmBAE31
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' STable and SGroupBy are converted in place, so P10 later reuses the MySQL form.
             STable = Replace_MySql(STable)
             SGroupBy = Replace_MySql(SGroupBy)
@@ -572,7 +572,7 @@ Public Class FrmBAE31
         SSolRet.Text = "Commission : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The totals wrap the grid's own select, WHERE and GROUP BY in a derived table, so
                 ' they match the rows shown. SQL Server and MySQL require an alias on a derived
                 ' table; the Access query leaves it out.
@@ -603,7 +603,7 @@ Public Class FrmBAE31
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code)" _
                 & " INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan)" _
                 & " INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" _
@@ -629,7 +629,7 @@ Public Class FrmBAE31
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code)" _
                 & " INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan)" _
                 & " INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" _

@@ -41,7 +41,7 @@ Public Class FrmBAE32
     ''' </summary>
     Private Function Sql_Str(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
@@ -49,15 +49,15 @@ Public Class FrmBAE32
         On Error Resume Next
         Dim I As Integer
         Dim J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The date literal syntax depends on DatabaseType: quoted strings for 0 and 2, #
             ' delimiters for 1. Between includes both end dates.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
                 End If
             End If
@@ -103,7 +103,7 @@ Public Class FrmBAE32
         ' While Is_SP is False, only rows with Number = 0 pass.
         If Not Is_SP Then SS = SS & " And Stock_F_G.Number = 0"
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub Auto_Size()
@@ -207,7 +207,7 @@ Public Class FrmBAE32
         End If
 
         If Users_Check(11) Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
 
@@ -224,7 +224,7 @@ Public Class FrmBAE32
                 ' expressions for SType1 and SType2 are repeated here word for word.
                 SGroupBy = " Group By Employee.NameE, Employee.NameA" & S5 & ", Stock_F_G.Date" & S1 & S3 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END"
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                     Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
 
@@ -240,7 +240,7 @@ Public Class FrmBAE32
         Else
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 ' Without Users_Check(11), the second set sums SerialOut instead of QtyOut under
                 ' the same conditions.
@@ -250,7 +250,7 @@ Public Class FrmBAE32
                 QtyEOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut1"
                 QtyEOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut2"
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                     QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
                     QtyROut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyROut1"
@@ -261,7 +261,7 @@ Public Class FrmBAE32
             End If
             SGroupBy = " Group By Employee.NameE, Employee.NameA" & S5 & ", Stock_F_G.Date" & S1 & S3 & ", Stock_A.Type1, Stock_A.Type2"
         End If
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) Then
                 ' Users_Check(33) multiplies GG_Total by SolM, otherwise GG_Total is divided by
                 ' it. Example: GG_Total 200 and SolM 4 give 800 or 50.
@@ -276,7 +276,7 @@ Public Class FrmBAE32
             ' IsPaid is not aggregated, so the same expression is added to the grouping.
             SGroupBy = SGroupBy & ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'Paid' ELSE '' END"
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                     SumPaid = ", Round(Sum(IIf(Stock_F_G.SolNet = Stock_F_G.SolPay, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumPaid"
@@ -293,7 +293,7 @@ Public Class FrmBAE32
         ' column here shifts every header, width and stored index.
         STable = "Employee.NameE AS E_NameE, Employee.NameA AS E_NameA" & S4 & ", Stock_F_G.Date" & S1 & QtyOut1 & QtyROut1 & QtyEOut1 & Type1 & QtyOut2 & QtyROut2 & QtyEOut2 & Type2 & SumOut & S2 & IsPaid & SumPaid & " , Max(Employee.Salary) AS E_Salary, Max(ACC_B.FRased) AS B_FRased, Max(ACC_B.Mos) AS B_Mos"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Option1 loads into DT1 and Option2 into DT2. The same query feeds both, and the
             ' layouts differ only through S1.
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Employee.NameA, Stock_F_G.Date", GSQLConnection)
@@ -311,7 +311,7 @@ Public Class FrmBAE32
             GDR.Close()
             S_Enabled()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Employee.NameA, Stock_F_G.Date", AccessConnection)
                 If Option1.Checked Then
                     AccessDR = AccessCmd.ExecuteReader
@@ -327,7 +327,7 @@ Public Class FrmBAE32
                 AccessDR.Close()
                 S_Enabled()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     ' For MySQL the select list and the grouping pass through Replace_MySql, as
                     ' SWhere already did in Reading_Record. P10 reuses these converted strings.
                     STable = Replace_MySql(STable)
@@ -473,7 +473,7 @@ Public Class FrmBAE32
         SSolRet.Text = "Commission : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The totals query wraps the grid query as a derived table. SQL Server and MySQL
                 ' require the alias AS STable, and the Access branch leaves it out.
                 GSQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
@@ -494,7 +494,7 @@ Public Class FrmBAE32
                 If Math.Round(GDR!SSQtyEOut2, Users_Digits) <> 0 Then SQtyOut3.Text = SQtyOut3.Text & " / " & Math.Round(GDR!SSQtyEOut2, Users_Digits)
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ")"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -510,7 +510,7 @@ Public Class FrmBAE32
                     If Math.Round(AccessDR!SSQtyEOut2, Users_Digits) <> 0 Then SQtyOut3.Text = SQtyOut3.Text & " / " & Math.Round(AccessDR!SSQtyEOut2, Users_Digits)
                     AccessDR.Close()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()

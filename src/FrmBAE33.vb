@@ -25,13 +25,13 @@ Public Class FrmBAE33
 
         ' Date delimiters differ by database: quotes for types 0 and 2, # for type 1 (Access).
         ' Between includes both end dates.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) _
                 & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) _
                 & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) _
                 & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -67,7 +67,7 @@ Public Class FrmBAE33
         ' refresh run in that state sees only lines with Number = 0.
         If Is_SP = False Then SS = SS & " And Stock_F_G.Number = " & 0
         ' Applied last so the whole clause, filters included, goes through the MySQL conversion.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     ''' <summary>
     ''' Sized to the main window's tool strip width and the main window's height, less 40 each, at a
@@ -197,7 +197,7 @@ Public Class FrmBAE33
         ' Otherwise the first set sums QtyOut, the second sums SerialOut, and both types are shown
         ' as stored.
         If Users_Check(11) = True Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
                 ' Sales are positive QtyOut at a non-zero price. Returns are negative QtyOut at a
@@ -213,7 +213,7 @@ Public Class FrmBAE33
                 ' expressions must stay identical to Type1 and Type2 above.
                 SGroupBy = " Group By Employee.NameE" & S7 & S5 & ", Stock_F_G.Date" & S1 & S3 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END"
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
                 QtyOut1 = ", Round(Sum(IIf(Stock_A.Type1 = Stock_F_G.Type And Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
@@ -227,7 +227,7 @@ Public Class FrmBAE33
         Else
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut2"
                 QtyROut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyROut1"
@@ -235,7 +235,7 @@ Public Class FrmBAE33
                 QtyEOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut1"
                 QtyEOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 And Stock_F_G.UPrice = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyEOut2"
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyOut > 0 And Stock_F_G.UPrice <> 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
                 QtyROut1 = ", Round(Sum(IIf(Stock_F_G.QtyOut < 0 And Stock_F_G.UPrice <> 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyROut1"
@@ -248,7 +248,7 @@ Public Class FrmBAE33
 
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) = True Then
                 ' Users_Check(33) decides whether GG_Total is multiplied or divided by SolM. With
                 ' GG_Total 100 and SolM 4 a line adds 400 or 25. Only lines with QtyIn = 0 count
@@ -266,7 +266,7 @@ Public Class FrmBAE33
             ' salesman and date come out as separate rows.
             SGroupBy = SGroupBy & ", CASE WHEN Stock_F_G.SolNet = Stock_F_G.SolPay THEN 'Paid' ELSE '' END"
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                 SumPaid = ", Round(Sum(IIf(Stock_F_G.SolNet = Stock_F_G.SolPay, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumPaid"
@@ -286,7 +286,7 @@ Public Class FrmBAE33
             & SumOut & S2 & IsPaid & SumPaid & " , Max(Employee.Salary) AS E_Salary, Max(ACC_B.FRased) AS B_FRased, Max(ACC_B.Mos) AS B_Mos"
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Salesmen are linked by name, so Stock_F_G.SalesMan must equal ACC_B.Name. The inner
             ' joins drop lines with no matching ACC_B, Employee or Stock_A row. The nested
             ' parentheses are the form Access needs for several joins.
@@ -307,7 +307,7 @@ Public Class FrmBAE33
             MdlConnection.GDR.Close()
             Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             MdlConnection.AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) " _
             & "INNER JOIN Stock_F_G ON ACC_B.Name = Stock_F_G.SalesMan) INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" _
             & SWhere & SGroupBy _
@@ -324,7 +324,7 @@ Public Class FrmBAE33
             End If
             MdlConnection.AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' SWhere was converted in Reading_Record. STable and SGroupBy are stored converted, so
             ' the totals query and P10 reuse the MySQL text.
             STable = Replace_MySql(STable)
@@ -456,7 +456,7 @@ Public Class FrmBAE33
         SSumPaid.Text = "Total Paid : 0"
         SSolRet.Text = "Commission : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Totals re-run the same grouped query as a derived table and add up its already
                 ' rounded rows, so a total can differ from rounding the raw sum. Example: three
                 ' rows of 0.333 at 2 digits show 0.33 each and total 0.99, not 1.00. SQL Server
@@ -481,7 +481,7 @@ Public Class FrmBAE33
                 If Math.Round(GDR("SSQtyEOut2"), Users_Digits) <> 0 Then SQtyOut3.Text = SQtyOut3.Text & " / " & Math.Round(GDR("SSQtyEOut2"), Users_Digits)
                 MdlConnection.GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 MdlConnection.AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, " _
                     & "Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, " _
                     & "Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " _
@@ -500,7 +500,7 @@ Public Class FrmBAE33
                 If Math.Round(AccessDR("SSQtyROut2"), Users_Digits) <> 0 Then SQtyOut2.Text = SQtyOut2.Text & " / " & Math.Round(AccessDR("SSQtyROut2"), Users_Digits)
                 If Math.Round(AccessDR("SSQtyEOut2"), Users_Digits) <> 0 Then SQtyOut3.Text = SQtyOut3.Text & " / " & Math.Round(AccessDR("SSQtyEOut2"), Users_Digits)
                 MdlConnection.AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, " _
                     & "Sum(SQtyROut1) AS SSQtyROut1, Sum(SQtyROut2) AS SSQtyROut2, Sum(SQtyEOut1) AS SSQtyEOut1, " _
                     & "Sum(SQtyEOut2) AS SSQtyEOut2, Sum(SSumOut) AS SSSumOut, Sum(SSumPaid) AS SSumPaid From (SELECT " _

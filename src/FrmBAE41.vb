@@ -26,7 +26,7 @@ Public Class FrmBAE41
         ' final SQL. Other databases get named placeholders by index; the third call, for example,
         ' returns "@P2".
         SParams.Add(Value)
-        If DatabaseType = 1 Then Return "?"
+        If DatabaseType = DBType.Access Then Return "?"
         Return "@P" & (SParams.Count - 1)
     End Function
     '=========================================================
@@ -49,12 +49,12 @@ Public Class FrmBAE41
         ' Clears the values from the previous query. It must run before any Add_Param call, or
         ' placeholder indexes would no longer match list positions.
         SParams.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Between includes both ends, so rows dated on FDate and on TDate are both kept.
             SS = " Where [Date] Between '" & Format$(FDate.Value, R_Date) & "' And '" & Format$(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format$(FDate.Value, R_Date) & "# And #" & Format$(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format$(FDate.Value, R_Date) & "' And '" & Format$(TDate.Value, R_Date) & "'"
         End If
 
@@ -102,9 +102,9 @@ Public Class FrmBAE41
 
         ' Without right 34, rows flagged SP are hidden. SQL Server compares against the text
         ' 'False'; the other databases compare against the boolean literal.
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS &= " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
             SS &= " And [SP] = False"
         End If
 
@@ -119,7 +119,7 @@ Public Class FrmBAE41
 
         ' Applied last so the conversion sees every condition appended above, including the
         ' parameter placeholders.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     '=========================================================
     Private Sub Get_Fields()
@@ -234,14 +234,14 @@ Public Class FrmBAE41
         ' colour, size and serial. Its columns are fixed by this SELECT order, so the captions and
         ' widths below use hard indexes 0 to 8.
         If IsSerial Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd = New SqlCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], Sum([QtyIn] - " & _
                                          "[QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , " & _
                                          "[G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", GSQLConnection)
                 Call Set_Params(GSQLCmd)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR) : DG.DataSource = DT1 : GDR.Close() : Call S_Enabled()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], Sum([QtyIn] - " & _
                                              "[QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], " & _
                                              "SGroup , [G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By " & _
@@ -249,7 +249,7 @@ Public Class FrmBAE41
                 Call Set_Params(AccessCmd)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR) : DG.DataSource = DT1 : AccessDR.Close() : Call S_Enabled()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySqlCommand("SELECT Stock, SGroup, G_Code, G_Name, Type, Color, Mensure, Serial, Sum(QtyIn - QtyOut) AS QtyNow " & _
                                             "FROM Stock_F_G" & SWhere & TSFilter & " And Serial <> '' Group By Type, Stock, SGroup, G_Code, G_Name, Color, " & _
                                             "Mensure, Serial Having (Sum(QtyIn - QtyOut) / 2) > 0 Order By G_Code", MySQLConnection)
@@ -271,19 +271,19 @@ Public Class FrmBAE41
 
             DG.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         Else
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Number is selected first and Num last, matching the order Get_Fields gave
                 ' Field_List.
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", GSQLConnection)
                 Call Set_Params(GSQLCmd)
                 GDR = GSQLCmd.ExecuteReader
                 DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : Call S_Enabled()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", AccessConnection)
                 Call Set_Params(AccessCmd)
                 AccessDR = AccessCmd.ExecuteReader
                 DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : Call S_Enabled()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", Num FROM Stock_F_G" & SWhere & TSFilter & " Order By Date, Number, Num, TypeE", MySQLConnection)
                 Call Set_Params(MySQLCmd)
                 MyDR = MySQLCmd.ExecuteReader
@@ -304,7 +304,7 @@ Public Class FrmBAE41
         SumRet.Text = "Profit Value : " & 0 : NH.Text = "Profit Ratio : " & 0
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 If Users_Check(33) Then
                     ' The same command object is reused with only CommandText changed. The
                     ' parameters bound above stay attached, and SWhere uses the same placeholders.
@@ -332,7 +332,7 @@ Public Class FrmBAE41
                     NH.Text = "Profit Ratio : " & 0
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SumRet, Sum(IIf ([QtyOut] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalOut From Stock_F_G" & SWhere & TSFilter & " And [NoInv] <> 'تصحيح'"
                 Else
@@ -349,7 +349,7 @@ Public Class FrmBAE41
                     NH.Text = "Profit Ratio : " & 0
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SumRet, Sum(CASE WHEN QtyOut = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalOut From Stock_F_G" & SWhere & TSFilter & " And NoInv <> 'تصحيح'"
                 Else
@@ -371,11 +371,11 @@ Public Class FrmBAE41
 
         ' Parameters are cleared so later lookups in P04, P11 and Open_Form, which reuse these
         ' command objects with inline values, run without leftover bindings.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
         End If
 
@@ -496,19 +496,19 @@ Public Class FrmBAE41
         ' G_NumCode.
         Dim F As New FrmANE6 : DG.Focus() : New_Edit(3) = P04.Enabled : GSearch(1) = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The row is located by Number (first grid column) and Num (last grid column). Both
             ' are hidden but must stay in those positions.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then T_NumRec = GDR("G_NumCode")
             GDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then T_NumRec = AccessDR("G_NumCode")
             AccessDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then T_NumRec = MyDR("G_NumCode")
@@ -558,17 +558,17 @@ Public Class FrmBAE41
         If DG.RowCount > 0 Then
             Dim F As New FrmBAE44 : DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then tCode = GDR("G_Code") : tGroup = GDR("SGroup")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then tCode = AccessDR("G_Code") : tGroup = AccessDR("SGroup")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then tCode = MyDR("G_Code") : tGroup = MyDR("SGroup")
@@ -646,19 +646,19 @@ Public Class FrmBAE41
     '=========================================================
     Private Sub Open_Form()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Only Number is used here: any line of the document gives the same NoInvE and
             ' CodeInv, which pick the form below.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then tNoInv = GDR("NoInvE") : tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then tNoInv = AccessDR("NoInvE") : tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then tNoInv = MyDR("NoInvE") : tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number")

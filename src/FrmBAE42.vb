@@ -25,18 +25,18 @@ Public Class FrmBAE42
     ''' </summary>
     Private Function Sql_Str(ByVal S As String) As String
         Sql_Str = Replace(S, "'", "''")
-        If DatabaseType = 2 Then Sql_Str = Replace(Sql_Str, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Str = Replace(Sql_Str, "\", "\\")
     End Function
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I As Integer, J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' SQL Server and MySQL take the date as a quoted string, while Access needs #
             ' delimiters. R_Date supplies the format for all three.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' A type is excluded when it is unchecked in either list. The item text is compared with
@@ -77,9 +77,9 @@ Public Class FrmBAE42
         End If
         ' Without permission 34, only rows with SP false are shown. SQL Server gets the string
         ' 'False', which converts to bit 0; Access and MySQL take the boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             SS &= " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DBType.SqlServer Then
             SS &= " And [SP] = False"
         End If
         If SGroup.Text <> "" Then
@@ -100,7 +100,7 @@ Public Class FrmBAE42
         End If
         ' Replace_MySql runs last so it sees the whole clause. Anything appended after this point
         ' would miss the conversion.
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -220,7 +220,7 @@ Public Class FrmBAE42
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT = New DataTable
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' SVAT is VAT for CodeInv 6 rows and 0 otherwise. The same expression must also appear
             ' in GROUP BY, and TSFilter has to follow GROUP BY because it holds a HAVING clause.
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], " _
@@ -237,7 +237,7 @@ Public Class FrmBAE42
             ' command and connection built in the matching branch here.
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], " _
                                          & "IIf([CodeInv] = 6, [VAT], 0) AS SVAT " _
                                          & "FROM Stock_F_G" & SWhere _
@@ -250,7 +250,7 @@ Public Class FrmBAE42
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, " _
                                         & "CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT " _
                                         & "FROM Stock_F_G" & SWhere _
@@ -274,7 +274,7 @@ Public Class FrmBAE42
         SumRet.Text = "Profit Value : 0"
         NH.Text = "Profit Ratio : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Users_Check(33) picks whether line profit and values are multiplied or divided
                 ' by SolM. With GG_Total 100 and SolM 4, a line adds 400 in this branch and 25 in
                 ' the other. Both branches must stay in step across all three databases.
@@ -320,7 +320,7 @@ Public Class FrmBAE42
                     NH.Text = "Profit Ratio : 0"
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut " _
                                             & "From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SG_SolRet, Sum(IIf ([QtyOut] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And CodeInv <> 7, [GG_Total] * [SolM], 0)) AS TotalOut, [Number], [Pay], [Rmoney], [Stock], SGroup , [NoInv], [NumInv], [Date], [Code], [Name], [SalesMan], [Ssend], [TypeE], [Gather], " _
@@ -351,7 +351,7 @@ Public Class FrmBAE42
                     NH.Text = "Profit Ratio : 0"
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut " _
                                             & "From (Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SG_SolRet, Sum(CASE WHEN QtyOut = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And CodeInv <> 7 THEN GG_Total * SolM ELSE 0 END) AS TotalOut, Number, Pay, Rmoney, Stock, SGroup, NoInv, NumInv, Date, Code, Name, SalesMan, Ssend, TypeE, Gather, " _
@@ -625,7 +625,7 @@ Public Class FrmBAE42
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Val turns a non-numeric cell into 0. If no record matches, tNoInv, tNumInv and
             ' T_NumRec keep their earlier values and the Select below acts on those.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
@@ -637,7 +637,7 @@ Public Class FrmBAE42
                 T_NumRec = CInt(GDR("Number"))
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
@@ -647,7 +647,7 @@ Public Class FrmBAE42
                 T_NumRec = CInt(AccessDR("Number"))
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()

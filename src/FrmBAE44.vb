@@ -235,9 +235,9 @@ Public Class FrmBAE44
         Next I
 
         ' SQL Server compares SP as text here, while Access and MySQL compare it as a boolean.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [SP] = False"
         End If
         ' Stored Pay values may be in either language, so both forms are matched.
@@ -277,7 +277,7 @@ Public Class FrmBAE44
         ' This exclusion always applies, whatever is checked.
         S1 = S1 & " And [NoInv] <> 'نموذج صنع' And [CodeInv] <> 4"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
 
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
         '-----------------------------------------------------------------------------------------------------
@@ -287,7 +287,7 @@ Public Class FrmBAE44
         ' are added only with option 11, numbered one past the filters so it follows them in
         ' Add_Params.
         If Users_Check(11) Then S2 = S2 & " And [Type] = @P" & (S1Vals.Count + 1) : PType.Add(SType.Items(0))
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The opening balance uses rows strictly before FDate, while the statement uses FDate
             ' through TDate inclusive, so no row is counted twice.
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
@@ -295,13 +295,13 @@ Public Class FrmBAE44
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#", AccessConnection)
             Add_Params(AccessCmd, PType.ToArray())
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
             Add_Params(MySQLCmd, PType.ToArray())
@@ -322,19 +322,19 @@ Public Class FrmBAE44
             ' off the first balance and NNoInv 1 adds QtyIn. These rules must match the correction
             ' branch of Add_To_Ti, or the opening balance and the running balance disagree.
             S2 = "Select Sum([QtyOut]) AS Rased1 From Stock_F_G WHERE [G_Code] = @P0" & S1 & " And [NoInv] = 'تصحيح' And [NNoInv] = -1"
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
                 Add_Params(GSQLCmd)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#", AccessConnection)
                 Add_Params(AccessCmd)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 S2 = Replace_MySql(S2)
                 MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
                 Add_Params(MySQLCmd)
@@ -348,19 +348,19 @@ Public Class FrmBAE44
             DT1.Clear()
             '-----------------------------------------------------------------------------------------------------
             S2 = "Select Sum([QtyIn]) AS Rased1 From Stock_F_G WHERE [G_Code] = @P0" & S1 & " And [NoInv] = 'تصحيح' And [NNoInv] = 1"
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
                 Add_Params(GSQLCmd)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#", AccessConnection)
                 Add_Params(AccessCmd)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 S2 = Replace_MySql(S2)
                 MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
                 Add_Params(MySQLCmd)
@@ -387,19 +387,19 @@ Public Class FrmBAE44
             S2 = "Select Sum([SerialIn] - [SerialOut]) AS Rased2 From Stock_F_G WHERE [G_Code] = @P0" & S1 & " And [NoInv] <> 'تصحيح'"
             PType.Clear()
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
             Add_Params(GSQLCmd, PType.ToArray())
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#", AccessConnection)
             Add_Params(AccessCmd, PType.ToArray())
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
             Add_Params(MySQLCmd, PType.ToArray())
@@ -420,19 +420,19 @@ Public Class FrmBAE44
         Else
             S2 = "Select Sum([SerialOut]) AS Rased2 From Stock_F_G WHERE [G_Code] = @P0" & S1 & " And [NoInv] = 'تصحيح' And [NNoInv] = -1"
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
             Add_Params(GSQLCmd)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#", AccessConnection)
             Add_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
             Add_Params(MySQLCmd)
@@ -450,19 +450,19 @@ Public Class FrmBAE44
         Else
             S2 = "Select Sum([SerialIn]) AS Rased2 From Stock_F_G WHERE [G_Code] = @P0" & S1 & " And [NoInv] = 'تصحيح' And [NNoInv] = 1"
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S2 & " And [Date] < '" & Format(FDate.Value, R_Date) & "'", GSQLConnection)
             Add_Params(GSQLCmd)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S2 & " And [Date] < #" & Format(FDate.Value, R_Date) & "#", AccessConnection)
             Add_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S2 & " And Date < '" & Format(FDate.Value, R_Date) & "'", MySQLConnection)
             Add_Params(MySQLCmd)
@@ -478,7 +478,7 @@ Public Class FrmBAE44
         ' movement rows, because Add_To_Ti adds each row onto Rased1 and Rased2 as it goes.
         If Rased1 <> 0 Or Rased2 <> 0 Then Add_To_Ti(0, 0)
         '-----------------------------------------------------------------------------------------------------
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The running balance follows this order, so Date, NumB, Number and Num decide each
             ' row's balance.
             GSQLCmd = New SqlCommand("Select * From Stock_F_G WHERE [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "' And [G_Code] = @P0" & S1 & " Order By [Date], [NumB], [Number], [Num]", GSQLConnection)
@@ -486,13 +486,13 @@ Public Class FrmBAE44
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select * From Stock_F_G WHERE [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "# And [G_Code] = @P0" & S1 & " Order By [Date], [NumB], [Number], [Num]", AccessConnection)
             Add_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select * From Stock_F_G WHERE Date >= '" & Format(FDate.Value, R_Date) & "' And Date <= '" & Format(TDate.Value, R_Date) & "' And G_Code = @P0" & S1 & " Order By Date, NumB, Number, Num", MySQLConnection)
             Add_Params(MySQLCmd)
             MyDR = MySQLCmd.ExecuteReader
@@ -525,7 +525,7 @@ Public Class FrmBAE44
                     ' the same table.
                     If Busey = 0 Then TTi1 = Get_TableName() : Create_Tables(TTi1, 1)
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' There is no date filter here, so every row of the product in the archive
                         ' is copied.
                         OldGSQLCmd = New SqlCommand("Select * From Stock_F_G WHERE [G_Code] = @P0" & S1 & " Order By [Date], [NumB], [Number], [Num]", OldGSQLConnection)
@@ -533,13 +533,13 @@ Public Class FrmBAE44
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From Stock_F_G WHERE [G_Code] = @P0" & S1 & " Order By [Date], [NumB], [Number], [Num]", OldAccessConnection)
                         Add_Params(OldAccessCmd)
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand("Select * From Stock_F_G WHERE G_Code = @P0" & S1 & " Order By Date, NumB, Number, Num", OldMySQLConnection)
                         Add_Params(OldMySQLCmd)
                         OldMyDR = OldMySQLCmd.ExecuteReader
@@ -554,19 +554,19 @@ Public Class FrmBAE44
                     TDataRc.Close()
                     Busey += 1
                     DB = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' The command is reused for the Constants lookup, so the product
                         ' parameters are cleared first.
                         OldGSQLCmd.Parameters.Clear()
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader : OldGDR.Read()
                         DB = OldGDR.Item("SDataBase") : OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd.Parameters.Clear()
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader : OldAccessDR.Read()
                         DB = OldAccessDR.Item("SDataBase") : OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd.Parameters.Clear()
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader : OldMyDR.Read()
@@ -771,16 +771,16 @@ Public Class FrmBAE44
     Private Sub Read_Serial()
         On Error Resume Next
         Serial.Items.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Grouping by Serial and Code lists each serial of the product once.
             Adapt = New SqlDataAdapter("Select [Serial], [Code] FROM [Stock_G] GROUP BY [Serial], [Code] HAVING [Code] = @P0", GSQLConnection)
             Adapt.SelectCommand.Parameters.AddWithValue("@P0", BCode.Text)
             Adapt.Fill(DS, "Stock_G")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AAdapt = New OleDbDataAdapter("Select [Serial], [Code] FROM [Stock_G] GROUP BY [Serial], [Code] HAVING [Code] = @P0", AccessConnection)
             AAdapt.SelectCommand.Parameters.AddWithValue("@P0", BCode.Text)
             AAdapt.Fill(DS, "Stock_G")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MAdapt = New MySqlDataAdapter("Select Serial, Code FROM Stock_G GROUP BY Serial, Code HAVING Code = @P0", MySQLConnection)
             MAdapt.SelectCommand.Parameters.AddWithValue("@P0", BCode.Text)
             MAdapt.Fill(DS, "Stock_G")
@@ -799,15 +799,15 @@ Public Class FrmBAE44
     Private Sub BCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BCode.TextChanged
         On Error Resume Next
         If BCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_A] Where [Code] = @P0" & SSP(1), GSQLConnection)
                 Adapt.SelectCommand.Parameters.AddWithValue("@P0", BCode.Text)
                 Adapt.Fill(DS, "Stock_A")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_A] Where [Code] = @P0" & SSP(1), AccessConnection)
                 AAdapt.SelectCommand.Parameters.AddWithValue("@P0", BCode.Text)
                 AAdapt.Fill(DS, "Stock_A")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_A Where Code = @P0" & SSP(1), MySQLConnection)
                 MAdapt.SelectCommand.Parameters.AddWithValue("@P0", BCode.Text)
                 MAdapt.Fill(DS, "Stock_A")
@@ -845,15 +845,15 @@ Public Class FrmBAE44
     Private Sub SCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SCode.TextChanged
         On Error Resume Next
         If SCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [ACC_A] Where [Code] = @P0", GSQLConnection)
                 Adapt.SelectCommand.Parameters.AddWithValue("@P0", SCode.Text)
                 Adapt.Fill(DS, "ACC_A")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_A] Where [Code] = @P0", AccessConnection)
                 AAdapt.SelectCommand.Parameters.AddWithValue("@P0", SCode.Text)
                 AAdapt.Fill(DS, "ACC_A")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = @P0", MySQLConnection)
                 MAdapt.SelectCommand.Parameters.AddWithValue("@P0", SCode.Text)
                 MAdapt.Fill(DS, "ACC_A")

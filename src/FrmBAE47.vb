@@ -16,19 +16,19 @@ Public Class FrmBAE47
 
     Private Function SqlText(ByVal S As String) As String
         SqlText = Replace(S, "'", "''")
-        If DatabaseType = 2 Then SqlText = Replace(SqlText, "\", "\\")
+        If DatabaseType = DBType.MySQL Then SqlText = Replace(SqlText, "\", "\\")
     End Function
 
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) _
                     & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) _
                     & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) _
                     & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -65,8 +65,8 @@ Public Class FrmBAE47
         ElseIf Pay.Text = "InValid" Then
             SS = SS & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
-        If Not Users_Check(34) And DatabaseType = 0 Then SS = SS & " And [SP] = 'False'" _
-        Else If Not Users_Check(34) And DatabaseType <> 0 Then SS = SS & " And [SP] = False"
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then SS = SS & " And [SP] = 'False'" _
+        Else If Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then SS = SS & " And [SP] = False"
 
         If SGroup.Text <> "" Then SS = SS & " And [SGroup] = '" & SqlText(SGroup.Text) & "'"
         If SColor.Text <> "" Then SS = SS & " And [Color] = '" & SqlText(SColor.Text) & "'"
@@ -74,7 +74,7 @@ Public Class FrmBAE47
         If SStock.Text <> "" Then SS = SS & " And [Stock] = '" & SqlText(SStock.Text) & "'"
         If Not Is_SP Then SS = SS & " And [G_NumCode] = 0"
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub Get_Fields()
@@ -242,7 +242,7 @@ Public Class FrmBAE47
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
@@ -250,7 +250,7 @@ Public Class FrmBAE47
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
@@ -258,7 +258,7 @@ Public Class FrmBAE47
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
 
@@ -280,7 +280,7 @@ Public Class FrmBAE47
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -292,7 +292,7 @@ Public Class FrmBAE47
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -304,7 +304,7 @@ Public Class FrmBAE47
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -14,18 +14,18 @@ Public Class FrmBAE48
 
     Private Function Sql_Str(ByVal S As String) As String
         Sql_Str = Replace(S, "'", "''")
-        If DatabaseType = 2 Then Sql_Str = Replace(Sql_Str, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Str = Replace(Sql_Str, "\", "\\")
     End Function
 
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim II As Integer, IM As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And " & "'" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And " & "#" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And " & "'" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -60,9 +60,9 @@ Public Class FrmBAE48
             SS = SS & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
 
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS = SS + " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
             SS = SS + " And [SP] = False"
         End If
         If SGroup.Text <> "" Then
@@ -85,7 +85,7 @@ Public Class FrmBAE48
             SS = SS & " And [Stock] = ''"
         End If
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
 
 
@@ -228,7 +228,7 @@ Public Class FrmBAE48
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -236,7 +236,7 @@ Public Class FrmBAE48
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -244,7 +244,7 @@ Public Class FrmBAE48
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
@@ -265,7 +265,7 @@ Public Class FrmBAE48
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet" & _
                                       " From (" & S1 & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
@@ -277,7 +277,7 @@ Public Class FrmBAE48
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet" & _
                                         " From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
@@ -289,7 +289,7 @@ Public Class FrmBAE48
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet" & _
                                        " From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader

@@ -19,7 +19,7 @@ Public Class FrmBAE49
     End Function
     Private Function SqlParam(ByVal V As Object) As String
         SParams.Add(V)
-        If DatabaseType = 1 Then Return "?"
+        If DatabaseType = DBType.Access Then Return "?"
         Return "@P" & (SParams.Count - 1)
     End Function
     Private Sub Add_Params(ByVal Cmd As System.Data.IDbCommand)
@@ -36,11 +36,11 @@ Public Class FrmBAE49
         On Error Resume Next
         Dim Rec, I As Integer
         SParams.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         For Rec = 0 To List1.Items.Count - 1
@@ -68,9 +68,9 @@ Public Class FrmBAE49
             SS = SS & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
 
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DBType.SqlServer Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -81,7 +81,7 @@ Public Class FrmBAE49
         If Is_SP = False Then
             SS = SS & " And [Stock] = ''"
         End If
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -195,7 +195,7 @@ Public Class FrmBAE49
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand(S1 & S2, GSQLConnection)
             Call Add_Params(GSQLCmd)
             GDR = GSQLCmd.ExecuteReader
@@ -204,7 +204,7 @@ Public Class FrmBAE49
             GDR.Close()
 
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand(S1 & S2, AccessConnection)
             Call Add_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
@@ -213,7 +213,7 @@ Public Class FrmBAE49
             AccessDR.Close()
 
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand(S1 & S2, MySQLConnection)
@@ -235,7 +235,7 @@ Public Class FrmBAE49
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -246,7 +246,7 @@ Public Class FrmBAE49
                 SumIn3.Text = "Balance Value : " & Math.Round(GDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -257,7 +257,7 @@ Public Class FrmBAE49
                 SumIn3.Text = "Balance Value : " & Math.Round(AccessDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

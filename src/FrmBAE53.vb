@@ -17,11 +17,11 @@ Public Class FrmBAE53
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I As Integer, J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format$(FDate.Value, R_Date) & "' And '" & Format$(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format$(FDate.Value, R_Date) & "# And #" & Format$(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format$(FDate.Value, R_Date) & "' And '" & Format$(TDate.Value, R_Date) & "'"
         End If
         For I = 0 To List1.Items.Count - 1
@@ -39,11 +39,11 @@ Public Class FrmBAE53
         " And [NoInv] <> 'إدخال' And [NumCode] <> 0"
         If CheckBox1.Checked Then SS = SS & " And [SolNet] = [SolPay]"
         If CheckBox2.Checked Then SS = SS & " And [SolNet] <> [SolPay]"
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
     Private Sub Get_Fields()
@@ -84,32 +84,32 @@ Public Class FrmBAE53
         On Error GoTo Flex_Ref_Err
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere) : DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT 0, " & STable & " FROM Stock_F" & SWhere & " Group By [SalesMan]" & TSFilter & " Order By [SalesMan]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT 0, " & STable & " FROM Stock_F" & SWhere & " Group By [SalesMan]" & TSFilter & " Order By [SalesMan]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader() : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT 0, " & STable & " FROM Stock_F" & SWhere & " Group By SalesMan" & TSFilter & " Order By SalesMan", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader() : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         Maden.Text = "Sales Total : 0" : Daen.Text = "Payments Total : 0" : SumRet.Text = "Profits Total : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & " FROM Stock_F" & SWhere & " Group By [SalesMan]" & TSFilter & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader() : GDR.Read()
                 Maden.Text = "Sales Total : " & Math.Round(GDR("SMaden"), Users_Digits)
                 Daen.Text = "Payments Total : " & Math.Round(GDR("SDaen"), Users_Digits)
                 SumRet.Text = "Profits Total : " & Math.Round(GDR("SumRet"), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & " FROM Stock_F" & SWhere & " Group By [SalesMan]" & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
                 Maden.Text = "Sales Total : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 Daen.Text = "Payments Total : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 SumRet.Text = "Profits Total : " & Math.Round(AccessDR("SumRet"), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & " FROM Stock_F" & SWhere & " Group By SalesMan" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
                 Maden.Text = "Sales Total : " & Math.Round(MyDR("SMaden"), Users_Digits)

@@ -20,7 +20,7 @@ Public Class FrmBAE54
         ' MySQL treats a backslash inside a quoted literal as an escape, so it is doubled before
         ' the quotes are. Either way a single quote becomes two, so typed text stays inside its
         ' literal.
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
     ''' <summary>
@@ -34,13 +34,13 @@ Public Class FrmBAE54
         On Error Resume Next
         Dim i As Integer
         Dim j As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Both date bounds are inclusive. Access needs #...# literals; SQL Server and MySQL
             ' take quoted strings in the R_Date format.
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' An empty box gives Like '%%', which matches any non-null value. Rows with NULL in one of
@@ -84,38 +84,38 @@ Public Class FrmBAE54
             S1 = S1 & " And [NoInv] <> 'مر.إخراج'"
         End If
         '---------------------
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked And DatabaseType <> 0 Then
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
         '------------------------
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked And DatabaseType <> 0 Then
+        If CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
         '-------------------------
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked And DatabaseType <> 0 Then
+        If CheckBox3.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = True"
         End If
         '-------------------------
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked And DatabaseType <> 0 Then
+        If CheckBox4.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = False"
         End If
         '--------------------------
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked And DatabaseType <> 0 Then
+        If CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [SP] = True"
         End If
         '----------------------------
@@ -128,7 +128,7 @@ Public Class FrmBAE54
             S1 = S1 & " And [Number] = 0"
         End If
         ' This must stay the last step so that Replace_MySql sees every fragment appended above.
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -222,7 +222,7 @@ Public Class FrmBAE54
         DG.DataSource = Nothing
         DT = New DataTable
         '------------------------------------------------------
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' TSFilter is appended straight after SWhere, so it has to continue an existing WHERE
             ' clause.
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
@@ -231,14 +231,14 @@ Public Class FrmBAE54
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -254,7 +254,7 @@ Public Class FrmBAE54
             ' AllowUserToAddRows is False, so Rows.Count has no placeholder row and equals the
             ' number of invoices.
             TQty.Text = "Invoices Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 If Users_Check(33) Then
                     ' Rows whose NoInv is in the listed return types count as negative in the
                     ' amount; the profit sum is never sign-flipped. Users_Check(33) picks
@@ -269,7 +269,7 @@ Public Class FrmBAE54
                 STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
                 SolRet.Text = "Profits Total : " & Math.Round(GDR("SSolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) * [SolM]) AS STotal, Sum([SolRet] * [SolM]) AS SSolRet From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -280,7 +280,7 @@ Public Class FrmBAE54
                 STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 SolRet.Text = "Profits Total : " & Math.Round(AccessDR("SSolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * (CASE WHEN NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) * SolM) AS STotal, Sum(SolRet * SolM) AS SSolRet From Stock_F" & SWhere & TSFilter
                 Else
@@ -399,7 +399,7 @@ Public Class FrmBAE54
         DG.Focus()
         GSearch(3) = ""
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -408,7 +408,7 @@ Public Class FrmBAE54
                 tNoInv = GDR("NoInvE")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -416,7 +416,7 @@ Public Class FrmBAE54
                 tNoInv = AccessDR("NoInvE")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -548,7 +548,7 @@ Public Class FrmBAE54
             e.SuppressKeyPress = True
             GSearch(3) = ""
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -556,7 +556,7 @@ Public Class FrmBAE54
                     tNoInv = GDR("NoInvE")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -564,7 +564,7 @@ Public Class FrmBAE54
                     tNoInv = AccessDR("NoInvE")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -39,11 +39,11 @@ Public Class FrmBAE61
 
         ' Date bounds are inlined as literals in each engine's syntax: quoted for SQL Server and
         ' MySQL, #...# for Access. Everything after them goes through SParams.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -86,9 +86,9 @@ Public Class FrmBAE61
 
         ' Users without right 34 never see SP rows. SQL Server compares the column with the string
         ' 'False', the other engines with a boolean literal.
-        If Not Users_Check(34) And DatabaseType = 0 Then        'عرض الأرصدة خارج المخزن
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then        'عرض الأرصدة خارج المخزن
             SS &= " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
             SS &= " And [SP] = False"
         End If
 
@@ -99,7 +99,7 @@ Public Class FrmBAE61
 
         If Not Is_SP Then SS &= " And [G_NumCode] = 0"
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub Get_Fields()
@@ -304,7 +304,7 @@ Public Class FrmBAE61
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand(S1 & S2, GSQLConnection)
             Add_Params(GSQLCmd)
             GDR = GSQLCmd.ExecuteReader
@@ -315,7 +315,7 @@ Public Class FrmBAE61
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand(S1 & S2, AccessConnection)
             Add_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
@@ -326,7 +326,7 @@ Public Class FrmBAE61
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' Both parts are converted for MySQL before being joined.
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
@@ -356,7 +356,7 @@ Public Class FrmBAE61
         ' still apply to the WHERE inside S1. Access gets no alias on the derived table; SQL
         ' Server and MySQL need one.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -367,7 +367,7 @@ Public Class FrmBAE61
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -378,7 +378,7 @@ Public Class FrmBAE61
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

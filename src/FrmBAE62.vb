@@ -30,7 +30,7 @@ Public Class FrmBAE62
 
     Private Function Add_Param(ByVal Value As String) As String
         SParams.Add(Value)
-        If DatabaseType = 1 Then Return "?"
+        If DatabaseType = DBType.Access Then Return "?"
         Return "@P" & (SParams.Count - 1)
     End Function
     Private Sub Load_Params(ByVal Cmd As System.Data.Common.DbCommand)
@@ -52,13 +52,13 @@ Public Class FrmBAE62
         Dim II, I As Integer
         SParams.Clear()
         ' Dates go in as literals: quoted for SQL Server and MySQL, wrapped in # for Access.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & _
                 Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & _
                 Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & _
                 Format(TDate.Value, R_Date) & "'"
         End If
@@ -100,9 +100,9 @@ Public Class FrmBAE62
 
         ' Without permission 34, rows flagged SP are hidden; SQL Server compares the flag as the
         ' string 'False', the others as a boolean.
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DBType.SqlServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And DatabaseType <> 0 Then
+        ElseIf Not Users_Check(34) And DatabaseType <> DBType.SqlServer Then
             SS = SS & " And [SP] = False"
         End If
         If SGroup.Text <> "" Then
@@ -119,7 +119,7 @@ Public Class FrmBAE62
         End If
         ' While Is_SP is False, only rows with G_NumCode 0 are kept.
         If Not Is_SP Then SS = SS & " And [G_NumCode] = 0"
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -270,7 +270,7 @@ Public Class FrmBAE62
         End If
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(S1 & S2, GSQLConnection)
             Load_Params(GSQLCmd)
             GDR = GSQLCmd.ExecuteReader
@@ -282,7 +282,7 @@ Public Class FrmBAE62
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand(S1 & S2, AccessConnection)
             Load_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
@@ -292,7 +292,7 @@ Public Class FrmBAE62
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
             S2 = Replace_MySql(S2)
             MySQLCmd = New MySqlCommand(S1 & S2, MySQLConnection)
@@ -313,7 +313,7 @@ Public Class FrmBAE62
         SG_SolRet.Text = "Profit Value : 0"
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The same command is reused, so the parameters loaded above still match the
                 ' placeholders S1 carries. SQL Server and MySQL need the alias on the derived
                 ' table; Access does not.
@@ -326,7 +326,7 @@ Public Class FrmBAE62
                 SumIn3.Text = "Balance Value : " & Math.Round(GDR.Item("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR.Item("SSG_SolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -336,7 +336,7 @@ Public Class FrmBAE62
                 SumIn3.Text = "Balance Value : " & Math.Round(AccessDR.Item("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR.Item("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & S1 & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -13,7 +13,7 @@ Public Class FrmBAE64
         S = Replace(S, "'", "''")
         ' MySQL treats a backslash in a string literal as an escape, so it is doubled there as
         ' well as the quote.
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
     ''' <summary>
@@ -23,11 +23,11 @@ Public Class FrmBAE64
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I As Integer, J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' Every unchecked invoice type is excluded by its text, so item text must match the stored
@@ -57,9 +57,9 @@ Public Class FrmBAE64
             SS = SS & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
         ' SQL Server has no boolean literal, so SP is compared with the string 'False' there.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DBType.SqlServer Then
             SS = SS & " And Stock_F_G.SP = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DBType.SqlServer Then
             SS = SS & " And Stock_F_G.SP = False"
         End If
         If SGroup.Text <> "" Then SS = SS & " And Stock_F_G.SGroup = '" & SqlText(SGroup.Text) & "'"
@@ -69,7 +69,7 @@ Public Class FrmBAE64
         ' Any refresh run before Load sets Is_SP reads only rows with G_NumCode = 0.
         If Is_SP = False Then SS = SS & " And [G_NumCode] = 0"
         ' Must stay after the last appended clause so every part of SS passes through it.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Auto_Size()
         On Error Resume Next
@@ -169,7 +169,7 @@ Public Class FrmBAE64
         If Option2.Checked = True Then S1 = ", [Stock]"
         If Option3.Checked = True Then S1 = ", [Stock]" : S2 = ", Stock_F_G.Mensure, Stock_F_G.Color"
         If Users_Check(11) = True Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Type1 = ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END AS SType1"
                 Type2 = ", CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END AS SType2"
                 ' With Users_Check(11), quantity is split into two columns by whether the row's
@@ -180,7 +180,7 @@ Public Class FrmBAE64
                 ' SQL Server and Access cannot group by a select alias, so each CASE here repeats
                 ' its select expression word for word; change both together.
                 SGroupBy = " Group By NumCode, Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S4 & S2 & ", CASE WHEN Stock_A.Type1 = Stock_F_G.Type THEN Stock_A.Type1 ELSE '' END, CASE WHEN Stock_A.Type2 = Stock_F_G.Type THEN Stock_A.Type2 ELSE '' END, [NameE], [G_NumCode]"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Type1 = ", IIf(Stock_A.Type1 = Stock_F_G.Type, Stock_A.Type1, '') AS SType1"
                 Type2 = ", IIf(Stock_A.Type2 = Stock_F_G.Type, Stock_A.Type2, '') AS SType2"
                 QtyOut1 = ", Round(Sum(IIf(Stock_A.Type1 = Stock_F_G.Type And Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
@@ -190,16 +190,16 @@ Public Class FrmBAE64
         Else
             Type1 = ", Stock_A.Type1 AS SType1"
             Type2 = ", Stock_A.Type2 AS SType2"
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 QtyOut1 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.QtyOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN Stock_F_G.SerialOut ELSE 0 END), " & Users_Digits & ") AS SQtyOut2"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 QtyOut1 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.QtyOut, 0)), " & Users_Digits & ") AS SQtyOut1"
                 QtyOut2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, Stock_F_G.SerialOut, 0)), " & Users_Digits & ") AS SQtyOut2"
             End If
             SGroupBy = " Group By NumCode, Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S4 & S2 & ", Stock_A.Type1, Stock_A.Type2, [NameE], [G_NumCode]"
         End If
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
             If Users_Check(33) = True Then
                 ' Users_Check(33) decides whether SolM multiplies or divides the amounts. With
                 ' GG_Total 100 and SolM 2, value is 200 when multiplying and 50 when dividing.
@@ -213,7 +213,7 @@ Public Class FrmBAE64
                 SumIn2 = ", Round(Sum(CASE WHEN Stock_F_G.QtyIn = 0 THEN (GG_Total - G_SolRet) / Stock_F_G.SolM ELSE 0 END), " & Users_Digits & ") AS SSumIn2"
                 SolRet = ", Round(Sum(G_SolRet / Stock_F_G.SolM), " & Users_Digits & ") AS SSolRet"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If Users_Check(33) = True Then
                 SumOut = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, GG_Total * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumOut"
                 SumIn2 = ", Round(Sum(IIf(Stock_F_G.QtyIn = 0, (GG_Total - G_SolRet) * Stock_F_G.SolM, 0)), " & Users_Digits & ") AS SSumIn2"
@@ -228,7 +228,7 @@ Public Class FrmBAE64
         ' index, and the totals query and P10 reuse this text, so a column added or moved must be
         ' matched in all of them.
         STable = "NumCode , Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & ", [NameE], [G_NumCode]"
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", GSQLConnection)
             If Option1.Checked = True Then
                 GDR = GSQLCmd.ExecuteReader() : DT1.Load(GDR) : DG.DataSource = DT1
@@ -239,7 +239,7 @@ Public Class FrmBAE64
             End If
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", AccessConnection)
             If Option1.Checked = True Then
                 AccessDR = AccessCmd.ExecuteReader() : DT1.Load(AccessDR) : DG.DataSource = DT1
@@ -250,7 +250,7 @@ Public Class FrmBAE64
             End If
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' STable is overwritten with the converted text, so the totals query and P10 use that
             ' form afterwards.
             STable = Replace_MySql(STable) : SGroupBy = Replace_MySql(SGroupBy)
@@ -343,7 +343,7 @@ Public Class FrmBAE64
         SSolRet.Text = "Profit Value : 0"
         ' Runs only when rows came back; with none, the labels keep 0.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Totals are summed over the same grouped rows the grid shows, so they agree with
                 ' it. The derived table has no ORDER BY because SQL Server rejects one there.
                 GSQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
@@ -355,7 +355,7 @@ Public Class FrmBAE64
                 ' The second quantity is appended only when nonzero, e.g. "Sales Qty : 12 / 3".
                 If Math.Round(GDR("SSQtyOut2"), Users_Digits) <> 0 Then SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(GDR("SSQtyOut2"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Access takes the derived table without an alias.
                 AccessCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ")"
                 AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
@@ -365,7 +365,7 @@ Public Class FrmBAE64
                 SSolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSSolRet"), Users_Digits)
                 If Math.Round(AccessDR("SSQtyOut2"), Users_Digits) <> 0 Then SQtyOut.Text = SQtyOut.Text & " / " & Math.Round(AccessDR("SSQtyOut2"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SQtyOut1) AS SSQtyOut1, Sum(SQtyOut2) AS SSQtyOut2, Sum(SSumIn2) AS SSSumIn2, Sum(SSumOut) AS SSSumOut, Sum(SSolRet) AS SSSolRet From (SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
                 SQtyOut.Text = "Sales Qty : " & Math.Round(MyDR("SSQtyOut1"), Users_Digits)

@@ -33,11 +33,11 @@ Public Class FrmBAE7
         ' the others take quoted text. Between includes both FDate and TDate.
         On Error Resume Next
         '================================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SS = " Where [FDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SS = " Where [FDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SS = " Where [FDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         '===================================================================================================================
@@ -54,7 +54,7 @@ Public Class FrmBAE7
         '
         If Is_SP = False Then SS = SS & " And ACC_K.Number = 0"
         '
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DBType.MySQL Then SS = Replace_MySql(SS)
     End Sub
     '=======================================================================================
     Private Sub Get_Fields()
@@ -153,7 +153,7 @@ Public Class FrmBAE7
         DT.Clear()
         '=========================================================================================
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' TSFilter is appended straight after SWhere, so it must be empty or a clause that
             ' continues the Where. Column 0 of the result is ACC_K.Number.
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", GSQLConnection)
@@ -165,7 +165,7 @@ Public Class FrmBAE7
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -173,7 +173,7 @@ Public Class FrmBAE7
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_K.Number, " & STable & " FROM ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter & " Order By ACC_K.FDate, ACC_K.Code1", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -189,7 +189,7 @@ Public Class FrmBAE7
             ' The count comes from grid rows. AllowUserToAddRows is False, so there is no blank
             ' new row in it.
             Me.SQty.Text = "Visits Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Runs only when rows exist, because Sum over no rows gives NULL. The Else branch
                 ' writes 0 instead. There is no Order By, but the Where is the same as the grid's.
                 GSQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
@@ -198,13 +198,13 @@ Public Class FrmBAE7
                 ' Rounds to the user's digit count, e.g. 1234.5678 with 2 digits shows 1234.57.
                 Me.STotal.Text = "Total Amount : " & Math.Round(If(IsDBNull(GDR.Item("SAmount")), 0, GDR.Item("SAmount")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 Me.STotal.Text = "Total Amount : " & Math.Round(If(IsDBNull(AccessDR.Item("SAmount")), 0, AccessDR.Item("SAmount")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -289,19 +289,19 @@ Public Class FrmBAE7
                 Me.SQty.Text = "Visits Total : " & DG.Rows.Count
                 ' Reuses the command object from the last Flex_Ref. P03 is only enabled after a
                 ' refresh has filled the grid.
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     Me.STotal.Text = "Total Amount : " & Math.Round(GDR.Item("SAmount"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([Amount]) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     Me.STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("SAmount"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(Amount) AS SAmount From ((ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code) INNER JOIN ACC_K ON ACC_B.Name = ACC_K.UserName)" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -25,7 +25,7 @@ Partial Public Class FrmCNA1
 
         ' 0, 1 and 2 select the SQL Server, Access and MySQL command objects. Any other value
         ' leaves both lists empty.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader
             Do While GDR IsNot Nothing AndAlso Not GDR.IsClosed AndAlso GDR.Read
@@ -37,7 +37,7 @@ Partial Public Class FrmCNA1
             ' The reader is closed so the shared command and connection can be used for the next
             ' query.
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
             Do While AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed AndAlso AccessDR.Read
@@ -45,7 +45,7 @@ Partial Public Class FrmCNA1
                 Users_List.Items.Add(AccessDR.Item("UserName"))
             Loop
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
             Do While MyDR IsNot Nothing AndAlso Not MyDR.IsClosed AndAlso MyDR.Read

@@ -83,7 +83,7 @@ Partial Public Class FrmCNA1
         ' All three branches read the same three tables and columns. Only the command object and
         ' the name quoting differ: square brackets for the first two, none for MySQL. Any other
         ' DatabaseType value reads nothing and leaves the cleared fields empty.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' NumRec selects the configuration record, and only the first row returned is read.
             GSQLCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
@@ -162,7 +162,7 @@ Partial Public Class FrmCNA1
             Next I
 #End Region
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -231,7 +231,7 @@ Partial Public Class FrmCNA1
             Next I
 #End Region
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Constants Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

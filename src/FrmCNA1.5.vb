@@ -13,7 +13,7 @@ Partial Public Class FrmCNA1
     End Sub
     Private Sub CmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdEdit.Click
         On Error Resume Next
-        If DatabaseType <> 1 Then
+        If DatabaseType <> DBType.Access Then
             If FrmLServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then SDataBase.Text = UCase(FrmLServer.List1.Text)
         Else
             FrmMain.OpenFileDialog1.Filter = "Database Access Files (*.DAT) | *.DAT"

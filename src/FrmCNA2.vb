@@ -6,7 +6,7 @@ Public Class FrmCNA2
     Dim CheckList(169) As Boolean, ChkEmpList(100) As Boolean
     Private Sub Read_Users()
         Users_List.Items.Clear() : List_Id.Items.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader
             While GDR.Read
@@ -14,7 +14,7 @@ Public Class FrmCNA2
                 Users_List.Items.Add(GDR.Item("UserName"))
             End While
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read
@@ -22,7 +22,7 @@ Public Class FrmCNA2
                 Users_List.Items.Add(AccessDR.Item("UserName"))
             End While
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read
@@ -44,7 +44,7 @@ Public Class FrmCNA2
         End If
         If ChE Then
             For I = 0 To 39
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     SRec += "[Check" & Trim(Str(I)) & "] = '" & Users_Check(I) & "', "
                 Else
                     SRec += "[Check" & Trim(Str(I)) & "] = " & Users_Check(I) & ", "
@@ -53,7 +53,7 @@ Public Class FrmCNA2
             Call Data_UpDate("Constants", SRec & "[UserName] = '" & STitle & "'", " Where [Number] = " & NumRec)
         End If
         If OldPass.Text = PassW Then PassW = NewPass.Text
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SRec = ""
             For I = 1 To 168
                 SRec += "[U" & Trim(Str(I)) & "] = '" & CheckList(I) & "', "
@@ -95,9 +95,9 @@ Public Class FrmCNA2
                 Users_CheckL(I) = CheckList(I)
                 If (I = 7 Or I = 19 Or I = 26 Or I = 36 Or I = 46 Or I = 56 Or I = 66 Or I = 76 Or I = 86 Or I = 96 Or I = 106 Or I = 116 Or I = 126) And Users_CheckL(I) Then : SSP(S) = "" : S += 1
                 ElseIf (I = 7 Or I = 19 Or I = 26 Or I = 36 Or I = 46 Or I = 56 Or I = 66 Or I = 76 Or I = 86 Or I = 96 Or I = 106 Or I = 116 Or I = 126) And Not Users_CheckL(I) Then
-                    If DatabaseType = 0 Then : SSP(S) = " And [SP] = 'False'"
-                    ElseIf DatabaseType = 1 Then : SSP(S) = " And [SP] = False"
-                    ElseIf DatabaseType = 2 Then : SSP(S) = " And SP = False"
+                    If DatabaseType = DBType.SqlServer Then : SSP(S) = " And [SP] = 'False'"
+                    ElseIf DatabaseType = DBType.Access Then : SSP(S) = " And [SP] = False"
+                    ElseIf DatabaseType = DBType.MySQL Then : SSP(S) = " And SP = False"
                     End If : S += 1
                 End If
             Next
@@ -105,9 +105,9 @@ Public Class FrmCNA2
                 Users_EmpChk(N) = ChkEmpList(N)
                 If (N = 7 Or N = 17 Or N = 36) And Users_CheckL(N) Then : SSP(S) = "" : S += 1
                 ElseIf (N = 7 Or N = 17 Or N = 36) And Not Users_CheckL(N) Then
-                    If DatabaseType = 0 Then : SSP(S) = " And [SP] = 'False'"
-                    ElseIf DatabaseType = 1 Then : SSP(S) = " And [SP] = False"
-                    ElseIf DatabaseType = 2 Then : SSP(S) = " And SP = False"
+                    If DatabaseType = DBType.SqlServer Then : SSP(S) = " And [SP] = 'False'"
+                    ElseIf DatabaseType = DBType.Access Then : SSP(S) = " And [SP] = False"
+                    ElseIf DatabaseType = DBType.MySQL Then : SSP(S) = " And SP = False"
                     End If : S += 1
                 End If
             Next
@@ -954,7 +954,7 @@ Public Class FrmCNA2
 
     Private Sub Read_Card(ByVal Change As Boolean)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -977,7 +977,7 @@ Public Class FrmCNA2
                 ChkEmpList(I) = GDR.Item("U" & Trim(Str(I)))
             Next
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -1000,7 +1000,7 @@ Public Class FrmCNA2
                 ChkEmpList(I) = AccessDR.Item("U" & Trim(Str(I)))
             Next
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Users Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -14,7 +14,7 @@ Partial Public Class FrmCNE1
         Users_List.Items.Clear()
         List_Id.Items.Clear()
         ' 0 is SQL Server, 1 is Access and 2 is MySQL; any other value leaves both lists empty.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             Err.Clear()
             GDR = GSQLCmd.ExecuteReader
@@ -25,7 +25,7 @@ Partial Public Class FrmCNE1
             Loop
             ' The reader is closed so the shared command's connection can run its next query.
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             Err.Clear()
             AccessDR = AccessCmd.ExecuteReader
@@ -35,7 +35,7 @@ Partial Public Class FrmCNE1
                 Users_List.Items.Add(AccessDR("UserName"))
             Loop
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             Err.Clear()
             MyDR = MySQLCmd.ExecuteReader

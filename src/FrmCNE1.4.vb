@@ -85,7 +85,7 @@ Partial Public Class FrmCNE1
         ' query, so the flags below come from whatever Users_Check and Users_EmpChk already hold.
         ' All three branches read the same columns into the same controls and must be changed
         ' together.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
@@ -174,7 +174,7 @@ Partial Public Class FrmCNE1
             Next
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
@@ -250,7 +250,7 @@ Partial Public Class FrmCNE1
             Next
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             ' These are the same reads as the other branches, with unbracketed names for MySQL.
             MySQLCmd.CommandText = "SELECT * FROM Constants Where Number = " & NumRec

@@ -12,7 +12,7 @@ Partial Public Class FrmCNE1
     Private Sub CmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdEdit.Click
         On Error Resume Next
         Select Case DatabaseType
-            Case Is <> 1
+            Case Is <> DBType.Access
                 If FrmLServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     SDataBase.Text = UCase(FrmLServer.List1.Text)
                 End If

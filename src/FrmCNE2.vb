@@ -7,19 +7,19 @@ Public Class FrmCNE2
     Dim List_Id As New ListBox, CheckList(169) As Boolean, ChkEmpList(100) As Boolean
     Private Sub Read_Users()
         Users_List.Items.Clear() : List_Id.Items.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader
             While GDR.Read
                 List_Id.Items.Add(GDR("Number")) : Users_List.Items.Add(GDR("UserName"))
             End While : GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read
                 List_Id.Items.Add(AccessDR("Number")) : Users_List.Items.Add(AccessDR("UserName"))
             End While : AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read
@@ -38,7 +38,7 @@ Public Class FrmCNE2
         End If
         If Add_Record = True Then
             For i = 0 To 39
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Up += "[Check" & Trim(Str(i)) & "] = '" & Users_Check(i) & "', "
                 Else
                     Up += "[Check" & Trim(Str(i)) & "] = " & Users_Check(i) & ", "
@@ -46,7 +46,7 @@ Public Class FrmCNE2
             Next : Data_UpDate("Constants", Up & "[UserName] = '" & STitle & "'", " Where [Number] = " & NumRec)
         End If
         If OldPass.Text = PassW Then PassW = NewPass.Text
-        If DatabaseType = 0 Then : Up = ""
+        If DatabaseType = DBType.SqlServer Then : Up = ""
             For i = 1 To 168
                 Up += "[U" & Trim(Str(i)) & "] = '" & CheckList(i) & "', "
             Next : Data_UpDate("Users", "[UserName] = '" & UserName.Text.Replace("'", "''") & "', " & _
@@ -87,9 +87,9 @@ Public Class FrmCNE2
                     SSP(C) = ""
                     C += 1
                 ElseIf (i = 7 Or i = 19 Or i = 26 Or i = 36 Or i = 46 Or i = 56 Or i = 66 Or i = 76 Or i = 86 Or i = 96 Or i = 106 Or i = 116 Or i = 126) And Users_CheckL(i) = False Then
-                    If DatabaseType = 0 Then SSP(C) = " And [SP] = 'False'" : GoTo 2226
-                    If DatabaseType = 1 Then SSP(C) = " And [SP] = False" : GoTo 2226
-                    If DatabaseType = 2 Then SSP(C) = " And SP = False"
+                    If DatabaseType = DBType.SqlServer Then SSP(C) = " And [SP] = 'False'" : GoTo 2226
+                    If DatabaseType = DBType.Access Then SSP(C) = " And [SP] = False" : GoTo 2226
+                    If DatabaseType = DBType.MySQL Then SSP(C) = " And SP = False"
 2226:               C += 1
                 End If
             Next : For i = 1 To 100
@@ -98,9 +98,9 @@ Public Class FrmCNE2
                     SSP(C) = ""
                     C += 1
                 ElseIf (i = 7 Or i = 17 Or i = 36) And Users_CheckL(i) = False Then
-                    If DatabaseType = 0 Then SSP(C) = " And [SP] = 'False'" : GoTo 2228
-                    If DatabaseType = 1 Then SSP(C) = " And [SP] = False" : GoTo 2228
-                    If DatabaseType = 2 Then SSP(C) = " And SP = False"
+                    If DatabaseType = DBType.SqlServer Then SSP(C) = " And [SP] = 'False'" : GoTo 2228
+                    If DatabaseType = DBType.Access Then SSP(C) = " And [SP] = False" : GoTo 2228
+                    If DatabaseType = DBType.MySQL Then SSP(C) = " And SP = False"
 2228:               C += 1
                 End If
             Next
@@ -862,7 +862,7 @@ Public Class FrmCNE2
     End Sub
     Private Sub Read_Card(ByVal Change As Boolean)
         On Error Resume Next
-        If DatabaseType = 0 Then '0
+        If DatabaseType = DBType.SqlServer Then '0
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If Change = True Then
@@ -875,7 +875,7 @@ Public Class FrmCNE2
             For i = 1 To 100
                 ChkEmpList(i) = GDR("U" & Trim(Str(i)))
             Next : GDR.Close()
-        ElseIf DatabaseType = 1 Then '1
+        ElseIf DatabaseType = DBType.Access Then '1
             AccessCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If Change = True Then
@@ -889,7 +889,7 @@ Public Class FrmCNE2
             For i = 1 To 100
                 ChkEmpList(i) = AccessDR("U" & Trim(Str(i)))
             Next : AccessDR.Close()
-        ElseIf DatabaseType = 2 Then '2
+        ElseIf DatabaseType = DBType.MySQL Then '2
             MySQLCmd.CommandText = "SELECT * FROM Users Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Change = True Then

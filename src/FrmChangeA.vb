@@ -80,25 +80,25 @@ Public Class FrmChangeA
 
         List2.Items.Clear()
         If Field_List.Text = "[Money]" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                 Do While GDR.Read : List2.Items.Add(GDR.Item("Money")) : Loop : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                 Do While AccessDR.Read : List2.Items.Add(AccessDR.Item("Money")) : Loop : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                 Do While MyDR.Read : List2.Items.Add(MyDR.Item("Money")) : Loop : MyDR.Close()
             End If : Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = List2.Items(0).ToString
 
         ElseIf Field_List.Text = "[SGroup]" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_W]" : GDR = GSQLCmd.ExecuteReader
                 Do While GDR.Read : List2.Items.Add(GDR.Item("Name")) : Loop : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_W]" : AccessDR = AccessCmd.ExecuteReader
                 Do While AccessDR.Read : List2.Items.Add(AccessDR.Item("Name")) : Loop : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_W" : MyDR = MySQLCmd.ExecuteReader
                 Do While MyDR.Read : List2.Items.Add(MyDR.Item("Name")) : Loop : MyDR.Close()
             End If : Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = List2.Items(0).ToString
@@ -224,7 +224,7 @@ Public Class FrmChangeA
         If Types_List.Items(List1.SelectedIndex) = "S" And List2.Visible = False Then ComboBox1.Items.Add("= قيمة + الحقل")
         ' MySQL reads & as bitwise AND, not string concatenation. On MySQL, text fields are
         ' therefore offered only the fixed-value formula.
-        If DatabaseType = 2 And Types_List.Items(List1.SelectedIndex) = "S" Then
+        If DatabaseType = DBType.MySQL And Types_List.Items(List1.SelectedIndex) = "S" Then
             ComboBox1.Items.Clear() : _
             ComboBox1.Items.Add("= قيمة ثابتة")
         End If
@@ -270,13 +270,13 @@ Public Class FrmChangeA
     ''' literals between # signs, and the other two databases take them between quotes.
     ''' </summary>
     Private Sub Date1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Date1.ValueChanged
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "dd/MM/yyyy") & "'"
             SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             Label5.Text = List1.Text & " = #" & Format(Date1.Value, "dd/MM/yyyy") & "#"
             SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'"
             SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
         End If
@@ -348,13 +348,13 @@ Public Class FrmChangeA
                 If List2.Visible = True Then
                     Label5.Text = List1.Text & " = '" & List2.Text & "'"
                     SSet = Field_List.Text & " = '" & Replace(List2.Text, "'", "''") & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 0 Then
+                ElseIf Date1.Visible = True And DatabaseType = DBType.SqlServer Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy/MM/dd") & "'"
                     SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 1 Then
+                ElseIf Date1.Visible = True And DatabaseType = DBType.Access Then
                     Label5.Text = List1.Text & " = #" & Format(Date1.Value, "yyyy/MM/dd") & "#"
                     SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-                ElseIf Date1.Visible = True And DatabaseType = 2 Then
+                ElseIf Date1.Visible = True And DatabaseType = DBType.MySQL Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'"
                     SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
                 ElseIf Text1.Visible = True Then
@@ -427,15 +427,15 @@ Public Class FrmChangeA
                     Data_UpDate("Stock_A", "[NoPecE] = '" & To_English(List2.Text) & "', GNum = 0", SFilter)
                 Case "[Money]"
                     Dim RMoney As String = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(List2.Text, "'", "''") & "'"
                         ' If no ACC_Y row matches, Read returns False and reading Item fails,
                         ' which stops the change before RMoney is written.
                         GDR = GSQLCmd.ExecuteReader() : GDR.Read() : RMoney = GDR.Item("RMoney") : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(List2.Text, "'", "''") & "'"
                         AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read() : RMoney = AccessDR.Item("RMoney") : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Money = '" & Replace(List2.Text, "'", "''") & "'"
                         MyDR = MySQLCmd.ExecuteReader() : MyDR.Read() : RMoney = MyDR.Item("RMoney") : MyDR.Close()
                     End If

@@ -18,7 +18,7 @@ Public Class FrmChangeE
     ''' </summary>
     Private Function SqlText(ByVal value As String) As String
         Dim s As String = value
-        If DatabaseType = 2 Then s = s.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then s = s.Replace("\", "\\")
         Return s.Replace("'", "''")
     End Function
 
@@ -99,21 +99,21 @@ Public Class FrmChangeE
         On Error Resume Next
         List2.Items.Clear()
         If Field_List.Text = "[Money]" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                 GDR = GSQLCmd.ExecuteReader
                 Do While GDR.Read
                     List2.Items.Add(GDR("Money"))
                 Loop
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                 AccessDR = AccessCmd.ExecuteReader
                 Do While AccessDR.Read
                     List2.Items.Add(AccessDR("Money"))
                 Loop
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                 MyDR = MySQLCmd.ExecuteReader
                 Do While MyDR.Read
@@ -132,21 +132,21 @@ Public Class FrmChangeE
         End If
 
         If Field_List.Text = "[SGroup]" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                 GDR = GSQLCmd.ExecuteReader
                 Do While GDR.Read
                     List2.Items.Add(GDR("Name"))
                 Loop
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                 AccessDR = AccessCmd.ExecuteReader
                 Do While AccessDR.Read
                     List2.Items.Add(AccessDR("Name"))
                 Loop
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                 MyDR = MySQLCmd.ExecuteReader
                 Do While MyDR.Read
@@ -293,7 +293,7 @@ Public Class FrmChangeE
         If Types_List.Items(List1.SelectedIndex) = "S" And Not List2.Visible Then ComboBox1.Items.Add("= Value + Field")
         ' The joins built below use &, which MySQL reads as bitwise AND rather than string
         ' concatenation, so text fields on MySQL get only "= Fixed Value".
-        If DatabaseType = 2 And Types_List.Items(List1.SelectedIndex) = "S" Then
+        If DatabaseType = DBType.MySQL And Types_List.Items(List1.SelectedIndex) = "S" Then
             ComboBox1.Items.Clear()
             ComboBox1.Items.Add("= Fixed Value")
         End If
@@ -328,13 +328,13 @@ Public Class FrmChangeE
     ''' literals and the other databases use quotes.
     ''' </summary>
     Private Sub Date1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Date1.ValueChanged
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "dd/MM/yyyy") & "'"
             SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             Label5.Text = List1.Text & " = #" & Format(Date1.Value, "dd/MM/yyyy") & "#"
             SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'"
             SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
         End If
@@ -396,13 +396,13 @@ Public Class FrmChangeE
                 If List2.Visible = True Then
                     Label5.Text = List1.Text & " = '" & List2.Text & "'"
                     SSet = Field_List.Text & " = '" & SqlText(List2.Text) & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 0 Then
+                ElseIf Date1.Visible = True And DatabaseType = DBType.SqlServer Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "dd/MM/yyyy") & "'"
                     SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 1 Then
+                ElseIf Date1.Visible = True And DatabaseType = DBType.Access Then
                     Label5.Text = List1.Text & " = #" & Format(Date1.Value, "dd/MM/yyyy") & "#"
                     SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-                ElseIf Date1.Visible = True And DatabaseType = 2 Then
+                ElseIf Date1.Visible = True And DatabaseType = DBType.MySQL Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'"
                     SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
                 ElseIf Text1.Visible = True Then
@@ -465,7 +465,7 @@ Public Class FrmChangeE
                     Data_UpDate("Stock_A", "[NoPec] = '" & To_Arabic(List2.Text) & "', GNum = 0", SFilter)
                 Case "[Money]"
                     Dim SC As String = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = @Money"
                         ' The command object is shared with other code, so parameters are cleared
                         ' before use and again after, leaving no stale @Money behind.
@@ -476,7 +476,7 @@ Public Class FrmChangeE
                         SC = GDR("RMoney")
                         GDR.Close()
                         GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         ' OleDb placeholders are positional, so the "@Money" name is ignored and
                         ' only the order of added parameters counts.
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = ?"
@@ -487,7 +487,7 @@ Public Class FrmChangeE
                         SC = AccessDR("RMoney")
                         AccessDR.Close()
                         AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Money = @Money"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Money", List2.Text)
@@ -510,13 +510,13 @@ Public Class FrmChangeE
         Exit Sub
 UpdateFailed:
         MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If

@@ -25,33 +25,33 @@ Public Class FrmCollA
         On Error GoTo CollectFail
         Collecting = False
         Dim WPlus As String = " Where [CodeInv] = " & CodeInv & " And [Number] <> " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Money] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("Money").ToString) & "' And [SolM] = " & DS.Tables("Stock_F").Rows(i).Item("SolM").ToString & " And [Code] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("Code").ToString) & "' And [CCode] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("CCode").ToString) & "' And [TPay] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("TPay").ToString) & "' And [SalesMan] = '" & SqlText(DS.Tables("Stock_F").Rows(i).Item("SalesMan").ToString) & "' And [PayE] ='" & SqlText(DS.Tables("Stock_F").Rows(i).Item("PayE").ToString) & "'"
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F]" & WPlus & " And [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i).Item("Date").ToString), R_Date) & "' And [SP] = '" & CBool(DS.Tables("Stock_F").Rows(i).Item("SP").ToString) & "' And [Send] = '" & CBool(DS.Tables("Stock_F").Rows(i).Item("Send").ToString) & "' Order By [Date], [NumB]", GSQLConnection)
             Adapt.Fill(DS1, "Stock_F")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F]" & WPlus & " And [Date] = #" & Format(CDate(DS.Tables("Stock_F").Rows(i).Item("Date").ToString), R_Date) & "# And [SP] = " & CBool(DS.Tables("Stock_F").Rows(i).Item("SP").ToString) & " And [Send] = " & CBool(DS.Tables("Stock_F").Rows(i).Item("Send").ToString) & " Order By [Date], [NumB]", AccessConnection)
             AAdapt.Fill(DS1, "Stock_F")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F" & Replace_MySql(WPlus) & " And Date = '" & Format(CDate(DS.Tables("Stock_F").Rows(i).Item("Date").ToString), R_Date) & "' And SP = " & CBool(DS.Tables("Stock_F").Rows(i).Item("SP").ToString) & " And Send = " & CBool(DS.Tables("Stock_F").Rows(i).Item("Send").ToString) & " Order By Date, NumB", MySQLConnection)
             MAdapt.Fill(DS1, "Stock_F")
         End If
         Dim I1, J1, K1 As Integer
         For I1 = 0 To DS1.Tables("Stock_F").Rows.Count - 1
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("Number").ToString & " Order By [Num]", GSQLConnection)
                 Adapt.Fill(DS1, "Stock_G")
                 Adapt = New SqlDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("NumRec").ToString, GSQLConnection)
                 Adapt.Fill(DS1, "ACC_D")
                 Adapt = New SqlDataAdapter("SELECT * FROM [ACC_E] Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("NumRec").ToString & " Order By [Num]", GSQLConnection)
                 Adapt.Fill(DS1, "ACC_E")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("Number").ToString & " Order By [Num]", AccessConnection)
                 AAdapt.Fill(DS1, "Stock_G")
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("NumRec").ToString, AccessConnection)
                 AAdapt.Fill(DS1, "ACC_D")
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_E] Where [Number] = " & DS1.Tables("Stock_F").Rows(I1).Item("NumRec").ToString & " Order By [Num]", AccessConnection)
                 AAdapt.Fill(DS1, "ACC_E")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & DS1.Tables("Stock_F").Rows(I1).Item("Number").ToString & " Order By Num", MySQLConnection)
                 MAdapt.Fill(DS1, "Stock_G")
                 MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_D Where Number = " & DS1.Tables("Stock_F").Rows(I1).Item("NumRec").ToString, MySQLConnection)
@@ -66,15 +66,15 @@ Public Class FrmCollA
                 Else
                     WCodeStock_G = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("Number").ToString & " And [Stock] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Stock").ToString) & "' And [Code] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Code").ToString) & "' And [BarCode] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("BarCode").ToString) & "' And [Mensure] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Mensure").ToString) & "' And [Color] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Color").ToString) & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("Type").ToString) & "' And [TypeE] = '" & SqlText(DS1.Tables("Stock_G").Rows(J1).Item("TypeE").ToString) & "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(J1).Item("UPrice").ToString
                 End If
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     WCodeStock_G &= " And Gather = '" & CBool(DS1.Tables("Stock_G").Rows(J1).Item("Gather").ToString) & "'"
                     Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G]" & WCodeStock_G, GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     WCodeStock_G &= " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(J1).Item("Gather").ToString)
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G]" & WCodeStock_G, AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     WCodeStock_G = Replace_MySql(WCodeStock_G) & " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(J1).Item("Gather").ToString)
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G" & WCodeStock_G, MySQLConnection)
                     MAdapt.Fill(DS, "Stock_G")
@@ -104,13 +104,13 @@ Public Class FrmCollA
             '****************************** **************************************************
             For K1 = 0 To DS1.Tables("ACC_E").Rows.Count - 1
                 Dim WCodeExp_E As String = " Where [Number] = " & DS.Tables("Stock_F").Rows(i).Item("NumRec").ToString & " And [Code] = '" & SqlText(DS1.Tables("ACC_E").Rows(K1).Item("Code").ToString) & "' And [Num] = " & DS1.Tables("ACC_E").Rows(K1).Item("Num").ToString
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_E]" & WCodeExp_E, GSQLConnection)
                     Adapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_E]" & WCodeExp_E, AccessConnection)
                     AAdapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     WCodeExp_E = Replace_MySql(WCodeExp_E)
                     MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_E" & WCodeExp_E, MySQLConnection)
                     MAdapt.Fill(DS, "ACC_E")
@@ -169,15 +169,15 @@ CollectFail:
             Open_Net()
             CmdOk.Enabled = False
             CmdCancel.Enabled = False
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Data_UpDate("Stock_F", "[CPay] = 0", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv)
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", GSQLConnection)
                 Adapt.Fill(DS, "Stock_F")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Data_UpDate("Stock_F", "[CPay] = 0", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv)
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", AccessConnection)
                 AAdapt.Fill(DS, "Stock_F")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 Data_UpDate("Stock_F", "[CPay] = 0", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv)
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where Date >= '" & Format(F_Date, R_Date) & "' And Date <= '" & Format(T_Date, R_Date) & "' And CodeInv = " & CodeInv & " Order By Date, NumB", MySQLConnection)
                 MAdapt.Fill(DS, "Stock_F")
@@ -187,17 +187,17 @@ CollectFail:
             Bar1.Maximum = X
             U = 0
             Do Until U > X - 1
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(U).Item("NumRec").ToString, GSQLConnection)
                     Adapt.Fill(DS, "ACC_D")
                     Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS.Tables("Stock_F").Rows(U).Item("Number").ToString, GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(U).Item("NumRec").ToString, AccessConnection)
                     AAdapt.Fill(DS, "ACC_D")
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS.Tables("Stock_F").Rows(U).Item("Number").ToString, AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_D Where Number = " & DS.Tables("Stock_F").Rows(U).Item("NumRec").ToString, MySQLConnection)
                     MAdapt.Fill(DS, "ACC_D")
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & DS.Tables("Stock_F").Rows(U).Item("Number").ToString, MySQLConnection)
@@ -226,15 +226,15 @@ CollectFail:
                 If Collecting(U) Then
                     Data_UpDate("ACC_D", "[Maden] = " & D_Maden & ", [Daen] = " & D_Daen, " Where [Number] = " & DS.Tables("Stock_F").Rows(U).Item("NumRec").ToString)
                     Data_UpDate("Stock_F", "[Total] = " & F_Total & ", [SolNet] = " & F_SolNet & ", [SolH] = " & F_SolH & ", [SolOther] = " & F_SolOther & ", [SolD] = " & F_SolD & ", [SolPay] = " & F_SolPay & ", [SolRet] = " & F_SolRet & ", [MVAT] = " & F_MVAT & ", [PayTime] = " & F_PayTime & ", [CPay] = 1, [Payment] = " & F_Payment, " Where [Number] = " & DS.Tables("Stock_F").Rows(U).Item("Number").ToString)
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", GSQLConnection)
                         DS.Clear()
                         Adapt.Fill(DS, "Stock_F")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", AccessConnection)
                         DS.Clear()
                         AAdapt.Fill(DS, "Stock_F")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where Date >= '" & Format(F_Date, R_Date) & "' And Date <= '" & Format(T_Date, R_Date) & "' And CodeInv = " & CodeInv & " Order By Date, NumB", MySQLConnection)
                         DS.Clear()
                         MAdapt.Fill(DS, "Stock_F")
@@ -260,7 +260,7 @@ CollectFail:
     End Sub
 
     Private Function SqlText(ByVal s As String) As String
-        If DatabaseType = 2 Then s = s.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then s = s.Replace("\", "\\")
         Return s.Replace("'", "''")
     End Function
 

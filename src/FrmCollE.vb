@@ -30,7 +30,7 @@ Public Class FrmCollE
     ''' </summary>
     Private Function SqlText(ByVal value As String) As String
         Dim s As String = value
-        If DatabaseType = 2 Then s = s.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then s = s.Replace("\", "\\")
         Return s.Replace("'", "''")
     End Function
 
@@ -55,21 +55,21 @@ Public Class FrmCollE
             "' And [SalesMan] = '" & SqlText(DS.Tables("Stock_F").Rows(i)("SalesMan").ToString) & _
             "' And [PayE] ='" & SqlText(DS.Tables("Stock_F").Rows(i)("PayE").ToString) & "'"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F]" & t3 & _
                 " And [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
                 "' And [SP] = '" & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & _
                 "' And [Send] = '" & CBool(DS.Tables("Stock_F").Rows(i)("Send").ToString) & _
                 "' Order By [Date], [NumB]", GSQLConnection)
             Adapt.Fill(DS1, "Stock_F")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F]" & t3 & _
                 " And [Date] = #" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
                 "# And [SP] = " & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & " And [Send] = " & _
                 CBool(DS.Tables("Stock_F").Rows(i)("Send").ToString) & _
                 " Order By [Date], [NumB]", AccessConnection)
             AAdapt.Fill(DS1, "Stock_F")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F" & Replace_MySql(t3) & _
                 " And Date = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
                 "' And SP = " & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & " And Send = " & _
@@ -81,7 +81,7 @@ Public Class FrmCollE
         ' Each row here is one invoice to be folded into invoice i.
         For gg1 = 0 To DS1.Tables("Stock_F").Rows.Count - 1
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & _
                     DS1.Tables("Stock_F").Rows(gg1)("Number").ToString & _
                     " Order By [Num]", GSQLConnection)
@@ -96,7 +96,7 @@ Public Class FrmCollE
                     " Order By [Num]", GSQLConnection)
                 Adapt.Fill(DS1, "ACC_E")
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & _
                     DS1.Tables("Stock_F").Rows(gg1)("Number").ToString & _
                     " Order By [Num]", AccessConnection)
@@ -111,7 +111,7 @@ Public Class FrmCollE
                     " Order By [Num]", AccessConnection)
                 AAdapt.Fill(DS1, "ACC_E")
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & _
                     DS1.Tables("Stock_F").Rows(gg1)("Number").ToString & _
                     " Order By Num", MySQLConnection)
@@ -160,19 +160,19 @@ Public Class FrmCollE
                 End If
                 ' Gather is compared per database for the same literal-syntax reason as Date, SP
                 ' and Send above.
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     t3 = t3 & " And Gather = '" & CBool(DS1.Tables("Stock_G").Rows(t)("Gather").ToString) & "'"
 
                     Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G]" & t3, GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     t3 = t3 & " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(t)("Gather").ToString)
 
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G]" & t3, AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     t3 = Replace_MySql(t3) & " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(t)("Gather").ToString)
 
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G" & t3, MySQLConnection)
@@ -228,13 +228,13 @@ Public Class FrmCollE
                 t3 = " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString & _
                     " And [Code] = '" & SqlText(DS1.Tables("ACC_E").Rows(t)("Code").ToString) & _
                     "' And [Num] = " & DS1.Tables("ACC_E").Rows(t)("Num").ToString
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_E]" & t3, GSQLConnection)
                     Adapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_E]" & t3, AccessConnection)
                     AAdapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     t3 = Replace_MySql(t3)
                     MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_E" & t3, MySQLConnection)
                     MAdapt.Fill(DS, "ACC_E")
@@ -312,18 +312,18 @@ CollectFail:
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
             CmdOk.Enabled = False : CmdCancel.Enabled = False
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Resetting CPay to 0 marks every invoice in range as not yet visited. The first
                 ' visit sets PayTime = 1 and CPay = 1, so after a reload a kept invoice keeps its
                 ' count instead of restarting at 1.
                 Data_UpDate("Stock_F", "[CPay] = 0", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv)
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", GSQLConnection)
                 Adapt.Fill(DS, "Stock_F")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Data_UpDate("Stock_F", "[CPay] = 0", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv)
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", AccessConnection)
                 AAdapt.Fill(DS, "Stock_F")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 Data_UpDate("Stock_F", "[CPay] = 0", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv)
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where Date >= '" & Format(F_Date, R_Date) & "' And Date <= '" & Format(T_Date, R_Date) & "' And CodeInv = " & CodeInv & " Order By Date, NumB", MySQLConnection)
                 MAdapt.Fill(DS, "Stock_F")
@@ -336,17 +336,17 @@ CollectFail:
             ' A Do loop is used because t1 and t2 are reset after every merge. The loop ends only
             ' after a pass in which no invoice merges.
             Do Until t1 > t2 - 1
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(t1)("NumRec").ToString, GSQLConnection)
                     Adapt.Fill(DS, "ACC_D")
                     Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS.Tables("Stock_F").Rows(t1)("Number").ToString, GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(t1)("NumRec").ToString, AccessConnection)
                     AAdapt.Fill(DS, "ACC_D")
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS.Tables("Stock_F").Rows(t1)("Number").ToString, AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_D Where Number = " & DS.Tables("Stock_F").Rows(t1)("NumRec").ToString, MySQLConnection)
                     MAdapt.Fill(DS, "ACC_D")
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & DS.Tables("Stock_F").Rows(t1)("Number").ToString, MySQLConnection)
@@ -389,17 +389,17 @@ CollectFail:
                         F_SolH & ", [SolOther] = " & F_SolOther & ", [SolD] = " & F_SolD & ", [SolPay] = " & F_SolPay & ", [SolRet] = " & F_SolRet & _
                         ", [MVAT] = " & F_MVAT & ", [PayTime] = " & F_PayTime & ", [CPay] = 1, [Payment] = " & F_Payment, _
                         " Where [Number] = " & DS.Tables("Stock_F").Rows(t1)("Number").ToString)
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", GSQLConnection)
                         ' DS.Clear is required because Fill appends. The reload drops the deleted
                         ' invoices, and t1 = 0 restarts the scan from the first invoice.
                         DS.Clear()
                         Adapt.Fill(DS, "Stock_F")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", AccessConnection)
                         DS.Clear()
                         AAdapt.Fill(DS, "Stock_F")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where Date >= '" & Format(F_Date, R_Date) & "' And Date <= '" & Format(T_Date, R_Date) & "' And CodeInv = " & CodeInv & " Order By Date, NumB", MySQLConnection)
                         DS.Clear()
                         MAdapt.Fill(DS, "Stock_F")

@@ -47,15 +47,15 @@ Partial Public Class FrmExpA1
             End If
             ' The unprefixed connection is opened on the file or catalog picked on this form,
             ' using the chosen type.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLConnection.ConnectionString = tSrvrConnectionString & "Initial Catalog=" & FileName.Text & ";"
                 GSQLConnection.Open()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & FileName.Text & ";")
                     AccessConnection.Open()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & FileName.Text & ";"
                         MySQLConnection.Open()
                     End If
@@ -410,15 +410,15 @@ Partial Public Class FrmExpA1
             tGSQLConnection.Close()
             tAccessConnection.Close()
             tMySQLConnection.Close()
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
                 GSQLConnection.Open()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
                     AccessConnection.Open()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                         MySQLConnection.Open()
                     End If
@@ -445,7 +445,7 @@ Partial Public Class FrmExpA1
     ''' becomes O''Neil.
     ''' </summary>
     Private Function SqlText(ByVal value As String) As String
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             Return Global.MySql.Data.MySqlClient.MySqlHelper.EscapeString(value)
         End If
         Return value.Replace("'", "''")

@@ -34,11 +34,11 @@ Partial Public Class FrmExpE1
                 tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";" : tMySQLConnection.Open()
             End If
             '---------------------------------------------------------------------------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLConnection.ConnectionString = tSrvrConnectionString & "Initial Catalog=" & FileName.Text & ";" : GSQLConnection.Open()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=MyPassowrd;Data Source=" & FileName.Text & ";") : AccessConnection.Open()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & FileName.Text & ";" : MySQLConnection.Open()
             End If
             '---------------------------------------------------------------------------------------
@@ -379,11 +379,11 @@ Partial Public Class FrmExpE1
             GSQLConnection.Close() : AccessConnection.Close() : MySQLConnection.Close()
             tGSQLConnection.Close() : tAccessConnection.Close() : tMySQLConnection.Close()
             '---------------------------------------------------------------------------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";" : GSQLConnection.Open()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=MyPassowrd;Data Source=" & DataName & ";") : AccessConnection.Open()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";" : MySQLConnection.Open()
             End If
             '---------------------------------------------------------------------------------------

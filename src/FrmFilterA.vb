@@ -38,7 +38,7 @@ Public Class FrmFilterA
                     ' saved choice. With no match, nothing is selected.
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' Every row of ACC_Y adds one item in reader order, with no
                         ' de-duplication. With repeated values, List2.Text picks the first equal
                         ' item.
@@ -50,14 +50,14 @@ Public Class FrmFilterA
                         ' The reader is closed before leaving so the shared command is free for
                         ' the next ExecuteReader.
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         ' The MySQL branch names the table without brackets, since MySQL does not
                         ' accept [ ] quoting.
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
@@ -125,21 +125,21 @@ Public Class FrmFilterA
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -161,7 +161,7 @@ Public Class FrmFilterA
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "KindR" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' KindR takes its choices from the Ras column of ACC_Z.
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         GDR = GSQLCmd.ExecuteReader
@@ -169,14 +169,14 @@ Public Class FrmFilterA
                             List2.Items.Add(GDR.Item("Ras"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Ras"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Z"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -245,21 +245,21 @@ Public Class FrmFilterA
             ' Reports 3 and 35 share one set of editors.
             Case 3, 35
                 If Field_List.Text = "SGroup" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -272,21 +272,21 @@ Public Class FrmFilterA
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -351,21 +351,21 @@ Public Class FrmFilterA
             ' extra item for 38 and 39.
             Case 6, 7, 8, 10, 11, 38, 39
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -453,21 +453,21 @@ Public Class FrmFilterA
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -499,21 +499,21 @@ Public Class FrmFilterA
                 End If
             Case 13, 14
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -558,21 +558,21 @@ Public Class FrmFilterA
                 End If
             Case 16
                 If Field_List.Text = "SGroup" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -585,21 +585,21 @@ Public Class FrmFilterA
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Stock" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -612,21 +612,21 @@ Public Class FrmFilterA
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -675,21 +675,21 @@ Public Class FrmFilterA
                 End If
             Case 44
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -765,21 +765,21 @@ Public Class FrmFilterA
                 End If
             Case 22
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -862,21 +862,21 @@ Public Class FrmFilterA
                 End If
             Case 24
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -924,21 +924,21 @@ Public Class FrmFilterA
             ' method.
             Case 26, 27, 28, 29, 30, 31
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -1007,21 +1007,21 @@ Public Class FrmFilterA
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "ACC_B.Addr1" Then
                     ' ACC_B.Addr1 draws its choices from the Name column of Stock_V.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While GDR.Read
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While AccessDR.Read
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While MyDR.Read = True
@@ -1088,7 +1088,7 @@ Public Class FrmFilterA
         Types_List.Items.Clear()
         Value_List.Items.Clear()
         Equality_List.Items.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Rows come ordered by Serial_Number so that List1 and the hidden lists share one
             ' order.
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
@@ -1113,7 +1113,7 @@ Public Class FrmFilterA
                 Equality_List.Items.Add("يساوي =")
             Loop
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
             Do While AccessDR.Read
@@ -1132,7 +1132,7 @@ Public Class FrmFilterA
                 Equality_List.Items.Add("يساوي =")
             Loop
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' MySQL does not accept [ ] quoting, so this query names the table and columns bare.
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
@@ -1233,11 +1233,11 @@ Public Class FrmFilterA
                 ElseIf (T_NumRec = 6 Or T_NumRec = 7 Or T_NumRec = 8 Or T_NumRec = 10 Or T_NumRec = 11 Or T_NumRec = 22 Or T_NumRec = 39 Or T_NumRec = 38) And Field_List.Items(i) = "DueDate" Then
                     ' DueDate is [Date] plus [PayTime] days, written in each engine's own date-add
                     ' syntax. A PayTime of 30 gives the date 30 days after [Date].
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         SFilter = SFilter & "And DateAdd(Day, [PayTime], [Date])"
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         SFilter = SFilter & "And DateAdd('d', [PayTime], [Date])"
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         SFilter = SFilter & "And Date_Add([Date], INTERVAL + [PayTime] DAY)"
                     End If
                 ElseIf T_NumRec = 24 And Field_List.Items(i) = "Credit" Then
@@ -1267,31 +1267,31 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum([G_SolRet] / [SolM])"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SQtyIn" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DBType.Access And Field_List.Items(i) = "SQtyIn" Then
                     ' DatabaseType 1 (Access) has no CASE, so these branches use IIf. The CASE
                     ' WHEN branches further down must stay logically equal to them.
                     SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [QtyIn], 0))"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SQtyOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DBType.Access And Field_List.Items(i) = "SQtyOut" Then
                     SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0))"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SFQty" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DBType.Access And Field_List.Items(i) = "SFQty" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumIn1" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DBType.Access And Field_List.Items(i) = "SumIn1" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumIn2" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DBType.Access And Field_List.Items(i) = "SumIn2" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]), 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumIn3" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DBType.Access And Field_List.Items(i) = "SumIn3" Then
                     If Users_Check(33) Then
                         ' Each row contributes three terms. Rows with NoInv = 'أول المدة' add
                         ' [GG_Total] scaled by [SolM]. Other rows with [CodeInv] <> 7 and [QtyOut]
@@ -1302,38 +1302,38 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] / [SolM], 0) + IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyOut] = 0, [GG_Total] / [SolM], 0) - IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DBType.Access And Field_List.Items(i) = "SumOut" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Fqty" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "Fqty" Then
                     ' Fqty sums [QtyIn] only over rows whose NoInv is 'أول المدة'.
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SQtyIn" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "SQtyIn" Then
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SQtyOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "SQtyOut" Then
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END)"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SFQty" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "SFQty" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumIn1" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "SumIn1" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumIn2" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "SumIn2" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]) ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumIn3" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "SumIn3" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * [SolM] ELSE 0 END + " & _
                                                  "CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyOut] = 0 THEN [GG_Total] * [SolM] ELSE 0 END - " & _
@@ -1343,7 +1343,7 @@ Public Class FrmFilterA
                                                  "CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END - " & _
                                                  "CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "SumOut" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
@@ -1355,7 +1355,7 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum([SolRet] / [SolM])"
                     End If
-                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And DatabaseType = 1 And Field_List.Items(i) = "Maden" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And DatabaseType = DBType.Access And Field_List.Items(i) = "Maden" Then
                     If Users_Check(33) Then
                         ' Rows whose NoInv is 'مر.مبيعات' or 'مر.إخراج' count with sign -1, all
                         ' others with +1. So 50 on a normal row and 20 on one of those gives 50 -
@@ -1364,13 +1364,13 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum([SolNet] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) / [SolM])"
                     End If
-                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And DatabaseType = 1 And Field_List.Items(i) = "Daen" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And DatabaseType = DBType.Access And Field_List.Items(i) = "Daen" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum([SolPay] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) * [SolM])"
                     Else
                         SFilter = SFilter & " And Sum([SolPay] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) / [SolM])"
                     End If
-                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Maden" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "Maden" Then
                     If Users_Check(33) Then
                         ' Unlike the Access form, these qualify the column as Stock_F.NoInv. The
                         ' query receiving the filter must therefore have a table or alias named
@@ -1379,7 +1379,7 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum([SolNet] * (CASE WHEN Stock_F.NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) / [SolM])"
                     End If
-                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Daen" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 15) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(i) = "Daen" Then
                     If Users_Check(33) Then
                         SFilter = SFilter & " And Sum([SolPay] * (CASE WHEN Stock_F.NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) * [SolM])"
                     Else
@@ -1388,23 +1388,23 @@ Public Class FrmFilterA
                 ElseIf T_NumRec = 40 And Field_List.Items(i) = "Cnumber" Then
                     ' Count([Number]) counts the non-null Number values in each group.
                     SFilter = SFilter & " And Count([Number])"
-                ElseIf (T_NumRec = 41 And DatabaseType = 1) And Field_List.Items(i) = "Discount" And Checks(25) Then
+                ElseIf (T_NumRec = 41 And DatabaseType = DBType.Access) And Field_List.Items(i) = "Discount" And Checks(25) Then
                     ' Checks(25) only changes the negative-[Bak] case. With [Rased] 200, [PayPer]
                     ' 5 and [Bak] -3 the result is 10 + 3 = 13, and without it 10. When [Bak] >= 0
                     ' both give 200 * 5 / 100 = 10.
                     SFilter = SFilter & " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100) + ABS(Bak))"
-                ElseIf (T_NumRec = 41 And DatabaseType = 1) And Field_List.Items(i) = "Discount" And Not Checks(25) Then
+                ElseIf (T_NumRec = 41 And DatabaseType = DBType.Access) And Field_List.Items(i) = "Discount" And Not Checks(25) Then
                     SFilter = SFilter & " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100))"
-                ElseIf (T_NumRec = 41 And (DatabaseType = 0 Or DatabaseType = 2)) And Field_List.Items(i) = "Discount" And Checks(25) Then
+                ElseIf (T_NumRec = 41 And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL)) And Field_List.Items(i) = "Discount" And Checks(25) Then
                     SFilter = SFilter & " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) + ABS(Bak) END"
-                ElseIf (T_NumRec = 41 And (DatabaseType = 0 Or DatabaseType = 2)) And Field_List.Items(i) = "Discount" And Not Checks(25) Then
+                ElseIf (T_NumRec = 41 And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL)) And Field_List.Items(i) = "Discount" And Not Checks(25) Then
                     SFilter = SFilter & " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) END"
-                ElseIf (T_NumRec = 42 And DatabaseType = 1) And Field_List.Items(i) = "Discount" Then
+                ElseIf (T_NumRec = 42 And DatabaseType = DBType.Access) And Field_List.Items(i) = "Discount" Then
                     ' This uses STable2.SPayment, so the receiving query must expose STable2. With
                     ' [Rased] 80 and SPayment 30 the value is 50; when SPayment is 80 or more it
                     ' is the full 80.
                     SFilter = SFilter & " And IIf(STable2.SPayment < [Rased], [Rased] - STable2.SPayment, [Rased])"
-                ElseIf (T_NumRec = 42 And Not DatabaseType = 1) And Field_List.Items(i) = "Discount" Then
+                ElseIf (T_NumRec = 42 And Not DatabaseType = DBType.Access) And Field_List.Items(i) = "Discount" Then
                     SFilter = SFilter & " And CASE WHEN STable2.SPayment < [Rased] THEN [Rased] - STable2.SPayment ELSE [Rased] END"
                 ElseIf T_NumRec = 4 Or T_NumRec = 50 Then
                     SFilter = SFilter & " And " & Field_List.Items(i)
@@ -1418,18 +1418,18 @@ Public Class FrmFilterA
                     ' Val reads the leading number and ignores the rest, so "12.5kg" gives 12.5,
                     ' and "" or "abc" gives 0. The number goes in unquoted.
                     ADate = Val(Value_List.Items(i))
-                ElseIf Types_List.Items(i) = "D" And (DatabaseType = 0 Or DatabaseType = 2) Then
+                ElseIf Types_List.Items(i) = "D" And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) Then
                     ' SQL Server and MySQL take the date as a quoted string, while Access needs #
                     ' delimiters; both use the R_Date format. CDate accepts the Date stored by
                     ' Load or Date1 as well as text typed earlier.
                     ADate = "'" & Format(CDate(Value_List.Items(i)), R_Date) & "'"
-                ElseIf Types_List.Items(i) = "D" And DatabaseType = 1 Then
+                ElseIf Types_List.Items(i) = "D" And DatabaseType = DBType.Access Then
                     ADate = "#" & Format(CDate(Value_List.Items(i)), R_Date) & "#"
-                ElseIf Types_List.Items(i) = "B" And (DatabaseType = 0 Or DatabaseType = 2) Then
+                ElseIf Types_List.Items(i) = "B" And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) Then
                     ' CBool("True") gives True, so the literal becomes 'True' for SQL Server and
                     ' MySQL and bare True for Access.
                     ADate = "'" & CStr(CBool(Value_List.Items(i))) & "'"
-                ElseIf Types_List.Items(i) = "B" And DatabaseType = 1 Then
+                ElseIf Types_List.Items(i) = "B" And DatabaseType = DBType.Access Then
                     ADate = CStr(CBool(Value_List.Items(i)))
                 ElseIf Equality_List.Items(i) = "يتضمن Like" Then
                     ' Doubling single quotes keeps the value inside one literal: a'b becomes
@@ -1460,7 +1460,7 @@ Public Class FrmFilterA
         Next
         ' MySQL gets one Replace_MySql pass over the whole finished string, which is why the
         ' expressions above are written identically for DatabaseType 0 and 2.
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             SFilter = Replace_MySql(SFilter)
         End If
         ' The result goes back only through SFilter and PassGo; OK sets no DialogResult.

@@ -34,7 +34,7 @@ Public Class FrmFilterE
                     ' matches, nothing is selected.
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' Every row of ACC_Y supplies one Money entry, so duplicate values appear
                         ' as duplicate items.
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
@@ -45,14 +45,14 @@ Public Class FrmFilterE
                         ' The shared reader is closed at once because the shared command cannot
                         ' run another query while it is open.
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -107,21 +107,21 @@ Public Class FrmFilterE
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Money"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -139,21 +139,21 @@ Public Class FrmFilterE
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "KindR" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Ras"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Ras"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Z"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -210,21 +210,21 @@ Public Class FrmFilterE
             ' Reports 103 and 135 share the same field choices.
             Case 103, 135
                 If Field_List.Text = "SGroup" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Name"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Name"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -235,21 +235,21 @@ Public Class FrmFilterE
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Money"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -298,21 +298,21 @@ Public Class FrmFilterE
             ' appears in Apply's DueDate branch without appearing in the Balance branch.
             Case 106, 107, 108, 110, 111, 138, 139
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Money"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -382,21 +382,21 @@ Public Class FrmFilterE
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Money"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -420,21 +420,21 @@ Public Class FrmFilterE
                 End If
             Case 113, 114
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("RMoney"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("RMoney"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -469,21 +469,21 @@ Public Class FrmFilterE
                 End If
             Case 116
                 If Field_List.Text = "SGroup" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Name"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Name"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -494,21 +494,21 @@ Public Class FrmFilterE
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Stock" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Name"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Name"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -519,21 +519,21 @@ Public Class FrmFilterE
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Money"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -570,21 +570,21 @@ Public Class FrmFilterE
                 End If
             Case 144
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("RMoney"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("RMoney"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -638,21 +638,21 @@ Public Class FrmFilterE
                 End If
             Case 122
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Money"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -719,21 +719,21 @@ Public Class FrmFilterE
                 End If
             Case 124
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Money"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Money"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -769,21 +769,21 @@ Public Class FrmFilterE
                 End If
             Case 126, 127, 128, 129, 130, 131
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("RMoney"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("RMoney"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -836,21 +836,21 @@ Public Class FrmFilterE
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "ACC_B.Addr1" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]"
                         GDR = GSQLCmd.ExecuteReader
                         While GDR.Read = True
                             List2.Items.Add(GDR("Name"))
                         End While
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]"
                         AccessDR = AccessCmd.ExecuteReader
                         While AccessDR.Read = True
                             List2.Items.Add(AccessDR("Name"))
                         End While
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V"
                         MyDR = MySQLCmd.ExecuteReader
                         While MyDR.Read = True
@@ -899,7 +899,7 @@ Public Class FrmFilterE
         List1.Items.Clear() : Text1.Clear() : PassGo = False
         Field_List.Items.Clear() : Types_List.Items.Clear()
         Value_List.Items.Clear() : Equality_List.Items.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Serial_Number fixes the order of the fields, and that order is also the order of the
             ' terms in the built filter.
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
@@ -924,7 +924,7 @@ Public Class FrmFilterE
                 Equality_List.Items.Add("equality =")
             End While
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read = True
@@ -942,7 +942,7 @@ Public Class FrmFilterE
                 Equality_List.Items.Add("equality =")
             End While
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read = True
@@ -1058,11 +1058,11 @@ Public Class FrmFilterE
                     ' The due date is computed as Date plus PayTime days, in each engine's own
                     ' date function. For example, PayTime 30 compares the day 30 days after
                     ' [Date]. The three forms must stay equal in meaning.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         SFilter += "And DateAdd(Day, [PayTime], [Date])"
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         SFilter += "And DateAdd('d', [PayTime], [Date])"
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         SFilter += "And Date_Add([Date], INTERVAL + [PayTime] DAY)"
                     End If
 
@@ -1101,15 +1101,15 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum([G_SolRet] / [SolM])"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SQtyIn" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DBType.Access And Field_List.Items(I) = "SQtyIn" Then
                     ' The Access branches use IIf because Access SQL has no CASE expression. The
                     ' SQL Server/MySQL branches further down must produce the same numbers. Rows
                     ' whose NoInv equals the quoted literal are left out of these sums. The
                     ' literal has to match the stored text exactly.
                     SFilter += " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [QtyIn], 0))"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SQtyOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DBType.Access And Field_List.Items(I) = "SQtyOut" Then
                     SFilter += " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0))"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumIn1" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DBType.Access And Field_List.Items(I) = "SumIn1" Then
                     If Users_Check(33) Then
                         ' SumIn1 sums GG_Total, scaled by SolM, over rows with no QtyOut, again
                         ' skipping rows that carry the NoInv literal.
@@ -1117,7 +1117,7 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumIn2" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DBType.Access And Field_List.Items(I) = "SumIn2" Then
                     If Users_Check(33) Then
                         ' SumIn2 sums GG_Total minus G_SolRet, scaled by SolM, over rows with no
                         ' QtyIn, skipping CodeInv 7 and the NoInv literal. For example, with SolM
@@ -1126,7 +1126,7 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum(IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumIn3" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DBType.Access And Field_List.Items(I) = "SumIn3" Then
                     If Users_Check(33) Then
                         ' SumIn3 has three parts: rows carrying the NoInv literal, plus in-rows,
                         ' minus the SumIn2 amount of out-rows. For example, with SolM 1, an
@@ -1136,22 +1136,22 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] / [SolM], 0) + IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyOut] = 0, [GG_Total] / [SolM], 0) - IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DBType.Access And Field_List.Items(I) = "SumOut" Then
                     If Users_Check(33) Then
                         SFilter += " And Sum(IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter += " And Sum(IIf([NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0, [GG_Total] / [SolM], 0))"
                     End If
 
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Fqty" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "Fqty" Then
                     ' SQL Server and MySQL share this CASE WHEN text, including the square
                     ' brackets. The MySQL form is produced from it only once, after the loop.
                     SFilter += " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SQtyIn" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "SQtyIn" Then
                     SFilter += " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SQtyOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "SQtyOut" Then
                     SFilter += " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END)"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SFQty" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "SFQty" Then
                     ' SFQty is the SolM-scaled value of the rows carrying the NoInv literal. Fqty
                     ' above counts their QtyIn instead.
                     If Users_Check(33) Then
@@ -1159,25 +1159,25 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumIn1" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "SumIn1" Then
                     If Users_Check(33) Then
                         SFilter += " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter += " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumIn2" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "SumIn2" Then
                     If Users_Check(33) Then
                         SFilter += " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]) ELSE 0 END)"
                     Else
                         SFilter += " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumIn3" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "SumIn3" Then
                     If Users_Check(33) Then
                         SFilter += " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * [SolM] ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyOut] = 0 THEN [GG_Total] * [SolM] ELSE 0 END - CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]) ELSE 0 END)"
                     Else
                         SFilter += " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] / [SolM] ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END - CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "SumOut" Then
                     If Users_Check(33) Then
                         SFilter += " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [CodeInv] <> 7 And [QtyIn] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
@@ -1190,7 +1190,7 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum([SolRet] / [SolM])"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And DatabaseType = 1 And Field_List.Items(I) = "Maden" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And DatabaseType = DBType.Access And Field_List.Items(I) = "Maden" Then
                     If Users_Check(33) Then
                         ' Maden and Daen reverse the sign of rows whose NoInv equals either quoted
                         ' literal. For example, SolNet 100 on such a row counts as -100, so
@@ -1199,13 +1199,13 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum([SolNet] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) / [SolM])"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And DatabaseType = 1 And Field_List.Items(I) = "Daen" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And DatabaseType = DBType.Access And Field_List.Items(I) = "Daen" Then
                     If Users_Check(33) Then
                         SFilter += " And Sum([SolPay] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) * [SolM])"
                     Else
                         SFilter += " And Sum([SolPay] * (IIf([NoInv] = 'مر.مبيعات' Or [NoInv] = 'مر.إخراج', -1, 1)) / [SolM])"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Maden" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "Maden" Then
                     If Users_Check(33) Then
                         ' In the SQL Server/MySQL forms, NoInv is qualified as Stock_F.NoInv, so
                         ' the report query must expose that table name. The Access forms use the
@@ -1214,7 +1214,7 @@ Public Class FrmFilterE
                     Else
                         SFilter += " And Sum([SolNet] * (CASE WHEN Stock_F.NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) / [SolM])"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Daen" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 115) And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "Daen" Then
                     If Users_Check(33) Then
                         SFilter += " And Sum([SolPay] * (CASE WHEN Stock_F.NoInv IN ('مر.مبيعات','مر.إخراج') THEN -1 ELSE 1 END) * [SolM])"
                     Else
@@ -1224,24 +1224,24 @@ Public Class FrmFilterE
                     ' Cnumber compares the number of rows in the group, not a stored value.
                     SFilter += " And Count([Number])"
 
-                ElseIf T_NumRec = 141 And DatabaseType = 1 And Field_List.Items(I) = "Discount" And Checks(25) Then
+                ElseIf T_NumRec = 141 And DatabaseType = DBType.Access And Field_List.Items(I) = "Discount" And Checks(25) Then
                     ' Discount on report 141 is Rased times PayPer percent. When Bak is negative,
                     ' the absolute value is taken. Checks(25) also adds the absolute value of Bak.
                     ' For example, Rased 200, PayPer 10 and Bak -5 give 25 with Checks(25) and 20
                     ' without it. Any Bak of 0 or more gives 20.
                     SFilter += " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100) + ABS(Bak))"
-                ElseIf T_NumRec = 141 And DatabaseType = 1 And Field_List.Items(I) = "Discount" And Not Checks(25) Then
+                ElseIf T_NumRec = 141 And DatabaseType = DBType.Access And Field_List.Items(I) = "Discount" And Not Checks(25) Then
                     SFilter += " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100))"
-                ElseIf T_NumRec = 141 And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Discount" And Checks(25) Then
+                ElseIf T_NumRec = 141 And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "Discount" And Checks(25) Then
                     SFilter += " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) + ABS(Bak) END"
-                ElseIf T_NumRec = 141 And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Discount" And Not Checks(25) Then
+                ElseIf T_NumRec = 141 And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) And Field_List.Items(I) = "Discount" And Not Checks(25) Then
                     SFilter += " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) END"
-                ElseIf T_NumRec = 142 And DatabaseType = 1 And Field_List.Items(I) = "Discount" Then
+                ElseIf T_NumRec = 142 And DatabaseType = DBType.Access And Field_List.Items(I) = "Discount" Then
                     ' Discount on report 142 depends on the STable2 alias, so the report query has
                     ' to define it. For example, Rased 100 with SPayment 30 gives 70, and with
                     ' SPayment 120 gives 100.
                     SFilter += " And IIf(STable2.SPayment < [Rased], [Rased] - STable2.SPayment, [Rased])"
-                ElseIf T_NumRec = 142 And Not DatabaseType = 1 And Field_List.Items(I) = "Discount" Then
+                ElseIf T_NumRec = 142 And Not DatabaseType = DBType.Access And Field_List.Items(I) = "Discount" Then
                     SFilter += " And CASE WHEN STable2.SPayment < [Rased] THEN [Rased] - STable2.SPayment ELSE [Rased] END"
 
                 ElseIf T_NumRec = 104 Or T_NumRec = 150 Then
@@ -1262,18 +1262,18 @@ Public Class FrmFilterE
                     ' Val reads up to the first character that is not numeric. For example,
                     ' "12.5x" gives 12.5 and empty text gives 0. The number is written unquoted.
                     Value = Val(Value_List.Items(I))
-                ElseIf Types_List.Items(I) = "D" And (DatabaseType = 0 Or DatabaseType = 2) Then
+                ElseIf Types_List.Items(I) = "D" And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) Then
                     ' CDate accepts the stored value both as text and as the Date that Date1
                     ' writes back. R_Date sets the layout inside the quotes.
                     Value = "'" + Format(CDate(Value_List.Items(I)), R_Date) + "'"
-                ElseIf Types_List.Items(I) = "D" And DatabaseType = 1 Then
+                ElseIf Types_List.Items(I) = "D" And DatabaseType = DBType.Access Then
                     ' Access marks date literals with # instead of quotes.
                     Value = "#" + Format(CDate(Value_List.Items(I)), R_Date) + "#"
-                ElseIf Types_List.Items(I) = "B" And (DatabaseType = 0 Or DatabaseType = 2) Then
+                ElseIf Types_List.Items(I) = "B" And (DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL) Then
                     ' CStr(CBool(...)) always yields True or False. SQL Server and MySQL receive
                     ' it quoted, Access receives it bare.
                     Value = "'" + CStr(CBool(Value_List.Items(I))) + "'"
-                ElseIf Types_List.Items(I) = "B" And DatabaseType = 1 Then
+                ElseIf Types_List.Items(I) = "B" And DatabaseType = DBType.Access Then
                     Value = CStr(CBool(Value_List.Items(I)))
                 ElseIf Equality_List.Items(I) = "Like" Then
                     ' Like matches anywhere in the text. For example, abc becomes '%abc%'. Single
@@ -1300,7 +1300,7 @@ Public Class FrmFilterE
         Next
         ' The MySQL form is made once from the finished string. The per-field branches above
         ' therefore write SQL Server syntax for MySQL as well.
-        If DatabaseType = 2 Then SFilter = Replace_MySql(SFilter)
+        If DatabaseType = DBType.MySQL Then SFilter = Replace_MySql(SFilter)
         ' Closing ends the dialog. The caller reads the result from SFilter and PassGo, not from a
         ' return value.
         Me.Close()

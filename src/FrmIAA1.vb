@@ -276,30 +276,30 @@ Public Class FrmIAA1
                         ' Old selects the earlier-year connections opened by OldGeneralConnection.
                         ' Otherwise the current database is read.
                         If Old Then
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DBType.SqlServer Then
                                 Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString() & S7 & " Order By [Num]", OldGSQLConnection)
                                 Adapt.Fill(DS, S6)
                             Else
-                                If DatabaseType = 1 Then
+                                If DatabaseType = DBType.Access Then
                                     AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString() & S7 & " Order By [Num]", OldAccessConnection)
                                     AAdapt.Fill(DS, S6)
                                 Else
-                                    If DatabaseType = 2 Then
+                                    If DatabaseType = DBType.MySQL Then
                                         MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString() & S7 & " Order By Num", OldMySQLConnection)
                                         MAdapt.Fill(DS, S6)
                                     End If
                                 End If
                             End If
                         Else
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DBType.SqlServer Then
                                 Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString() & S7 & " Order By [Num]", GSQLConnection)
                                 Adapt.Fill(DS, S6)
                             Else
-                                If DatabaseType = 1 Then
+                                If DatabaseType = DBType.Access Then
                                     AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString() & S7 & " Order By [Num]", AccessConnection)
                                     AAdapt.Fill(DS, S6)
                                 Else
-                                    If DatabaseType = 2 Then
+                                    If DatabaseType = DBType.MySQL Then
                                         MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString() & S7 & " Order By Num", MySQLConnection)
                                         MAdapt.Fill(DS, S6)
                                     End If
@@ -631,10 +631,10 @@ Public Class FrmIAA1
 
         ' Without Users_Check(36), SP entries are left out. SQL Server compares SP with the string
         ' 'False', while Access and MySQL compare with the boolean False.
-        If Not Users_Check(36) And DatabaseType = 0 Then
+        If Not Users_Check(36) And DatabaseType = DBType.SqlServer Then
             S3 = " And ACC_D_E.SP = 'False'"
         Else
-            If Not Users_Check(36) And DatabaseType <> 0 Then
+            If Not Users_Check(36) And DatabaseType <> DBType.SqlServer Then
                 S3 = " And ACC_D_E.SP = False"
             End If
         End If
@@ -657,20 +657,20 @@ Public Class FrmIAA1
         Next R
 
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' DT2 holds the range entries in the order rows are written. S2 is always empty here.
             GSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= #" & Format(FDate.Value, R_Date) & "# And ACC_D_E.E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 Load_Joined(DT2, AccessDR, "ACC_D_E", "Stock_F")
                 AccessDR.Close()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader
                     Load_Joined(DT2, MyDR, "ACC_D_E", "Stock_F")
@@ -680,7 +680,7 @@ Public Class FrmIAA1
         End If
 
         'Search 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' DT1 holds every entry of the supplier regardless of date and is used only for the
             ' opening balance.
             GSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", GSQLConnection)
@@ -688,13 +688,13 @@ Public Class FrmIAA1
             DT1.Load(GDR)
             GDR.Close()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 Load_Joined(DT1, AccessDR, "ACC_D_E", "Stock_F")
                 AccessDR.Close()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader
                     Load_Joined(DT1, MyDR, "ACC_D_E", "Stock_F")
@@ -841,19 +841,19 @@ Public Class FrmIAA1
                     ' into the same temp table.
                     If I = 0 Then TTi1 = Get_TableName() : Create_Tables(TTi1, 2)
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
                     Else
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DBType.Access Then
                             OldAccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldAccessConnection)
                             OldAccessDR = OldAccessCmd.ExecuteReader
                             DT2.Load(OldAccessDR)
                             OldAccessDR.Close()
                         Else
-                            If DatabaseType = 2 Then
+                            If DatabaseType = DBType.MySQL Then
                                 OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldMySQLConnection)
                                 OldMyDR = OldMySQLCmd.ExecuteReader
                                 DT2.Load(OldMyDR)
@@ -917,21 +917,21 @@ Public Class FrmIAA1
                     TDataRc.Close()
                     I = I + 1
                     TDB = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read()
                         TDB = OldGDR("SDataBase")
                         OldGDR.Close()
                     Else
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DBType.Access Then
                             OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                             OldAccessDR = OldAccessCmd.ExecuteReader
                             OldAccessDR.Read()
                             TDB = OldAccessDR("SDataBase")
                             OldAccessDR.Close()
                         Else
-                            If DatabaseType = 2 Then
+                            If DatabaseType = DBType.MySQL Then
                                 OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                                 OldMyDR = OldMySQLCmd.ExecuteReader
                                 OldMyDR.Read()

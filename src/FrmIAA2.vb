@@ -264,24 +264,24 @@ Public Class FrmIAA2
                         End If
                         ' Lines are read in Num order for the voucher's NumInv.
                         If Old Then
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DBType.SqlServer Then
                                 Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", OldGSQLConnection)
                                 Adapt.Fill(DS, S6)
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DBType.Access Then
                                 AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", OldAccessConnection)
                                 AAdapt.Fill(DS, S6)
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DBType.MySQL Then
                                 MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By Num", OldMySQLConnection)
                                 MAdapt.Fill(DS, S6)
                             End If
                         Else
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DBType.SqlServer Then
                                 Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", GSQLConnection)
                                 Adapt.Fill(DS, S6)
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DBType.Access Then
                                 AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", AccessConnection)
                                 AAdapt.Fill(DS, S6)
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DBType.MySQL Then
                                 MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By Num", MySQLConnection)
                                 MAdapt.Fill(DS, S6)
                             End If
@@ -598,16 +598,16 @@ Public Class FrmIAA2
         ' Access and MySQL take the literal.
         If Check16.Checked Then
             FDate.Value = DDT
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 S2 = " And ACC_D_E.E_Abeer = 'False'"
             Else
                 S2 = " And ACC_D_E.E_Abeer = False"
             End If
         End If
         ' Without right 36, rows flagged SP are left out.
-        If Users_Check(36) = False And DatabaseType = 0 Then
+        If Users_Check(36) = False And DatabaseType = DBType.SqlServer Then
             S3 = " And ACC_D_E.SP = 'False'"
-        ElseIf Users_Check(36) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(36) = False And DatabaseType <> DBType.SqlServer Then
             S3 = " And ACC_D_E.SP = False"
         End If
         ' Unless Check20 is set, rows whose two amounts add to 0 are left out.
@@ -645,17 +645,17 @@ Public Class FrmIAA2
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
         ' DT2 holds the rows inside the range. Dates are written with R_Date and quoted, except
         ' for Access, which needs # delimiters.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= #" & Format(FDate.Value, R_Date) & "# And ACC_D_E.E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             Load_Joined(DT2, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             Load_Joined(DT2, MyDR, "ACC_D_E", "Stock_F")
@@ -664,17 +664,17 @@ Public Class FrmIAA2
 
         ' DT1 has the same account filter with no date limit and without S2. It is used only for
         ' the opening balance.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             Load_Joined(DT1, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             Load_Joined(DT1, MyDR, "ACC_D_E", "Stock_F")
@@ -810,17 +810,17 @@ Public Class FrmIAA2
                         Create_Tables(TTi1, 2)
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         DT2.Load(OldMyDR)
@@ -879,19 +879,19 @@ Public Class FrmIAA2
                     TDataRc.Close()
                     Y += 1
                     SDataBase = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read()
                         SDataBase = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read()
                         SDataBase = OldAccessDR.Item("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read()
@@ -1155,7 +1155,7 @@ Public Class FrmIAA2
     ''' there backslashes are doubled first: a'b\c becomes a''b\\c on MySQL and a''b\c elsewhere.
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 End Class

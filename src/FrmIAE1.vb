@@ -255,26 +255,26 @@ Public Class FrmIAE1
                     S7 = " And TypeE = ''"
                 End If
                 If Old Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' The invoice number is placed straight into the SQL text, so it must be
                         ' numeric.
                         Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", OldGSQLConnection)
                         Adapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", OldAccessConnection)
                         AAdapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By Num", OldMySQLConnection)
                         MAdapt.Fill(DS, S6)
                     End If
                 Else
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", GSQLConnection)
                         Adapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", AccessConnection)
                         AAdapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X).Item("ACC_D_E.NumInv").ToString & S7 & " Order By Num", MySQLConnection)
                         MAdapt.Fill(DS, S6)
                     End If
@@ -585,9 +585,9 @@ Public Class FrmIAE1
         S1 = "ACC_D_E.E_Code = '" & SCode.Text.Replace("'", "''") & "'"
         ' SQL Server compares SP against the string 'False', while the other engines use a boolean
         ' literal.
-        If Users_Check(36) = False And DatabaseType = 0 Then
+        If Users_Check(36) = False And DatabaseType = DBType.SqlServer Then
             S3 = " And ACC_D_E.SP = 'False'"
-        ElseIf Users_Check(36) = False And Not DatabaseType = 0 Then
+        ElseIf Users_Check(36) = False And Not DatabaseType = DBType.SqlServer Then
             S3 = " And ACC_D_E.SP = False"
         End If
         ' With Check20 off, entries whose Maden plus Daen is zero are left out.
@@ -605,7 +605,7 @@ Public Class FrmIAE1
         Next
 
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' S2 is always empty here. Only DT2 is limited to the FDate..TDate range, and both
             ' queries share the S1 and S3 filters, so the opening balance uses the same rules as
             ' the statement.
@@ -616,7 +616,7 @@ Public Class FrmIAE1
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                      " WHERE ACC_D_E.E_Date >= #" & Format(FDate.Value, R_Date) & "# And ACC_D_E.E_Date <= #" & _
                                      Format(TDate.Value, R_Date) & "# And " & S1 & S2 & S3 & _
@@ -624,7 +624,7 @@ Public Class FrmIAE1
             AccessDR = AccessCmd.ExecuteReader()
             Load_Joined(DT2, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                      " WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & _
                                      Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & _
@@ -633,7 +633,7 @@ Public Class FrmIAE1
             Load_Joined(DT2, MyDR, "ACC_D_E", "Stock_F")
             MyDR.Close()
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' DT1 holds every matching row of the supplier in date order. It is used only to work
             ' out the opening balance.
             GSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
@@ -642,14 +642,14 @@ Public Class FrmIAE1
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                      " WHERE " & S1 & S3 & _
                                      " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             Load_Joined(DT1, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                      " WHERE " & S1 & S3 & _
                                      " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
@@ -791,7 +791,7 @@ Public Class FrmIAE1
                         Create_Tables(TTi1, 2)
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' The archive queries have no date limit, so every matching row is taken.
                         OldGSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                                  " WHERE " & S1 & S3 & _
@@ -799,14 +799,14 @@ Public Class FrmIAE1
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                                  " WHERE " & S1 & S3 & _
                                                  " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec" & _
                                                  " WHERE " & S1 & S3 & _
                                                  " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldMySQLConnection)
@@ -869,19 +869,19 @@ Public Class FrmIAE1
 
                     X += 1
                     Vv$ = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read()
                         Vv$ = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read()
                         Vv$ = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read()

@@ -264,24 +264,24 @@ Public Class FrmIAE2
                 ' current database. The branches differ only in provider and in bracket quoting,
                 ' which MySQL does not use.
                 If Old Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", OldGSQLConnection)
                         Adapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", OldAccessConnection)
                         AAdapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X)("ACC_D_E.NumInv").ToString & S7 & " Order By Num", OldMySQLConnection)
                         MAdapt.Fill(DS, S6)
                     End If
                 Else
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         Adapt = New SqlDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", GSQLConnection)
                         Adapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("ACC_D_E.NumInv").ToString & S7 & " Order By [Num]", AccessConnection)
                         AAdapt.Fill(DS, S6)
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MAdapt = New MySqlDataAdapter("SELECT * FROM " & S6 & " Where Number = " & DT2.Rows(X)("ACC_D_E.NumInv").ToString & S7 & " Order By Num", MySQLConnection)
                         MAdapt.Fill(DS, S6)
                     End If
@@ -605,16 +605,16 @@ Public Class FrmIAE2
         ' take the bare literal.
         If Check16.Checked Then
             FDate.Value = DDT
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 S2 = " And ACC_D_E.E_Abeer = 'False'"
             Else
                 S2 = " And ACC_D_E.E_Abeer = False"
             End If
         End If
         ' Without Users_Check(36), SP entries are left out.
-        If Not Users_Check(36) And DatabaseType = 0 Then
+        If Not Users_Check(36) And DatabaseType = DBType.SqlServer Then
             S3 = " And ACC_D_E.SP = 'False'"
-        ElseIf Not Users_Check(36) And Not DatabaseType = 0 Then
+        ElseIf Not Users_Check(36) And Not DatabaseType = DBType.SqlServer Then
             S3 = " And ACC_D_E.SP = False"
         End If
         ' With Check20 unticked, entries whose Maden plus Daen is zero are hidden. With Check21
@@ -639,38 +639,38 @@ Public Class FrmIAE2
             S3 &= " And (Stock_F.Pay = 'تالفة' Or Stock_F.Pay = 'InValid')"
         End If
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The ordering matters. The invoice grouping below needs all rows of one Number to be
             ' adjacent, and the opening-balance scan needs date order.
             GSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' Access needs # around date literals; SQL Server and MySQL take quoted strings.
             AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= #" & Format(FDate.Value, R_Date) & "# And ACC_D_E.E_Date <= #" & Format(TDate.Value, R_Date) & "# And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             Load_Joined(DT2, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE ACC_D_E.E_Date >= '" & Format(FDate.Value, R_Date) & "' And ACC_D_E.E_Date <= '" & Format(TDate.Value, R_Date) & "' And " & S1 & S2 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             Load_Joined(DT2, MyDR, "ACC_D_E", "Stock_F")
             MyDR.Close()
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' These are the same filters without the date range and without S2. DT1 is only used
             ' to total what lies before the range.
             GSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             Load_Joined(DT1, AccessDR, "ACC_D_E", "Stock_F")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             Load_Joined(DT1, MyDR, "ACC_D_E", "Stock_F")
@@ -804,18 +804,18 @@ Public Class FrmIAE2
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
 
                         OldGSQLCmd = New SqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd = New MySqlCommand("Select * From ACC_D_E LEFT JOIN Stock_F ON ACC_D_E.Number = Stock_F.NumRec WHERE " & S1 & S3 & " Order By ACC_D_E.E_Date, ACC_D_E.NumB, ACC_D_E.Number, ACC_D_E.Num", OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         DT2.Load(OldMyDR)
@@ -875,19 +875,19 @@ Public Class FrmIAE2
 
                     ' The next archive name is read here, before the connections are closed below.
                     M = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read()
                         M = OldGDR.Item("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read()
                         M = OldAccessDR.Item("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read()

@@ -371,15 +371,15 @@ Public Class FrmINA2
             Me.Cursor = Cursors.WaitCursor : Open_Net()
             Data_UpDate("ACC_A", "[Date] = '" & Format(T_Date, S_Date) & _
             "'", " Where [Number] = " & NumCode)
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Data_UpDate("ACC_E", "[Abeer] = 'True'", " Where [Date] >= '" & _
     Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & _
     "' And [NumCode] = " & NumCode)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= #" & _
     Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & _
     "# And [NumCode] = " & NumCode)
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= '" & _
     Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & _
     "' And [NumCode] = " & NumCode)

@@ -624,19 +624,19 @@ Public Class FrmINE2
         Data_Update("ACC_A", "[Date] = '" & Format(T_Date, S_Date) & "'", _
                     " Where [Number] = " & NumCode)
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Data_Update("ACC_E", "[Abeer] = 'True'", _
                         " Where [Date] >= '" & Format(F_Date, R_Date) & _
                         "' And [Date] <= '" & _
                         Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             Data_Update("ACC_E", "[Abeer] = True", _
                         " Where [Date] >= #" & Format(F_Date, R_Date) & _
                         "# And [Date] <= #" & Format(T_Date, R_Date) & _
                         "# And [NumCode] = " & NumCode)
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             Data_Update("ACC_E", "[Abeer] = True", _
                         " Where [Date] >= '" & Format(F_Date, R_Date) & _
                         "' And [Date] <= '" & _

@@ -382,7 +382,7 @@ Public Class FrmKey
             ' The "s" key at this position is "س" in both Arabic sets, so Ctrl with that key saves
             ' in either language. An empty text is never saved.
             If Special = "^" And (Key = "s" Or Key = "S" Or Key = "س") And Not Text1.Text = "" Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
 
                     ' Saved notes are written with Number = 0 and Num = 0, which is the filter
                     ' used when the list is read back.
@@ -390,7 +390,7 @@ Public Class FrmKey
                     GSQLCmd.Parameters.AddWithValue("@Note", Text1.Text)
                     GSQLCmd.ExecuteNonQuery()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
 
                     ' OleDb parameters are positional. Only the order counts here, not the name
                     ' "@Note".
@@ -398,7 +398,7 @@ Public Class FrmKey
                     AccessCmd.Parameters.AddWithValue("@Note", Text1.Text)
                     AccessCmd.ExecuteNonQuery()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
 
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Insert Into ACC_T (Number, Num, NumK, NumDoc, Amount, Note) Values (0, 0, 0, '', 0, @Note)", MySQLConnection)
                     MySQLCmd.Parameters.AddWithValue("@Note", Text1.Text)

@@ -183,13 +183,13 @@ Partial Public Class FrmMain
 
         ' DatabaseType 0 is SQL Server, 1 is Access and 2 is MySQL. Any other value leaves SP1 and
         ' SP7 as they were, for example still "Ready" and empty after Majeda.
-        If DatabaseType = 0 = True Then
+        If DatabaseType = DBType.SqlServer = True Then
             SP1.Text = "SQL Server 2012 - " & DataName
             SP7.Text = NameData
-        ElseIf DatabaseType = 1 = True Then
+        ElseIf DatabaseType = DBType.Access = True Then
             SP1.Text = "Database Access - " & DataName
             SP7.Text = NameData
-        ElseIf DatabaseType = 2 = True Then
+        ElseIf DatabaseType = DBType.MySQL = True Then
             SP1.Text = "MySQL Server - " & DataName
             SP7.Text = NameData
         End If

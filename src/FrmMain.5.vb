@@ -156,7 +156,7 @@ Partial Public Class FrmMain
                 ' time and lands in the Catch.
                 TLDatabase = CreateObject("JRO.JetEngine")
 
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     AccessConnection.Close()
                     If System.IO.File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then System.IO.File.Delete(Application.StartupPath & "\Compact_db1.mdb")
                     TLDatabase.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb")

@@ -31,19 +31,19 @@ Public Class FrmPriceA
         ' Starting from tSolM makes the factor exactly 1 when the item is already priced in
         ' tMoney, or when no ACC_Y row is found for its currency.
         MSolM = tSolM
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Adapt = New SqlDataAdapter("SELECT * FROM [Stock_A] Where [Code] = @Code", GSQLConnection)
             Adapt.SelectCommand.Parameters.AddWithValue("@Code", If(gStr, ""))
             Adapt.Fill(DS, "Stock_A")
             Adapt.Dispose()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' OLE DB parameters bind by position, not by name, so they must be added in the order
             ' of the ? marks.
             AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_A] Where [Code] = ?", AccessConnection)
             AAdapt.SelectCommand.Parameters.AddWithValue("@Code", If(gStr, ""))
             AAdapt.Fill(DS, "Stock_A")
             AAdapt.Dispose()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_A Where Code = @Code", MySQLConnection)
             MAdapt.SelectCommand.Parameters.AddWithValue("@Code", If(gStr, ""))
             MAdapt.Fill(DS, "Stock_A")
@@ -52,17 +52,17 @@ Public Class FrmPriceA
         If DS.Tables("Stock_A").Rows.Count > 0 Then
             ' The item is stored in another currency, so that currency's SolM is read from ACC_Y.
             If DS.Tables("Stock_A").Rows(0).Item("Money").ToString <> tMoney Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_Y] Where [Money] = @Money", GSQLConnection)
                     Adapt.SelectCommand.Parameters.AddWithValue("@Money", DS.Tables("Stock_A").Rows(0).Item("Money").ToString)
                     Adapt.Fill(DS, "ACC_Y")
                     Adapt.Dispose()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_Y] Where [Money] = ?", AccessConnection)
                     AAdapt.SelectCommand.Parameters.AddWithValue("@Money", DS.Tables("Stock_A").Rows(0).Item("Money").ToString)
                     AAdapt.Fill(DS, "ACC_Y")
                     AAdapt.Dispose()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_Y Where Money = @Money", MySQLConnection)
                     MAdapt.SelectCommand.Parameters.AddWithValue("@Money", DS.Tables("Stock_A").Rows(0).Item("Money").ToString)
                     MAdapt.Fill(DS, "ACC_Y")
@@ -120,21 +120,21 @@ Public Class FrmPriceA
             ' UPrice is not multiplied by MSolM because the rows are already limited to Money =
             ' tMoney.
             If (tCode <> "") And Users_Check(11) = True Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlDataAdapter("Select * FROM [Stock_D] Where [CodeA] = @CodeA And [CodeB] = @CodeB And [Type] = @Type And [Money] = @Money Order By [Date] DESC", GSQLConnection)
                     Adapt.SelectCommand.Parameters.AddWithValue("@CodeA", tCode)
                     Adapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
                     Adapt.SelectCommand.Parameters.AddWithValue("@Type", If(gStr1, ""))
                     Adapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                     Adapt.Fill(DS, "Stock_D")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("Select * FROM [Stock_D] Where [CodeA] = ? And [CodeB] = ? And [Type] = ? And [Money] = ? Order By [Date] DESC", AccessConnection)
                     AAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", tCode)
                     AAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
                     AAdapt.SelectCommand.Parameters.AddWithValue("@Type", If(gStr1, ""))
                     AAdapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                     AAdapt.Fill(DS, "Stock_D")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySqlDataAdapter("Select * FROM Stock_D Where CodeA = @CodeA And CodeB = @CodeB And Type = @Type And Money = @Money Order By Date DESC", MySQLConnection)
                     MAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", tCode)
                     MAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
@@ -149,19 +149,19 @@ Public Class FrmPriceA
                     List1.Items.Add("آخر سعر = " & Math.Round(Amount, Users_Digits))
                 End If
             ElseIf (tCode <> "") And Users_Check(11) = False Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlDataAdapter("Select * FROM [Stock_D] Where [CodeA] = @CodeA And [CodeB] = @CodeB And [Money] = @Money Order By [Date] DESC", GSQLConnection)
                     Adapt.SelectCommand.Parameters.AddWithValue("@CodeA", tCode)
                     Adapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
                     Adapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                     Adapt.Fill(DS, "Stock_D")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("Select * FROM [Stock_D] Where [CodeA] = ? And [CodeB] = ? And [Money] = ? Order By [Date] DESC", AccessConnection)
                     AAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", tCode)
                     AAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
                     AAdapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                     AAdapt.Fill(DS, "Stock_D")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySqlDataAdapter("Select * FROM Stock_D Where CodeA = @CodeA And CodeB = @CodeB And Money = @Money Order By Date DESC", MySQLConnection)
                     MAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", tCode)
                     MAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))

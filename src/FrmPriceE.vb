@@ -22,19 +22,19 @@ Public Class FrmPriceE
         ' MSolM starts as the document's rate, so an item already in the document currency gets a
         ' factor of 1 (e.g. 1500 / 1500).
         MSolM = tSolM
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_A] Where [Code] = @Code", GSQLConnection)
             Adapt.SelectCommand.Parameters.AddWithValue("@Code", If(gStr, ""))
             Adapt.Fill(DS, "Stock_A")
             Adapt.Dispose()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' OleDb binds parameters by position, not by name, so the AddWithValue calls must
             ' follow the order of the ? marks.
             AAdapt = New OleDb.OleDbDataAdapter("SELECT * FROM [Stock_A] Where [Code] = ?", AccessConnection)
             AAdapt.SelectCommand.Parameters.AddWithValue("@Code", If(gStr, ""))
             AAdapt.Fill(DS, "Stock_A")
             AAdapt.Dispose()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_A Where Code = @Code", MySQLConnection)
             MAdapt.SelectCommand.Parameters.AddWithValue("@Code", If(gStr, ""))
             MAdapt.Fill(DS, "Stock_A")
@@ -44,19 +44,19 @@ Public Class FrmPriceE
             ' The rate is looked up in ACC_Y only when the item's currency differs from the
             ' document's currency (tMoney).
             If DS.Tables("Stock_A").Rows(0).Item("Money").ToString <> tMoney Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_Y] Where [Money] = @Money", GSQLConnection)
                     Adapt.SelectCommand.Parameters.AddWithValue("@Money", DS.Tables("Stock_A").Rows(0).Item("Money").ToString)
                     Adapt.Fill(DS, "ACC_Y")
                     Adapt.Dispose()
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DBType.Access Then
                         AAdapt = New OleDb.OleDbDataAdapter("SELECT * FROM [ACC_Y] Where [Money] = ?", AccessConnection)
                         AAdapt.SelectCommand.Parameters.AddWithValue("@Money", DS.Tables("Stock_A").Rows(0).Item("Money").ToString)
                         AAdapt.Fill(DS, "ACC_Y")
                         AAdapt.Dispose()
                     Else
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DBType.MySQL Then
                             MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_Y Where Money = @Money", MySQLConnection)
                             MAdapt.SelectCommand.Parameters.AddWithValue("@Money", DS.Tables("Stock_A").Rows(0).Item("Money").ToString)
                             MAdapt.Fill(DS, "ACC_Y")
@@ -146,7 +146,7 @@ Public Class FrmPriceE
             ' The last price charged needs an account code (tCode). With Users_Check(11), it is
             ' also limited to the chosen type.
             If Not tCode = "" And Users_Check(11) = True Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     ' Rows are sorted newest first, so Rows(0) is the most recent sale.
                     Adapt = New SqlClient.SqlDataAdapter("Select * FROM [Stock_D] Where [CodeA] = @CodeA And [CodeB] = @CodeB And [Type] = @Type And [Money] = @Money Order By [Date] DESC", GSQLConnection)
                     Adapt.SelectCommand.Parameters.AddWithValue("@CodeA", If(tCode, ""))
@@ -155,7 +155,7 @@ Public Class FrmPriceE
                     Adapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                     Adapt.Fill(DS, "Stock_D")
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DBType.Access Then
                         AAdapt = New OleDb.OleDbDataAdapter("Select * FROM [Stock_D] Where [CodeA] = ? And [CodeB] = ? And [Type] = ? And [Money] = ? Order By [Date] DESC", AccessConnection)
                         AAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", If(tCode, ""))
                         AAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
@@ -163,7 +163,7 @@ Public Class FrmPriceE
                         AAdapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                         AAdapt.Fill(DS, "Stock_D")
                     Else
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DBType.MySQL Then
                             MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("Select * FROM Stock_D Where CodeA = @CodeA And CodeB = @CodeB And Type = @Type And Money = @Money Order By Date DESC", MySQLConnection)
                             MAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", If(tCode, ""))
                             MAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
@@ -180,21 +180,21 @@ Public Class FrmPriceE
                     List1.Items.Add("Last Price = " & Math.Round(n1, Users_Digits))
                 End If
             ElseIf Not tCode = "" And Users_Check(11) = False Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("Select * FROM [Stock_D] Where [CodeA] = @CodeA And [CodeB] = @CodeB And [Money] = @Money Order By [Date] DESC", GSQLConnection)
                     Adapt.SelectCommand.Parameters.AddWithValue("@CodeA", If(tCode, ""))
                     Adapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
                     Adapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                     Adapt.Fill(DS, "Stock_D")
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DBType.Access Then
                         AAdapt = New OleDb.OleDbDataAdapter("Select * FROM [Stock_D] Where [CodeA] = ? And [CodeB] = ? And [Money] = ? Order By [Date] DESC", AccessConnection)
                         AAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", If(tCode, ""))
                         AAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))
                         AAdapt.SelectCommand.Parameters.AddWithValue("@Money", If(tMoney, ""))
                         AAdapt.Fill(DS, "Stock_D")
                     Else
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DBType.MySQL Then
                             MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("Select * FROM Stock_D Where CodeA = @CodeA And CodeB = @CodeB And Money = @Money Order By Date DESC", MySQLConnection)
                             MAdapt.SelectCommand.Parameters.AddWithValue("@CodeA", If(tCode, ""))
                             MAdapt.SelectCommand.Parameters.AddWithValue("@CodeB", If(gStr, ""))

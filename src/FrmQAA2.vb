@@ -8,32 +8,32 @@ Public Class FrmQAA2
 
     Private Function Safe_Text(ByVal S As String) As String
         Safe_Text = Replace(S, "'", "''")
-        If DatabaseType = 2 Then Safe_Text = Replace(Safe_Text, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Safe_Text = Replace(Safe_Text, "\", "\\")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where ACC_D_E.E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
         S1 &= " And ACC_D_E.E_Code Like '%" & Safe_Text(SCode.Text) & "%' And ACC_D_E.Name Like '%" & Safe_Text(SName.Text) & "%' And Stock_F.SalesMan Like '%" & Safe_Text(SalesMan.Text) & "%' And Stock_F.NoInv Like '%" & Safe_Text(NoInv.Text) & "%' And ACC_D_E.SNumInv Like '%" & Safe_Text(SNumInv.Text) & "%' And Stock_F.NumInv Like '%" & Safe_Text(SNumDoc.Text) & "%' And (ACC_D_E.E_Note Like '%" & Safe_Text(Note.Text) & "%' Or ACC_D_E.Note Like '%" & Safe_Text(Note.Text) & "%' Or Stock_F.Note Like '%" & Safe_Text(Note.Text) & "%') And ACC_D_E.Code = 2 And ACC_D_E.Type = 0"
         S1 &= " And (Stock_F.CodeInv <= 2 Or Stock_F.CodeInv = 8)"
-        If Not Users_CheckL(26) And DatabaseType = 0 Then S1 &= " And ACC_D_E.SP = 'False'"
-        If Not Users_CheckL(26) And DatabaseType <> 0 Then S1 &= " And ACC_D_E.SP = False"
-        If Not Users_CheckL(27) And DatabaseType = 0 Then S1 &= " And ACC_D_E.Send = 'False'"
-        If Not Users_CheckL(27) And DatabaseType <> 0 Then S1 &= " And ACC_D_E.Send = False"
-        If Not Users_CheckL(28) And DatabaseType = 0 Then S1 &= " And ACC_D_E.Send = 'True'"
-        If Not Users_CheckL(28) And DatabaseType <> 0 Then S1 &= " And ACC_D_E.Send = True"
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 &= " And ACC_D_E.Send = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 &= " And ACC_D_E.Send = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 &= " And ACC_D_E.Send = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 &= " And ACC_D_E.Send = False"
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 &= " And ACC_D_E.SP = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 &= " And ACC_D_E.SP = True"
+        If Not Users_CheckL(26) And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_D_E.SP = 'False'"
+        If Not Users_CheckL(26) And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_D_E.SP = False"
+        If Not Users_CheckL(27) And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_D_E.Send = 'False'"
+        If Not Users_CheckL(27) And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_D_E.Send = False"
+        If Not Users_CheckL(28) And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_D_E.Send = 'True'"
+        If Not Users_CheckL(28) And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_D_E.Send = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_D_E.Send = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_D_E.Send = True"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_D_E.Send = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_D_E.Send = False"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then S1 &= " And ACC_D_E.SP = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then S1 &= " And ACC_D_E.SP = True"
         If Not Is_SP Then
             S1 &= " And ACC_D_E.Number = 0"
         End If
@@ -103,7 +103,7 @@ Public Class FrmQAA2
         DT.Clear()
         Err.Clear()
         ''''''''''''''''''''''''''''''''''''''''' SELECT SQL '''''''''''''''''''''''''''''''''''''''''''''
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInv, Stock_F.Date, Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.SNumInv, Stock_F.SalesMan, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -111,7 +111,7 @@ Public Class FrmQAA2
             GDR.Close()
             S_Enabled()
             ''''''''''''''''''''''''''''''''''''''''' SELECT Access '''''''''''''''''''''''''''''''''''''''''''''
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInv, Stock_F.Date, Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.SNumInv, Stock_F.SalesMan, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -119,7 +119,7 @@ Public Class FrmQAA2
             AccessDR.Close()
             S_Enabled()
             ''''''''''''''''''''''''''''''''''''''''' SELECT MySQL '''''''''''''''''''''''''''''''''''''''''''''
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInv, Stock_F.Date, Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.SNumInv, Stock_F.SalesMan, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -159,7 +159,7 @@ Public Class FrmQAA2
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الدفعات : " & DG.Rows.Count()
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                 Else
@@ -171,7 +171,7 @@ Public Class FrmQAA2
                 TotalIn.Text = "إجمالي المقبوض : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                 Total.Text = "المبلغ الإجمالي : " & Math.Round(GDR.Item("SMaden") - GDR.Item("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                 Else
@@ -183,7 +183,7 @@ Public Class FrmQAA2
                 TotalIn.Text = "إجمالي المقبوض : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                 Total.Text = "المبلغ الإجمالي : " & Math.Round(AccessDR.Item("SMaden") - AccessDR.Item("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                 Else
@@ -291,7 +291,7 @@ Public Class FrmQAA2
             Close_Net()
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الدفعات : " & DG.Rows.Count()
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     If Users_Check(33) Then
                         GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                     Else
@@ -303,7 +303,7 @@ Public Class FrmQAA2
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round(GDR.Item("SMaden") - GDR.Item("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                     Else
@@ -315,7 +315,7 @@ Public Class FrmQAA2
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round(AccessDR.Item("SMaden") - AccessDR.Item("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     If Users_Check(33) Then
                         MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                     Else
@@ -394,26 +394,26 @@ Public Class FrmQAA2
         Dim SWhere1, SWhere2 As String
         SWhere1 = ""
         SWhere2 = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             SWhere1 = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             SWhere1 = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             SWhere1 = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
         SWhere1 &= " And E_Code Like '%" & Safe_Text(SCode.Text) & "%' And Name Like '%" & Safe_Text(SName.Text) & "%' And SNumInv Like '%" & Safe_Text(SNumInv.Text) & "%' And (E_Note Like '%" & Safe_Text(Note.Text) & "%' Or Note Like '%" & Safe_Text(Note.Text) & "%') And Code = 2 And Type = 0 And NumDoc <> 0"
-        If Not Users_CheckL(26) And DatabaseType = 0 Then SWhere1 &= " And SP = 'False'"
-        If Not Users_CheckL(26) And DatabaseType <> 0 Then SWhere1 &= " And SP = False"
-        If Not Users_CheckL(27) And DatabaseType = 0 Then SWhere1 &= " And Send = 'False'"
-        If Not Users_CheckL(27) And DatabaseType <> 0 Then SWhere1 &= " And Send = False"
-        If Not Users_CheckL(28) And DatabaseType = 0 Then SWhere1 &= " And Send = 'True'"
-        If Not Users_CheckL(28) And DatabaseType <> 0 Then SWhere1 &= " And Send = True"
-        If CheckBox1.Checked And DatabaseType = 0 Then SWhere1 &= " And Send = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then SWhere1 &= " And Send = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then SWhere1 &= " And Send = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then SWhere1 &= " And Send = False"
-        If CheckBox5.Checked And DatabaseType = 0 Then SWhere1 &= " And SP = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then SWhere1 &= " And SP = True"
+        If Not Users_CheckL(26) And DatabaseType = DBType.SqlServer Then SWhere1 &= " And SP = 'False'"
+        If Not Users_CheckL(26) And DatabaseType <> DBType.SqlServer Then SWhere1 &= " And SP = False"
+        If Not Users_CheckL(27) And DatabaseType = DBType.SqlServer Then SWhere1 &= " And Send = 'False'"
+        If Not Users_CheckL(27) And DatabaseType <> DBType.SqlServer Then SWhere1 &= " And Send = False"
+        If Not Users_CheckL(28) And DatabaseType = DBType.SqlServer Then SWhere1 &= " And Send = 'True'"
+        If Not Users_CheckL(28) And DatabaseType <> DBType.SqlServer Then SWhere1 &= " And Send = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then SWhere1 &= " And Send = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then SWhere1 &= " And Send = True"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then SWhere1 &= " And Send = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then SWhere1 &= " And Send = False"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then SWhere1 &= " And SP = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then SWhere1 &= " And SP = True"
         SWhere2 = " Where SalesMan Like '%" & Safe_Text(SalesMan.Text) & "%' And NoInv Like '%" & Safe_Text(NoInv.Text) & "%' And Stock_F.NumInv Like '%" & Safe_Text(SNumDoc.Text) & "%' And Note Like '%" & Safe_Text(Note.Text) & "%' And (CodeInv <= 2 Or CodeInv = 8)"
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''' SELECT
         Read_To_DataSet("SELECT * FROM ACC_D_E" & SWhere1, "ACC_D_E", DS)

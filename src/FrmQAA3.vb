@@ -22,16 +22,16 @@ Public Class FrmQAA3
         '------------------------------------------
         S1 = " Where [SNumInv] = ' Cheques'" & " And [Code] = 2 And [CCode] <> ''"
         '------------------------------------------
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' CCode holds the due date as dd/mm/yyyy text (style 103). It is parsed before
             ' comparing, and both ends of the range are inclusive. A CCode that does not parse
             ' makes the whole query fail.
             S1 = S1 & " And convert(date, CCode, 103) >= '" & Format(FDate.Value, R_Date) & "' And convert(date, CCode, 103) <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' Access parses CCode with CDate, so this branch depends on the machine's date
             ' settings matching the stored text.
             S1 = S1 & " And CDate([CCode]) >= #" & Format(FDate.Value, R_Date) & "# And CDate([CCode]) <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' '%d/%m/%Y' must stay in step with style 103 in the SQL Server branch. If they
             ' differ, the same data gives different lists.
             S1 = S1 & " And STR_TO_DATE(CCode, '%d/%m/%Y') >= '" & Format(FDate.Value, R_Date) & "' And STR_TO_DATE(CCode, '%d/%m/%Y') <= '" & Format(TDate.Value, R_Date) & "'"
@@ -51,7 +51,7 @@ Public Class FrmQAA3
             S1 = S1 & " And [Number] = 0"
         End If
         '-------------------------------------------------------------------
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             ' Replace_MySql runs on the finished clause. Any condition appended after this line
             ' would skip it.
             S1 = Replace_MySql(S1)
@@ -176,7 +176,7 @@ Public Class FrmQAA3
         '---------------------------
         DT.Clear()
         '================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             '-------------------------------------
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NoInv]," & " " & STable & " " & "FROM ACC_D_E" & SWhere & " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [Ssend] Order By convert(date, CCode, 103), [Customer]", GSQLConnection)
             ' GROUP BY collapses identical rows. Any column that STable selects must appear in
@@ -189,7 +189,7 @@ Public Class FrmQAA3
             GDR.Close()
             S_Enabled()
             '----------------------------
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             '-------------------------------------
             AccessCmd = New OleDb.OleDbCommand("SELECT [NoInv]," & " " & STable & " " & "FROM ACC_D_E" & SWhere & " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [Ssend] Order By CDate([CCode]), [Customer]", AccessConnection)
             Add_Params(AccessCmd)
@@ -200,7 +200,7 @@ Public Class FrmQAA3
             AccessDR.Close()
             S_Enabled()
             '----------------------------
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             '-------------------------------------
             MySQLCmd = New MySqlCommand("SELECT NoInv," & " " & STable & " " & "FROM ACC_D_E" & SWhere & " Group By NoInv, Customer, Ccode, Ncustomer, E_Code, Name, E_Note, Money, Rmoney, SolM, Date, Ssend Order By STR_TO_DATE(CCode, '%d/%m/%Y'), Customer", MySQLConnection)
             Add_Params(MySQLCmd)
@@ -219,7 +219,7 @@ Public Class FrmQAA3
             ' AllowUserToAddRows is False, so this count has no blank new-row placeholder in it.
             TQty.Text = "عدد الشيكات : " & DG.Rows.Count
             '-------------------------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 '-----------------------------------------
                 If Users_Check(33) = True Then
                     '-------------------------------------
@@ -241,7 +241,7 @@ Public Class FrmQAA3
                 '--------------------------------
                 GDR.Close()
                 '--------------------------------
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 '-----------------------------------------
                 If Users_Check(33) = True Then
                     '-------------------------------------
@@ -259,7 +259,7 @@ Public Class FrmQAA3
                 '--------------------------------
                 AccessDR.Close()
                 '--------------------------------
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 '-----------------------------------------
                 If Users_Check(33) = True Then
                     '-------------------------------------
@@ -309,13 +309,13 @@ Public Class FrmQAA3
         '------------------------------------
         Call Auto_Size()
         '================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Presets the range to the earliest and latest cheque dates in ACC_E. That way the
             ' first list shows every cheque.
             Call Read_To_DataSet("SELECT convert(date, CCode, 103) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> '' Order By convert(date, CCode, 103)", "ACC_E", DS)
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             Call Read_To_DataSet("SELECT CDate([CCode]) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> '' Order By CDate([CCode])", "ACC_E", DS)
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             Call Read_To_DataSet("SELECT STR_TO_DATE(CCode, '%d/%m/%Y') AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> '' Order By STR_TO_DATE(CCode, '%d/%m/%Y')", "ACC_E", DS)
         End If
         '================================
@@ -358,12 +358,12 @@ Public Class FrmQAA3
     Private Sub P07_Click(sender As Object, e As EventArgs) Handles P07.Click
         On Error Resume Next
         '================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Resets the range to the full span of cheque dates, as Load does, and then refreshes.
             Call Read_To_DataSet("SELECT convert(date, CCode, 103) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> '' Order By convert(date, CCode, 103)", "ACC_E", DS)
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             Call Read_To_DataSet("SELECT CDate([CCode]) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> '' Order By CDate([CCode])", "ACC_E", DS)
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             Call Read_To_DataSet("SELECT STR_TO_DATE(CCode, '%d/%m/%Y') AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> '' Order By STR_TO_DATE(CCode, '%d/%m/%Y')", "ACC_E", DS)
         End If
         '================================

@@ -19,7 +19,7 @@ Public Class FrmQAE2
     ''' 2) backslashes are doubled too, so a\b becomes a\\b and is not read as an escape.
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
@@ -30,13 +30,13 @@ Public Class FrmQAE2
         On Error Resume Next
         ' Date literals use # for Access (DatabaseType 1) and quotes for SQL Server and MySQL.
         ' Between includes both end dates.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & _
                  "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where ACC_D_E.E_Date Between #" & Format(FDate.Value, R_Date) & _
                  "# And #" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & _
                  "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
@@ -55,20 +55,20 @@ Public Class FrmQAE2
         S1 = S1 & " And (Stock_F.CodeInv <= 2 Or Stock_F.CodeInv = 8)"
         ' SQL Server compares these flags with the strings 'False'/'True'; Access and MySQL take
         ' bare boolean literals. Keep both forms of each pair in step.
-        If Not Users_CheckL(26) And DatabaseType = 0 Then S1 = S1 & " And ACC_D_E.SP = 'False'"
-        If Not Users_CheckL(26) And DatabaseType <> 0 Then S1 = S1 & " And ACC_D_E.SP = False"
-        If Not Users_CheckL(27) And DatabaseType = 0 Then S1 = S1 & " And ACC_D_E.Send = 'False'"
-        If Not Users_CheckL(27) And DatabaseType <> 0 Then S1 = S1 & " And ACC_D_E.Send = False"
-        If Not Users_CheckL(28) And DatabaseType = 0 Then S1 = S1 & " And ACC_D_E.Send = 'True'"
-        If Not Users_CheckL(28) And DatabaseType <> 0 Then S1 = S1 & " And ACC_D_E.Send = True"
+        If Not Users_CheckL(26) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_D_E.SP = 'False'"
+        If Not Users_CheckL(26) And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And ACC_D_E.SP = False"
+        If Not Users_CheckL(27) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = 'False'"
+        If Not Users_CheckL(27) And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = False"
+        If Not Users_CheckL(28) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = 'True'"
+        If Not Users_CheckL(28) And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = True"
         ' These conditions are ANDed. Ticking both CheckBox1 and CheckBox2 asks for Send True and
         ' Send False together, so the list comes back empty.
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And ACC_D_E.Send = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And ACC_D_E.Send = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And ACC_D_E.Send = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 = S1 & " And ACC_D_E.Send = False"
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And ACC_D_E.SP = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And ACC_D_E.SP = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = True"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And ACC_D_E.Send = False"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And ACC_D_E.SP = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And ACC_D_E.SP = True"
         ' While Is_SP is False, only rows with Number = 0 pass.
         If Is_SP = False Then S1 = S1 & " And ACC_D_E.Number = 0"
     End Sub
@@ -145,7 +145,7 @@ Public Class FrmQAE2
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The column order of this SELECT fixes the grid indexes used below and by edit and
             ' delete. Column 0 must stay ACC_D_E.Number.
             GSQLCmd = New SqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Date, " & _
@@ -158,7 +158,7 @@ Public Class FrmQAE2
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Date, " & _
                 "Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.SNumInv, " & _
                 "Stock_F.SalesMan, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN " & _
@@ -169,7 +169,7 @@ Public Class FrmQAE2
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Date, " & _
                 "Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.SNumInv, " & _
                 "Stock_F.SalesMan, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN " & _
@@ -217,7 +217,7 @@ Public Class FrmQAE2
             ' The count is grid rows, while the sums come from a second query over the same
             ' SWhere.
             TQty.Text = "Payments Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Users_Check(33) chooses multiplying or dividing each amount by SolM. Example:
                 ' Maden 100 with SolM 3.75 gives 375 when multiplying, or 26.6667 when dividing,
                 ' shown as 26.67 with Users_Digits = 2.
@@ -235,7 +235,7 @@ Public Class FrmQAE2
                 ' The net is In minus Out, taken from SMaden and SDaen before rounding.
                 Total.Text = "Total Amount : " & Math.Round((GDR("SMaden") - GDR("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                             " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -249,7 +249,7 @@ Public Class FrmQAE2
                 TotalIn.Text = "Total In : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 Total.Text = "Total Amount : " & Math.Round((AccessDR("SMaden") - AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                             " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -386,7 +386,7 @@ Public Class FrmQAE2
             ' boxes as they stand now.
             If DG.RowCount > 0 Then
                 TQty.Text = "Payments Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     If Users_Check(33) = True Then
                         GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                 " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -400,7 +400,7 @@ Public Class FrmQAE2
                     TotalIn.Text = "Total In : " & Math.Round(GDR("SMaden"), Users_Digits)
                     Total.Text = "Total Amount : " & Math.Round((GDR("SMaden") - GDR("SDaen")), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     If Users_Check(33) = True Then
                         AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                 " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -414,7 +414,7 @@ Public Class FrmQAE2
                     TotalIn.Text = "Total In : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     Total.Text = "Total Amount : " & Math.Round((AccessDR("SMaden") - AccessDR("SDaen")), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     If Users_Check(33) = True Then
                         MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                 " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -504,13 +504,13 @@ Public Class FrmQAE2
         On Error Resume Next
         Dim STR, STR2 As String
         STR = "" : STR2 = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             STR = " Where E_Date Between '" & Format(FDate.Value, R_Date) & _
                   "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             STR = " Where E_Date Between #" & Format(FDate.Value, R_Date) & _
                   "# And #" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             STR = " Where E_Date Between '" & Format(FDate.Value, R_Date) & _
                   "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
@@ -520,18 +520,18 @@ Public Class FrmQAE2
                     "%' And (E_Note Like '%" & Sql_Text(Note.Text) & _
                     "%' Or Note Like '%" & Sql_Text(Note.Text) & _
                     "%') And Code = 2 And Type = 0 And NumDoc <> 0"
-        If Not Users_CheckL(26) And DatabaseType = 0 Then STR = STR & " And SP = 'False'"
-        If Not Users_CheckL(26) And DatabaseType <> 0 Then STR = STR & " And SP = False"
-        If Not Users_CheckL(27) And DatabaseType = 0 Then STR = STR & " And Send = 'False'"
-        If Not Users_CheckL(27) And DatabaseType <> 0 Then STR = STR & " And Send = False"
-        If Not Users_CheckL(28) And DatabaseType = 0 Then STR = STR & " And Send = 'True'"
-        If Not Users_CheckL(28) And DatabaseType <> 0 Then STR = STR & " And Send = True"
-        If CheckBox1.Checked And DatabaseType = 0 Then STR = STR & " And Send = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then STR = STR & " And Send = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then STR = STR & " And Send = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then STR = STR & " And Send = False"
-        If CheckBox5.Checked And DatabaseType = 0 Then STR = STR & " And SP = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then STR = STR & " And SP = True"
+        If Not Users_CheckL(26) And DatabaseType = DBType.SqlServer Then STR = STR & " And SP = 'False'"
+        If Not Users_CheckL(26) And DatabaseType <> DBType.SqlServer Then STR = STR & " And SP = False"
+        If Not Users_CheckL(27) And DatabaseType = DBType.SqlServer Then STR = STR & " And Send = 'False'"
+        If Not Users_CheckL(27) And DatabaseType <> DBType.SqlServer Then STR = STR & " And Send = False"
+        If Not Users_CheckL(28) And DatabaseType = DBType.SqlServer Then STR = STR & " And Send = 'True'"
+        If Not Users_CheckL(28) And DatabaseType <> DBType.SqlServer Then STR = STR & " And Send = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then STR = STR & " And Send = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then STR = STR & " And Send = True"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then STR = STR & " And Send = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then STR = STR & " And Send = False"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then STR = STR & " And SP = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then STR = STR & " And SP = True"
         STR2 = " Where SalesMan Like '%" & Sql_Text(SalesMan.Text) & "%' And NoInvE Like '%" & _
                Sql_Text(NoInv.Text) & "%' And Stock_F.NumInv Like '%" & Sql_Text(SNumDoc.Text) & _
                "%' And Note Like '%" & Sql_Text(Note.Text) & "%' And (CodeInv <= 2 Or CodeInv = 8)"

@@ -22,7 +22,7 @@ Public Class FrmQAE3
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
@@ -33,12 +33,12 @@ Public Class FrmQAE3
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
         S1 = " Where [SNumInv] = ' Cheques' And [Code] = 2 And [CCode] <> ''"
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And convert(date, CCode, 103) >= '" & Format(FDate.Value, R_Date) & "' And convert(date, CCode, 103) <= '" & Format(TDate.Value, R_Date) & "'"
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 S1 = S1 & " And CDate([CCode]) >= #" & Format(FDate.Value, "yyyy-MM-dd") & "# And CDate([CCode]) <= #" & Format(TDate.Value, "yyyy-MM-dd") & "#"
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 S1 = S1 & " And STR_TO_DATE(CCode, '%d/%m/%Y') >= '" & Format(FDate.Value, R_Date) & "' And STR_TO_DATE(CCode, '%d/%m/%Y') <= '" & Format(TDate.Value, R_Date) & "'"
             End If
         End If
@@ -53,7 +53,7 @@ Public Class FrmQAE3
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
         ' The clause above uses bracket quoting. On MySQL it goes through Replace_MySql before
         ' use.
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -115,7 +115,7 @@ Public Class FrmQAE3
         Reading_Record(SWhere)
         ' The grid is detached before DT is cleared, so it does not react while the table empties.
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Grouping on every listed column shows each distinct row once. The list is ordered by
             ' parsed due date, then customer.
             GSQLCmd = New SqlCommand("SELECT [NoInv], " & STable & " FROM ACC_D_E" & SWhere & _
@@ -124,14 +124,14 @@ Public Class FrmQAE3
             DT.Load(GDR) : DG.DataSource = DT
             GDR.Close() : S_Enabled()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT [NoInv], " & STable & " FROM ACC_D_E" & SWhere & _
                 " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [SsendE] Order By CDate([CCode]), [Customer]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT.Load(AccessDR) : DG.DataSource = DT
                 AccessDR.Close() : S_Enabled()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT NoInv, " & STable & " FROM ACC_D_E" & SWhere & _
                     " Group By NoInv, Customer, Ccode, Ncustomer, E_Code, Name, E_Note, Money, Rmoney, SolM, Date, SsendE Order By STR_TO_DATE(CCode, '%d/%m/%Y'), Customer", MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader()
@@ -147,7 +147,7 @@ Public Class FrmQAE3
         ' with SolM 2 adds 1000 in the first case and 250 in the second.
         If DG.RowCount > 0 Then
             TQty.Text = "Cheques Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum(CASE WHEN [NoInv] = 'إيصال قبض' THEN [NCustomer] * [SolM] ELSE 0 END) AS SMaden, Sum(CASE WHEN [NoInv] = 'إيصال دفع' THEN [NCustomer] * [SolM] ELSE 0 END) AS SDaen From (SELECT [NoInv], " & STable & " FROM ACC_D_E" & SWhere & _
                     " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [SsendE]) AS AA"
@@ -161,7 +161,7 @@ Public Class FrmQAE3
                 Daen.Text = "Payable Total : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum(IIF([NoInv] = 'إيصال قبض', [NCustomer] * [SolM], 0)) AS SMaden, Sum(IIF([NoInv] = 'إيصال دفع', [NCustomer] * [SolM], 0)) AS SDaen From (SELECT [NoInv], " & STable & " FROM ACC_D_E" & SWhere & _
                         " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [SsendE])"
@@ -174,7 +174,7 @@ Public Class FrmQAE3
                     Daen.Text = "Payable Total : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         If Users_Check(33) Then
                             MySQLCmd.CommandText = "Select Sum(CASE WHEN NoInv = 'إيصال قبض' THEN NCustomer * SolM ELSE 0 END) AS SMaden, Sum(CASE WHEN NoInv = 'إيصال دفع' THEN NCustomer * SolM ELSE 0 END) AS SDaen From (SELECT NoInv, " & STable & " FROM ACC_D_E" & SWhere & _
                             " Group By NoInv, Customer, Ccode, Ncustomer, E_Code, Name, E_Note, Money, Rmoney, SolM, Date, SsendE) AS AA"
@@ -217,15 +217,15 @@ Public Class FrmQAE3
         ' Is_SP stays False until the date range is set. It is then switched on before the first
         ' refresh.
         Is_SP = False : Auto_Size()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Read_To_DataSet("SELECT convert(date, CCode, 103) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> ''" & _
             " Order By convert(date, CCode, 103)", "ACC_E", DS)
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 Read_To_DataSet("SELECT CDate([CCode]) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> ''" & _
                 " Order By CDate([CCode])", "ACC_E", DS)
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     Read_To_DataSet("SELECT STR_TO_DATE(CCode, '%d/%m/%Y') AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> ''" & _
                     " Order By STR_TO_DATE(CCode, '%d/%m/%Y')", "ACC_E", DS)
                 End If
@@ -262,15 +262,15 @@ Public Class FrmQAE3
     ''' </summary>
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Read_To_DataSet("SELECT convert(date, CCode, 103) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> ''" & _
             " Order By convert(date, CCode, 103)", "ACC_E", DS)
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DBType.Access Then
                 Read_To_DataSet("SELECT CDate([CCode]) AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> ''" & _
                 " Order By CDate([CCode])", "ACC_E", DS)
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DBType.MySQL Then
                     Read_To_DataSet("SELECT STR_TO_DATE(CCode, '%d/%m/%Y') AS SDate FROM ACC_E Where SNumInv = ' Cheques' And CCode <> ''" & _
                     " Order By STR_TO_DATE(CCode, '%d/%m/%Y')", "ACC_E", DS)
                 End If

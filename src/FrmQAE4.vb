@@ -9,11 +9,11 @@ Public Class FrmQAE4
         ' A failing read or print stops the report and is shown; DS is still cleared.
         On Error GoTo ErrHandler
         Dim W1 As String = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             W1 = " Where E_Date Between '" & Format(FDate.Value, "M/d/yyyy") & "' And '" & Format(TDate.Value, "M/d/yyyy") & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             W1 = " Where E_Date Between #" & Format(FDate.Value, "M/d/yyyy") & "# And #" & Format(TDate.Value, "M/d/yyyy") & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             W1 = " Where E_Date Between '" & Format(FDate.Value, "yyyy-M-d") & "' And '" & Format(TDate.Value, "yyyy-M-d") & "'"
         End If
         ' Keeps rows with Code 2 or a nonzero NumDoc, and drops rows whose E_Maden plus E_Daen is

@@ -1096,7 +1096,7 @@ Public Class FrmQMA2
         If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
         ' The same lookup runs for each DatabaseType. Type 2 goes through MySQL without square
         ' brackets, which MySQL does not accept around names.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'" : GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then
@@ -1104,7 +1104,7 @@ Public Class FrmQMA2
                 T_NumRec = GDR("Number")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'" : AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then
@@ -1112,7 +1112,7 @@ Public Class FrmQMA2
                 T_NumRec = AccessDR("Number")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'" : MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows Then

@@ -15,7 +15,7 @@ Public Class FrmQNA1
     '=============================================== (Escape text for SQL)
     Private Function Sql_Text(ByVal Value As String) As String
         Sql_Text = Replace(Value, "'", "''")
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Text = Replace(Sql_Text, "\", "\\")
     End Function
     '=================== (Define and Fill the Card Form) =================='
     Private Sub Fill_Card(ByVal MR As Boolean)
@@ -108,7 +108,7 @@ Public Class FrmQNA1
     '=============================================== (Is Older)
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & NoInv.Text & "' And [NumRec] = '" & Sql_Text(SNumRec.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -120,7 +120,7 @@ Public Class FrmQNA1
                 Ok = False
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & NoInv.Text & "' And [NumRec] = '" & Sql_Text(SNumRec.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -133,7 +133,7 @@ Public Class FrmQNA1
             End If
 
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInv = '" & NoInv.Text & "' And NumRec = '" & Sql_Text(SNumRec.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -169,7 +169,7 @@ Public Class FrmQNA2
     '----------------------------------------------------------------------------
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The receipt number is free when no receipt of the same kind uses it, or when the
             ' only match is this receipt itself. Only the first matching row is read.
             GSqlCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & SqlText(NoInv) & "' And [NumRec] = '" & SqlText(SNumRec.Text) & "'"
@@ -186,7 +186,7 @@ Public Class FrmQNA2
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & SqlText(NoInv) & "' And [NumRec] = '" & SqlText(SNumRec.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -201,7 +201,7 @@ Public Class FrmQNA2
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' Same check as the other branches, but written without square brackets around the
             ' names.
             MySqlCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInv = '" & SqlText(NoInv) & "' And NumRec = '" & SqlText(SNumRec.Text) & "'"

@@ -112,7 +112,7 @@ Public Class FrmQNE1
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInvE] = @NoInvE And [NumRec] = @NumRec"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NoInvE", NoInv.Text)
@@ -124,7 +124,7 @@ Public Class FrmQNE1
             GDR.Read()
             If GDR.HasRows = False Then Ok = True Else Ok = (GDR.Item("Number") = NumRec)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' OleDb binds parameters by position and ignores their names, so the AddWithValue
             ' order must match the order of the ? marks.
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInvE] = ? And [NumRec] = ?"
@@ -136,7 +136,7 @@ Public Class FrmQNE1
             AccessDR.Read()
             If AccessDR.HasRows = False Then Ok = True Else Ok = (AccessDR.Item("Number") = NumRec)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInvE = @NoInvE And NumRec = @NumRec"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NoInvE", NoInv.Text)

@@ -25,7 +25,7 @@ Public Class FrmQNE2
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
     ''' <summary>
@@ -146,7 +146,7 @@ Public Class FrmQNE2
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = @NoInv And [NumRec] = @NumRec"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NoInv", NoInv)
@@ -161,7 +161,7 @@ Public Class FrmQNE2
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' Access parameters are positional, so they must be added in the same order as the ?
             ' marks.
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = ? And [NumRec] = ?"
@@ -178,7 +178,7 @@ Public Class FrmQNE2
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInv = @NoInv And NumRec = @NumRec"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NoInv", NoInv)

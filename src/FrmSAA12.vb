@@ -16,11 +16,11 @@ Public Class FrmSAA12
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%' And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [CCode] Like '%" & Replace(CCode.Text, "'", "''") & "%' And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%' And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%' And ([NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%' Or [NumOrder] Like '%" & Replace(NumInv.Text, "'", "''") & "%') And [NoInv] = 'مر.مبيعات'" & SSP(6)
@@ -30,47 +30,47 @@ Public Class FrmSAA12
         ElseIf Pay.Text = "تالفة" Then
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
-        If Users_CheckL(67) = False And DatabaseType = 0 Then
+        If Users_CheckL(67) = False And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If Users_CheckL(67) = False And DatabaseType <> 0 Then
+        If Users_CheckL(67) = False And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If Users_CheckL(68) = False And DatabaseType = 0 Then
+        If Users_CheckL(68) = False And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If Users_CheckL(68) = False And DatabaseType <> 0 Then
+        If Users_CheckL(68) = False And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox1.Checked = True And DatabaseType = 0 Then
+        If CheckBox1.Checked = True And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then
+        If CheckBox1.Checked = True And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If CheckBox2.Checked = True And DatabaseType = 0 Then
+        If CheckBox2.Checked = True And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then
+        If CheckBox2.Checked = True And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If CheckBox3.Checked = True And DatabaseType = 0 Then
+        If CheckBox3.Checked = True And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then
+        If CheckBox3.Checked = True And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = True"
         End If
-        If CheckBox4.Checked = True And DatabaseType = 0 Then
+        If CheckBox4.Checked = True And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then
+        If CheckBox4.Checked = True And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [Audit] = False"
         End If
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DBType.SqlServer Then
             S1 = S1 & " And [SP] = True"
         End If
         If CheckBox6.Checked = True Then
@@ -80,7 +80,7 @@ Public Class FrmSAA12
         If Is_SP = False Then
             S1 = S1 & " And [Number] = 0"
         End If
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -178,7 +178,7 @@ Public Class FrmSAA12
         DT.Clear()
         On Error GoTo Query_Err
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             GDR = GSQLCmd.ExecuteReader()
@@ -188,7 +188,7 @@ Public Class FrmSAA12
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             AccessDR = AccessCmd.ExecuteReader()
@@ -198,7 +198,7 @@ Public Class FrmSAA12
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
             MyDR = MySQLCmd.ExecuteReader()
@@ -214,7 +214,7 @@ Public Class FrmSAA12
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -223,7 +223,7 @@ Public Class FrmSAA12
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -232,7 +232,7 @@ Public Class FrmSAA12
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -339,7 +339,7 @@ Query_Err:
 
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
@@ -348,7 +348,7 @@ Query_Err:
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader()
                     AccessDR.Read()
@@ -357,7 +357,7 @@ Query_Err:
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()

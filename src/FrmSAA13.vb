@@ -13,11 +13,11 @@ Public Class FrmSAA13
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format$(FDate.Value, R_Date) & "' And [Date] <= '" & Format$(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format$(FDate.Value, R_Date) & "# And [Date] <= #" & Format$(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format$(FDate.Value, R_Date) & "' And [Date] <= '" & Format$(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & Sql_Text(SCode.Text) & "%' And [Name] Like '%" & Sql_Text(SName.Text) & "%' And [Note] Like '%" & Sql_Text(Note.Text) & "%' And [CCode] Like '%" & Sql_Text(CCode.Text) & "%' And [Customer] Like '%" & _
@@ -27,30 +27,30 @@ Public Class FrmSAA13
         ElseIf Pay.Text = "تالفة" Then
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
-        If Not Users_CheckL(77) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Not Users_CheckL(77) And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
+        If Not Users_CheckL(77) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_CheckL(77) And (Not DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = False"
 
-        If Not Users_CheckL(78) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Not Users_CheckL(78) And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
+        If Not Users_CheckL(78) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_CheckL(78) And (Not DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And (Not DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And (Not DatabaseType = 0) Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And (Not DatabaseType = 0) Then S1 = S1 & " And [Audit] = False"
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And (Not DatabaseType = 0) Then S1 = S1 & " And [SP] = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And (Not DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And (Not DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And (Not DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And (Not DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And (Not DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [SP] = True"
         If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
@@ -113,15 +113,15 @@ Public Class FrmSAA13
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing
         DT.Clear()
         On Error GoTo Query_Err
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
@@ -130,21 +130,21 @@ Public Class FrmSAA13
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد المذكرات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 STotal.Text = "إجمالي المذكرات : " & Math.Round(GDR.Item("STotal"), Users_Digits)
                 SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR.Item("SSolPay"), Users_Digits)
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 STotal.Text = "إجمالي المذكرات : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
                 SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR.Item("SSolPay"), Users_Digits)
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 STotal.Text = "إجمالي المذكرات : " & Math.Round(MyDR.Item("STotal"), Users_Digits)
@@ -222,21 +222,21 @@ Query_Err:
             Me.Cursor = Cursors.Default : S_Enabled() : Call Close_Net()
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد المذكرات : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     STotal.Text = "إجمالي المذكرات : " & Math.Round(GDR.Item("STotal"), Users_Digits)
                     SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR.Item("SSolPay"), Users_Digits)
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     STotal.Text = "إجمالي المذكرات : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
                     SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR.Item("SSolPay"), Users_Digits)
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                     STotal.Text = "إجمالي المذكرات : " & Math.Round(MyDR.Item("STotal"), Users_Digits)

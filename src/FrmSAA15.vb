@@ -21,11 +21,11 @@ Public Class FrmSAA15
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -36,30 +36,30 @@ Public Class FrmSAA15
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
 
-        If Not Users_EmpChk(37) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Not Users_EmpChk(37) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Not Users_EmpChk(38) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Not Users_EmpChk(38) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If Not Users_EmpChk(37) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_EmpChk(37) And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
+        If Not Users_EmpChk(38) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_EmpChk(38) And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
 
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
+        If CheckBox3.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = True"
 
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = False"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = True"
 
         If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
 
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -160,7 +160,7 @@ Public Class FrmSAA15
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
@@ -171,7 +171,7 @@ Public Class FrmSAA15
 
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
 
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
@@ -182,7 +182,7 @@ Public Class FrmSAA15
 
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
 
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
@@ -200,7 +200,7 @@ Public Class FrmSAA15
         If DG.RowCount > 0 Then
             TQty.Text = "عدد المذكرات : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -209,7 +209,7 @@ Public Class FrmSAA15
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -218,7 +218,7 @@ Public Class FrmSAA15
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -332,7 +332,7 @@ Flex_Err:
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد المذكرات : " & DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
@@ -341,7 +341,7 @@ Flex_Err:
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader()
                     AccessDR.Read()
@@ -350,7 +350,7 @@ Flex_Err:
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()

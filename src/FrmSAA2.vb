@@ -24,17 +24,17 @@ Public Class FrmSAA2
     ''' character in literals, so backslashes are doubled there too.
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DBType.MySQL Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -44,29 +44,29 @@ Public Class FrmSAA2
 
         ' With both permission 107 and 108 missing, Send must be both False and True, and the list
         ' is empty.
-        If Users_CheckL(107) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(107) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Users_CheckL(108) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(108) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If Users_CheckL(107) = False And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(107) = False And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(108) = False And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(108) = False And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
 
         ' SQL Server compares its bit columns to the strings 'True' and 'False'; Access and MySQL
         ' take bare True and False. Ticking both boxes of a pair (1 and 2, or 3 and 4) gives an
         ' empty list.
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If CheckBox3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox1.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = True"
 
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
         ' Applied last so that it sees the whole clause, including the flag conditions.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -193,7 +193,7 @@ Public Class FrmSAA2
         ' append another copy of the rows.
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -201,7 +201,7 @@ Public Class FrmSAA2
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -209,7 +209,7 @@ Public Class FrmSAA2
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -226,7 +226,7 @@ Public Class FrmSAA2
         If DG.RowCount > 0 Then
 
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
 
                 ' Uses the same WHERE and filter as the listing, so the totals match the rows
                 ' shown. With SolNet 100, SolPay 70 and Payment 50, this gives cash 50, bank 20
@@ -241,7 +241,7 @@ Public Class FrmSAA2
                 Balance.Text = "المبلغ المتبقي : " & Math.Round(GDR("Balance"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([Payment]) AS Cash, Sum([SolPay] - [Payment]) AS Credit, Sum([SolNet] - [SolPay]) AS Balance From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
@@ -253,7 +253,7 @@ Public Class FrmSAA2
                 Balance.Text = "المبلغ المتبقي : " & Math.Round(AccessDR("Balance"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
 
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(Payment) AS Cash, Sum(SolPay - Payment) AS Credit, Sum(SolNet - SolPay) AS Balance From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
@@ -386,7 +386,7 @@ Public Class FrmSAA2
             If DG.RowCount > 0 Then
 
                 TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
 
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([Payment]) AS Cash, Sum([SolPay] - [Payment]) AS Credit, Sum([SolNet] - [SolPay]) AS Balance From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader
@@ -398,7 +398,7 @@ Public Class FrmSAA2
                     Balance.Text = "المبلغ المتبقي : " & Math.Round(GDR("Balance"), Users_Digits)
 
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
 
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([Payment]) AS Cash, Sum([SolPay] - [Payment]) AS Credit, Sum([SolNet] - [SolPay]) AS Balance From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader
@@ -410,7 +410,7 @@ Public Class FrmSAA2
                     Balance.Text = "المبلغ المتبقي : " & Math.Round(AccessDR("Balance"), Users_Digits)
 
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
 
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(Payment) AS Cash, Sum(SolPay - Payment) AS Credit, Sum(SolNet - SolPay) AS Balance From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader

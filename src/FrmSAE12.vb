@@ -5,11 +5,11 @@ Public Class FrmSAE12
     'Reading Records
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%'" & " And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%'" & " And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%'" & " And [CCode] Like '%" & Replace(CCode.Text, "'", "''") & "%'" & " And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%'" & " And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%'" & " And ([NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%' Or [NumOrder] Like '%" & Replace(NumInv.Text, "'", "''") & "%') And [NoInv] = 'مر.مبيعات'" & SSP(6)
@@ -18,23 +18,23 @@ Public Class FrmSAE12
         ElseIf Pay.Text = "InValid" Then
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
-        If Users_CheckL(67) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(67) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Users_CheckL(68) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(68) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If CheckBox3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If Users_CheckL(67) = False And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(67) = False And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(68) = False And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(68) = False And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = True"
         If CheckBox6.Checked = True Then S1 = S1 & " And [SolNet] <> [SolPay]"
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
     'Get Fields
     Private Sub Get_Fields()
@@ -99,28 +99,28 @@ Public Class FrmSAE12
         Me.Cursor = Cursors.WaitCursor : Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
         On Error GoTo Query_Err
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection) : GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]" : GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection) : GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]" : AccessDR = AccessCmd.ExecuteReader() : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection) : GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB" : MyDR = MySQLCmd.ExecuteReader() : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
         On Error Resume Next
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader() : GDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
                 SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(MyDR("STotal"), Users_Digits)
                 SPaid.Text = "Total Paid : " & Math.Round(MyDR("SSolPay"), Users_Digits)
@@ -178,17 +178,17 @@ Query_Err:
             Me.Cursor = Cursors.Default : S_Enabled() : Close_Net()
             If DG.RowCount > 0 Then
                 TQty.Text = "Invoices Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader() : GDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
                     SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
                     SBalance.Text = "Total Balance : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits) : GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
                     SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                     SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits) : AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(MyDR("STotal"), Users_Digits)
                     SPaid.Text = "Total Paid : " & Math.Round(MyDR("SSolPay"), Users_Digits)

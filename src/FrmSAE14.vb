@@ -19,11 +19,11 @@ Public Class FrmSAE14
 
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%' And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%' And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%' And ([NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%' Or [NumOrder] Like '%" & Replace(NumInv.Text, "'", "''") & "%') And [NoInv] = 'إدخال'" & SSP(5)
@@ -33,23 +33,23 @@ Public Class FrmSAE14
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
 
-        If Not (Users_CheckL(57)) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Not (Users_CheckL(57)) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
-        If Not (Users_CheckL(58)) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Not (Users_CheckL(58)) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = False"
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [SP] = True"
+        If Not (Users_CheckL(57)) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If Not (Users_CheckL(57)) And Not (DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = False"
+        If Not (Users_CheckL(58)) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If Not (Users_CheckL(58)) And Not (DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And Not (DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And Not (DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And Not (DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And Not (DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And Not (DatabaseType = DBType.SqlServer) Then S1 = S1 & " And [SP] = True"
         If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -150,7 +150,7 @@ Public Class FrmSAE14
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             GDR = GSQLCmd.ExecuteReader
@@ -158,7 +158,7 @@ Public Class FrmSAE14
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             AccessDR = AccessCmd.ExecuteReader
@@ -166,7 +166,7 @@ Public Class FrmSAE14
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
             MyDR = MySQLCmd.ExecuteReader
@@ -178,7 +178,7 @@ Public Class FrmSAE14
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Entry Notes Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -186,7 +186,7 @@ Public Class FrmSAE14
                 SPaid.Text = "Total Paid : " & Math.Round(GDR.Item("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -194,7 +194,7 @@ Public Class FrmSAE14
                 SPaid.Text = "Total Paid : " & Math.Round(AccessDR.Item("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -304,7 +304,7 @@ Flex_Err:
             Close_Net()
             If DG.RowCount > 0 Then
                 TQty.Text = "Entry Notes Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -312,7 +312,7 @@ Flex_Err:
                     SPaid.Text = "Total Paid : " & Math.Round(GDR.Item("SSolPay"), Users_Digits)
                     SBalance.Text = "Total Balance : " & Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -320,7 +320,7 @@ Flex_Err:
                     SPaid.Text = "Total Paid : " & Math.Round(AccessDR.Item("SSolPay"), Users_Digits)
                     SBalance.Text = "Total Balance : " & Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

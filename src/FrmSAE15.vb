@@ -16,11 +16,11 @@ Public Class FrmSAE15
 
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -35,39 +35,39 @@ Public Class FrmSAE15
             S1 = S1 & " And ([Pay] = 'تالفة' Or [Pay] = 'InValid')"
         End If
 
-        If Not Users_EmpChk(37) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_EmpChk(37) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
 
-        If Not Users_EmpChk(37) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+        If Not Users_EmpChk(37) And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = False"
 
-        If Not Users_EmpChk(38) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_EmpChk(38) And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
 
-        If Not Users_EmpChk(38) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+        If Not Users_EmpChk(38) And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
 
-        If CheckBox1.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
 
-        If CheckBox2.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = False"
 
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'True'"
 
-        If CheckBox3.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Audit] = True"
+        If CheckBox3.Checked And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = True"
 
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'False'"
 
-        If CheckBox4.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Audit] = False"
+        If CheckBox4.Checked And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = False"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
 
-        If CheckBox5.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked And Not DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = True"
 
         If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
 
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -182,7 +182,7 @@ Public Class FrmSAE15
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
 
@@ -192,7 +192,7 @@ Public Class FrmSAE15
             DG.DataSource = DT : GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
 
@@ -202,7 +202,7 @@ Public Class FrmSAE15
             DG.DataSource = DT : AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
 
@@ -220,7 +220,7 @@ Public Class FrmSAE15
 
             TQty.Text = "Return Lists Total : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
 
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader : GDR.Read()
 
@@ -230,7 +230,7 @@ Public Class FrmSAE15
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
 
@@ -240,7 +240,7 @@ Public Class FrmSAE15
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
 
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
 
@@ -387,7 +387,7 @@ Flex_Err:
 
                 TQty.Text = "Return Lists Total : " & DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
 
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader : GDR.Read()
 
@@ -397,7 +397,7 @@ Flex_Err:
 
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
 
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
 
@@ -407,7 +407,7 @@ Flex_Err:
 
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
 
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
 

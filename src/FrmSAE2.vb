@@ -6,35 +6,35 @@ Public Class FrmSAE2
     Private Function SqlText(ByVal S As String) As String
         If S Is Nothing Then Return ""
         S = S.Replace("'", "''")
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then S = S.Replace("\", "\\")
         Return S
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Note] Like '%" & SqlText(Note.Text) & "%' And [CCode] Like '%" & SqlText(CCode.Text) & "%' And [Customer] Like '%" & SqlText(Customer.Text) & "%' And [NumInv] Like '%" & SqlText(NumInv.Text) & "%' And [TPayE] Like '%" & SqlText(TPay.Text) & "%' And [CodeInv] = 8" & SSP(10)
-        If Users_CheckL(107) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(107) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Users_CheckL(108) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(108) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If CheckBox3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If Users_CheckL(107) = False And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(107) = False And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(108) = False And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(108) = False And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked = True And DatabaseType = DBType.SqlServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DBType.SqlServer Then S1 = S1 & " And [SP] = True"
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DBType.MySQL Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -109,17 +109,17 @@ Public Class FrmSAE2
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR) : DG.DataSource = DT
             GDR.Close() : Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR) : DG.DataSource = DT
             AccessDR.Close() : Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR) : DG.DataSource = DT
@@ -129,7 +129,7 @@ Public Class FrmSAE2
         If DG.RowCount > 0 Then
 
             TQty.Text = "Invoices Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([Payment]) AS Cash, Sum([SolPay] - [Payment]) AS Credit, Sum([SolNet] - [SolPay]) AS Balance From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(GDR.Item("STotal"), Users_Digits)
@@ -137,7 +137,7 @@ Public Class FrmSAE2
                 Credit.Text = "Bank Paid : " & Math.Round(GDR.Item("Credit"), Users_Digits)
                 Balance.Text = "Total Balance : " & Math.Round(GDR.Item("Balance"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([Payment]) AS Cash, Sum([SolPay] - [Payment]) AS Credit, Sum([SolNet] - [SolPay]) AS Balance From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
@@ -145,7 +145,7 @@ Public Class FrmSAE2
                 Credit.Text = "Bank Paid : " & Math.Round(AccessDR.Item("Credit"), Users_Digits)
                 Balance.Text = "Total Balance : " & Math.Round(AccessDR.Item("Balance"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(Payment) AS Cash, Sum(SolPay - Payment) AS Credit, Sum(SolNet - SolPay) AS Balance From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(MyDR.Item("STotal"), Users_Digits)
@@ -222,7 +222,7 @@ Public Class FrmSAE2
             '-------------------------------------------
             If DG.RowCount > 0 Then
                 TQty.Text = "Invoices Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([Payment]) AS Cash, Sum([SolPay] - [Payment]) AS Credit, Sum([SolNet] - [SolPay]) AS Balance From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(GDR.Item("STotal"), Users_Digits)
@@ -230,7 +230,7 @@ Public Class FrmSAE2
                     Credit.Text = "Bank Paid : " & Math.Round(GDR.Item("Credit"), Users_Digits)
                     Balance.Text = "Total Balance : " & Math.Round(GDR.Item("Balance"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([Payment]) AS Cash, Sum([SolPay] - [Payment]) AS Credit, Sum([SolNet] - [SolPay]) AS Balance From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
@@ -238,7 +238,7 @@ Public Class FrmSAE2
                     Credit.Text = "Bank Paid : " & Math.Round(AccessDR.Item("Credit"), Users_Digits)
                     Balance.Text = "Total Balance : " & Math.Round(AccessDR.Item("Balance"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(Payment) AS Cash, Sum(SolPay - Payment) AS Credit, Sum(SolNet - SolPay) AS Balance From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(MyDR.Item("STotal"), Users_Digits)

@@ -39,13 +39,13 @@ Public Class FrmSAE42
         On Error Resume Next
         ' Date literals are quoted for type 0, wrapped in # for type 1, and quoted then rewritten
         ' by Replace_MySql for type 2.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
                 "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & _
                 "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
                 "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -74,45 +74,45 @@ Public Class FrmSAE42
         ' Without permission 127 only unsent documents show, and without 128 only sent ones. If
         ' both are missing, both conditions apply and no row matches. The same holds when
         ' CheckBox1 and CheckBox2 are both ticked.
-        If Not Users_CheckL(127) And DatabaseType = 0 Then
+        If Not Users_CheckL(127) And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If Not Users_CheckL(127) And Not DatabaseType = 0 Then
+        If Not Users_CheckL(127) And Not DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If Not Users_CheckL(128) And DatabaseType = 0 Then
+        If Not Users_CheckL(128) And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If Not Users_CheckL(128) And Not DatabaseType = 0 Then
+        If Not Users_CheckL(128) And Not DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
         ' Type 0 compares [Send] with quoted text, while the other types compare with a boolean
         ' literal.
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If CheckBox1.Checked And Not DatabaseType = 0 Then
+        If CheckBox1.Checked And Not DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If CheckBox2.Checked And Not DatabaseType = 0 Then
+        If CheckBox2.Checked And Not DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
 
-        If CheckBox5.Checked And Not DatabaseType = 0 Then
+        If CheckBox5.Checked And Not DatabaseType = DBType.SqlServer Then
             S1 = S1 & " And [SP] = True"
         End If
 
@@ -120,7 +120,7 @@ Public Class FrmSAE42
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DBType.MySQL Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -270,7 +270,7 @@ Public Class FrmSAE42
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & _
                 " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             Set_Filter_Parameters(GSQLCmd)
@@ -279,7 +279,7 @@ Public Class FrmSAE42
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & _
                 " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             Set_Filter_Parameters(AccessCmd)
@@ -288,7 +288,7 @@ Public Class FrmSAE42
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & _
                 " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             Set_Filter_Parameters(MySQLCmd)
@@ -306,7 +306,7 @@ Public Class FrmSAE42
 
             TQty.Text = "Documents Total : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Reuses the command from the grid query, with the same WHERE text and refreshed
                 ' parameters, so the total matches the listed rows.
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
@@ -315,14 +315,14 @@ Public Class FrmSAE42
                 GDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(GDR.Item("STotal"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
                 Set_Filter_Parameters(AccessCmd)
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal From Stock_F" & SWhere & TSFilter
                 Set_Filter_Parameters(MySQLCmd)
                 MyDR = MySQLCmd.ExecuteReader
@@ -455,21 +455,21 @@ Flex_Ref_Error:
 
                 TQty.Text = "Documents Total : " & DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     GSQLCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
                     Set_Filter_Parameters(GSQLCmd)
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(GDR.Item("STotal"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
                     Set_Filter_Parameters(AccessCmd)
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(AccessDR.Item("STotal"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(Total) AS STotal From Stock_F" & SWhere & TSFilter
                     Set_Filter_Parameters(MySQLCmd)
                     MyDR = MySQLCmd.ExecuteReader

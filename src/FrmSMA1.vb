@@ -42,19 +42,19 @@ Public Class FrmSMA1
             If tFoFo <> 0 Then
                 SS = " And NCustomer = " & tFoFo
             End If
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Only Draft invoices for CodeInv are listed, in date then NumB order, which is
                 ' the tile order.
                 GSQLCmd = New SqlClient.SqlCommand("SELECT * FROM [Stock_F] Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "' And [CodeInv] = " & CodeInv & " And [SSendE] = 'Draft'" & SS & " Order By [Date], [NumB]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT * FROM [Stock_F] Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "# And [CodeInv] = " & CodeInv & " And [SSendE] = 'Draft'" & SS & " Order By [Date], [NumB]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * FROM Stock_F Where Date >= '" & Format(FDate.Value, R_Date) & "' And Date <= '" & Format(TDate.Value, R_Date) & "' And CodeInv = " & CodeInv & " And SSendE = 'Draft'" & SS & " Order By Date, NumB", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT.Load(MyDR)

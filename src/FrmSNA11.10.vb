@@ -15,7 +15,7 @@ Partial Public Class FrmSNA11
         ' MySQL reads a backslash inside a quoted literal as an escape, so only there it is
         ' doubled. Every back end gets single quotes doubled. For example, O'Neil\ becomes
         ' O''Neil\\ on MySQL.
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click
@@ -245,7 +245,7 @@ ExitFor1:
             If SFind = "" Then Exit Sub
             ' DatabaseType picks the back end: 0 uses GSQLCmd with bracketed names, 1 uses
             ' AccessCmd, and 2 uses MySQL without brackets.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Only records whose NoInv equals this form's NoInv are searched.
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = " & "'" & SqlText(SFind) & "' And [NoInv] = " & "'" & SqlText(NoInv) & "'"
                 GDR = GSQLCmd.ExecuteReader
@@ -260,7 +260,7 @@ ExitFor1:
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = " & "'" & SqlText(SFind) & "' And [NoInv] = " & "'" & SqlText(NoInv) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -271,7 +271,7 @@ ExitFor1:
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = " & "'" & SqlText(SFind) & "' And NoInv = " & "'" & SqlText(NoInv) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -200,7 +200,7 @@ Partial Public Class FrmSNA11
             T_NumRec = 0
             ' Each DatabaseType has its own command object. Type 2 (MySQL) uses names without
             ' brackets.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -210,7 +210,7 @@ Partial Public Class FrmSNA11
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -219,7 +219,7 @@ Partial Public Class FrmSNA11
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -374,14 +374,14 @@ Partial Public Class FrmSNA11
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & Replace(NoInv, "'", "''") & "'"
                 ' The SQL Server form compares these flags to the strings 'False' and 'True'. The
                 ' other databases use boolean literals.
-                If Users_CheckL(66) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If Users_CheckL(66) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
-                If Users_CheckL(67) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-                If Users_CheckL(67) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = False"
+                If Users_CheckL(66) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If Users_CheckL(66) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
+                If Users_CheckL(67) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+                If Users_CheckL(67) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
                 ' When both 67 and 68 are off, the two Send conditions exclude each other and no
                 ' invoice is listed.
-                If Users_CheckL(68) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-                If Users_CheckL(68) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+                If Users_CheckL(68) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+                If Users_CheckL(68) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"
             End If
             Read_To_DataSet(GSearch(3), "Stock_F", DS)

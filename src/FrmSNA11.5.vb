@@ -408,7 +408,7 @@ Partial Public Class FrmSNA11
     Private Sub Is_Older()
         On Error GoTo Is_Older_Err
         ' If the query fails, Ok is set False and the number does not pass the check.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0" & _
             " Or [CodeInv] = 8) And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
@@ -424,7 +424,7 @@ Partial Public Class FrmSNA11
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0" & _
                         " Or [CodeInv] = 8) And [NumInv] = ?"
             AccessCmd.Parameters.Clear()
@@ -440,7 +440,7 @@ Partial Public Class FrmSNA11
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' The MySQL form drops the square brackets that the other two branches use around
             ' names.
             MySQLCmd.CommandText = "Select Number from Stock_F Where (CodeInv = 0" & _

@@ -242,7 +242,7 @@ Partial Public Class FrmSNA12
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("... أدخل رقم الفاتورة", STitle, SFind)
             If SFind = "" Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Only the first matching row is used. NoInv limits the match to this invoice
                 ' type.
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
@@ -257,7 +257,7 @@ Partial Public Class FrmSNA12
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -268,7 +268,7 @@ Partial Public Class FrmSNA12
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL does not accept bracketed names, so this branch writes them bare.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & Replace(SFind, "'", "''") & "' And NoInv = '" & NoInv & "'"
                 MyDR = MySQLCmd.ExecuteReader

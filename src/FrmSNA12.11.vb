@@ -254,7 +254,7 @@ Partial Public Class FrmSNA12
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' These command objects are shared, so parameters are cleared both before and
                 ' after use.
                 GSQLCmd.Parameters.Clear()
@@ -269,7 +269,7 @@ Partial Public Class FrmSNA12
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG(2, DG.CurrentRow.Index).Value)
                 ' The ? placeholder is bound by position, not by the @Code name. Keep exactly one
@@ -283,7 +283,7 @@ Partial Public Class FrmSNA12
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG(2, DG.CurrentRow.Index).Value)
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
@@ -452,12 +452,12 @@ Partial Public Class FrmSNA12
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & Replace(NoInv, "'", "''") & "'"
                 ' DatabaseType 0 compares the flags as the strings 'False' and 'True'. The other
                 ' types use bare booleans.
-                If Users_CheckL(66) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If Users_CheckL(66) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
-                If Users_CheckL(67) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-                If Users_CheckL(67) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = False"
-                If Users_CheckL(68) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-                If Users_CheckL(68) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+                If Users_CheckL(66) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If Users_CheckL(66) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
+                If Users_CheckL(67) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+                If Users_CheckL(67) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
+                If Users_CheckL(68) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+                If Users_CheckL(68) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
 
                 ' This order is the order Id_Number pages through.
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"

@@ -242,7 +242,7 @@ Partial Public Class FrmSNA13
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("... أدخل رقم المذكرة", STitle, SFind)
             If SFind = 0 Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -256,7 +256,7 @@ Partial Public Class FrmSNA13
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -267,7 +267,7 @@ Partial Public Class FrmSNA13
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL also treats a backslash in a string literal as an escape by default, so
                 ' backslashes are doubled before quotes are.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & Replace(Replace(SFind, "\", "\\"), "'", "''") & "' And NoInv = '" & NoInv & "'"

@@ -224,7 +224,7 @@ Partial Public Class FrmSNA13
             ' clicked. That means T_NumRec, tCode and tGroup are ready for the click handlers.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -234,7 +234,7 @@ Partial Public Class FrmSNA13
                     T_NumRec = GDR("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -242,7 +242,7 @@ Partial Public Class FrmSNA13
                     T_NumRec = AccessDR("Number")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' For MySQL, backslashes are doubled as well as quotes, because backslash is an
                 ' escape character inside MySQL string literals.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & Replace(Replace(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "\", "\\"), "'", "''") & "'"
@@ -420,22 +420,22 @@ Partial Public Class FrmSNA13
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & Replace(NoInv, "'", "''") & "'"
                 ' DatabaseType 0 compares the flags as the text 'False' or 'True'. The other types
                 ' use boolean literals.
-                If Not Users_CheckL(76) And DatabaseType = 0 Then
+                If Not Users_CheckL(76) And DatabaseType = DBType.SqlServer Then
                     GSearch(3) = GSearch(3) & " And SP = 'False'"
                 End If
-                If Not Users_CheckL(76) And DatabaseType <> 0 Then
+                If Not Users_CheckL(76) And DatabaseType <> DBType.SqlServer Then
                     GSearch(3) = GSearch(3) & " And SP = False"
                 End If
-                If Not Users_CheckL(77) And DatabaseType = 0 Then
+                If Not Users_CheckL(77) And DatabaseType = DBType.SqlServer Then
                     GSearch(3) = GSearch(3) & " And Send = 'False'"
                 End If
-                If Not Users_CheckL(77) And DatabaseType <> 0 Then
+                If Not Users_CheckL(77) And DatabaseType <> DBType.SqlServer Then
                     GSearch(3) = GSearch(3) & " And Send = False"
                 End If
-                If Not Users_CheckL(78) And DatabaseType = 0 Then
+                If Not Users_CheckL(78) And DatabaseType = DBType.SqlServer Then
                     GSearch(3) = GSearch(3) & " And Send = 'True'"
                 End If
-                If Not Users_CheckL(78) And DatabaseType <> 0 Then
+                If Not Users_CheckL(78) And DatabaseType <> DBType.SqlServer Then
                     GSearch(3) = GSearch(3) & " And Send = True"
                 End If
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"

@@ -340,7 +340,7 @@ Partial Public Class FrmSNA13
         ' DatabaseType 0 is SQL Server, 1 is Access and 2 is MySQL. For any other value Ok keeps
         ' whatever value it had before; if the query fails, Ok is False.
         Select Case DatabaseType
-            Case 0
+            Case DBType.SqlServer
                 With GSQLCmd
                     .CommandText = "Select [Number] from [Stock_F] Where [NoInv] = @NoInv And [NumInv] = @NumInv"
                     .Parameters.Clear()
@@ -361,7 +361,7 @@ Partial Public Class FrmSNA13
                     GDR.Close()
                     .Parameters.Clear()
                 End With
-            Case 1
+            Case DBType.Access
                 With AccessCmd
                     ' OleDb binds ? markers by position, so the parameters must be added in the
                     ' order NoInv, NumInv.
@@ -382,7 +382,7 @@ Partial Public Class FrmSNA13
                     AccessDR.Close()
                     .Parameters.Clear()
                 End With
-            Case 2
+            Case DBType.MySQL
                 With MySQLCmd
                     .CommandText = "Select Number from Stock_F Where NoInv = @NoInv And NumInv = @NumInv"
                     .Parameters.Clear()

@@ -107,12 +107,12 @@ Partial Public Class FrmSNA14
             ' Single quotes are doubled so the invoice number stays inside its string literal.
             GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & Replace(NoInv, "'", "''") & "'"
             ' DatabaseType 0 compares booleans as quoted text. Other types use bare True/False.
-            If Users_CheckL(56) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-            If Users_CheckL(56) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
-            If Users_CheckL(57) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-            If Users_CheckL(57) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = False"
-            If Users_CheckL(58) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-            If Users_CheckL(58) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+            If Users_CheckL(56) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+            If Users_CheckL(56) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
+            If Users_CheckL(57) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+            If Users_CheckL(57) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
+            If Users_CheckL(58) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+            If Users_CheckL(58) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
             GSearch(3) = GSearch(3) & " Order By Date, NumB"
         End If
         Read_To_DataSet(GSearch(3), "Stock_F", DS)

@@ -401,7 +401,7 @@ Partial Public Class FrmSNA14
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("... أدخل رقم المذكرة", STitle, SFind)
             If SFind = "" Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
                 GDR = GSQLCmd.ExecuteReader
                 ' Only the first matching record is read. With no match the current card is kept.
@@ -413,7 +413,7 @@ Partial Public Class FrmSNA14
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -424,7 +424,7 @@ Partial Public Class FrmSNA14
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL uses no square brackets. The query is otherwise the same as the two
                 ' branches above.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & Replace(SFind, "'", "''") & "' And NoInv = '" & NoInv & "'"

@@ -289,7 +289,7 @@ Partial Public Class FrmSNA14
             Me.Edit_E.Visible = True : Me.Move_E.Visible = True : Me.EditAC.Visible = False : Me.MoveAC.Visible = False
             Me.PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG(2, DG.CurrentRow.Index).Value))
@@ -302,7 +302,7 @@ Partial Public Class FrmSNA14
                 ' The command is shared, so its parameters are cleared after use as well as
                 ' before.
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG(2, DG.CurrentRow.Index).Value))
@@ -311,7 +311,7 @@ Partial Public Class FrmSNA14
                 If AccessDR.HasRows = True Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL does not accept [ ] identifier quotes, so the table and column names are
                 ' bare here.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"

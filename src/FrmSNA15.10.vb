@@ -169,7 +169,7 @@ Partial Public Class FrmSNA15
             SFind = InputBox("... أدخل رقم المذكرة", STitle, SFind)
             ' An empty entry cancels the search.
             If SFind = "" Then Exit Sub
-            If DatabaseType = 0 Then 'SQL
+            If DatabaseType = DBType.SqlServer Then 'SQL
                 ' The search is limited to invoices with this form's NoInv. The Number found is
                 ' the record key that Fill_Card loads.
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
@@ -177,11 +177,11 @@ Partial Public Class FrmSNA15
                 ' The shared reader is closed on both branches before Fill_Card runs, which leaves
                 ' the shared command free.
                 If GDR.HasRows = True Then NumRec = GDR("Number") : GDR.Close() : Fill_Card(True) Else GDR.Close()
-            ElseIf DatabaseType = 1 Then 'ACCESS
+            ElseIf DatabaseType = DBType.Access Then 'ACCESS
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & NoInv & "'"
                 AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
                 If AccessDR.HasRows = True Then NumRec = AccessDR("Number") : AccessDR.Close() : Fill_Card(True) Else AccessDR.Close()
-            ElseIf DatabaseType = 2 Then 'MySQL
+            ElseIf DatabaseType = DBType.MySQL Then 'MySQL
                 ' The MySQL branch escapes with MySqlHelper.EscapeString and drops the bracketed
                 ' names that SQL Server and Access accept.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & MySqlHelper.EscapeString(SFind) & "' And NoInv = '" & NoInv & "'"

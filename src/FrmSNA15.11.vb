@@ -197,7 +197,7 @@ Partial Public Class FrmSNA15
             ' can pick a menu item.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG.Item(2, DG.CurrentRow.Index).Value & "", "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -206,7 +206,7 @@ Partial Public Class FrmSNA15
                     T_NumRec = GDR.Item("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG.Item(2, DG.CurrentRow.Index).Value & "", "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -214,7 +214,7 @@ Partial Public Class FrmSNA15
                     T_NumRec = AccessDR.Item("Number")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL treats a backslash as an escape inside string literals, so backslashes are
                 ' doubled before quotes are doubled. The other two database types only need the
                 ' quote doubling.
@@ -352,13 +352,13 @@ Partial Public Class FrmSNA15
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & Replace(NoInv & "", "'", "''") & "'"
                 ' DatabaseType 0 compares SP and Send as the text 'False'/'True'; the other types
                 ' compare them as booleans.
-                If Users_EmpChk(36) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If Users_EmpChk(36) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
+                If Users_EmpChk(36) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If Users_EmpChk(36) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
 
-                If Users_EmpChk(37) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-                If Users_EmpChk(37) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = False"
-                If Users_EmpChk(38) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-                If Users_EmpChk(38) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+                If Users_EmpChk(37) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+                If Users_EmpChk(37) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
+                If Users_EmpChk(38) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+                If Users_EmpChk(38) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"
             End If
             Read_To_DataSet(GSearch(3), "Stock_F", DS)

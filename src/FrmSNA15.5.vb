@@ -230,7 +230,7 @@ Partial Public Class FrmSNA15
     Private Sub Is_Older()
         ' If the query throws, Ok is left False.
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             ' The command objects are shared, so their parameters are cleared before and after
             ' each use.
@@ -253,7 +253,7 @@ Partial Public Class FrmSNA15
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             ' OLE DB binds ? placeholders by position, so NoInv must be added before NumInv. The
             ' names given here are not used for binding.
@@ -274,7 +274,7 @@ Partial Public Class FrmSNA15
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = @NoInv And NumInv = @NumInv"
             MySQLCmd.Parameters.AddWithValue("@NoInv", If(NoInv, ""))

@@ -209,7 +209,7 @@ X:              Next
             ' DatabaseType picks the provider: 0 SqlClient, 1 OleDb, 2 MySQL. Each branch runs the
             ' same query.
             If SFind = "" Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInv] = @NoInv"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@NumInv", SFind)
@@ -227,7 +227,7 @@ X:              Next
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' OleDb binds ? placeholders by position and ignores parameter names, so the
                 ' AddWithValue order must match the query.
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = ? And [NoInv] = ?"
@@ -244,7 +244,7 @@ X:              Next
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = @NumInv And NoInv = @NoInv"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@NumInv", SFind)

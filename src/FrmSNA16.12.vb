@@ -184,7 +184,7 @@ Partial Public Class FrmSNA16
             T_NumRec = 0
             ' DatabaseType 0 uses the SQL Server command, 1 the Access command and 2 the MySQL
             ' command. Each one needs its own quoting and placeholder syntax.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -196,7 +196,7 @@ Partial Public Class FrmSNA16
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' Parameters here bind by position through the ? placeholder, so the name "@Code"
                 ' is only a label.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -209,7 +209,7 @@ Partial Public Class FrmSNA16
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -344,8 +344,8 @@ Partial Public Class FrmSNA16
             GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & SqlLiteralText(NoInv) & "'"
             ' Without permission 116, rows flagged SP are left out. SQL Server compares SP with
             ' the string 'False', while the other back ends use a boolean literal.
-            If Not Users_CheckL(116) And DatabaseType = 0 Then GSearch(3) &= " And SP = 'False'"
-            If Not Users_CheckL(116) And DatabaseType <> 0 Then GSearch(3) &= " And SP = False"
+            If Not Users_CheckL(116) And DatabaseType = DBType.SqlServer Then GSearch(3) &= " And SP = 'False'"
+            If Not Users_CheckL(116) And DatabaseType <> DBType.SqlServer Then GSearch(3) &= " And SP = False"
             GSearch(3) &= " Order By Date, NumB"
         End If
         Read_To_DataSet(GSearch(3), "Stock_F", DS)
@@ -366,7 +366,7 @@ Partial Public Class FrmSNA16
         ' MySQL reads a backslash inside a quoted literal as an escape character, so backslashes
         ' are doubled before quotes are doubled. For example, O'B\x becomes O''B\\x on MySQL and
         ' O''B\x elsewhere. Nothing returns an empty string.
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
 

@@ -48,7 +48,7 @@ Partial Public Class FrmSNA21
             PopMnu.Show(System.Windows.Forms.Control.MousePosition.X, System.Windows.Forms.Control.MousePosition.Y)
             T_NumRec = 0
             ' 0 is SQL Server, 1 is Access and 2 is MySQL. Any other value leaves T_NumRec at 0.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 'Using SQL Server Database
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
@@ -59,7 +59,7 @@ Partial Public Class FrmSNA21
                 End If
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     'Using Access Database
                     AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "'", "''") & "'"
                     AccessDR = AccessCmd.ExecuteReader
@@ -69,7 +69,7 @@ Partial Public Class FrmSNA21
                     End If
                     AccessDR.Close()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DBType.MySQL Then
                         'Using MySQL Database
                         MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & Replace(Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "\", "\\"), "'", "''") & "'"
                         MyDR = MySQLCmd.ExecuteReader

@@ -444,7 +444,7 @@ Partial Public Class FrmSNA21
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             If TPay.Text = "وردية 4" Then
                 GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'إخراج' And [NumInv] = @NumInv"
             Else
@@ -473,7 +473,7 @@ Partial Public Class FrmSNA21
             ' Parameters are cleared after closing the reader because the shared command is reused
             ' elsewhere.
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If TPay.Text = "وردية 4" Then
                 ' Access parameters are positional, so only the order of AddWithValue matters
                 ' here, not the name.
@@ -500,7 +500,7 @@ Partial Public Class FrmSNA21
             Loop
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             If TPay.Text = "وردية 4" Then
                 MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = 'إخراج' And NumInv = @NumInv"
             Else

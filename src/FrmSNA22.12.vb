@@ -307,20 +307,20 @@ Partial Public Class FrmSNA22
             ' handlers.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value, "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 ' T_NumRec stays 0 when the code has no row.
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value, "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' The MySQL query is written without square brackets.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value, "'", "''") & "'"
                 MyDR = MySQLCmd.ExecuteReader

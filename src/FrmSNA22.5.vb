@@ -158,7 +158,7 @@ Partial Public Class FrmSNA22
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             ' With TPay "وردية 4" the number is checked against 'إخراج' records, otherwise against
             ' CodeInv 0 or 8.
@@ -192,7 +192,7 @@ Partial Public Class FrmSNA22
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             If TPay.Text = "وردية 4" Then
                 ' OleDb binds "?" by position, so the parameter name is ignored and the order of
@@ -224,7 +224,7 @@ Partial Public Class FrmSNA22
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             If TPay.Text = "وردية 4" Then
                 MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = 'إخراج' And NumInv = @NumInv"

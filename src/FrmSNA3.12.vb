@@ -176,7 +176,7 @@ Partial Public Class FrmSNA3
                     For j = 0 To .RowCount - 1
                         .Rows.RemoveAt(0)
                     Next j
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         GSQLCmd = New System.Data.SqlClient.SqlCommand( _
                         "Select Stock_A.Code AS SCode, Stock_B.Stock AS SStock, Stock_A.Type1 AS SType1, Stock_A.Type2 AS SType2, Stock_B.Mensure AS SMensure, Stock_B.Color AS SColor, " & _
                         "Stock_B.NumNow1 AS SNumNow1, Stock_B.NumNow2 AS SNumNow2, Stock_A.NumType AS SNumType, Stock_A.NameA AS SNameA, Stock_A.SGroup AS SSGroup, " & _
@@ -188,7 +188,7 @@ Partial Public Class FrmSNA3
                         ' i is the form-level field that Text1_KeyDown also writes. Starting at -1
                         ' makes the first added line index 0.
                         i = -1
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DBType.Access Then
                         AccessCmd = New OleDbCommand( _
                         "Select Stock_A.Code AS SCode, Stock_B.Stock AS SStock, Stock_A.Type1 AS SType1, Stock_A.Type2 AS SType2, Stock_B.Mensure AS SMensure, Stock_B.Color AS SColor, " & _
                         "Stock_B.NumNow1 AS SNumNow1, Stock_B.NumNow2 AS SNumNow2, Stock_A.NumType AS SNumType, Stock_A.NameA AS SNameA, Stock_A.SGroup AS SSGroup, " & _
@@ -198,7 +198,7 @@ Partial Public Class FrmSNA3
                         F.Load(AccessDR)
                         AccessDR.Close()
                         i = -1
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DBType.MySQL Then
                         MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand( _
                         "Select Stock_A.Code AS SCode, Stock_B.Stock AS SStock, Stock_A.Type1 AS SType1, Stock_A.Type2 AS SType2, Stock_B.Mensure AS SMensure, Stock_B.Color AS SColor, " & _
                         "Stock_B.NumNow1 AS SNumNow1, Stock_B.NumNow2 AS SNumNow2, Stock_A.NumType AS SNumType, Stock_A.NameA AS SNameA, Stock_A.SGroup AS SSGroup, " & _

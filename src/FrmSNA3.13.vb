@@ -228,7 +228,7 @@ Partial Public Class FrmSNA3
             T_NumRec = 0
             ' DatabaseType 0, 1 or 2 picks the command and reader. For any other value no lookup
             ' runs, but tCode and tGroup are still set.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value)
@@ -242,7 +242,7 @@ Partial Public Class FrmSNA3
                 GDR.Close()
                 ' Parameters are cleared so the next query built on this command starts with none.
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value)
@@ -253,7 +253,7 @@ Partial Public Class FrmSNA3
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' The MySQL text has no [ ] quoting, which MySQL does not accept.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()

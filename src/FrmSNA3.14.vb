@@ -179,7 +179,7 @@ Partial Public Class FrmSNA3
             ' The three branches run the same lookup. SQL Server uses a named @Code parameter.
             ' OleDb binds ? by position, so the parameter name there is not used. MySQL uses @Code
             ' without brackets.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The command objects are shared, so parameters are cleared before use and again
                 ' after.
                 GSQLCmd.Parameters.Clear()
@@ -198,7 +198,7 @@ Partial Public Class FrmSNA3
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
@@ -209,7 +209,7 @@ Partial Public Class FrmSNA3
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
 
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
@@ -229,13 +229,13 @@ Partial Public Class FrmSNA3
 PopMnuErr:
         ' A failed lookup leaves no usable record number, so the menu is not left open.
         PopMnu.Close()
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If

@@ -149,7 +149,7 @@ Partial Public Class FrmSNA3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Appending "" passes an empty cell as an empty string instead of Nothing.
@@ -164,7 +164,7 @@ Partial Public Class FrmSNA3
                 ' The command object is shared, so its parameters are cleared before and after
                 ' each use.
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' The ? marker is matched by position, not by the name given to AddWithValue.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
@@ -176,7 +176,7 @@ Partial Public Class FrmSNA3
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG3.Item(2, DG3.CurrentRow.Index).Value & "")

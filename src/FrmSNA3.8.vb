@@ -86,7 +86,7 @@ Partial Public Class FrmSNA3
     Private Sub Is_Older()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = @NoInv And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -107,7 +107,7 @@ Partial Public Class FrmSNA3
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' The ? marks bind by position, so parameters must be added in the order NoInv,
             ' NumInv.
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = ? And [NumInv] = ?"
@@ -128,7 +128,7 @@ Partial Public Class FrmSNA3
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = @NoInv And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)

@@ -430,7 +430,7 @@ Partial Public Class FrmSNA41
         '~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~
         On Error Resume Next
         '~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 7 And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
@@ -467,7 +467,7 @@ Partial Public Class FrmSNA41
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             ' OLE DB binds ? parameters by position, so the name given to AddWithValue is ignored
             ' and only the order in which parameters are added counts.
@@ -501,7 +501,7 @@ Partial Public Class FrmSNA41
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             ' Same check without square brackets, since MySQL does not accept bracket-quoted
             ' names.

@@ -338,7 +338,7 @@ Partial Public Class FrmSNA42
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Every branch runs the same query, written in the syntax of the database selected by
             ' DatabaseType.
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 7 And [NumInv] = @NumInv"
@@ -357,7 +357,7 @@ Partial Public Class FrmSNA42
             ' connection can run the next query without stale state.
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' OLE DB binds parameters by position at ?, so the name given below is not used for
             ' matching.
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 7 And [NumInv] = ?"
@@ -374,7 +374,7 @@ Partial Public Class FrmSNA42
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 7 And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)

@@ -310,7 +310,7 @@ Partial Public Class FrmSNA42
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
             '------------------------------------------------------------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
 
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -326,7 +326,7 @@ Partial Public Class FrmSNA42
                 ' Cleared so the shared command does not carry @Code into its next use.
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
 
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
@@ -339,7 +339,7 @@ Partial Public Class FrmSNA42
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
 
                 ' The same lookup as the other branches, but without brackets, because MySQL does
                 ' not accept them as identifier quotes.

@@ -230,7 +230,7 @@ Partial Public Class FrmSNA5
             ' search runs.
             If SNo = Nothing Then Exit Sub
             SFind = SNo
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The order is matched by its number within the current document type (NoInv).
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & Replace(NoInv, "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
@@ -244,7 +244,7 @@ Partial Public Class FrmSNA5
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInv] = '" & Replace(NoInv, "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -255,7 +255,7 @@ Partial Public Class FrmSNA5
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL treats a backslash inside a string literal as an escape character, so
                 ' backslashes are doubled here as well as quotes.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & Replace(Replace(SFind, "\", "\\"), "'", "''") & "' And NoInv = '" & Replace(Replace(NoInv, "\", "\\"), "'", "''") & "'"

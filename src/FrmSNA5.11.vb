@@ -202,7 +202,7 @@ Partial Public Class FrmSNA5
             ' so the values set below are ready before they run.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Concatenating with "" turns a Nothing cell into an empty string, so the
@@ -216,7 +216,7 @@ Partial Public Class FrmSNA5
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' The ? placeholder is matched by order, so the parameter name here is not used to
                 ' bind it.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -229,7 +229,7 @@ Partial Public Class FrmSNA5
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", "" & DG.Item(2, DG.CurrentRow.Index).Value)
@@ -387,8 +387,8 @@ Partial Public Class FrmSNA5
             GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & Replace(NoInv, "'", "''") & "'"
             ' For DatabaseType 0 the SP flag is compared as the text 'False'. For the other
             ' databases it is a boolean literal.
-            If Users_CheckL(116) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-            If Users_CheckL(116) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
+            If Users_CheckL(116) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+            If Users_CheckL(116) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
             GSearch(3) = GSearch(3) & " Order By Date, NumB"
         End If
         Read_To_DataSet(GSearch(3), "Stock_F", DS)

@@ -228,7 +228,7 @@ Partial Public Class FrmSNA5
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = ("Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = @NumInv")
             ' Parameters are cleared before and after the query because the command object is
             ' shared. A leftover @NumInv would otherwise be sent with the next statement.
@@ -247,7 +247,7 @@ Partial Public Class FrmSNA5
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = ("Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = @NumInv")
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
@@ -264,7 +264,7 @@ Partial Public Class FrmSNA5
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' The MySQL text drops the square brackets, since MySQL does not accept them around
             ' identifiers.
             MySQLCmd.CommandText = ("Select Number from Stock_F Where CodeInv = 4 And NumInv = @NumInv")

@@ -218,7 +218,7 @@ Partial Public Class FrmSNE11
             ' The entered invoice number also becomes the F11 find text.
             SFind = InputBox("Enter invoice no. ...", STitle, SFind)
             If SFind = "" Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInvE] = @NoInvE"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@NumInv", SFind)
@@ -231,7 +231,7 @@ Partial Public Class FrmSNE11
                 Else
                     GDR.Close() : GSQLCmd.Parameters.Clear()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' OleDb binds ? placeholders by position, not by name. The parameters must be
                 ' added in the same order as the placeholders appear.
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = ? And [NoInvE] = ?"
@@ -245,7 +245,7 @@ Partial Public Class FrmSNE11
                 Else
                     AccessDR.Close() : AccessCmd.Parameters.Clear()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = @NumInv And NoInvE = @NoInvE"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@NumInv", SFind)

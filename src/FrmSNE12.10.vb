@@ -261,7 +261,7 @@ Partial Public Class FrmSNE12
             If SFind = "" Then Exit Sub
             ' Each branch runs the same lookup on a different shared command. The search is
             ' limited to invoices of the same kind, NoInv.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInvE] = @NoInvE"
                 ' Parameters are cleared before and after the query because the command object is
                 ' shared with other code.
@@ -279,7 +279,7 @@ Partial Public Class FrmSNE12
                     GDR.Close()
                     GSQLCmd.Parameters.Clear()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInvE] = @NoInvE"
                 ' OleDb binds parameters by position, not by name, so they must be added in
                 ' placeholder order.
@@ -299,7 +299,7 @@ Partial Public Class FrmSNE12
                     AccessDR.Close()
                     AccessCmd.Parameters.Clear()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = @NumInv And NoInvE = @NoInvE"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@NumInv", SFind)

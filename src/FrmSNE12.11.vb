@@ -188,21 +188,21 @@ Partial Public Class FrmSNE12
             ' DatabaseType picks the command set: 0 uses the SqlClient command with named
             ' parameters, 1 uses positional "?" placeholders, so only the order of the added
             ' parameters counts, and 2 uses MySQL. If no stock row matches, T_NumRec stays 0.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If : GDR.Close() : GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear() : AccessCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then
                     T_NumRec = AccessDR.Item("Number")
                 End If : AccessDR.Close() : AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear() : MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
@@ -344,22 +344,22 @@ Partial Public Class FrmSNE12
             GSearch(3) = "SELECT Number FROM Stock_F Where NoInvE = " & "'" & Replace(NoInv, "'", "''") & "'"
             ' On SQL Server the flags are compared with the strings 'True' and 'False'. The other
             ' databases take the boolean literals.
-            If Not Users_CheckL(66) And DatabaseType = 0 Then
+            If Not Users_CheckL(66) And DatabaseType = DBType.SqlServer Then
                 GSearch(3) = GSearch(3) & " And SP = 'False'"
             End If
-            If Not Users_CheckL(66) And DatabaseType <> 0 Then
+            If Not Users_CheckL(66) And DatabaseType <> DBType.SqlServer Then
                 GSearch(3) = GSearch(3) & " And SP = False"
             End If
-            If Not Users_CheckL(67) And DatabaseType = 0 Then
+            If Not Users_CheckL(67) And DatabaseType = DBType.SqlServer Then
                 GSearch(3) = GSearch(3) & " And Send = 'False'"
             End If
-            If Not Users_CheckL(67) And DatabaseType <> 0 Then
+            If Not Users_CheckL(67) And DatabaseType <> DBType.SqlServer Then
                 GSearch(3) = GSearch(3) & " And Send = False"
             End If
-            If Not Users_CheckL(68) And DatabaseType = 0 Then
+            If Not Users_CheckL(68) And DatabaseType = DBType.SqlServer Then
                 GSearch(3) = GSearch(3) & " And Send = 'True'"
             End If
-            If Not Users_CheckL(68) And DatabaseType <> 0 Then
+            If Not Users_CheckL(68) And DatabaseType <> DBType.SqlServer Then
                 GSearch(3) = GSearch(3) & " And Send = True"
             End If
             GSearch(3) = GSearch(3) & " Order By Date, NumB"

@@ -148,7 +148,7 @@ Partial Public Class FrmSNE12
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             '-----------------------------------------------------------
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] = 8) And [NumInv] = @NumInv"
             ' The command is shared; parameters are cleared before and after use so none carries
@@ -168,7 +168,7 @@ Partial Public Class FrmSNE12
             GDR.Close()
             GSQLCmd.Parameters.Clear()
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             '-------------------------------------------------------------
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] = 8) And [NumInv] = ?"
             AccessCmd.Parameters.Clear()
@@ -186,7 +186,7 @@ Partial Public Class FrmSNE12
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             '-------------------------------------------------------------
             MySQLCmd.CommandText = "Select Number from Stock_F Where (CodeInv = 0 Or CodeInv = 8) And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()

@@ -153,19 +153,19 @@ Partial Public Class FrmSNE13
             MoveAC.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Types 0 and 1 use bracketed names and double the apostrophes. Appending "" turns
                 ' a Nothing cell value into an empty string.
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG(2, DG.CurrentRow.Index).Value & "", "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows = True Then T_NumRec = GDR("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG(2, DG.CurrentRow.Index).Value & "", "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows = True Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL string literals treat backslash as an escape, so backslashes are doubled
                 ' as well as apostrophes.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & Replace(Replace(DG(2, DG.CurrentRow.Index).Value & "", "\", "\\"), "'", "''") & "'"
@@ -291,14 +291,14 @@ Partial Public Class FrmSNE13
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInvE = '" & Replace(NoInv, "'", "''") & "'"
                 ' Database type 0 compares the flags to quoted 'False' and 'True'. The other types
                 ' use bare Boolean literals.
-                If Users_CheckL(76) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If Users_CheckL(76) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
-                If Users_CheckL(77) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-                If Users_CheckL(77) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = False"
+                If Users_CheckL(76) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If Users_CheckL(76) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
+                If Users_CheckL(77) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+                If Users_CheckL(77) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
                 ' If both Users_CheckL(77) and Users_CheckL(78) are False, the query requires Send
                 ' to be both False and True, so no row matches.
-                If Users_CheckL(78) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-                If Users_CheckL(78) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+                If Users_CheckL(78) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+                If Users_CheckL(78) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"
             End If
             Read_To_DataSet(GSearch(3), "Stock_F", DS)

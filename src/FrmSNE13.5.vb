@@ -333,7 +333,7 @@ Partial Public Class FrmSNE13
         On Error Resume Next
         ' For any other DatabaseType Ok keeps whatever value it had before this call; if the
         ' query fails, Ok is False.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = @NoInvE And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             ' A Nothing NoInv is sent as an empty string, so a note with no series still matches
@@ -354,7 +354,7 @@ Partial Public Class FrmSNE13
             GDR.Close()
             ' The shared command is left without parameters so the next caller starts clean.
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             ' The ? placeholders are bound by position, not by name, so these two parameters must
             ' stay in this order.
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = ? And [NumInv] = ?"
@@ -371,7 +371,7 @@ Partial Public Class FrmSNE13
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInvE = @NoInvE And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NoInvE", If(NoInv, ""))

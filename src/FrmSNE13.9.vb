@@ -247,7 +247,7 @@ Partial Public Class FrmSNE13
             ' text.
             SFind = InputBox("Enter delivery note no. ...", STitle, SFind)
             If SFind = 0 Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' DatabaseType 0 uses SqlClient, 1 uses OleDb, and 2 uses MySQL, each through its
                 ' own shared command.
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = @NumInv And [NoInvE] = @NoInvE"
@@ -269,7 +269,7 @@ Partial Public Class FrmSNE13
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 ' OleDb binds "?" by position, so the AddWithValue calls must stay in this order.
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = ? And [NoInvE] = ?"
                 AccessCmd.Parameters.Clear()
@@ -285,7 +285,7 @@ Partial Public Class FrmSNE13
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = @NumInv And NoInvE = @NoInvE"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@NumInv", SFind)
@@ -448,7 +448,7 @@ Partial Public Class FrmSNE13
     Private Function SqlString(ByVal s As String) As String
         ' MySQL also reads backslash as an escape in string literals, so it is doubled as well as
         ' the quote.
-        If DatabaseType = 2 Then Return s.Replace("\", "\\").Replace("'", "''")
+        If DatabaseType = DBType.MySQL Then Return s.Replace("\", "\\").Replace("'", "''")
         Return s.Replace("'", "''")
     End Function
 

@@ -116,14 +116,14 @@ Partial Public Class FrmSNE14
             GSearch(3) = "SELECT Number FROM Stock_F Where NoInvE = '" & Replace(NoInv, "'", "''") & "'"
             ' DatabaseType 0 compares flags as quoted text. Other database types use bare boolean
             ' literals.
-            If Not Users_CheckL(56) And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-            If Not Users_CheckL(56) And Not DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = False"
-            If Not Users_CheckL(57) And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-            If Not Users_CheckL(57) And Not DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = False"
+            If Not Users_CheckL(56) And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+            If Not Users_CheckL(56) And Not DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
+            If Not Users_CheckL(57) And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+            If Not Users_CheckL(57) And Not DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
             ' Lacking right 57 limits rows to Send = False and lacking 58 limits them to Send =
             ' True, so a user lacking both gets no rows.
-            If Not Users_CheckL(58) And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-            If Not Users_CheckL(58) And Not DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+            If Not Users_CheckL(58) And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+            If Not Users_CheckL(58) And Not DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
             GSearch(3) = GSearch(3) & " Order By Date, NumB"
         End If
         Read_To_DataSet(GSearch(3), "Stock_F", DS)

@@ -241,7 +241,7 @@ Partial Public Class FrmSNE14
     Private Sub Is_Older()
         On Error Resume Next
         ' Database types other than 0, 1 and 2 leave Ok unchanged. A failed query sets Ok False.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = @NoInv And [NumInv] = @NumInv"
             ' A Nothing NoInv is sent as an empty string.
@@ -264,7 +264,7 @@ Partial Public Class FrmSNE14
             End If
 
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             ' The ? markers are matched by position, not name. The two parameters must stay in
             ' this order.
@@ -286,7 +286,7 @@ Partial Public Class FrmSNE14
             End If
 
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInvE = @NoInv And NumInv = @NumInv"
             MySQLCmd.Parameters.AddWithValue("@NoInv", If(NoInv, ""))

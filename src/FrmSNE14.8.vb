@@ -392,7 +392,7 @@ Partial Public Class FrmSNE14
         ElseIf e.KeyCode = Keys.F4 Then
             SFind = InputBox("Enter entry note no. ...", STitle, SFind)
             If SFind <> "" Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     ' Only invoices of this form's type (NoInv) match, and the first match is
                     ' taken. The three branches issue the same query, each on its own database
                     ' type.
@@ -408,7 +408,7 @@ Partial Public Class FrmSNE14
                     Else
                         GDR.Close()
                     End If
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInvE] = '" & NoInv & "'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -419,7 +419,7 @@ Partial Public Class FrmSNE14
                     Else
                         AccessDR.Close()
                     End If
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     ' MySQL escapes the text with EscapeString, while the other branches double
                     ' the quotes.
                     MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & MySqlHelper.EscapeString(SFind) & "' And NoInvE = '" & NoInv & "'"

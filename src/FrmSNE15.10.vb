@@ -261,7 +261,7 @@ Partial Public Class FrmSNE15
             SFind = InputBox("Enter return list no. ...", STitle, SFind)
             ' SFind is a string compared with an empty string.
             If SFind <> "" Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     ' Matching NoInvE against NoInv limits the search to lists of this kind. The
                     ' first matching row supplies the record number.
                     GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInvE] = '" & Replace(NoInv, "'", "''") & "'"
@@ -278,7 +278,7 @@ Partial Public Class FrmSNE15
                     Else
                         GDR.Close()
                     End If
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInvE] = '" & Replace(NoInv, "'", "''") & "'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -289,7 +289,7 @@ Partial Public Class FrmSNE15
                     Else
                         AccessDR.Close()
                     End If
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     ' MySQL takes unbracketed names, and here the values are escaped with
                     ' EscapeString instead of doubled quotes.
                     MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & MySqlHelper.EscapeString(SFind) & "' And NoInvE = '" & MySqlHelper.EscapeString(NoInv) & "'"

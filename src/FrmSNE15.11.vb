@@ -200,7 +200,7 @@ Partial Public Class FrmSNE15
             T_NumRec = 0
             ' All three backends run the same lookup. SQL Server and MySQL use the named @Code
             ' parameter, while OleDb for Access binds the positional "?".
-            If (DatabaseType = 0) Then
+            If (DatabaseType = DBType.SqlServer) Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -210,7 +210,7 @@ Partial Public Class FrmSNE15
                 If GDR.HasRows() Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf (DatabaseType = 1) Then
+            ElseIf (DatabaseType = DBType.Access) Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("?", Convert.ToString(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -219,7 +219,7 @@ Partial Public Class FrmSNE15
                 If AccessDR.HasRows() Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf (DatabaseType = 2) Then
+            ElseIf (DatabaseType = DBType.MySQL) Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -349,14 +349,14 @@ Partial Public Class FrmSNE15
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInvE = '" & Replace(NoInv, "'", "''") & "'"
                 ' SQL Server is compared against the text 'False' or 'True', while Access and
                 ' MySQL get boolean literals. Keep the three variants paired when adding a filter.
-                If Users_EmpChk(36) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If Users_EmpChk(36) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
+                If Users_EmpChk(36) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If Users_EmpChk(36) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
                 ' Permission 37 admits sent invoices and 38 admits unsent ones. If both are False,
                 ' both Send conditions are added and the query matches no rows.
-                If Users_EmpChk(37) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-                If Users_EmpChk(37) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = False"
-                If Users_EmpChk(38) = False And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-                If Users_EmpChk(38) = False And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+                If Users_EmpChk(37) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+                If Users_EmpChk(37) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = False"
+                If Users_EmpChk(38) = False And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+                If Users_EmpChk(38) = False And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And Send = True"
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"
             End If
 

@@ -165,7 +165,7 @@ Partial Public Class FrmSNE15
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = @NoInv And [NumInv] = @NumInv"
             ' A null NoInv is sent as an empty string.
@@ -178,7 +178,7 @@ Partial Public Class FrmSNE15
             ' callers.
             GSQLCmd.Parameters.Clear()
             '-------
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = ? And [NumInv] = ?"
             ' OleDb binds ? markers by position, so these Add calls must stay in the order of the
@@ -190,7 +190,7 @@ Partial Public Class FrmSNE15
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
             '-------
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInvE = @NoInv And NumInv = @NumInv"
             MySQLCmd.Parameters.AddWithValue("@NoInv", If(NoInv, ""))

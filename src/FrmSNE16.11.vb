@@ -176,7 +176,7 @@ Partial Public Class FrmSNE16
             ' SFind is also the text F11 looks for in the grid.
             SFind = InputBox("Enter order no. ...", STitle, SFind)
             If SFind = "" Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Quotes are doubled so the order number cannot end the SQL string. Matches are
                 ' limited to the current NoInv series.
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInvE] = '" & Replace(NoInv, "'", "''") & "'"
@@ -190,7 +190,7 @@ Partial Public Class FrmSNE16
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "' And [NoInvE] = '" & Replace(NoInv, "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then
@@ -200,7 +200,7 @@ Partial Public Class FrmSNE16
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL treats a backslash as an escape inside string literals, so backslashes are
                 ' doubled here as well as quotes.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & Replace(Replace(SFind, "\", "\\"), "'", "''") & "' And NoInvE = '" & Replace(Replace(NoInv, "\", "\\"), "'", "''") & "'"

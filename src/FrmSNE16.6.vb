@@ -111,7 +111,7 @@ Partial Public Class FrmSNE16
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' Clearing before and after keeps parameters from other queries off this command.
             GSQLCmd.Parameters.Clear()
             ' CodeInv 4 matches the 4 passed to Read_NumB_Stock_F in Fill_Card.
@@ -132,7 +132,7 @@ Partial Public Class FrmSNE16
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             ' OleDb binds ? by position, so the parameter name here has no effect.
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = ?"
@@ -150,7 +150,7 @@ Partial Public Class FrmSNE16
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 4 And NumInv = @NumInv"
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)

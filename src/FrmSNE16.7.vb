@@ -160,7 +160,7 @@ Partial Public Class FrmSNE16
 
     Private Function Sql_Str(ByVal Value As Object) As String
         Sql_Str = Convert.ToString(Value).Replace("'", "''")
-        If DatabaseType = 2 Then Sql_Str = Sql_Str.Replace("\", "\\")
+        If DatabaseType = DBType.MySQL Then Sql_Str = Sql_Str.Replace("\", "\\")
     End Function
 #End Region
 

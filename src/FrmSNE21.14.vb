@@ -45,7 +45,7 @@ Partial Public Class FrmSNE21
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -55,7 +55,7 @@ Partial Public Class FrmSNE21
                 End If
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -63,7 +63,7 @@ Partial Public Class FrmSNE21
                     T_NumRec = AccessDR.Item("Number")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL treats a backslash as an escape inside string literals, so backslashes are
                 ' doubled as well as quotes. The other two backends only double quotes.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & Replace(Replace(DG1.Item(2, DG1.CurrentRow.Index).Value & "", "\", "\\"), "'", "''") & "'"

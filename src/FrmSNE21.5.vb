@@ -473,7 +473,7 @@ Partial Public Class FrmSNE21
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             ' "Shift 4" invoices are checked only against rows with the NoInv literal, and other
             ' invoices only against CodeInv 0 or 8. A number used in one group therefore does not
@@ -504,7 +504,7 @@ Partial Public Class FrmSNE21
             Loop
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             If TPay.Text = "Shift 4" Then
                 AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'إخراج' And [NumInv] = ?"
@@ -531,7 +531,7 @@ Partial Public Class FrmSNE21
             Loop
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             If TPay.Text = "Shift 4" Then
                 MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = 'إخراج' And NumInv = @NumInv"
             Else

@@ -307,7 +307,7 @@ Partial Public Class FrmSNE22
             MoveAC.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' The product's Number is stored in T_NumRec for the Edit_E and Move_E menu items.
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG1.Item(2, DG1.CurrentRow.Index).Value), "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
@@ -317,7 +317,7 @@ Partial Public Class FrmSNE22
                     T_NumRec = GDR.Item("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(DG1.Item(2, DG1.CurrentRow.Index).Value), "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -325,7 +325,7 @@ Partial Public Class FrmSNE22
                     T_NumRec = AccessDR.Item("Number")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL does not accept bracketed names, so this branch sends the same query
                 ' without brackets.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & Replace(CStr(DG1.Item(2, DG1.CurrentRow.Index).Value), "'", "''") & "'"

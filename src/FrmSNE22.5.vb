@@ -145,7 +145,7 @@ Partial Public Class FrmSNE22
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.Parameters.Clear()
             ' A Shift 4 sale is checked only against rows with that NoInv value. Other sales are
             ' checked against CodeInv 0 or 8.
@@ -176,7 +176,7 @@ Partial Public Class FrmSNE22
             Loop
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             If TPay.Text = "Shift 4" Then
                 AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'إخراج' And [NumInv] = @NumInv"
@@ -201,7 +201,7 @@ Partial Public Class FrmSNE22
             Loop
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             If TPay.Text = "Shift 4" Then
                 MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = 'إخراج' And NumInv = @NumInv"

@@ -179,7 +179,7 @@ Partial Public Class FrmSNE3
                         .Rows.RemoveAt(0)
                     Next
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DBType.SqlServer Then
                         ' NumType > 1 keeps the divisor of every Mod and \ below nonzero. The
                         ' ordering by group, code and stock sets the order of the DG3 lines. Each
                         ' backend branch runs the same query on the connection DatabaseType
@@ -192,14 +192,14 @@ Partial Public Class FrmSNE3
                         ' writing.
                         i = -1
                     Else
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DBType.Access Then
                             AccessCmd = New OleDb.OleDbCommand("Select Stock_A.Code AS SCode, Stock_B.Stock AS SStock, Stock_A.Type1 AS SType1, Stock_A.Type2 AS SType2, Stock_B.Mensure AS SMensure, Stock_B.Color AS SColor, Stock_B.NumNow1 AS SNumNow1, Stock_B.NumNow2 AS SNumNow2, Stock_A.NumType AS SNumType, Stock_A.NameA AS SNameA, Stock_A.SGroup AS SSGroup, Stock_A.Serial1 AS SSerial1, Stock_A.Serial2 AS SSerial2, Stock_A.Money AS SMoney FROM Stock_A INNER JOIN Stock_B ON Stock_A.Number = Stock_B.Number Where (Stock_B.NumNow1 <> 0 OR Stock_B.NumNow2 <> 0) And Stock_A.NoPec = 'مخزنية' And Stock_A.NumType > 1 Order By Stock_A.SGroup, Stock_A.Code, Stock_B.Stock", AccessConnection)
                             AccessDR = AccessCmd.ExecuteReader()
                             dt.Load(AccessDR)
                             AccessDR.Close()
                             i = -1
                         Else
-                            If DatabaseType = 2 Then
+                            If DatabaseType = DBType.MySQL Then
                                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Stock_A.Code AS SCode, Stock_B.Stock AS SStock, Stock_A.Type1 AS SType1, Stock_A.Type2 AS SType2, Stock_B.Mensure AS SMensure, Stock_B.Color AS SColor, Stock_B.NumNow1 AS SNumNow1, Stock_B.NumNow2 AS SNumNow2, Stock_A.NumType AS SNumType, Stock_A.NameA AS SNameA, Stock_A.SGroup AS SSGroup, Stock_A.Serial1 AS SSerial1, Stock_A.Serial2 AS SSerial2, Stock_A.Money AS SMoney FROM Stock_A INNER JOIN Stock_B ON Stock_A.Number = Stock_B.Number Where (Stock_B.NumNow1 <> 0 OR Stock_B.NumNow2 <> 0) And Stock_A.NoPec = 'مخزنية' And Stock_A.NumType > 1 Order By Stock_A.SGroup, Stock_A.Code, Stock_B.Stock", MySQLConnection)
                                 MyDR = MySQLCmd.ExecuteReader()
                                 dt.Load(MyDR)

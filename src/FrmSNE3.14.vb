@@ -171,7 +171,7 @@ Partial Public Class FrmSNE3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
 
-            If (DatabaseType = 0) Then
+            If (DatabaseType = DBType.SqlServer) Then
 
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -188,7 +188,7 @@ Partial Public Class FrmSNE3
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf (DatabaseType = 1) Then
+            ElseIf (DatabaseType = DBType.Access) Then
 
                 ' The ? placeholder binds by position, so the "@Code" name given below is not used
                 ' for matching.
@@ -204,7 +204,7 @@ Partial Public Class FrmSNE3
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf (DatabaseType = 2) Then
+            ElseIf (DatabaseType = DBType.MySQL) Then
 
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()

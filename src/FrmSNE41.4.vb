@@ -322,7 +322,7 @@ Partial Public Class FrmSNE41
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 7 And [NumInv] = '" & Replace(NumInv.Text, "'", "''") & "'"
             GDR = GSQLCmd.ExecuteReader
             ' Read moves to the first row so Number can be read. HasRows reports whether any row
@@ -338,7 +338,7 @@ Partial Public Class FrmSNE41
                 Ok = False
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 7 And [NumInv] = '" & Replace(NumInv.Text, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -352,7 +352,7 @@ Partial Public Class FrmSNE41
                 Ok = False
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             ' MySQL treats backslash as an escape in string literals by default, so backslashes
             ' are doubled as well as quotes. Square-bracket quoting is not used in this query.
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 7 And NumInv = '" & Replace(Replace(NumInv.Text, "\", "\\"), "'", "''") & "'"

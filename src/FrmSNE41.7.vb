@@ -287,7 +287,7 @@ Partial Public Class FrmSNE41
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
             ' DatabaseType picks which shared command runs the same item-code query on Stock_A.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value)
@@ -297,7 +297,7 @@ Partial Public Class FrmSNE41
                 If GDR.HasRows = True Then T_NumRec = CInt(GDR.Item("Number"))
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value)
@@ -306,7 +306,7 @@ Partial Public Class FrmSNE41
                 If AccessDR.HasRows = True Then T_NumRec = CInt(AccessDR.Item("Number"))
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value)

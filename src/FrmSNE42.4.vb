@@ -312,7 +312,7 @@ Partial Public Class FrmSNE42
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 7 And [NumInv] = @NumInv"
@@ -329,7 +329,7 @@ Partial Public Class FrmSNE42
             ' Parameters are cleared again because the command object is shared and must not carry
             ' this value into the next query.
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             AccessCmd.Parameters.Clear()
             ' OleDb binds parameters by position, so the "?" order must match the query. The
             ' parameter name plays no part.
@@ -346,7 +346,7 @@ Partial Public Class FrmSNE42
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 7 And NumInv = @NumInv"

@@ -251,7 +251,7 @@ Partial Public Class FrmSNE42
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
             ' DatabaseType selects which shared command and reader run the same query: 0, 1 or 2.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' These command objects are shared, so the parameters are cleared before and
                 ' after. That leaves no @Code behind for the next query on the same command.
@@ -266,7 +266,7 @@ Partial Public Class FrmSNE42
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(1, DG.CurrentRow.Index).Value))
@@ -278,7 +278,7 @@ Partial Public Class FrmSNE42
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 ' MySQL does not accept square-bracket identifiers, so this branch drops them.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()

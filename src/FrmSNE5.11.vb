@@ -206,20 +206,20 @@ Partial Public Class FrmSNE5
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
             'Read Records Check
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value & "")
                 GDR = GSQLCmd.ExecuteReader() : GDR.Read()
                 ' T_NumRec only changes when the code is found. Otherwise it stays 0.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close() : GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear() : AccessCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value & "")
                 AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close() : AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear() : MySQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value & "")
                 MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
@@ -321,13 +321,13 @@ Partial Public Class FrmSNE5
             If GSearch(3) = "" Then
                 ' MySQL text is escaped by MySqlHelper. The other databases get each apostrophe
                 ' doubled. & "" turns Nothing into an empty string.
-                Dim InvText As String = If(DatabaseType = 2, MySqlHelper.EscapeString(NoInv & ""), (NoInv & "").Replace("'", "''"))
+                Dim InvText As String = If(DatabaseType = DBType.MySQL, MySqlHelper.EscapeString(NoInv & ""), (NoInv & "").Replace("'", "''"))
                 GSearch(3) = "SELECT Number FROM Stock_F Where NoInv = '" & InvText & "'"
                 ' Without Users_CheckL(116), only invoices whose SP is false are listed.
                 ' DatabaseType 0 compares with the text 'False', the others with the literal
                 ' False.
-                If Not Users_CheckL(116) And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If Not Users_CheckL(116) And DatabaseType <> 0 Then GSearch(3) = GSearch(3) & " And SP = False"
+                If Not Users_CheckL(116) And DatabaseType = DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If Not Users_CheckL(116) And DatabaseType <> DBType.SqlServer Then GSearch(3) = GSearch(3) & " And SP = False"
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"
             End If
             Read_To_DataSet(GSearch(3), "Stock_F", DS)

@@ -243,7 +243,7 @@ Partial Public Class FrmSNE5
     Private Sub Is_Older()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
 
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = @NumInv"
@@ -263,7 +263,7 @@ Partial Public Class FrmSNE5
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
 
             AccessCmd.Parameters.Clear()
             ' OLE DB parameters are bound by position to the ?, so the name given here is not used
@@ -284,7 +284,7 @@ Partial Public Class FrmSNE5
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
 
             MySQLCmd.Parameters.Clear()
             ' Same query as the other branches, without the square-bracket quoting.

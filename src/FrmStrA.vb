@@ -105,7 +105,7 @@ Public Class FrmStrA
             ' 0 uses SqlClient, 1 uses OLE DB and 2 uses MySQL. The MySQL text drops the square
             ' brackets, which MySQL does not accept around identifiers. Any other value loads no
             ' rows, so the loop does not run.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Only posted entries are replayed, in date order, so balances build up in posting
                 ' sequence.
                 GSQLCmd = New SqlClient.SqlCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", GSQLConnection)
@@ -114,12 +114,12 @@ Public Class FrmStrA
                 ' add to old rows.
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * From ACC_D_E WHERE SSend = 'مرحل' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT1.Load(MyDR)
@@ -167,19 +167,19 @@ Public Class FrmStrA
             Call Data_Delete("Stock_B", "")
             Call Data_UpDate("Stock_F", "SolRet = 0", "")
             Call Data_UpDate("Stock_G", "SolRet = 0", "")
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Excludes CodeInv 4 and rows with that NoInv value. Ordering by Date, Number, Num
                 ' replays documents in sequence and keeps each document's lines together.
                 GSQLCmd = New SqlClient.SqlCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT2.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT2.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * From Stock_F_G WHERE CodeInv <> 4 And NoInv <> 'نموذج صنع' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT2.Load(MyDR)

@@ -108,17 +108,17 @@ Public Class FrmStrE
             ' The query is repeated per provider. 0 uses SqlClient, 1 uses OleDb, and 2 uses
             ' MySQL, which has no bracket quoting, so that version is unbracketed. Any other
             ' DatabaseType loads nothing, and the loop below runs zero times.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 GSQLCmd = New SqlClient.SqlCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * From ACC_D_E WHERE SSend = 'مرحل' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT1.Load(MyDR)
@@ -155,19 +155,19 @@ Public Class FrmStrE
             Data_Delete("Stock_B", "")
             Data_UpDate("Stock_F", "SolRet = 0", "")
             Data_UpDate("Stock_G", "SolRet = 0", "")
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' Rows with CodeInv 4 and rows whose NoInv equals the excluded marker are left out
                 ' of the replay.
                 GSQLCmd = New SqlClient.SqlCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT2.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT2.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * From Stock_F_G WHERE CodeInv <> 4 And NoInv <> 'نموذج صنع' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT2.Load(MyDR)

@@ -367,36 +367,36 @@ Module Module2
             ' DatabaseType 0 and 2 take the date as a quoted string and 1 takes it between #
             ' delimiters; any other value runs no query. The date text comes from Format(SDate,
             ' R_Date), so R_Date must match what the database expects.
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                 Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] = 8) And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DBType.Access Then
                     Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] = 8) And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
                 End If
             End If
         Else
             If NoInv = "1" Then
-                If DatabaseType = 0 Or DatabaseType = 2 Then
+                If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                     Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 1 And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DBType.Access Then
                         Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 1 And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
                     End If
                 End If
             Else
                 If NoInv = "2" Then
-                    If DatabaseType = 0 Or DatabaseType = 2 Then
+                    If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                         Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 2 And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
                     Else
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DBType.Access Then
                             Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 2 And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
                         End If
                     End If
                 Else
-                    If DatabaseType = 0 Or DatabaseType = 2 Then
+                    If DatabaseType = DBType.SqlServer Or DatabaseType = DBType.MySQL Then
                         Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([NoInv] = '" & SqlStr(NoInv) & "' Or [NoInvE] = '" & SqlStr(NoInv) & "') And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
                     Else
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DBType.Access Then
                             Call Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([NoInv] = '" & SqlStr(NoInv) & "' Or [NoInvE] = '" & SqlStr(NoInv) & "') And ([TPay] = '" & SqlStr(TPay) & "' Or [TPayE] = '" & SqlStr(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
                         End If
                     End If

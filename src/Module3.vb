@@ -27,7 +27,7 @@ Module Module3
         ' on MySQL empties and rebuilds every table listed here. On SQL Server an existing table
         ' makes CREATE TABLE fail, the error is skipped, and the old table keeps its rows and its
         ' old columns.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             ' The key is declared inline and numbered by IDENTITY (1, 1): the first row gets 1,
             ' and each insert adds 1.
             CreateSQL = "CREATE TABLE [ACC_A] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
@@ -95,7 +95,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -119,7 +119,7 @@ Module Module3
 
         ' ACC_B takes a wider Code (20) and Name (255) than ACC_A (9 and 50). These are the widths
         ' that CCode and Customer have in the other tables.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_B] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_B]; " &
@@ -162,7 +162,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -178,7 +178,7 @@ Module Module3
 
         ' ACC_D.Number is the value that ACC_E.Number is matched against in ACC_D_E. CodeD is 9
         ' wide, the same width as ACC_A.Code.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_D] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_D]; " &
@@ -211,7 +211,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -228,7 +228,7 @@ Module Module3
         ' ACC_E is keyed by Id. Its Number is not unique, so many ACC_E lines can share one ACC_D
         ' Number. No constraint enforces that link, and a line whose Number matches no ACC_D row
         ' is absent from ACC_D_E.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_E] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_E]; " & "CREATE TABLE [ACC_E] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -256,7 +256,7 @@ Module Module3
                      "[Customer] nvarchar (255) NULL, " &
                      "[Date] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -272,7 +272,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_K] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_K]; " &
@@ -328,7 +328,7 @@ Module Module3
                      "[LastDate] date NULL, " &
                      "[SAmount] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -342,7 +342,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_S] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_S]; " & "CREATE TABLE [ACC_S] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -375,7 +375,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -389,7 +389,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_T] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_T]; " & "CREATE TABLE [ACC_T] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -402,7 +402,7 @@ Module Module3
                      "[Amount] float NULL, " &
                      "[Note] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -416,7 +416,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_X] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_X]; " & "CREATE TABLE [ACC_X] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -426,7 +426,7 @@ Module Module3
                      "[UserName] nvarchar(50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -444,7 +444,7 @@ Module Module3
         ' Money, so two ACC_Y rows with the same Money double every Stock_B row before the sums.
         ' For example, Stock_B NumNow1 values 5 and 3 would give SNumNow1 16 instead of 8. A Money
         ' with no ACC_Y row drops the item from those views altogether.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_Y] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_Y]; " & "CREATE TABLE [ACC_Y] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -459,7 +459,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -473,7 +473,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [ACC_Z] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [ACC_Z]; " &
@@ -484,7 +484,7 @@ Module Module3
                      "[UserName] nvarchar(50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -501,7 +501,7 @@ Module Module3
         ' The forty flags Check0 to Check39 are NOT NULL bits with no default, so on SQL Server
         ' any insert into this table has to set all forty. Code1 to Code14 are 9 wide, the same
         ' width as ACC_A.Code.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Constants] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Constants]; " & "CREATE TABLE [Constants] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -604,7 +604,7 @@ Module Module3
                      "[Digits] tinyint NULL, " &
                      "[SDataBase] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -618,7 +618,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Emp_A] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Emp_A]; " &
@@ -643,7 +643,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -657,7 +657,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Emp_B] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Emp_B]; " &
@@ -687,7 +687,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -701,7 +701,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Emp_C] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Emp_C]; " & "CREATE TABLE [Emp_C] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -724,7 +724,7 @@ Module Module3
                      "[Rased2] float NULL, " &
                      "[Note] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -738,7 +738,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Emp_S] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Emp_S]; " &
@@ -756,7 +756,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -772,7 +772,7 @@ Module Module3
 
         ' Emp_Users holds only the key and 100 flag columns. On SQL Server all of them are NOT
         ' NULL bits with no default.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Emp_Users] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Emp_Users]; " & "CREATE TABLE [Emp_Users] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -787,7 +787,7 @@ Module Module3
         ' If the loop bound becomes 100, [U100] appears twice and the CREATE TABLE fails.
         CreateSQL += "[U100] bit NOT NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -801,7 +801,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Employee] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Employee]; " & "CREATE TABLE [Employee] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -839,7 +839,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -853,7 +853,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [List] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [List]; " & "CREATE TABLE [List] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -869,7 +869,7 @@ Module Module3
                      "[Def_Field_Width] int NULL, " &
                      "[Field_Type] nvarchar (1) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -883,7 +883,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Others] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Others]; " & "CREATE TABLE [Others] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -910,7 +910,7 @@ Module Module3
                      "[Text19] nvarchar (255) NULL, " &
                      "[Text20] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -924,7 +924,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Panel] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Panel]; " &
@@ -937,7 +937,7 @@ Module Module3
                      "[SAlert] nvarchar (10) NULL, " &
                      "[Date] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -951,7 +951,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Phones] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Phones]; " & "CREATE TABLE [Phones] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -986,7 +986,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1000,7 +1000,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Save] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Save]; " & "CREATE TABLE [Save] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1025,7 +1025,7 @@ Module Module3
                      "[Text09] nvarchar (255) NULL, " &
                      "[Text10] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1042,7 +1042,7 @@ Module Module3
         ' Stock_A is the item table the stock views are built on. Its Number is what
         ' Stock_B.Number refers to. Its Money must match an ACC_Y.Money for the item to appear in
         ' Stock_0, Stock_1 or Stock_2.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_A] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_A]; " & "CREATE TABLE [Stock_A] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -1147,7 +1147,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1164,7 +1164,7 @@ Module Module3
         ' Stock_B rows are keyed by Id. Number is not unique and ties each row to a Stock_A item.
         ' The views sum its count columns per item and group by Pay in every view, by Stock from
         ' Stock_1 on, and by Mensure and Color in Stock_2.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_B] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_B]; " & "CREATE TABLE [Stock_B] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1232,7 +1232,7 @@ Module Module3
                      "[Rased2] float NULL, " &
                      "[SolRet] float NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1246,7 +1246,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_C] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_C]; " & "CREATE TABLE [Stock_C] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1264,7 +1264,7 @@ Module Module3
                      "[UPrice] float NULL, " &
                      "[Total] float NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1278,7 +1278,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_D] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_D]; " & "CREATE TABLE [Stock_D] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1293,7 +1293,7 @@ Module Module3
                      "[SolM] float NULL, " &
                      "[Type] nvarchar (10) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1309,7 +1309,7 @@ Module Module3
 
         ' Stock_F is the document header that Stock_G lines join on Number in Stock_F_G. NoInv and
         ' CodeInv here drive that view's in and out rules.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_F] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_F]; " & "CREATE TABLE [Stock_F] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -1361,7 +1361,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1377,7 +1377,7 @@ Module Module3
 
         ' Stock_G lines are keyed by Id and tied to a Stock_F header through the non-unique
         ' Number. Qty, TVAT, VAT, TypeE, Gather and Serial feed the computed columns of Stock_F_G.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_G] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_G]; " & "CREATE TABLE [Stock_G] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1408,7 +1408,7 @@ Module Module3
                      "[SolRet] float NULL, " &
                      "[Gather] bit NOT NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1422,7 +1422,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_I] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_I]; " & "CREATE TABLE [Stock_I] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1434,7 +1434,7 @@ Module Module3
                      "[Amount] float NULL, " &
                      "[Note] nvarchar (80) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1448,7 +1448,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_J] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_J]; " & "CREATE TABLE [Stock_J] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1463,7 +1463,7 @@ Module Module3
                      "[Payment] float NULL, " &
                      "[Note] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1478,7 +1478,7 @@ Module Module3
         End If
 
         ' Stock_L is the header that Stock_M lines join on Number in Stock_L_M.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_L] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_L]; " &
@@ -1515,7 +1515,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1530,7 +1530,7 @@ Module Module3
         End If
 
         ' Keyed by Id; Number is not unique and ties each line to a Stock_L header.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_M] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_M]; " & "CREATE TABLE [Stock_M] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1544,7 +1544,7 @@ Module Module3
                      "[Total] float NULL, " &
                      "[Note] nvarchar (80) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1558,7 +1558,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_V] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_V]; " & "CREATE TABLE [Stock_V] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -1570,7 +1570,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1584,7 +1584,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Stock_W] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Stock_W]; " & "CREATE TABLE [Stock_W] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -1596,7 +1596,7 @@ Module Module3
                      "[UserName] nvarchar (50) NULL, " &
                      "[LastDate] date NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1612,7 +1612,7 @@ Module Module3
 
         ' This [Temp] is created on the company connection. Get_TableName reads a [Temp] through
         ' dbTemp instead.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Temp] ([Id] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Temp]; " & "CREATE TABLE [Temp] ([Id] bigint NOT NULL AUTO_INCREMENT, "
@@ -1634,7 +1634,7 @@ Module Module3
                      "[Text09] nvarchar (255) NULL, " &
                      "[Text10] nvarchar (255) NULL"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1648,7 +1648,7 @@ Module Module3
             MySQLCmd.ExecuteNonQuery()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL = "CREATE TABLE [Users] ([Number] bigint Primary Key NOT NULL IDENTITY (1, 1) NOT FOR REPLICATION, "
         Else
             CreateSQL = "USE " & DataName & "; DROP TABLE IF EXISTS [Users]; " & "CREATE TABLE [Users] ([Number] bigint NOT NULL AUTO_INCREMENT, "
@@ -1667,7 +1667,7 @@ Module Module3
             CreateSQL += ", [U" & Trim(Str(M)) & "] bit NOT NULL"
         Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             CreateSQL += ")"
 
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
@@ -1789,7 +1789,7 @@ Module Module3
         ' a command of its own, without USE or DROP. Neither engine drops an existing view first.
         ' In that case CREATE VIEW fails and is skipped, and the existing view keeps its old
         ' definition.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
             GSQLCmd.ExecuteNonQuery()
         Else
@@ -2104,7 +2104,7 @@ Module Module3
 
         ' Same engine switch as for the tables. There is no type replacement because a view text
         ' declares no column types.
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
             GSQLCmd.ExecuteNonQuery()
         Else
@@ -2303,7 +2303,7 @@ Module Module3
                     PU &
                     PR
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
             GSQLCmd.ExecuteNonQuery()
         Else
@@ -2521,7 +2521,7 @@ Module Module3
                     PU &
                     PR
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
             GSQLCmd.ExecuteNonQuery()
         Else
@@ -2769,7 +2769,7 @@ Module Module3
                     "FROM Stock_F INNER JOIN Stock_G " &
                     "ON Stock_F.Number = Stock_G.Number"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
             GSQLCmd.ExecuteNonQuery()
         Else
@@ -2867,7 +2867,7 @@ Module Module3
                     "Stock_M.Note " &
                     "FROM Stock_L INNER JOIN Stock_M ON Stock_L.Number = Stock_M.Number;"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand(CreateSQL, GSQLConnection)
             GSQLCmd.ExecuteNonQuery()
         Else

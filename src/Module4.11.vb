@@ -129,14 +129,14 @@ Partial Module Module4
             ' The same query is written in three date dialects. DatabaseType 0 uses DateAdd(D,
             ' ...) with a quoted date, 1 uses DateAdd('d', ...) with # delimiters, and 2 uses
             ' DATE_ADD.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 ' An invoice is overdue when SolPay is below SolNet and Date plus PayTime days is
                 ' before today. With PayTime 30, an invoice counts from the 31st day after its
                 ' Date. The kind may match either NoInv or NoInvE.
                 Read_To_DataSet("Select * FROM Stock_F WHERE ([NoInv] = '" & NoInv & "' Or [NoInvE] = '" & NoInv & "') And [Code] = '" & Replace(SCode, "'", "''") & "' And [SolPay] < [SolNet] And DateAdd(D, [PayTime], [Date]) < '" & Format(Now.Date, R_Date) & "'", "Stock_F", DS)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DBType.Access Then
                 Read_To_DataSet("Select * FROM Stock_F WHERE ([NoInv] = '" & NoInv & "' Or [NoInvE] = '" & NoInv & "') And [Code] = '" & Replace(SCode, "'", "''") & "' And [SolPay] < [SolNet] And DateAdd('d', [PayTime], [Date]) < #" & Format(Now.Date, R_Date) & "#", "Stock_F", DS)
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DBType.MySQL Then
                 Read_To_DataSet("Select * FROM Stock_F WHERE ([NoInv] = '" & NoInv & "' Or [NoInvE] = '" & NoInv & "') And [Code] = '" & Replace(SCode, "'", "''") & "' And [SolPay] < [SolNet] And DATE_ADD(Date, INTERVAL PayTime DAY) < '" & Format(Now.Date, R_Date) & "'", "Stock_F", DS)
             End If
             If DS.Tables("Stock_F").Rows.Count > 0 Then

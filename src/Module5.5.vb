@@ -136,7 +136,7 @@ Partial Module Module5
             Open_Rec(dbTemp, TDataRc, "Select * From ACC_A")
             ' Database type 0 keeps the flag as the text 'False', the other type as a Boolean, so
             ' the literal in the filter has to match.
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where Mos = 1 And Tools = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where Mos = 1 And Tools = False", "ACC_A", DS)
@@ -265,7 +265,7 @@ Partial Module Module5
             Open_Rec(dbTemp, TDataRc, "Select * From ACC_D")
             Open_Rec(dbTemp, TDataRc1, "Select * From ACC_E")
             Open_Rec(dbTemp, TDataRc2, "Select * From Stock_D")
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where ([Code] = 5 Or [Code] = 8) And [Audit] = 'False'", "ACC_D", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where ([Code] = 5 Or [Code] = 8) And [Audit] = False", "ACC_D", DS)
@@ -289,7 +289,7 @@ Partial Module Module5
             Open_Rec(dbTemp, TDataRc, "Select * From ACC_D")
             Open_Rec(dbTemp, TDataRc1, "Select * From ACC_E")
             Open_Rec(dbTemp, TDataRc2, "Select * From Stock_D")
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where ([NoInv] = 'إخراج' Or [NoInv] = 'مر.إخراج') And [Audit] = 'False'", "ACC_D", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where ([NoInv] = 'إخراج' Or [NoInv] = 'مر.إخراج') And [Audit] = False", "ACC_D", DS)
@@ -312,7 +312,7 @@ Partial Module Module5
             Open_Rec(dbTemp, TDataRc, "Select * From ACC_D")
             Open_Rec(dbTemp, TDataRc1, "Select * From ACC_E")
             Open_Rec(dbTemp, TDataRc2, "Select * From Stock_D")
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where [NoInv] = 'إدخال' And [Audit] = 'False'", "ACC_D", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where [NoInv] = 'إدخال' And [Audit] = False", "ACC_D", DS)
@@ -357,7 +357,7 @@ Partial Module Module5
             Open_Rec(dbTemp, TDataRc, "Select * From ACC_D")
             Open_Rec(dbTemp, TDataRc1, "Select * From ACC_E")
             Open_Rec(dbTemp, TDataRc2, "Select * From Stock_D")
-            If DatabaseType = 0 Then
+            If DatabaseType = DBType.SqlServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And [Audit] = 'False'", "ACC_D", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And [Audit] = False", "ACC_D", DS)
@@ -401,7 +401,7 @@ Partial Module Module5
     Private Function Safe_Datafile(ByVal SFile As String) As String
         On Error Resume Next
         Dim N, e, Q As Integer
-        If DatabaseType <> 1 Then
+        If DatabaseType <> DBType.Access Then
             Safe_Datafile = SFile
             Exit Function
         End If

@@ -14,7 +14,7 @@ Partial Module Module5
         ' An existing file is never overwritten. The function returns False without writing
         ' anything.
         If IO.File.Exists(SS) Then Exit Function
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Dim SqlConnection As New Microsoft.Data.SqlClient.SqlConnection(SrvrConnectionString) : Dim ServerConnection _
             As New Microsoft.SqlServer.Management.Common.ServerConnection(SqlConnection) : Dim ThisServer _
             As New Microsoft.SqlServer.Management.Smo.Server(ServerConnection)
@@ -27,7 +27,7 @@ Partial Module Module5
                 MessageBox.Show(LMessage(13) & vbNewLine & "Exception message :" & vbNewLine & vbTab & ex.Message, STitle, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Error) : Database_BackUp = True
             End Try
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             Try
                 Dim JET As Object = CreateObject("JRO.JetEngine")
                 ' The database file must not be open while it is compacted. The connection is
@@ -40,7 +40,7 @@ Partial Module Module5
                 MessageBox.Show(LMessage(13) & vbNewLine & "Exception message :" & vbNewLine & vbTab & ex.Message, STitle, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Error) : GeneralConnection(DataName, False) : Database_BackUp = True
             End Try
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             Try
                 Using cmdBackup As New MySqlCommand()
                     Using mb As New MySqlBackup(cmdBackup) : cmdBackup.Connection = MySQLConnection : mb.ExportToFile(SS) : End Using
@@ -57,7 +57,7 @@ Partial Module Module5
     ''' </summary>
     Public Function Database_Restore(ByVal SS As String) As Boolean
         Database_Restore = False
-        If DatabaseType = 0 Then
+        If DatabaseType = DBType.SqlServer Then
             Dim SqlConnection As New Microsoft.Data.SqlClient.SqlConnection(SrvrConnectionString) : Dim ServerConnection As New Microsoft.SqlServer.Management.Common.ServerConnection(SqlConnection) : Dim ThisServer As New Microsoft.SqlServer.Management.Smo.Server(ServerConnection)
             Dim rb As New Microsoft.SqlServer.Management.Smo.Restore : rb.Action = Microsoft.SqlServer.Management.Smo.RestoreActionType.Database : rb.Checksum = True : rb.ContinueAfterError = True : rb.Database = DataName : rb.Devices.Add(New Microsoft.SqlServer.Management.Smo.BackupDeviceItem(SS, Microsoft.SqlServer.Management.Smo.DeviceType.File)) : rb.ReplaceDatabase = True : rb.Partial = False
             Try
@@ -70,7 +70,7 @@ Partial Module Module5
                 MessageBox.Show(LMessage(14) & vbNewLine & "Exception message :" & vbNewLine & vbTab & ex.Message, STitle, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Error) : Database_Restore = True
             End Try
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DBType.Access Then
             Try
                 Dim JET As Object = CreateObject("JRO.JetEngine") : AccessConnection.Close()
                 ' CompactDatabase will not write over an existing file, so the live database is
@@ -83,7 +83,7 @@ Partial Module Module5
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GeneralConnection(DataName, False) : Database_Restore = True
             End Try
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DBType.MySQL Then
             Try
                 Using cmdBackup As New MySqlCommand()
                     Using mb As New MySqlBackup(cmdBackup) : cmdBackup.Connection = MySQLConnection : mb.ImportFromFile(SS) : End Using

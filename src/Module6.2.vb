@@ -83,16 +83,16 @@ Partial Module Module6
                 ' the next line raises into the Catch. On a later run the empty table left by
                 ' DS.Clear makes the loop copy no rows. A data adapter opens a closed connection
                 ' for its Fill and closes it again afterwards.
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     ' Brackets quote the table name for SQL Server and Access. The MySQL branch
                     ' leaves the name bare because MySQL does not accept square-bracket quoting;
                     ' every MySQL branch below follows this rule.
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_A]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_A")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_A]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_A", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_A")
                 End If
@@ -155,13 +155,13 @@ Partial Module Module6
                 Else
                     FrmMain.SP7.Text = "Copying Salesmen Table ..."
                 End If
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_B]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_B")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_B]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_B")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_B", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_B")
                 End If
@@ -189,13 +189,13 @@ Partial Module Module6
                 Else
                     FrmMain.SP7.Text = "Copying Receipts Tables ..."
                 End If
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_D]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_D")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_D]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_D")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_D", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_D")
                 End If
@@ -219,13 +219,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Receipts Products
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_E]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_E]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_E", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_E")
                 End If
@@ -248,13 +248,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Receipts Services
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_K]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_K")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_K]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_K")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_K", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_K")
                 End If
@@ -279,13 +279,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Sales 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_S]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_S")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_S]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_S")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_S", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_S")
                 End If
@@ -307,13 +307,13 @@ Partial Module Module6
                 SQLiteCmd.ExecuteNonQuery()
 
                 DS.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_T]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_T")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_T]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_T")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_T", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_T")
                 End If
@@ -341,13 +341,13 @@ Partial Module Module6
                 Else
                     FrmMain.SP7.Text = "Copying Abbreviation Special Table ..."
                 End If
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_X]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_X")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_X]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_X")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_X", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_X")
                 End If
@@ -374,13 +374,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Currencies Table ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_Y]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_Y")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_Y]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_Y")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_Y", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_Y")
                 End If
@@ -409,13 +409,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Salesmen Table ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_Z]", GSQLConnection)
                     Adapt.Fill(DS, "ACC_Z")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_Z]", AccessConnection)
                     AAdapt.Fill(DS, "ACC_Z")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM ACC_Z", MySQLConnection)
                     MAdapt.Fill(DS, "ACC_Z")
                 End If
@@ -443,13 +443,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Salesmen Table ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Employee]", GSQLConnection)
                     Adapt.Fill(DS, "Employee")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Employee]", AccessConnection)
                     AAdapt.Fill(DS, "Employee")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Employee", MySQLConnection)
                     MAdapt.Fill(DS, "Employee")
                 End If
@@ -480,13 +480,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Paths Table ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Emp_A]", GSQLConnection)
                     Adapt.Fill(DS, "Emp_A")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Emp_A]", AccessConnection)
                     AAdapt.Fill(DS, "Emp_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Emp_A", MySQLConnection)
                     MAdapt.Fill(DS, "Emp_A")
                 End If
@@ -509,13 +509,13 @@ Partial Module Module6
                 SQLiteCmd.ExecuteNonQuery()
                 DS.Clear()
                 'Emp_B
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Emp_B]", GSQLConnection)
                     Adapt.Fill(DS, "Emp_B")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Emp_B]", AccessConnection)
                     AAdapt.Fill(DS, "Emp_B")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Emp_B", MySQLConnection)
                     MAdapt.Fill(DS, "Emp_B")
                 End If
@@ -539,13 +539,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Rep C
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Emp_C]", GSQLConnection)
                     Adapt.Fill(DS, "Emp_C")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Emp_C]", AccessConnection)
                     AAdapt.Fill(DS, "Emp_C")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Emp_C", MySQLConnection)
                     MAdapt.Fill(DS, "Emp_C")
                 End If
@@ -567,13 +567,13 @@ Partial Module Module6
                 DS.Clear()
                 'Rep S
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Emp_S]", GSQLConnection)
                     Adapt.Fill(DS, "Emp_S")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Emp_S]", AccessConnection)
                     AAdapt.Fill(DS, "Emp_S")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Emp_S", MySQLConnection)
                     MAdapt.Fill(DS, "Emp_S")
                 End If
@@ -602,13 +602,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Telephone Book Table ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Phones]", GSQLConnection)
                     Adapt.Fill(DS, "Phones")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Phones]", AccessConnection)
                     AAdapt.Fill(DS, "Phones")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Phones", MySQLConnection)
                     MAdapt.Fill(DS, "Phones")
                 End If
@@ -637,13 +637,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Private Operations Tables ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Constants]", GSQLConnection)
                     Adapt.Fill(DS, "Constants")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Constants]", AccessConnection)
                     AAdapt.Fill(DS, "Constants")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Constants", MySQLConnection)
                     MAdapt.Fill(DS, "Constants")
                 End If
@@ -682,13 +682,13 @@ Partial Module Module6
                 SQLiteCmd.ExecuteNonQuery()
                 DS.Clear()
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Others]", GSQLConnection)
                     Adapt.Fill(DS, "Others")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Others]", AccessConnection)
                     AAdapt.Fill(DS, "Others")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Others", MySQLConnection)
                     MAdapt.Fill(DS, "Others")
                 End If
@@ -710,13 +710,13 @@ Partial Module Module6
                 SQLiteCmd.ExecuteNonQuery()
                 DS.Clear()
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Users]", GSQLConnection)
                     Adapt.Fill(DS, "Users")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Users]", AccessConnection)
                     AAdapt.Fill(DS, "Users")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Users", MySQLConnection)
                     MAdapt.Fill(DS, "Users")
                 End If
@@ -753,13 +753,13 @@ Partial Module Module6
                 SQLiteCmd.ExecuteNonQuery()
                 DS.Clear()
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Emp_Users]", GSQLConnection)
                     Adapt.Fill(DS, "Emp_Users")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Emp_Users]", AccessConnection)
                     AAdapt.Fill(DS, "Emp_Users")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Emp_Users", MySQLConnection)
                     MAdapt.Fill(DS, "Emp_Users")
                 End If
@@ -787,15 +787,15 @@ Partial Module Module6
                 DS.Clear()
 
                 'List
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     ' List is the only table read with ORDER BY. Its rows reach SQLite sorted by
                     ' Table_Number and then Serial_Number and are inserted in that order.
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [List] Order By Table_Number, Serial_Number", GSQLConnection)
                     Adapt.Fill(DS, "List")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [List] Order By Table_Number, Serial_Number", AccessConnection)
                     AAdapt.Fill(DS, "List")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM List Order By Table_Number, Serial_Number", MySQLConnection)
                     MAdapt.Fill(DS, "List")
                 End If
@@ -817,13 +817,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Panel
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Panel]", GSQLConnection)
                     Adapt.Fill(DS, "Panel")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Panel]", AccessConnection)
                     AAdapt.Fill(DS, "Panel")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Panel", MySQLConnection)
                     MAdapt.Fill(DS, "Panel")
                 End If
@@ -852,13 +852,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Products Tables ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_A]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_A")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_A]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_A", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_A")
                 End If
@@ -883,13 +883,13 @@ Partial Module Module6
                 SQLiteCmd.ExecuteNonQuery()
                 DS.Clear()
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_B]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_B")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_B]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_B")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_B", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_B")
                 End If
@@ -912,13 +912,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Stock_C
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_C]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_C")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_C]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_C")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_C", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_C")
                 End If
@@ -948,13 +948,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Product Invoices Tables ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_D]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_D")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_D]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_D")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_D", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_D")
                 End If
@@ -979,13 +979,13 @@ Partial Module Module6
 
 
                 'Stock_F
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_F]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_F")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_F")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_F", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_F")
                 End If
@@ -1008,13 +1008,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Stock_G
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_G]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_G", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_G")
                 End If
@@ -1037,13 +1037,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Stock_I
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_I]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_I")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_I]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_I")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_I", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_I")
                 End If
@@ -1065,13 +1065,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Stock_J
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_J]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_J")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_J]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_J")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_J", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_J")
                 End If
@@ -1094,13 +1094,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Stock_L
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_L]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_L")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_L]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_L")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_L", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_L")
                 End If
@@ -1123,13 +1123,13 @@ Partial Module Module6
                 DS.Clear()
 
                 'Stock_M
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_M]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_M")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_M]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_M")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_M", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_M")
                 End If
@@ -1157,13 +1157,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Warehouses Tables ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_V]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_V")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_V]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_V")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_V", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_V")
                 End If
@@ -1193,13 +1193,13 @@ Partial Module Module6
                     FrmMain.SP7.Text = "Copying Groups Tables ..."
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DBType.SqlServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_W]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_W")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DBType.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_W]", AccessConnection)
                     AAdapt.Fill(DS, "Stock_W")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DBType.MySQL Then
                     MAdapt = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_W", MySQLConnection)
                     MAdapt.Fill(DS, "Stock_W")
                 End If

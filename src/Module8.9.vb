@@ -72,17 +72,17 @@ Partial Module Module8
                         End If
                         DS.Tables("Stock_F_G").Clear()
                     Else
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DBType.SqlServer Then
                             Read_To_DataSet("Select Sum(CAST([Serial] AS float)) AS Exp1 FROM [Stock_F_G] Where [Code] = '" & SCode & "'" & _
                                                              " And [G_Code] = '" & DS.Tables("Stock_A").Rows(0).Item("Code").ToString & "'" & _
                                                              " And " & Sgn & " And [UPrice] = 0 And [Number] <> " & NumRec _
                                                              , "Stock_F_G", DS)
-                        ElseIf DatabaseType = 1 Then
+                        ElseIf DatabaseType = DBType.Access Then
                             Read_To_DataSet("Select Sum(Val([Serial])) AS Exp1 FROM Stock_F_G Where [Code] = '" & SCode & "'" & _
                                                            " And [G_Code] = '" & DS.Tables("Stock_A").Rows(0).Item("Code").ToString & "'" & _
                                                            " And " & Sgn & " And [UPrice] = 0 And [Number] <> " & NumRec _
                                                            , "Stock_F_G", DS)
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DBType.MySQL Then
                             Read_To_DataSet("Select Sum(CAST(Serial AS DECIMAL(12, " & Users_Digits & "))) AS Exp1 FROM Stock_F_G Where Code = '" & SCode & "'" & _
                                                               " And G_Code = '" & DS.Tables("Stock_A").Rows(0).Item("Code").ToString & "'" & _
                                                               " And " & Sgn & " And UPrice = 0 And Number <> " & NumRec _
@@ -112,17 +112,17 @@ Partial Module Module8
                         DS.Tables("Stock_F_G").Clear()
                     Else
                         If IncNumType <> 0 Then
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DBType.SqlServer Then
                                 Read_To_DataSet("Select Sum(CAST([Serial] AS float)) AS Exp1 FROM Stock_F_G Where [Code] = '" & SCode & "'" & _
                                " And [G_Code] = '" & ItemCode & "'" & _
                                " And " & Sgn & " And [UPrice] <> 0 And [Number] <> " & NumRec _
                                , "Stock_F_G", DS)
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DBType.Access Then
                                 Read_To_DataSet("Select Sum(Val([Serial])) AS Exp1 FROM Stock_F_G Where [Code] = '" & SCode & "'" & _
                              " And [G_Code] = '" & ItemCode & "'" & _
                              " And " & Sgn & " And [UPrice] <> 0 And [Number] <> " & NumRec _
                              , "Stock_F_G", DS)
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DBType.MySQL Then
                                 Read_To_DataSet("Select Sum(CAST(Serial AS DECIMAL(12, " & Users_Digits & "))) AS Exp1 FROM Stock_F_G Where Code = '" & SCode & "'" & _
                              " And G_Code = '" & ItemCode & "'" & _
                              " And " & Sgn & " And UPrice <> 0 And Number <> " & NumRec _
@@ -132,17 +132,17 @@ Partial Module Module8
                                 IncNumType = IncNumType + Val(DS.Tables("Stock_F_G").Rows(0).Item("Exp1").ToString)
                             End If
                             DS.Tables("Stock_F_G").Clear()
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DBType.SqlServer Then
                                 Read_To_DataSet("Select Sum(CAST([Serial] AS float)) AS Exp1 FROM Stock_F_G Where [Code] = '" & SCode & "'" & _
                              " And [G_Code] = '" & ItemCode & "'" & _
                               " And " & Neg_Sgn & " And [UPrice] <> 0 And [Number] <> " & NumRec _
                              , "Stock_F_G", DS)
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DBType.Access Then
                                 Read_To_DataSet("Select Sum(Val([Serial])) AS Exp1 FROM Stock_F_G Where [Code] = '" & SCode & "'" & _
                            " And [G_Code] = '" & ItemCode & "'" & _
                             " And " & Neg_Sgn & " And [UPrice] <> 0 And [Number] <> " & NumRec _
                            , "Stock_F_G", DS)
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DBType.MySQL Then
                                 Read_To_DataSet("Select Sum(CAST(Serial AS DECIMAL(12, " & Users_Digits & "))) AS Exp1 FROM Stock_F_G Where Code = '" & SCode & "'" & _
                                 " And G_Code = '" & ItemCode & "'" & _
                                  " And " & Neg_Sgn & " And UPrice <> 0 And Number <> " & NumRec _
