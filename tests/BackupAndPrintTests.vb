@@ -1,5 +1,5 @@
-''' <summary>Part 2: backup and restore, copies, import and export of the database; printing, export and mail of reports.</summary>
-Public Class Part2Tests
+''' <summary>Backup and restore, copies, import and export of the database; printing, export and mail of reports.</summary>
+Public Class BackupAndPrintTests
     Implements IDisposable
 
     ' Drops answers that other tests left for TestDb's watcher.

@@ -1,6 +1,6 @@
 
 ''' <summary>Payments (menu Q) and services (menu Z), driven through their forms as a user would.</summary>
-Public Class Part5Tests
+Public Class PaymentsAndServicesTests
 
     ''' <summary>A new database with a currency, a cash box 1801 and customers 1101 and 1102.</summary>
     Private Shared Sub Setup(ByVal Name As String)
@@ -417,11 +417,11 @@ Public Class Part5Tests
         F.Show()
         Application.DoEvents()
         Assert.True(F.SName.Width >= 180)                                  ' the search box after "Find :"
-        Part1Tests.Type_In(F.DG, 1, 0, "Adam")
+        StartAndFileTests.Type_In(F.DG, 1, 0, "Adam")
         F.DG.EndEdit()                                                     ' on to the new row
         F.DG.CurrentCell = F.DG(0, 0)                                      ' which is left empty
-        Part1Tests.Type_In(F.DG, 1, F.DG.NewRowIndex, "Basil")
-        Part1Tests.Type_In(F.DG, 3, F.DG.CurrentCell.RowIndex, "0793333333")
+        StartAndFileTests.Type_In(F.DG, 1, F.DG.NewRowIndex, "Basil")
+        StartAndFileTests.Type_In(F.DG, 3, F.DG.CurrentCell.RowIndex, "0793333333")
         Answer()
         F.P02.PerformClick()
         Assert.Equal("", Unexpected)
@@ -430,7 +430,7 @@ Public Class Part5Tests
         Assert.Equal(2, F.DG.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow))
         F.SName.Text = "Bas"
         Run(F, "Flex_Ref")
-        Part1Tests.Type_In(F.DG, 2, 0, "Smith")
+        StartAndFileTests.Type_In(F.DG, 2, 0, "Smith")
         F.P02.PerformClick()
         Assert.Equal("Smith", Scalar("SELECT [LastName] FROM [Phones] WHERE [FirstName] = 'Basil'"))
         F.Close()

@@ -3,7 +3,7 @@
 ''' the user's accounts and two items in one store; each statement is typed into its form as a user
 ''' would (cell by cell through the form's own editor), saved, and its effects read back.
 ''' </summary>
-Public Class Part4Tests
+Public Class StatementTests
     Implements IDisposable
     Private ReadOnly Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 

@@ -1,6 +1,6 @@
 
 ''' <summary>The start and the File menu's own jobs, driven through FrmMain as a user would.</summary>
-Public Class Part1Tests
+Public Class StartAndFileTests
 
     Private Shared Function Start() As FrmMain
         Dim F As New FrmMain

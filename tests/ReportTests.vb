@@ -4,7 +4,7 @@
 ''' database the program made, filled with two customers, two items, two salesmen, a goods-in note
 ''' and two sales invoices (sales 100 and 15, profit 64 and 10).
 ''' </summary>
-Public Class Part6Tests
+Public Class ReportTests
 
     Private Shared Main As FrmMain
     Private Shared ReadOnly Today As String = Format(Now.Date, "yyyy/MM/dd")

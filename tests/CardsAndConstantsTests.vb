@@ -1,10 +1,10 @@
 ''' <summary>
-''' Part 3: the cards and constants of menus A and C, each opened through FrmMain's menu on a
+''' The cards and constants of menus A and C, each opened through FrmMain's menu on a
 ''' database the program made, in both languages. Lists and cards open modeless (Users_Check(10))
 ''' so that the test drives them after the click; the menus that always open modal are driven by
 ''' Modal. A message box nobody answers is closed and its text kept in Unexpected.
 ''' </summary>
-Public Class Part3Tests
+Public Class CardsAndConstantsTests
 
     Private Shared Function Start(ByVal Name As String, ByVal Lang As Byte) As FrmMain
         Dim F As New FrmMain
