@@ -1,4 +1,4 @@
-' Shared members of the statements (part 4): the running stock figures of one item (Stock_A) and
+' Shared members of the statements (menu I): the running stock figures of one item (Stock_A) and
 ' of its store line (Stock_B) that Module4 and Module8 read, change and write back; the line
 ' buffers of copy and paste (Module7); scale barcodes of the points of sale.
 ' OpenCashdrawer is a stand-in for the cash drawer device: it opens nothing and does nothing.
