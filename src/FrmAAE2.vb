@@ -418,14 +418,13 @@ Flex_Err:
         On Error Resume Next
 
         If Users_Check(1) Then
-            ' 4 + 16 gives Yes/No buttons with a critical icon; 6 is the Yes result. Without right
-            ' 1, deletion goes ahead with no prompt.
-            T_NumRec = MsgBox(LMessage(6), 4 + 16, STitle)
+            ' Without right 1, deletion goes ahead with no prompt.
+            T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.YesNo + MsgBoxStyle.Critical, STitle)
         Else
-            T_NumRec = 6
+            T_NumRec = MsgBoxResult.Yes
         End If
 
-        If T_NumRec = 6 Then
+        If T_NumRec = MsgBoxResult.Yes Then
             Dim Row As DataGridViewRow
             Me.Cursor = Cursors.WaitCursor
             Open_Net()

@@ -63,11 +63,11 @@ Public Class FrmBNE7
         On Error Resume Next
         Open_Net()
         If UserName.Text.Trim = "" Then
-            MsgBox("Type salesman name !", 48, STitle)
+            MsgBox("Type salesman name !", MsgBoxStyle.Exclamation, STitle)
             ' Ok = False tells CmdNew and CmdExit not to clear or close after a failed save.
             UserName.Focus() : Ok = False
         ElseIf NumCode1 = 0 Then
-            MsgBox("Type customer name !", 48, STitle)
+            MsgBox("Type customer name !", MsgBoxStyle.Exclamation, STitle)
             Code1.Focus() : Ok = False
         Else
             ' A NumRec of 0 means a new visit. The number returned here is what the Where clause
@@ -99,7 +99,7 @@ Public Class FrmBNE7
                         "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", _
                         " Where [Number] = " & NumRec)
             If Err.Number <> 0 Then
-                MsgBox(Err.Description, 16, STitle) : Ok = False
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
             Else
                 Is_Save(2) = True
                 Majed()
@@ -111,12 +111,11 @@ Public Class FrmBNE7
     Private Sub CmdNew_Click(sender As Object, e As EventArgs) Handles CmdNew.Click
         Ok = True
         If CmdSave.Enabled And Users_Check(0) Then
-            ' Style 35 is Yes/No/Cancel with a question icon. A result of 2 is Cancel and 6 is
-            ' Yes, and No goes on without saving.
-            T_NumRec = MsgBox(LMessage(18), 35, STitle)
-            If T_NumRec = 2 Then Exit Sub
+            ' No goes on without saving.
+            T_NumRec = MsgBox(LMessage(18), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
+            If T_NumRec = MsgBoxResult.Cancel Then Exit Sub
             Me.Cursor = Cursors.WaitCursor
-            If T_NumRec = 6 Then Call S_Save()
+            If T_NumRec = MsgBoxResult.Yes Then Call S_Save()
         End If
         ' Ok was set True above, so only a save that fails validation stops the form from being
         ' cleared.
@@ -134,11 +133,11 @@ Public Class FrmBNE7
 
     Private Sub CmdExit_Click(sender As Object, e As EventArgs) Handles CmdExit.Click
         If CmdSave.Enabled And Users_Check(3) Then
-            T_NumRec = MsgBox(LMessage(17), 35, STitle)
-            If T_NumRec = 2 Then Exit Sub
+            T_NumRec = MsgBox(LMessage(17), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
+            If T_NumRec = MsgBoxResult.Cancel Then Exit Sub
             Ok = True
             Me.Cursor = Cursors.WaitCursor
-            If T_NumRec = 6 Then Call S_Save()
+            If T_NumRec = MsgBoxResult.Yes Then Call S_Save()
             Me.Cursor = Cursors.Default
             If Ok Then Close()
         Else

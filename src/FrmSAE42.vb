@@ -409,14 +409,13 @@ Flex_Ref_Error:
         On Error Resume Next
 
         If Users_Check(1) Then
-            ' 20 is Yes/No plus the critical icon, and 6 is Yes. Without setting 1 the delete goes
-            ' ahead with no prompt.
-            T_NumRec = MsgBox(LMessage(6), 20, STitle)
+            ' Without setting 1 the delete goes ahead with no prompt.
+            T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.YesNo + MsgBoxStyle.Critical, STitle)
         Else
-            T_NumRec = 6
+            T_NumRec = MsgBoxResult.Yes
         End If
 
-        If T_NumRec = 6 Then
+        If T_NumRec = MsgBoxResult.Yes Then
             Cursor = Windows.Forms.Cursors.WaitCursor
 
             Dim row As DataGridViewRow
@@ -557,8 +556,7 @@ Flex_Ref_Error:
         On Error GoTo Renum_Err
         Dim NumInvE As String = ""
 
-        ' 36 is Yes/No plus the question icon.
-        If MsgBox(LMessage(19), 36, STitle) = MsgBoxResult.Yes Then
+        If MsgBox(LMessage(19), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
             Cursor = Windows.Forms.Cursors.WaitCursor
             Open_Net()
             Dim Count As Integer = 1

@@ -20,7 +20,7 @@ Partial Public Class FrmSNA14
         SumNumbers(2, True)
 
         If NumCode = 0 Then
-            MsgBox("لا تستطيع التخزين والترحيل دون إدخال المورد", 48, STitle)
+            MsgBox("لا تستطيع التخزين والترحيل دون إدخال المورد", MsgBoxStyle.Exclamation, STitle)
             Ok = False
             SCode.Focus()
         Else
@@ -34,21 +34,20 @@ Partial Public Class FrmSNA14
             If Ok = True Then
                 If Users_Check(12) = False And Send = False Then
                     If Users_Check(37) = True Then
-                        ' Style 35 is Yes/No/Cancel: 6 posts, 7 saves without posting, 2 cancels
-                        ' the save.
-                        i = MsgBox("هل تريد ترحيل المذكرة ؟", 35, STitle)
+                        ' Yes posts, No saves without posting, Cancel cancels the save.
+                        i = MsgBox("هل تريد ترحيل المذكرة ؟", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
                     Else
                         ' Without permission 37 the user is not asked and the invoice is saved
                         ' unposted.
-                        i = 7
+                        i = MsgBoxResult.No
                     End If
 
-                    If i = 2 Then
+                    If i = MsgBoxResult.Cancel Then
                         Ok = False
                         Close_Net()
                         Exit Sub
                     Else
-                        If i = 6 Then
+                        If i = MsgBoxResult.Yes Then
                             Send = True
                         Else
                             Send = False
@@ -83,7 +82,7 @@ Partial Public Class FrmSNA14
             Else
                 ' Reached when Ok is False after the number check; the number is reloaded and the
                 ' user must save again.
-                MsgBox("رقم الفاتورة المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", 48, STitle)
+                MsgBox("رقم الفاتورة المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", MsgBoxStyle.Exclamation, STitle)
                 Read_NumB_Stock_F(NoInv, NumB, NumInv.Text)
                 NumInv.Focus()
                 Ok = False

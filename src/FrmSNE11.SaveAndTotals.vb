@@ -13,19 +13,19 @@ Partial Public Class FrmSNE11
         ' journal rows with an empty column 2 are left out of the balance.
         SumNumbers(1, False)
         SumNumbers(2, True)
-        If NumCode = 0 Then MsgBox("You cannot save, without the customer entry", 48, STitle) : Ok = False : SCode.Focus() : Close_Net() : Exit Sub
+        If NumCode = 0 Then MsgBox("You cannot save, without the customer entry", MsgBoxStyle.Exclamation, STitle) : Ok = False : SCode.Focus() : Close_Net() : Exit Sub
         ' An empty invoice number skips the existing-number check. Is_Older decides Ok only when a
         ' number was typed.
         If Trim(NumInv.Text) <> "" Then Is_Older() Else Ok = True
         If Ok = True Then
             ' Users without permission 12 choose whether to confirm. The prompt is Yes/No/Cancel.
-            ' Without permission 37 the answer is taken as No (7), so the invoice stays
+            ' Without permission 37 the answer is taken as No, so the invoice stays
             ' unconfirmed.
             If Users_Check(12) = False And Send = False Then
                 If Users_Check(37) Then
-                    i = MsgBox("Do you want to confirm invoice ?", 35, STitle)
+                    i = MsgBox("Do you want to confirm invoice ?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
                 Else
-                    i = 7
+                    i = MsgBoxResult.No
                 End If
                 If i = MsgBoxResult.Cancel Then Ok = False : Close_Net() : Exit Sub
                 If i = MsgBoxResult.Yes Then Send = True Else Send = False
@@ -51,7 +51,7 @@ Partial Public Class FrmSNE11
                 End If
             End If
         Else
-            MsgBox("Invoice number entry already exists, will be changed automatically, save again !", 48, STitle)
+            MsgBox("Invoice number entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
             ' A new invoice number is read into NumInv. The user must press save again.
             Read_NumB_Stock_F("0", NumB, NumInv.Text)
             NumInv.Focus()
@@ -244,7 +244,7 @@ Partial Public Class FrmSNE11
     End Sub
     Private Sub CmdDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDel.Click
         If DG.RowCount = 0 Then Exit Sub
-        If MsgBox(LMessage(6), 20, STitle) = MsgBoxResult.Yes Then
+        If MsgBox(LMessage(6), MsgBoxStyle.YesNo + MsgBoxStyle.Critical, STitle) = MsgBoxResult.Yes Then
             DG.Rows.RemoveAt(DG.CurrentRow.Index)
             DG.Focus()
             SumNumbers(1, False)
@@ -278,7 +278,7 @@ Partial Public Class FrmSNE11
     End Sub
     Private Sub CmdCMoney_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCMoney.Click
         On Error Resume Next
-        If MsgBox(LMessage(22), 36, STitle) = MsgBoxResult.Yes Then
+        If MsgBox(LMessage(22), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
             Dim I As Integer
             With DG
                 For I = 0 To .RowCount - 1

@@ -9,16 +9,15 @@ Partial Public Class FrmSNE13
         Dim k As Integer
         ' ¬—œ  √ﬂÌœ „‰ «·Œ—ÊÃ
         If CmdSave.Enabled = True And Users_Check(3) = True Then
-            ' Buttons value 3 + 32 asks Yes/No/Cancel with a question icon. Cancel (2) stays on
-            ' the form, Yes (6) saves first, and No (7) closes without saving.
-            k = MsgBox(LMessage(17), 3 + 32, (STitle))
-            If k = 2 Then
+            ' Cancel stays on the form, Yes saves first, and No closes without saving.
+            k = MsgBox(LMessage(17), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, (STitle))
+            If k = MsgBoxResult.Cancel Then
                 Exit Sub                          ' ·„  —Ìœ «·Œ—ÊÃ
             End If
             ' Ok is set True before saving, so the form closes unless S_Save clears it.
             Ok = True
             Me.Cursor = Cursors.WaitCursor
-            If k = 6 Then S_Save(False)
+            If k = MsgBoxResult.Yes Then S_Save(False)
             Me.Cursor = Cursors.Default
             If Ok Then Me.Close()
         Else

@@ -10,7 +10,7 @@ Partial Public Class FrmSNE15
         Call SumNumbers(1, False)
         Call SumNumbers(2, True)
         If NumCode = 0 Then
-            MsgBox("You cannot save, without the customer entry", 48, STitle)
+            MsgBox("You cannot save, without the customer entry", MsgBoxStyle.Exclamation, STitle)
             Ok = 0 : SCode.Focus()
             GoTo Line1
         End If
@@ -25,14 +25,14 @@ Partial Public Class FrmSNE15
             ' the prompt.
             If Not Users_Check(12) And Send = False Then
                 If Users_Check(37) Then
-                    i = MsgBox("Do you want to confirm return list ?", 3 + 32, STitle)
+                    i = MsgBox("Do you want to confirm return list ?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
                 Else
                     ' Without permission 37 the answer counts as No, and the list is saved
                     ' unconfirmed.
-                    i = 7
+                    i = MsgBoxResult.No
            
                 End If
-                If i = 2 Then
+                If i = MsgBoxResult.Cancel Then
                     Ok = False
                     ' Exit Sub skips Line1, so the connection has to be closed here.
                     Call Close_Net()
@@ -67,7 +67,7 @@ Partial Public Class FrmSNE15
                 End If
             End If
         Else
-            MsgBox("Return List number entry already exists, will be changed automatically, save again !", 48, STitle)
+            MsgBox("Return List number entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
             Call Read_NumB_Stock_F(NoInv, NumB, NumInv.Text)
             NumInv.Focus() : Ok = 0
         End If
@@ -264,7 +264,7 @@ Line1:
 
     Private Sub CmdDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDel.Click
         If DG.RowCount = 0 Then Exit Sub
-        If MsgBox(LMessage(6), 4 + 16, STitle) = 6 Then
+        If MsgBox(LMessage(6), MsgBoxStyle.YesNo + MsgBoxStyle.Critical, STitle) = MsgBoxResult.Yes Then
             DG.Rows.RemoveAt(DG.CurrentRow.Index) : DG.Focus()
             Call SumNumbers(1, False) : Call SumNumbers(2, False)
         End If
@@ -300,7 +300,7 @@ Line1:
     Private Sub CmdCMoney_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCMoney.Click
         Dim j As Integer
         On Error Resume Next
-        If MsgBox(LMessage(22), 4 + 32, STitle) = 6 Then
+        If MsgBox(LMessage(22), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
             With DG
                 For j = 0 To DG.RowCount - 1
                     If Users_Check(33) Then

@@ -136,14 +136,13 @@ Partial Public Class FrmSNE42
         ' afterwards.
         Ok = True
         If CmdSave.Enabled And Users_Check(0) Then
-            ' MsgBox style 35 is Yes/No/Cancel with a question icon. 2 is Cancel, 6 is Yes and 7
-            ' is No. T_NumRec is reused to hold the answer; NumRec already took its value on load.
-            T_NumRec = MsgBox(LMessage(18), 35, STitle)
-            If T_NumRec = 2 Then
+            ' T_NumRec is reused to hold the answer; NumRec already took its value on load.
+            T_NumRec = MsgBox(LMessage(18), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
+            If T_NumRec = MsgBoxResult.Cancel Then
                 Exit Sub
             Else
                 Cursor = System.Windows.Forms.Cursors.WaitCursor
-                If T_NumRec = 6 Then S_Save(False)
+                If T_NumRec = MsgBoxResult.Yes Then S_Save(False)
             End If
         End If
         ' Answering No also reaches here, so unsaved changes are discarded.
@@ -160,14 +159,14 @@ Partial Public Class FrmSNE42
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click
         Dim Answer As Integer
         If CmdSave.Enabled And Users_Check(3) Then
-            Answer = MsgBox(LMessage(17), 35, STitle)
-            If Answer = 2 Then
+            Answer = MsgBox(LMessage(17), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, STitle)
+            If Answer = MsgBoxResult.Cancel Then
                 Exit Sub
             Else
                 ' The cursor is restored before closing, and the form closes only if Ok is still
                 ' True after the optional save.
                 Ok = True : Cursor = System.Windows.Forms.Cursors.WaitCursor
-                If Answer = 6 Then S_Save(False)
+                If Answer = MsgBoxResult.Yes Then S_Save(False)
                 Cursor = System.Windows.Forms.Cursors.Default : If Ok Then Me.Close()
             End If
         Else
