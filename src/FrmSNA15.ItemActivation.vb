@@ -136,8 +136,8 @@ Partial Public Class FrmSNA15
     Private Sub Activation_FrmAL6(ByVal ttCode As String, ByVal ttName As String, ByVal ttGroup As String, ByVal Row As Int32)
         On Error Resume Next
         If Users_CheckL(11) = True Then
-            Dim fSNA3 As New FrmALA6
-            With fSNA3
+            Dim tSearch As New FrmALA6
+            With tSearch
                 tCode = ttCode
                 tName = ttName
                 tGroup = ttGroup
@@ -218,9 +218,9 @@ Partial Public Class FrmSNA15
                     i = 0
                     Row = DG.CurrentRow.Index
                     Dim bRowPending As Boolean = False
-                    For Each R As DataGridViewRow In fSNA3.DG.SelectedRows
+                    For Each R As DataGridViewRow In tSearch.DG.SelectedRows
                         ' Each picked row is read by the Number in the picker's first column.
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & fSNA3.DG.Item(0, R.Index).Value, "Stock_A", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & tSearch.DG.Item(0, R.Index).Value, "Stock_A", DS)
                         i = i + 1
 
                         ' A Number with no Stock_A row is skipped. i still counts it, so no row is
@@ -266,7 +266,7 @@ Partial Public Class FrmSNA15
                             DG.Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString
                             DG.Item(20, Row).Value = Read_KG(DS, 0, DG.Item(9, Row).Value)
                             Sum_Qty(DG.CurrentCell.ColumnIndex, Row)
-                            If i < fSNA3.DG.SelectedRows.Count Then
+                            If i < tSearch.DG.SelectedRows.Count Then
                                 Row = Row + 1
                                 DG.Rows.Insert(Row)
                                 DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
