@@ -408,9 +408,9 @@ Partial Public Class FrmANA6
             tName = NameG.Text
             i = NewFrmSearch.ShowDialog(Me)
 
-            ' ShowDialog returns a DialogResult: 1 is OK and 6 is Yes. Either one copies column 1
-            ' of the chosen row into CodeG, which then runs the code lookup.
-            If i = 1 Or i = 6 Then
+            ' OK or Yes copies column 1 of the chosen row into CodeG, which then runs the code
+            ' lookup.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 CodeG.Text = NewFrmSearch.DG.Item(1, NewFrmSearch.DG.CurrentRow.Index).Value
             End If
             NewFrmSearch.Dispose()

@@ -468,9 +468,8 @@ Public Class FrmANE2
             Dim ID As New FrmALE2, RT As Integer
             tCode = CodeR.Text : tName = NameR.Text : tCodeR = KindE.Text
             RT = ID.ShowDialog(Me)
-            ' 1 and 6 are the OK and Yes results. Column 1 of the picker's current row is taken as
-            ' the main customer code.
-            If RT = 1 Or RT = 6 Then
+            ' Column 1 of the picker's current row is taken as the main customer code.
+            If RT = Windows.Forms.DialogResult.OK Or RT = Windows.Forms.DialogResult.Yes Then
                 CodeR.Text = ID.DG(1, ID.DG.CurrentRow.Index).Value
             End If
         End If

@@ -400,9 +400,9 @@ Partial Public Class FrmANE6
                 tCode = CodeG.Text
                 tName = NameG.Text
                 i = FrmTemp.ShowDialog(Me)
-                ' A DialogResult of 1 (OK) or 6 (Yes) copies column 1 of the chosen row into
-                ' CodeG, which then runs the code lookup.
-                If i = 1 Or i = 6 Then CodeG.Text = FrmTemp.DG.Item(1, FrmTemp.DG.CurrentRow.Index).Value
+                ' OK or Yes copies column 1 of the chosen row into CodeG, which then runs the code
+                ' lookup.
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CodeG.Text = FrmTemp.DG.Item(1, FrmTemp.DG.CurrentRow.Index).Value
                 FrmTemp.Dispose()
             End If
         End If

@@ -533,9 +533,8 @@ Public Class FrmBAA42
             Dim F As New FrmALA2 : Dim Chick As Integer
             tName = SCode.Text : tCode = ""
             Chick = F.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes. Column 2 of the lookup grid is
-            ' copied into SCode.
-            If Chick = 1 Or Chick = 6 Then SCode.Text = F.DG.Item(2, F.DG.CurrentRow.Index).Value
+            ' Column 2 of the lookup grid is copied into SCode.
+            If Chick = Windows.Forms.DialogResult.OK Or Chick = Windows.Forms.DialogResult.Yes Then SCode.Text = F.DG.Item(2, F.DG.CurrentRow.Index).Value
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
@@ -548,7 +547,7 @@ Public Class FrmBAA42
             ' tGroup passes the current group to the lookup. Column 1 of its grid is the code
             ' copied back.
             tCode = F_Code.Text : tName = "" : tGroup = SGroup.Text
-            Chick = F.ShowDialog(Me) : If Chick = 1 Or Chick = 6 Then F_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+            Chick = F.ShowDialog(Me) : If Chick = Windows.Forms.DialogResult.OK Or Chick = Windows.Forms.DialogResult.Yes Then F_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
@@ -560,7 +559,7 @@ Public Class FrmBAA42
         If e.KeyCode = Keys.F4 And Users_CheckL(11) Then
             Dim F As New FrmALA6 : Dim Chick As Integer
             tCode = T_Code.Text : tName = "" : tGroup = SGroup.Text
-            Chick = F.ShowDialog(Me) : If Chick = 1 Or Chick = 6 Then T_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+            Chick = F.ShowDialog(Me) : If Chick = Windows.Forms.DialogResult.OK Or Chick = Windows.Forms.DialogResult.Yes Then T_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If

@@ -449,7 +449,7 @@ Public Class FrmBAA43
             ' /////////////////////////////////////////////////
             See = Frm_Search.ShowDialog(Me)
             ' /////////////////////////////////////////////////
-            If See = 1 Or See = 6 Then
+            If See = Windows.Forms.DialogResult.OK Or See = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = Frm_Search.DG(2, Frm_Search.DG.CurrentRow.Index).Value
             End If
             ' /////////////////////////////////////////////////
@@ -468,7 +468,7 @@ Public Class FrmBAA43
             ' /////////////////////////////////////////////////
             See = Frm_Search.ShowDialog(Me)
             ' /////////////////////////////////////////////////
-            If See = 1 Or See = 6 Then
+            If See = Windows.Forms.DialogResult.OK Or See = Windows.Forms.DialogResult.Yes Then
                 F_Code.Text = Frm_Search.DG(1, Frm_Search.DG.CurrentRow.Index).Value
             End If
             ' /////////////////////////////////////////////////
@@ -487,7 +487,7 @@ Public Class FrmBAA43
             ' /////////////////////////////////////////////////
             See = Frm_Search.ShowDialog(Me)
             ' /////////////////////////////////////////////////
-            If See = 1 Or See = 6 Then
+            If See = Windows.Forms.DialogResult.OK Or See = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = Frm_Search.DG(1, Frm_Search.DG.CurrentRow.Index).Value
             End If
             ' /////////////////////////////////////////////////

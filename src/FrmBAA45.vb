@@ -585,9 +585,8 @@ Public Class FrmBAA45
             tCode = SCode.Text
             tName = SName.Text
             ERG = FNew.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes. Setting SCode here runs
-            ' SCode_TextChanged, which fills SName.
-            If ERG = 1 Or ERG = 6 Then
+            ' Setting SCode here runs SCode_TextChanged, which fills SName.
+            If ERG = Windows.Forms.DialogResult.OK Or ERG = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = FNew.DG.Item(1, FNew.DG.CurrentRow.Index).Value
             End If
         End If

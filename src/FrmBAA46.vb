@@ -411,9 +411,8 @@ Public Class FrmBAA46
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim FrmA2 As New FrmALA2 : tCode = SCode.Text : tName = SName.Text
             Dim Result As Integer = FrmA2.ShowDialog(Me)
-            ' 1 and 6 are DialogResult OK and Yes. Column 1 of the picked grid row is taken as the
-            ' account code.
-            If Result = 1 Or Result = 6 Then SCode.Text = FrmA2.DG.Item(1, FrmA2.DG.CurrentRow.Index).Value
+            ' Column 1 of the picked grid row is taken as the account code.
+            If Result = Windows.Forms.DialogResult.OK Or Result = Windows.Forms.DialogResult.Yes Then SCode.Text = FrmA2.DG.Item(1, FrmA2.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub SMoney_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SMoney.SelectedIndexChanged

@@ -485,7 +485,7 @@ Public Class FrmBAA61
             tName = SCode.Text
             tCode = ""
             Dim SB As Integer = Frm.ShowDialog(Me)
-            If SB = 1 Or SB = 6 Then
+            If SB = Windows.Forms.DialogResult.OK Or SB = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = Frm.DG.Item(2, Frm.DG.CurrentRow.Index).Value
             End If
 
@@ -501,7 +501,7 @@ Public Class FrmBAA61
             tName = ""
             tGroup = SGroup.Text
             Dim SB As Integer = Frm.ShowDialog(Me)
-            If SB = 1 Or SB = 6 Then
+            If SB = Windows.Forms.DialogResult.OK Or SB = Windows.Forms.DialogResult.Yes Then
                 F_Code.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             End If
 
@@ -517,7 +517,7 @@ Public Class FrmBAA61
             tName = ""
             tGroup = SGroup.Text
             Dim SB As Integer = Frm.ShowDialog(Me)
-            If SB = 1 Or SB = 6 Then
+            If SB = Windows.Forms.DialogResult.OK Or SB = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then

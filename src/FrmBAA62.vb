@@ -617,7 +617,7 @@ Public Class FrmBAA62
             tName = SCode.Text
             tCode = ""
             Dim S As Integer = I.ShowDialog(Me)
-            If S = 1 Or S = 6 Then
+            If S = Windows.Forms.DialogResult.OK Or S = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = I.DG(2, I.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then
@@ -633,7 +633,7 @@ Public Class FrmBAA62
             tName = ""
             tGroup = SGroup.Text
             Dim S As Integer = I.ShowDialog(Me)
-            If S = 1 Or S = 6 Then
+            If S = Windows.Forms.DialogResult.OK Or S = Windows.Forms.DialogResult.Yes Then
                 F_Code.Text = I.DG(1, I.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then
@@ -649,7 +649,7 @@ Public Class FrmBAA62
             tName = ""
             tGroup = SGroup.Text
             Dim S As Integer = I.ShowDialog(Me)
-            If S = 1 Or S = 6 Then
+            If S = Windows.Forms.DialogResult.OK Or S = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = I.DG(1, I.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then

@@ -831,9 +831,8 @@ Public Class FrmBAA63
 
             Dim HH As Integer = FrmALA6.ShowDialog(Me)
 
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes. The chosen code is taken from
-            ' column 1 of the lookup grid.
-            If HH = 1 Or HH = 6 Then
+            ' The chosen code is taken from column 1 of the lookup grid.
+            If HH = Windows.Forms.DialogResult.OK Or HH = Windows.Forms.DialogResult.Yes Then
 
                 F_Code.Text = FrmALA6.DG(1, FrmALA6.DG.CurrentRow.Index).Value
 
@@ -857,7 +856,7 @@ Public Class FrmBAA63
 
             Dim HH As Integer = FrmALA6.ShowDialog(Me)
 
-            If HH = 1 Or HH = 6 Then
+            If HH = Windows.Forms.DialogResult.OK Or HH = Windows.Forms.DialogResult.Yes Then
 
                 T_Code.Text = FrmALA6.DG(1, FrmALA6.DG.CurrentRow.Index).Value
 

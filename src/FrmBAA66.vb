@@ -656,8 +656,7 @@ Public Class FrmBAA66
             tCode = F_Code.Text
             tName = ""
             Dim A As Integer = Fm19.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes.
-            If A = 1 Or A = 6 Then
+            If A = Windows.Forms.DialogResult.OK Or A = Windows.Forms.DialogResult.Yes Then
                 F_Code.Text = Fm19.DG.Item(1, Fm19.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Return Then
@@ -672,7 +671,7 @@ Public Class FrmBAA66
             tCode = T_Code.Text
             tName = ""
             Dim A As Integer = Fm19.ShowDialog(Me)
-            If A = 1 Or A = 6 Then
+            If A = Windows.Forms.DialogResult.OK Or A = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = Fm19.DG.Item(1, Fm19.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Return Then

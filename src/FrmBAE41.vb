@@ -599,10 +599,9 @@ Public Class FrmBAE41
     Private Sub SCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SCode.KeyDown
         On Error Resume Next
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
-            ' A result of 1 or 6 (OK or Yes) copies the chosen row's third column, which is F.DG
-            ' column 2, into SCode.
+            ' OK or Yes copies the chosen row's third column, which is F.DG column 2, into SCode.
             Dim F As New FrmALE2 : tName = SCode.Text : tCode = "" : Dim R As Integer = F.ShowDialog(Me)
-            If R = 1 Or R = 6 Then SCode.Text = F.DG.Item(2, F.DG.CurrentRow.Index).Value
+            If R = Windows.Forms.DialogResult.OK Or R = Windows.Forms.DialogResult.Yes Then SCode.Text = F.DG.Item(2, F.DG.CurrentRow.Index).Value
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
@@ -614,7 +613,7 @@ Public Class FrmBAE41
             Dim F As New FrmALE6 : tCode = F_Code.Text : tName = "" : tGroup = SGroup.Text
             ' The product picker is seeded with the current code and group, and the chosen code is
             ' taken from its column 1.
-            Dim R As Integer = F.ShowDialog(Me) : If R = 1 Or R = 6 Then F_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+            Dim R As Integer = F.ShowDialog(Me) : If R = Windows.Forms.DialogResult.OK Or R = Windows.Forms.DialogResult.Yes Then F_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
@@ -624,7 +623,7 @@ Public Class FrmBAE41
         On Error Resume Next
         If e.KeyCode = Keys.F4 And Users_CheckL(11) Then
             Dim F As New FrmALE6 : tCode = T_Code.Text : tName = "" : tGroup = SGroup.Text
-            Dim R As Integer = F.ShowDialog(Me) : If R = 1 Or R = 6 Then T_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+            Dim R As Integer = F.ShowDialog(Me) : If R = Windows.Forms.DialogResult.OK Or R = Windows.Forms.DialogResult.Yes Then T_Code.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If

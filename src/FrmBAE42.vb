@@ -572,8 +572,7 @@ Public Class FrmBAE42
             tName = SCode.Text
             tCode = ""
             Dim II As Short = I.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes.
-            If II = 1 Or II = 6 Then
+            If II = Windows.Forms.DialogResult.OK Or II = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = I.DG(2, I.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then
@@ -588,7 +587,7 @@ Public Class FrmBAE42
             tName = ""
             tGroup = SGroup.Text
             Dim II As Short = I.ShowDialog(Me)
-            If II = 1 Or II = 6 Then
+            If II = Windows.Forms.DialogResult.OK Or II = Windows.Forms.DialogResult.Yes Then
                 F_Code.Text = I.DG(1, I.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then
@@ -603,7 +602,7 @@ Public Class FrmBAE42
             tName = ""
             tGroup = SGroup.Text
             Dim II As Short = I.ShowDialog(Me)
-            If II = 1 Or II = 6 Then
+            If II = Windows.Forms.DialogResult.OK Or II = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = I.DG(1, I.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then

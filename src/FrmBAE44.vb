@@ -876,9 +876,8 @@ Public Class FrmBAE44
             tName = BName.Text
             tGroup = SGroup.Text
             Dim p As Integer = X.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and Yes. Setting BCode triggers the product lookup in
-            ' BCode_TextChanged.
-            If p = 1 Or p = 6 Then
+            ' Setting BCode triggers the product lookup in BCode_TextChanged.
+            If p = Windows.Forms.DialogResult.OK Or p = Windows.Forms.DialogResult.Yes Then
                 BCode.Text = X.DG(1, X.DG.CurrentRow.Index).Value
             End If
         End If
@@ -891,7 +890,7 @@ Public Class FrmBAE44
             tCode = SCode.Text
             tName = SName.Text
             Dim p As Integer = X.ShowDialog(Me)
-            If p = 1 Or p = 6 Then
+            If p = Windows.Forms.DialogResult.OK Or p = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = X.DG(1, X.DG.CurrentRow.Index).Value
             End If
         End If

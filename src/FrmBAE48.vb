@@ -511,7 +511,7 @@ Public Class FrmBAE48
             tName = SCode.Text
             tCode = ""
             Result = PP.ShowDialog(Me)
-            If Result = 1 Or Result = 6 Then SCode.Text = PP.DG(2, PP.DG.CurrentRow.Index).Value
+            If Result = Windows.Forms.DialogResult.OK Or Result = Windows.Forms.DialogResult.Yes Then SCode.Text = PP.DG(2, PP.DG.CurrentRow.Index).Value
         ElseIf e.KeyCode = 13 Then
             Call Flex_Ref()
         End If
@@ -528,7 +528,7 @@ Public Class FrmBAE48
             tGroup = SGroup.Text
 
             Result = PP.ShowDialog(Me)
-            If Result = 1 Or Result = 6 Then F_Code.Text = PP.DG(1, PP.DG.CurrentRow.Index).Value
+            If Result = Windows.Forms.DialogResult.OK Or Result = Windows.Forms.DialogResult.Yes Then F_Code.Text = PP.DG(1, PP.DG.CurrentRow.Index).Value
 
         ElseIf e.KeyCode = 13 Then
             Call Flex_Ref()
@@ -546,7 +546,7 @@ Public Class FrmBAE48
             tGroup = SGroup.Text
 
             Result = PP.ShowDialog(Me)
-            If Result = 1 Or Result = 6 Then T_Code.Text = PP.DG(1, PP.DG.CurrentRow.Index).Value
+            If Result = Windows.Forms.DialogResult.OK Or Result = Windows.Forms.DialogResult.Yes Then T_Code.Text = PP.DG(1, PP.DG.CurrentRow.Index).Value
 
         ElseIf e.KeyCode = 13 Then
             Call Flex_Ref()

@@ -657,8 +657,7 @@ Public Class FrmBAE63
             tName = ""
             tGroup = SGroup.Text
             X = FRM.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes.
-            If X = 1 Or X = 6 Then
+            If X = Windows.Forms.DialogResult.OK Or X = Windows.Forms.DialogResult.Yes Then
                 F_Code.Text = FRM.DG.Item(1, FRM.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then
@@ -674,7 +673,7 @@ Public Class FrmBAE63
             tName = ""
             tGroup = SGroup.Text
             X = FRM.ShowDialog(Me)
-            If X = 1 Or X = 6 Then
+            If X = Windows.Forms.DialogResult.OK Or X = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = FRM.DG.Item(1, FRM.DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.Enter Then

@@ -217,9 +217,9 @@ Public Class FrmBNE7
         ElseIf e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = Code1.Text : tName = Name1.Text
             i = Frm.ShowDialog(Me)
-            ' A dialog result of 1 or 6 takes column 1 of the selected row as the code, and the
-            ' change to Code1 then triggers the customer lookup.
-            If i = 1 Or i = 6 Then Code1.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            ' OK or Yes takes column 1 of the selected row as the code, and the change to
+            ' Code1 then triggers the customer lookup.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then Code1.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             Frm.Dispose()
         End If
     End Sub
@@ -231,7 +231,7 @@ Public Class FrmBNE7
         ElseIf e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = Code1.Text : tName = Name1.Text
             i = Frm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then Code1.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then Code1.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             Frm.Dispose()
         End If
     End Sub

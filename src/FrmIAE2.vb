@@ -1097,9 +1097,9 @@ Public Class FrmIAE2
             tCode = SCode.Text
             tName = SName.Text
             Ok_Exit = FAAD.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes. Column 1 of the current row is
-            ' taken as the code, and assigning it runs the TextChanged lookup.
-            If Ok_Exit = 1 Or Ok_Exit = 6 Then
+            ' Column 1 of the current row is taken as the code, and assigning it runs the
+            ' TextChanged lookup.
+            If Ok_Exit = Windows.Forms.DialogResult.OK Or Ok_Exit = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = FAAD.DG.Item(1, FAAD.DG.CurrentRow.Index).Value
             End If
         End If
@@ -1112,7 +1112,7 @@ Public Class FrmIAE2
             tCode = CCode.Text
             tName = Customer.Text
             Ok_Exit = FAAD.ShowDialog(Me)
-            If Ok_Exit = 1 Or Ok_Exit = 6 Then
+            If Ok_Exit = Windows.Forms.DialogResult.OK Or Ok_Exit = Windows.Forms.DialogResult.Yes Then
                 CCode.Text = FAAD.DG.Item(1, FAAD.DG.CurrentRow.Index).Value
             End If
         End If

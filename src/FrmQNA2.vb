@@ -747,9 +747,8 @@ Public Class FrmQNA2
             tCode = SCode.Text
             tName = SName.Text
             i = FrmALA.ShowDialog(Me)
-            ' Results 1 and 6 are OK and Yes; either one copies the code from column 1 of the
-            ' chosen row.
-            If i = 1 Or i = 6 Then
+            ' Either OK or Yes copies the code from column 1 of the chosen row.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = FrmALA.DG(1, FrmALA.DG.CurrentRow.Index).Value
             End If
         End If
@@ -764,7 +763,7 @@ Public Class FrmQNA2
             tCode = SCode.Text
             tName = SName.Text
             i = FrmALA.ShowDialog(Me)
-            If i = 1 Or i = 6 Then
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = FrmALA.DG(1, FrmALA.DG.CurrentRow.Index).Value
             End If
         End If

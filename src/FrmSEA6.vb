@@ -328,9 +328,8 @@ Public Class FrmSEA6
         tName = ""
         FoFo = 1
         Dim Dr As Integer = Su2.ShowDialog(Me)
-        ' 1 and 6 are DialogResult.OK and DialogResult.Yes. Columns 0, 1 and 2 of the current row
-        ' give the number, the code and the name.
-        If Dr = 1 Or Dr = 6 Then
+        ' Columns 0, 1 and 2 of the current row give the number, the code and the name.
+        If Dr = Windows.Forms.DialogResult.OK Or Dr = Windows.Forms.DialogResult.Yes Then
             SCode = Su2.DG.Item(1, Su2.DG.CurrentRow.Index).Value
             NumCode = Su2.DG.Item(0, Su2.DG.CurrentRow.Index).Value
             SName.Text = Su2.DG.Item(2, Su2.DG.CurrentRow.Index).Value

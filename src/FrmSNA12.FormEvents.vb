@@ -293,9 +293,8 @@ Partial Public Class FrmSNA12
             ' The picker reads tCode and tName, so they must be set before ShowDialog.
             tCode = SCode.Text : tName = SName.Text
             i = F.ShowDialog(Me)
-            ' 1 and 6 are DialogResult OK and Yes. Column 1 of the picker's current row holds the
-            ' code.
-            If i = 1 Or i = 6 Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            ' Column 1 of the picker's current row holds the code.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
             F.Dispose()
         End If
     End Sub
@@ -309,14 +308,14 @@ Partial Public Class FrmSNA12
                 Dim F As New FrmALA2
                 tCode = SCode.Text : F.Tag = "CodeR"
                 i = F.ShowDialog(Me)
-                If i = 1 Or i = 6 Then CCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
             End If
             SendKeys.Send("{TAB}")
         ElseIf (e.KeyCode = Keys.F4 Or (e.KeyCode = Keys.Enter And NumCode = 0)) And Users_EmpChk(11) Then
             Dim F As New FrmALA2
             tCode = SCode.Text : tName = SName.Text
             i = F.ShowDialog(Me)
-            If i = 1 Or i = 6 Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
         End If
     End Sub
 
@@ -328,7 +327,7 @@ Partial Public Class FrmSNA12
             Dim F As New FrmALA2
             tCode = CCode.Text : tName = Customer.Text
             i = F.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
         End If
     End Sub
 
@@ -340,7 +339,7 @@ Partial Public Class FrmSNA12
             Dim F As New FrmALA2
             tCode = CCode.Text : tName = Customer.Text
             i = F.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
         End If
     End Sub
 

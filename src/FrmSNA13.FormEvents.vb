@@ -293,9 +293,9 @@ Partial Public Class FrmSNA13
             tCode = SCode.Text
             tName = SName.Text
             i = TFrm.ShowDialog(Me)
-            ' A result of 1 (OK) or 6 (Yes) takes the code from column 1 of the picker's current
-            ' row. Any other result leaves the field unchanged.
-            If i = 1 Or i = 6 Then SCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            ' OK or Yes takes the code from column 1 of the picker's current row. Any other result
+            ' leaves the field unchanged.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
             TFrm.Dispose()
         End If
     End Sub
@@ -310,7 +310,7 @@ Partial Public Class FrmSNA13
                 tCode = SCode.Text
                 TFrm.Tag = "CodeR"
                 i = TFrm.ShowDialog(Me)
-                If i = 1 Or i = 6 Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
                 TFrm.Dispose()
             End If
             SendKeys.Send("{TAB}")
@@ -319,7 +319,7 @@ Partial Public Class FrmSNA13
             tCode = SCode.Text
             tName = SName.Text
             i = TFrm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then SCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
             TFrm.Dispose()
         End If
     End Sub
@@ -333,7 +333,7 @@ Partial Public Class FrmSNA13
             tCode = CCode.Text
             tName = Customer.Text
             i = TFrm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
             TFrm.Dispose()
         End If
     End Sub
@@ -347,7 +347,7 @@ Partial Public Class FrmSNA13
             tCode = CCode.Text
             tName = Customer.Text
             i = TFrm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = TFrm.DG.Item(1, TFrm.DG.CurrentRow.Index).Value
             TFrm.Dispose()
         End If
     End Sub

@@ -12,10 +12,10 @@ Partial Public Class FrmSNA14
             ' These globals are set before the dialog opens, so they hold the current code and
             ' name while it is shown.
             tCode = Me.SCode.Text : tName = Me.SName.Text
-            ' ShowDialog's DialogResult is stored as an Integer: 1 is OK and 6 is Yes. With any
-            ' other result, SCode is left unchanged.
+            ' ShowDialog's DialogResult is stored as an Integer. With any result other than OK or
+            ' Yes, SCode is left unchanged.
             i = frm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then Me.SCode.Text = frm.DG(1, frm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then Me.SCode.Text = frm.DG(1, frm.DG.CurrentRow.Index).Value
         Else
             Exit Sub
         End If

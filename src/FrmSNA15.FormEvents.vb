@@ -195,9 +195,8 @@ Partial Public Class FrmSNA15
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             ' tCode and tName pass the current entry to the picker as its starting point.
             Dim Frm As New FrmALA2 : tCode = SCode.Text : tName = SName.Text : i = Frm.ShowDialog(Me)
-            ' ShowDialog results 1 and 6 are OK and Yes. Column 1 of the picker grid holds the
-            ' account code.
-            If i = 1 Or i = 6 Then SCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            ' Column 1 of the picker grid holds the account code.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             Frm.Dispose()
         End If
     End Sub
@@ -209,7 +208,7 @@ Partial Public Class FrmSNA15
             If (NCustomer = NumCode) And CodeR = "" And Users_EmpChk(11) Then
                 Dim Frm As New FrmALA2 : tCode = SCode.Text : Frm.Tag = "CodeR"
                 i = Frm.ShowDialog(Me)
-                If i = 1 Or i = 6 Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
                 Frm.Dispose()
             End If
             SendKeys.Send("{TAB}") : Exit Sub : End If
@@ -217,7 +216,7 @@ Partial Public Class FrmSNA15
         ' matched.
         If (e.KeyCode = Keys.F4 Or e.KeyCode = Keys.Enter And NumCode = 0) And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = SCode.Text : tName = SName.Text : i = Frm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then SCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             Frm.Dispose()
         End If
     End Sub
@@ -226,7 +225,7 @@ Partial Public Class FrmSNA15
         If e.KeyCode = Keys.Enter Then SendKeys.Send("{TAB}") : Exit Sub
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = CCode.Text : tName = Customer.Text : i = Frm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             Frm.Dispose()
         End If : End Sub
     Private Sub Customer_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Customer.KeyDown
@@ -234,7 +233,7 @@ Partial Public Class FrmSNA15
         If e.KeyCode = Keys.Enter Then SendKeys.Send("{TAB}") : Exit Sub
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim Frm As New FrmALA2 : tCode = CCode.Text : tName = Customer.Text : i = Frm.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = Frm.DG.Item(1, Frm.DG.CurrentRow.Index).Value
             Frm.Dispose()
         End If : End Sub
     Private Sub PayTime_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles PayTime.KeyDown

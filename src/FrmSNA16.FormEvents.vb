@@ -273,9 +273,9 @@ X:              Next
             tCode = SCode.Text
             tName = SName.Text
             i = F.ShowDialog(Me)
-            ' 1 is OK and 6 is Yes. The code from column 1 of the picked row is written to SCode,
-            ' which triggers the code lookup.
-            If i = 1 Or i = 6 Then
+            ' The code from column 1 of the picked row is written to SCode, which triggers the code
+            ' lookup.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
             End If
             F.Dispose()
@@ -293,7 +293,7 @@ X:              Next
             tCode = SCode.Text
             tName = SName.Text
             i = F.ShowDialog(Me)
-            If i = 1 Or i = 6 Then
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = F.DG.Item(1, F.DG.CurrentRow.Index).Value
             End If
             F.Dispose()

@@ -58,9 +58,8 @@ Partial Public Class FrmSNA21
             Dim frm As New FrmALA2
             tCode = "" : tName = ""
             i = frm.ShowDialog(Me)
-            ' 1 and 6 are DialogResult.OK and DialogResult.Yes. Any other close leaves the current
-            ' customer unchanged.
-            If i = 1 Or i = 6 Then
+            ' Any close other than OK or Yes leaves the current customer unchanged.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 Dim DS1 As New DataSet
                 ' The customer code is read from column 1 of the lookup's selected row.
                 SCode = frm.DG(1, frm.DG.CurrentRow.Index).Value

@@ -9,8 +9,7 @@ Partial Public Class FrmSNA21
         MdlConnection.tName = ""
         '-------------------------------------------------------
         i = Frm.ShowDialog(Me)
-        ' In DialogResult, 1 is OK and 6 is Yes.
-        If i = 1 Or i = 6 Then '-- Edit Or New
+        If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then '-- Edit Or New
             Dim Ds As New DataSet
             CCode = Frm.DG(1, Frm.DG.CurrentRow.Index).Value
             ' Single quotes are doubled so the code stays inside the SQL literal; with no matching

@@ -252,9 +252,8 @@ Partial Public Class FrmSNA21
 
             i = FrmSEA61.ShowDialog(Me)
 
-            ' Result 6 (Yes) saves like OK (1) but skips printing, which is tied to result 1
-            ' only.
-            If i = 1 Or i = 6 Then
+            ' Yes saves like OK but skips printing, which is tied to result 1 only.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
 
                 ' A split with only cash, or only credit, is saved as a plain Cash or Credit
                 ' sale, so PayE changes before S_Save runs again.

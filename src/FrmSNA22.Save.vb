@@ -171,8 +171,8 @@ S_Save_End:
             SEA6.SName.Text = SName.Text
             SEA6.Customer = Customer.Text : tMensure = 0
             i = SEA6.ShowDialog(Me)
-            ' Results 1 and 6 both store the sale, but only result 1 prints.
-            If i = 1 Or i = 6 Then
+            ' OK and Yes both store the sale, but only result 1 prints.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 ' A split that turns out to be all cash or all credit is stored as a plain cash or
                 ' credit sale, with PayE switched to match.
                 If Val(SEA6.Cash.Text) <> 0 And Val(SEA6.Credit.Text) = 0 And Val(SEA6.Debit.Text) = 0 Then

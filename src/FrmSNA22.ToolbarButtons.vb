@@ -266,8 +266,7 @@ Partial Public Class FrmSNA22
         tCode = ""
         tName = ""
         I = customerForm.ShowDialog(Me)
-        ' 1 and 6 are DialogResult.OK and DialogResult.Yes.
-        If I = 1 Or I = 6 Then
+        If I = Windows.Forms.DialogResult.OK Or I = Windows.Forms.DialogResult.Yes Then
             Dim DsT As New DataSet
             CCode = customerForm.DG.Item(1, customerForm.DG.CurrentRow.Index).Value
             ' Doubling single quotes keeps the code inside the SQL string literal.

@@ -273,9 +273,9 @@ Partial Public Class FrmSNE11
             Dim U As New FrmALE2
             tCode = SCode.Text : tName = SName.Text
             i = U.ShowDialog(Me)
-            ' Result 1 or 6 (OK or Yes) is taken as a choice. Column 1 of the picked row is the
-            ' code, and setting SCode fires the account lookup.
-            If i = 1 Or i = 6 Then SCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
+            ' OK or Yes is taken as a choice. Column 1 of the picked row is the code, and setting
+            ' SCode fires the account lookup.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
             U.Dispose()
         End If
     End Sub
@@ -288,13 +288,13 @@ Partial Public Class FrmSNE11
             If NCustomer = NumCode And CodeR = "" And Users_EmpChk(11) Then
                 U = New FrmALE2
                 tCode = SCode.Text : U.Tag = "CodeR" : i = U.ShowDialog(Me)
-                If i = 1 Or i = 6 Then CCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
             End If
             SendKeys.Send("{TAB}")
         ElseIf (e.KeyCode = Keys.F4 Or (e.KeyCode = Keys.Enter And NumCode = 0)) And Users_EmpChk(11) Then
             U = New FrmALE2
             tCode = SCode.Text : tName = SName.Text : i = U.ShowDialog(Me)
-            If i = 1 Or i = 6 Then SCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub CCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CCode.KeyDown
@@ -304,7 +304,7 @@ Partial Public Class FrmSNE11
         ElseIf e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim U As New FrmALE2
             tCode = CCode.Text : tName = Customer.Text : i = U.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub Customer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Customer.KeyDown
@@ -314,7 +314,7 @@ Partial Public Class FrmSNE11
         ElseIf e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim U As New FrmALE2
             tCode = CCode.Text : tName = Customer.Text : i = U.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = U.DG.Item(1, U.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub PayTime_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PayTime.KeyDown

@@ -329,9 +329,9 @@ Partial Public Class FrmSNE12
             tCode = SCode.Text
             tName = SName.Text
             i = Msg.ShowDialog(Me)
-            ' A dialog result of 1 (OK) or 6 (Yes) accepts the choice. The account code is read
-            ' from column 1 of the picker's current row. Writing SCode triggers the lookup.
-            If i = 1 Or i = 6 Then
+            ' OK or Yes accepts the choice. The account code is read from column 1 of the picker's
+            ' current row. Writing SCode triggers the lookup.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = Msg.DG.Item(1, Msg.DG.CurrentRow.Index).Value
             End If
             Msg.Dispose()
@@ -348,7 +348,7 @@ Partial Public Class FrmSNE12
                 tCode = SCode.Text
                 Msg.Tag = "CodeR"
                 i = Msg.ShowDialog(Me)
-                If i = 1 Or i = 6 Then
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                     CCode.Text = Msg.DG.Item(1, Msg.DG.CurrentRow.Index).Value
                 End If
             End If
@@ -359,7 +359,7 @@ Partial Public Class FrmSNE12
             tCode = SCode.Text
             tName = SName.Text
             i = Msg.ShowDialog(Me)
-            If i = 1 Or i = 6 Then
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = Msg.DG.Item(1, Msg.DG.CurrentRow.Index).Value
             End If
         End If
@@ -375,7 +375,7 @@ Partial Public Class FrmSNE12
             tCode = CCode.Text
             tName = Customer.Text
             i = Msg.ShowDialog(Me)
-            If i = 1 Or i = 6 Then
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 CCode.Text = Msg.DG.Item(1, Msg.DG.CurrentRow.Index).Value
             End If
         End If
@@ -390,7 +390,7 @@ Partial Public Class FrmSNE12
             tCode = CCode.Text
             tName = Customer.Text
             i = Msg.ShowDialog(Me)
-            If i = 1 Or i = 6 Then
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 CCode.Text = Msg.DG.Item(1, Msg.DG.CurrentRow.Index).Value
             End If
         End If

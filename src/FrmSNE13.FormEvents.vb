@@ -313,9 +313,9 @@ Partial Public Class FrmSNE13
             tCode = SCode.Text
             tName = SName.Text
             i = f.ShowDialog(Me)
-            ' DialogResult OK (1) or Yes (6) takes the code from column 1 of the picked row.
-            ' Setting SCode then runs the account lookup.
-            If i = 1 Or i = 6 Then SCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            ' DialogResult OK or Yes takes the code from column 1 of the picked row. Setting SCode
+            ' then runs the account lookup.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
             f.Dispose()
         End If
     End Sub
@@ -330,7 +330,7 @@ Partial Public Class FrmSNE13
                 tCode = SCode.Text
                 f.Tag = "CodeR"
                 i = f.ShowDialog(Me)
-                If i = 1 Or i = 6 Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
                 f.Dispose()
             End If
             SendKeys.Send("{TAB}")
@@ -339,7 +339,7 @@ Partial Public Class FrmSNE13
             tCode = SCode.Text
             tName = SName.Text
             i = f.ShowDialog(Me)
-            If i = 1 Or i = 6 Then SCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
             f.Dispose()
         End If
     End Sub
@@ -353,7 +353,7 @@ Partial Public Class FrmSNE13
             tCode = CCode.Text
             tName = Customer.Text
             i = f.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
             f.Dispose()
         End If
     End Sub
@@ -368,7 +368,7 @@ Partial Public Class FrmSNE13
             tCode = CCode.Text
             tName = Customer.Text
             i = f.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then CCode.Text = f.DG.Item(1, f.DG.CurrentRow.Index).Value
             f.Dispose()
         End If
     End Sub

@@ -26,10 +26,9 @@ Partial Public Class FrmSNE14
             ' The lookup reads the current code and name through tCode and tName.
             tCode = SCode.Text
             tName = SName.Text
-            ' Results 1 and 6 are DialogResult.OK and Yes. The code is read from column 1 of the
-            ' lookup's current row.
+            ' The code is read from column 1 of the lookup's current row.
             i = FrmA.ShowDialog(Me)
-            If i = 1 Or i = 6 Then
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = FrmA.DG(1, FrmA.DG.CurrentRow.Index).Value
             Else
                 Exit Sub

@@ -446,9 +446,8 @@ Partial Public Class FrmSNE14
             tCode = SCode.Text
             tName = SName.Text
             i = oForm.ShowDialog(Me)
-            ' The dialog results accepted here are 1 (OK) and 6 (Yes). The chosen code then runs
-            ' the SCode lookup through its TextChanged handler.
-            If i = 1 Or i = 6 Then
+            ' On OK or Yes, the chosen code runs the SCode lookup through its TextChanged handler.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = oForm.DG.Item(1, oForm.DG.CurrentRow.Index).Value
             End If
             oForm.Dispose()

@@ -224,9 +224,9 @@ Partial Public Class FrmSNE16
             ' The lookup form reads the current code and name through tCode and tName.
             tCode = SCode.Text : tName = SName.Text
             i = F.ShowDialog(Me)
-            ' Results 1 (OK) and 6 (Yes) copy column 1 of the chosen row into SCode, which fires
-            ' the account lookup.
-            If i = 1 Or i = 6 Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            ' OK or Yes copies column 1 of the chosen row into SCode, which fires the account
+            ' lookup.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
             F.Dispose()
         End If
     End Sub
@@ -238,7 +238,7 @@ Partial Public Class FrmSNE16
             Dim F As New FrmALE1
             tCode = SCode.Text : tName = SName.Text
             i = F.ShowDialog(Me)
-            If i = 1 Or i = 6 Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then SCode.Text = F.DG(1, F.DG.CurrentRow.Index).Value
             F.Dispose()
         End If
     End Sub

@@ -63,9 +63,8 @@ Partial Public Class FrmSNE21
                 tCode = ""          'For Begin
                 tName = ""
                 i = F.ShowDialog(Me)             'Show Form
-                ' 1 and 6 are DialogResult.OK and DialogResult.Yes. Any other result leaves the
-                ' current account unchanged.
-                If i = 1 Or i = 6 Then          'Alter It Or InsCl It
+                ' Any result other than OK or Yes leaves the current account unchanged.
+                If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then          'Alter It Or InsCl It
                     Dim dsAcc As New DataSet
                     SCode = F.DG.Item(1, F.DG.CurrentRow.Index).Value
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode, "'", "''") & "' And [Mos] = 1", "ACC_A", dsAcc)

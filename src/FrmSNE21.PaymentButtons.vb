@@ -10,9 +10,8 @@ Partial Public Class FrmSNE21
         tCode = ""
         tName = ""
         i = FC.ShowDialog(Me)
-        ' ShowDialog returns a DialogResult, so 1 is OK and 6 is Yes. Any other close leaves the
-        ' current customer unchanged.
-        If i = 1 Or i = 6 Then
+        ' Any close other than OK or Yes leaves the current customer unchanged.
+        If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
             Dim DSS As New DataSet
             ' The customer code is read from column 1 of the picker grid's current row.
             CCode = FC.DG.Item(1, FC.DG.CurrentRow.Index).Value

@@ -184,7 +184,7 @@ Partial Public Class FrmSNE21
             FrmSEE6.Customer = Customer.Text
             tMensure = 0
             i = FrmSEE6.ShowDialog(Me)
-            If i = 1 Or i = 6 Then
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 ' Cash alone turns the sale into a plain cash sale, and credit alone into a plain
                 ' credit sale. Any mix keeps the split path.
                 If Val(FrmSEE6.Cash.Text) <> 0 And Val(FrmSEE6.Credit.Text) = 0 And Val(FrmSEE6.Debit.Text) = 0 Then

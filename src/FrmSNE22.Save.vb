@@ -193,9 +193,8 @@ Partial Public Class FrmSNE22
             FrmSEE6.Customer = Customer.Text
             tMensure = 0
             i = FrmSEE6.ShowDialog(Me)
-            ' Result 6 (Yes) saves like OK but skips printing, because printing checks for 1
-            ' alone.
-            If i = 1 Or i = 6 Then
+            ' Yes saves like OK but skips printing, because printing checks for 1 alone.
+            If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
                 ' Not binds only to the first comparison, so this branch means cash only, with
                 ' credit and debit both zero. It is then saved as a plain cash sale.
                 If Not Val(FrmSEE6.Cash.Text) = 0 And Val(FrmSEE6.Credit.Text) = 0 And Val(FrmSEE6.Debit.Text) = 0 Then

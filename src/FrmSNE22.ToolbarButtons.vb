@@ -290,8 +290,7 @@ Partial Public Class FrmSNE22
         Dim AL As New FrmALE2
         tCode = "" : tName = ""
         i = AL.ShowDialog(Me)
-        ' Results 1 and 6 are DialogResult.OK and DialogResult.Yes.
-        If i = 1 Or i = 6 Then
+        If i = Windows.Forms.DialogResult.OK Or i = Windows.Forms.DialogResult.Yes Then
             Dim dt As Data.DataSet = New Data.DataSet
             CCode = AL.DG.Item(1, AL.DG.CurrentRow.Index).Value
             ' Single quotes in the code are doubled so they stay inside the SQL literal. Only

@@ -131,8 +131,7 @@ UpdateFailed:
             tCode = F_Code.Text
             tName = F_Name.Text
             X = F1.ShowDialog(Me)
-            ' 1 and 6 are the values of DialogResult.OK and DialogResult.Yes.
-            If X = 1 Or X = 6 Then
+            If X = Windows.Forms.DialogResult.OK Or X = Windows.Forms.DialogResult.Yes Then
                 ' Setting Text raises F_Code_TextChanged, which looks up the name and number.
                 F_Code.Text = F1.DG.Item(1, F1.DG.CurrentRow.Index).Value
             End If
@@ -151,7 +150,7 @@ UpdateFailed:
             tCode = T_Code.Text
             tName = T_Name.Text
             X = F1.ShowDialog(Me)
-            If X = 1 Or X = 6 Then
+            If X = Windows.Forms.DialogResult.OK Or X = Windows.Forms.DialogResult.Yes Then
                 T_Code.Text = F1.DG.Item(1, F1.DG.CurrentRow.Index).Value
             End If
             F1.Dispose()
