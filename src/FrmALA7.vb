@@ -216,11 +216,10 @@ Flex_Err:
     End Sub
 
     Private Sub FrmALA7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        ' 27 is Esc and 116 is F5.
-        If e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Escape Then
             DialogResult = Windows.Forms.DialogResult.Cancel
             Me.Close()
-        ElseIf e.KeyCode = 116 Then
+        ElseIf e.KeyCode = Keys.F5 Then
             Flex_Ref()
         End If
     End Sub
@@ -310,7 +309,7 @@ Flex_Err:
 
     Private Sub SCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CCode.KeyDown, Customer.KeyDown, UserName.KeyDown, Note.KeyDown, Shift.KeyDown
         ' Enter in any filter moves to the grid, so a second Enter picks the row.
-        If e.KeyCode = 13 Then DG.Focus()
+        If e.KeyCode = Keys.Enter Then DG.Focus()
     End Sub
 
     Private Sub Note_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Note.SelectedIndexChanged, UserName.SelectedIndexChanged, Shift.SelectedIndexChanged
@@ -318,7 +317,7 @@ Flex_Err:
     End Sub
 
     Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
-        If e.KeyCode = 13 And DG.RowCount > 0 Then
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             ' Without suppressing the key, the grid's own Enter handling would move the selection
             ' down a row before the form closes, and the caller would read the wrong row.
             e.SuppressKeyPress = True

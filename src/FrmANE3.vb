@@ -315,13 +315,12 @@ Public Class FrmANE3
         End If
     End Sub
     Private Sub FrmANE3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        ' 27 is Escape, 120 is F9 and 121 is F10. KeyPreview lets the form see these keys before
-        ' the focused control does.
-        If e.KeyCode = 27 Then
+        ' KeyPreview lets the form see these keys before the focused control does.
+        If e.KeyCode = Keys.Escape Then
             Me.CmdExit.Focus() : System.Windows.Forms.SendKeys.Send("{Enter}")
-        ElseIf e.KeyCode = 120 And Me.CmdNew.Enabled = True Then
+        ElseIf e.KeyCode = Keys.F9 And Me.CmdNew.Enabled = True Then
             Me.CmdNew.Focus() : System.Windows.Forms.SendKeys.Send("{Enter}")
-        ElseIf e.KeyCode = 121 And Me.CmdSave.Enabled = True Then
+        ElseIf e.KeyCode = Keys.F10 And Me.CmdSave.Enabled = True Then
             Me.CmdSave.Focus() : System.Windows.Forms.SendKeys.Send("{Enter}")
         End If
     End Sub
@@ -384,9 +383,9 @@ Public Class FrmANE3
     End Sub
     Private Sub CodeR_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CodeR.KeyDown
         On Error Resume Next
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             System.Windows.Forms.SendKeys.Send("{TAB}")
-        ElseIf e.KeyCode = 115 And Users_EmpChk(21) Then
+        ElseIf e.KeyCode = Keys.F4 And Users_EmpChk(21) Then
             Dim F As New FrmALE7, Res As Integer
             tCode = CodeR.Text : tName = NameR.Text
             Res = F.ShowDialog(Me)

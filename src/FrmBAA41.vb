@@ -504,7 +504,7 @@ Public Class FrmBAA41
     Private Sub FrmBAA41_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is set on the form, so Escape and F5 reach this handler even when a child
         ' control has focus.
-        If e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Escape Then
             Me.Close()
         ElseIf e.KeyCode = Keys.F5 Then
             Flex_Ref()
@@ -770,8 +770,8 @@ Public Class FrmBAA41
     End Sub
 
     Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
-        ' Key 13 is Enter. SuppressKeyPress stops the grid from also moving to the next row.
-        If e.KeyCode = 13 And DG.RowCount > 0 Then
+        ' SuppressKeyPress stops the grid from also moving to the next row.
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             If IsSerial = True Then Return
             e.SuppressKeyPress = True
             Open_Form()

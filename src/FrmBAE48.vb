@@ -499,12 +499,12 @@ Public Class FrmBAE48
     End Sub
 
     Private Sub SName_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles FDate.KeyDown, TDate.KeyDown, NumInv.KeyDown, SalesMan.KeyDown, BName.KeyDown, SColor.KeyDown, Mensure.KeyDown, SGroup.KeyDown, SStock.KeyDown, Pay.KeyDown
-        If e.KeyCode = 13 Then Call Flex_Ref()
+        If e.KeyCode = Keys.Enter Then Call Flex_Ref()
     End Sub
 
     Private Sub SCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SCode.KeyDown
         On Error Resume Next
-        If e.KeyCode = 115 And Users_EmpChk(11) Then
+        If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim PP As New FrmALE2
             Dim Result As Integer
 
@@ -512,14 +512,14 @@ Public Class FrmBAE48
             tCode = ""
             Result = PP.ShowDialog(Me)
             If Result = Windows.Forms.DialogResult.OK Or Result = Windows.Forms.DialogResult.Yes Then SCode.Text = PP.DG(2, PP.DG.CurrentRow.Index).Value
-        ElseIf e.KeyCode = 13 Then
+        ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
     End Sub
 
     Private Sub F_Code_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles F_Code.KeyDown
         On Error Resume Next
-        If e.KeyCode = 115 And Users_CheckL(11) Then
+        If e.KeyCode = Keys.F4 And Users_CheckL(11) Then
             Dim PP As New FrmALE6
             Dim Result As Integer
 
@@ -530,14 +530,14 @@ Public Class FrmBAE48
             Result = PP.ShowDialog(Me)
             If Result = Windows.Forms.DialogResult.OK Or Result = Windows.Forms.DialogResult.Yes Then F_Code.Text = PP.DG(1, PP.DG.CurrentRow.Index).Value
 
-        ElseIf e.KeyCode = 13 Then
+        ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
     End Sub
 
     Private Sub T_Code_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles T_Code.KeyDown
         On Error Resume Next
-        If e.KeyCode = 115 And Users_CheckL(11) Then
+        If e.KeyCode = Keys.F4 And Users_CheckL(11) Then
             Dim PP As New FrmALE6
             Dim Result As Integer
 
@@ -548,7 +548,7 @@ Public Class FrmBAE48
             Result = PP.ShowDialog(Me)
             If Result = Windows.Forms.DialogResult.OK Or Result = Windows.Forms.DialogResult.Yes Then T_Code.Text = PP.DG(1, PP.DG.CurrentRow.Index).Value
 
-        ElseIf e.KeyCode = 13 Then
+        ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
     End Sub

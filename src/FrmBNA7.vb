@@ -191,7 +191,7 @@ Public Class FrmBNA7
     End Sub
     Private Sub Code1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Code1.KeyDown
         On Error Resume Next
-        If e.KeyCode = 13 Then SendKeys.Send("{TAB}") : Exit Sub
+        If e.KeyCode = Keys.Enter Then SendKeys.Send("{TAB}") : Exit Sub
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim FEL As New FrmALA2 : tCode = Code1.Text : tName = Name1.Text : i = FEL.ShowDialog(Me)
             ' Column 1 of the chosen row holds the code. Setting Code1 fires the lookup that fills
@@ -202,7 +202,7 @@ Public Class FrmBNA7
     End Sub
     Private Sub Name1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Name1.KeyDown
         On Error Resume Next
-        If e.KeyCode = 13 Then SendKeys.Send("{TAB}") : Exit Sub
+        If e.KeyCode = Keys.Enter Then SendKeys.Send("{TAB}") : Exit Sub
         If e.KeyCode = Keys.F4 And Users_EmpChk(11) Then
             Dim FEL As New FrmALA2 : tCode = Code1.Text : tName = Name1.Text : i = FEL.ShowDialog(Me)
             If i = vbOK Or i = vbYes Then Code1.Text = FEL.DG.Item(1, FEL.DG.CurrentRow.Index).Value
@@ -210,7 +210,7 @@ Public Class FrmBNA7
         End If
     End Sub
     Private Sub Note_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NumDoc.KeyDown, UserName.KeyDown, NoInv.KeyDown, RDate.KeyDown, PDate.KeyDown, FDate.KeyDown, STime.KeyDown, Amount.KeyDown
-        If e.KeyCode = 13 Then SendKeys.Send("{TAB}")
+        If e.KeyCode = Keys.Enter Then SendKeys.Send("{TAB}")
     End Sub
     Private Sub Amount_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Amount.KeyPress
         ' Allows backspace, minus, dot and digits. On save, Val reads only the leading number, so

@@ -699,7 +699,7 @@ Public Class FrmBNE44
         End Select
     End Sub
     Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
-        If e.KeyCode = 13 And DG.RowCount > 0 Then
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             ' Enter normally moves the grid to the next row; suppressing the key keeps the current
             ' row for Open_Form.
             e.SuppressKeyPress = True

@@ -295,9 +295,9 @@ Public Class FrmINA2
     End Sub
     Private Sub FrmINA2_KeyDown(ByVal sender As Object, _
     ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        If e.KeyCode = 27 Then
+        If e.KeyCode = Keys.Escape Then
             Me.Close()
-        ElseIf e.KeyCode = 116 Then
+        ElseIf e.KeyCode = Keys.F5 Then
             NewDG.Visible = False : Flex_Ref()
         End If
     End Sub

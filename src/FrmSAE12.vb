@@ -277,7 +277,7 @@ Renum_Err:
     End Sub
     Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
         On Error Resume Next
-        If e.KeyCode = 13 And DG.RowCount > 0 Then
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True : Dim NewFrmSNE12 As New FrmSNE12()
             New_Edit(10) = P04.Enabled : Is_Save(10) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then NewFrmSNE12.Show(Me) Else NewFrmSNE12.ShowDialog(Me)

@@ -34,7 +34,7 @@ Partial Public Class FrmSNE22
     ''' </summary>
     Private Sub BBarCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BBarCode.KeyDown
         On Error Resume Next
-        If e.KeyCode = 13 And BBarCode.Text <> "" Then
+        If e.KeyCode = Keys.Enter And BBarCode.Text <> "" Then
             BBarCode.Text = Check_Scale_BarCode(BBarCode.Text)
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Serial2] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Code] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [NameA] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [NameE] = '" & Replace(BBarCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
             If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -58,7 +58,7 @@ Partial Public Class FrmSNE22
         End If
     End Sub
     Private Sub NumInv_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SDate.KeyDown, NumInv.KeyDown, Customer.KeyDown, SName.KeyDown, SalesMan.KeyDown, SolH.KeyDown, PayTime.KeyDown, MVAT.KeyDown, SolOther.KeyDown, TPay.KeyDown, TSale.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             SendKeys.Send("{TAB}")
         End If
     End Sub
@@ -67,12 +67,12 @@ Partial Public Class FrmSNE22
     ''' </summary>
     Private Sub SName_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown
         On Error Resume Next
-        If e.KeyCode = 13 And SCode <> "" Then
+        If e.KeyCode = Keys.Enter And SCode <> "" Then
             SendKeys.Send("{TAB}")
         Else
-            ' Key 115 is F4. The picker also opens on Enter while no customer code is set, but
+            ' The picker opens on F4, and on Enter while no customer code is set, but
             ' only if Users_EmpChk(11) allows it.
-            If (e.KeyCode = 115 Or (e.KeyCode = 13 And SCode = "")) And Users_EmpChk(11) = True Then
+            If (e.KeyCode = Keys.F4 Or (e.KeyCode = Keys.Enter And SCode = "")) And Users_EmpChk(11) = True Then
                 Dim F As New FrmALE2
                 tCode = ""
                 tName = ""

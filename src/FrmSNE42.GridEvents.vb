@@ -161,7 +161,7 @@ Partial Public Class FrmSNE42
                 ' Unlike F6, this removes the row itself and the rows below it move up.
                 DG.Rows.RemoveAt(DG.CurrentRow.Index)
                 Call SumNumbers()
-            ElseIf e.KeyCode = 13 Then
+            ElseIf e.KeyCode = Keys.Enter Then
                 ' SuppressKeyPress also marks the key handled. The grid therefore skips its own
                 ' move down, and DG_KeyPress never passes this Enter to pEditGrid.
                 e.SuppressKeyPress = True

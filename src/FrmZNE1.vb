@@ -52,8 +52,8 @@ Public Class FrmZNE1
     End Sub
 
     Private Sub FrmZNE1_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        ' 27 is Escape. Pressing Enter on the focused button runs its click handler.
-        If e.KeyCode = 27 Then
+        ' Pressing Enter on the focused button runs its click handler.
+        If e.KeyCode = Keys.Escape Then
             Me.CmdExit.Focus()
             SendKeys.Send("{Enter}")
         ElseIf e.KeyCode = Keys.F10 And Me.CmdSave.Enabled = True Then
