@@ -82,14 +82,18 @@ Public Class ReportTests
         Return DG.Rows.Cast(Of DataGridViewRow).Sum(Function(R) Val(R.Cells(Column).Value.ToString))
     End Function
 
-    ''' <summary>Runs Act on the next modal form that opens (the last one open).</summary>
+    ''' <summary>
+    ''' Runs Act on the next modal form that opens (the last one open), once its loop waits for
+    ''' input: Idle, unlike a timer, is not raised inside the DoEvents that a form calls while it
+    ''' loads, so Act never sees a half-filled form.
+    ''' </summary>
     Private Shared Sub OnDialog(ByVal Act As Action(Of Form), Optional ByVal Under As Form = Nothing)
-        Dim T As New Timer With {.Interval = 200}
-        AddHandler T.Tick, Sub()
-                               Dim D As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(X) X.Modal AndAlso X.Visible)
-                               If D IsNot Nothing AndAlso D IsNot Under Then T.Stop() : Act(D)
-                           End Sub
-        T.Start()
+        Dim Check As EventHandler = Nothing
+        Check = Sub()
+                    Dim D As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(X) X.Modal AndAlso X.Visible)
+                    If D IsNot Nothing AndAlso D IsNot Under Then RemoveHandler Application.Idle, Check : Act(D)
+                End Sub
+        AddHandler Application.Idle, Check
     End Sub
 
     <Theory>
