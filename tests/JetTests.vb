@@ -31,21 +31,21 @@ Public Class JetTests
 
     ''' <summary>
     ''' Runs each act in turn on the next modal form that opens (message boxes are left to TestDb's
-    ''' watcher), from that form's message loop, and then closes the form if the act left it open.
+    ''' watcher), once that form's loop waits for input, and then closes the form if the act left it
+    ''' open. Idle, unlike a timer, is not raised inside the DoEvents that a form calls while it
+    ''' loads, so an act never sees a half-filled form.
     ''' </summary>
     Friend Shared Sub OnForms(ParamArray Acts() As Action(Of Form))
-        Dim Q As New Queue(Of Action(Of Form))(Acts), Done As New List(Of Form), T As New Timer With {.Interval = 200}
-        AddHandler T.Tick, Sub()
-                               Dim F As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.Modal AndAlso X.Visible AndAlso Not Done.Contains(X) AndAlso Not X.GetType.Name.Contains("MessageBox"))
-                               If F Is Nothing Then Return
-                               Dim Act As Action(Of Form) = Q.Dequeue()
-                               Done.Add(F) : If Q.Count = 0 Then T.Stop()
-                               F.BeginInvoke(New MethodInvoker(Sub()
-                                                                   Act(F)
-                                                                   If F.Visible Then F.Close()
-                                                               End Sub))
-                           End Sub
-        T.Start()
+        Dim Q As New Queue(Of Action(Of Form))(Acts), Done As New List(Of Form), Check As EventHandler = Nothing
+        Check = Sub()
+                    Dim F As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.Modal AndAlso X.Visible AndAlso Not Done.Contains(X) AndAlso Not X.GetType.Name.Contains("MessageBox"))
+                    If F Is Nothing Then Return
+                    Dim Act As Action(Of Form) = Q.Dequeue()
+                    Done.Add(F) : If Q.Count = 0 Then RemoveHandler Application.Idle, Check
+                    Act(F)
+                    If F.Visible Then F.Close()
+                End Sub
+        AddHandler Application.Idle, Check
     End Sub
 
     ''' <summary>A file dialog's answer: File typed as the name, then Save or Open.</summary>

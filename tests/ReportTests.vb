@@ -82,20 +82,6 @@ Public Class ReportTests
         Return DG.Rows.Cast(Of DataGridViewRow).Sum(Function(R) Val(R.Cells(Column).Value.ToString))
     End Function
 
-    ''' <summary>
-    ''' Runs Act on the next modal form that opens (the last one open), once its loop waits for
-    ''' input: Idle, unlike a timer, is not raised inside the DoEvents that a form calls while it
-    ''' loads, so Act never sees a half-filled form.
-    ''' </summary>
-    Private Shared Sub OnDialog(ByVal Act As Action(Of Form), Optional ByVal Under As Form = Nothing)
-        Dim Check As EventHandler = Nothing
-        Check = Sub()
-                    Dim D As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(X) X.Modal AndAlso X.Visible)
-                    If D IsNot Nothing AndAlso D IsNot Under Then RemoveHandler Application.Idle, Check : Act(D)
-                End Sub
-        AddHandler Application.Idle, Check
-    End Sub
-
     <Theory>
     <InlineData("MenuB1", "Rased", 15)>
     <InlineData("MenuB2", "Qty1", 8)>
@@ -197,12 +183,12 @@ Public Class ReportTests
         Assert.Equal(0, CType(Find(F, "DG"), DataGridView).RowCount)
         CType(Find(F, "FDate"), DateTimePicker).Value = Now.Date : CType(Find(F, "TDate"), DateTimePicker).Value = Now.Date
         ' The filter dialog: sales over 50 keeps Ali alone.
-        OnDialog(Sub(D)
-                     Dim L As CheckedListBox = Find(D, "List1")
-                     L.SelectedIndex = L.Items.IndexOf("المبيعات") : L.SetItemChecked(L.SelectedIndex, True)
-                     Find(D, "ComboBox1").Text = "أكبر >" : Find(D, "Text1").Text = "50"
-                     CType(Find(D, "OK_Button"), Button).PerformClick()
-                 End Sub)
+        JetTests.OnForms(Sub(D)
+                             Dim L As CheckedListBox = Find(D, "List1")
+                             L.SelectedIndex = L.Items.IndexOf("المبيعات") : L.SetItemChecked(L.SelectedIndex, True)
+                             Find(D, "ComboBox1").Text = "أكبر >" : Find(D, "Text1").Text = "50"
+                             CType(Find(D, "OK_Button"), Button).PerformClick()
+                         End Sub)
         F.GetType().BaseType.GetMethod("P02_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
         Assert.Equal(100, Sum(F, "Maden"))
         Assert.Equal(1, CType(Find(F, "DG"), DataGridView).RowCount)
@@ -215,11 +201,11 @@ Public Class ReportTests
         Dim File As String = IO.Path.Combine(IO.Path.GetTempPath(), "p6_items.xlsx")
         IO.File.Delete(File)
         ' The file box, then Export; the message that it is done is closed.
-        OnDialog(Sub(D)
-                     D.Controls(0).Text = File
-                     Answer()  ' Answer's watcher closes it (a timer waiting for it outlived the test once the watcher ran)
-                     CType(D.Controls(1), Button).PerformClick()
-                 End Sub)
+        JetTests.OnForms(Sub(D)
+                             D.Controls(0).Text = File
+                             Answer()  ' Answer's watcher closes it (a timer waiting for it outlived the test once the watcher ran)
+                             CType(D.Controls(1), Button).PerformClick()
+                         End Sub)
         F.GetType().GetMethod("P09_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
         Assert.True(IO.File.Exists(File))
         F.Close()
@@ -320,18 +306,18 @@ Public Class ReportTests
         For Lang As Byte = 0 To 1
             Dim F = Open("MenuB2", Lang), Seen() As String = Nothing
             CType(Find(F, "Option6"), RadioButton).Checked = True
-            OnDialog(Sub(A)
-                         Try
-                             Dim DG As DataGridView = Find(A, "DG")
-                             Seen = DG.Rows.Cast(Of DataGridViewRow).Select(Function(R) $"{R.Cells(1).Value} {R.Cells(3).Value} {R.Cells(8).Value} {R.Cells(10).Value}").ToArray
-                             Find(A, "Text1").Visible = True : Find(A, "Text1").Text = "7"
-                             A.GetType().GetMethod("PSetCellValue", Flags).Invoke(A, New Object() {9, 0})
-                             Answer("Yes")
-                             A.GetType().GetMethod("S_Save", Flags).Invoke(A, Nothing)
-                         Finally
-                             A.Close()
-                         End Try
-                     End Sub)
+            JetTests.OnForms(Sub(A)
+                                 Try
+                                     Dim DG As DataGridView = Find(A, "DG")
+                                     Seen = DG.Rows.Cast(Of DataGridViewRow).Select(Function(R) $"{R.Cells(1).Value} {R.Cells(3).Value} {R.Cells(8).Value} {R.Cells(10).Value}").ToArray
+                                     Find(A, "Text1").Visible = True : Find(A, "Text1").Text = "7"
+                                     A.GetType().GetMethod("PSetCellValue", Flags).Invoke(A, New Object() {9, 0})
+                                     Answer("Yes")
+                                     A.GetType().GetMethod("S_Save", Flags).Invoke(A, Nothing)
+                                 Finally
+                                     A.Close()
+                                 End Try
+                             End Sub)
             F.GetType().GetMethod("P12_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
             Assert.Equal({"ST1 I1 5 ", "ST1 I2 3 ", "ST1 I2 2 علبة"}, Seen)
             Assert.Equal(2.0, CDbl(Scalar("SELECT [Qty] FROM [Stock_G] WHERE [Code] = 'I1' AND [Stock] = 'ST1' AND [Number] = (SELECT Max([Number]) FROM [Stock_F])")))
