@@ -318,15 +318,23 @@ Public Module MdlConnection
         End If
     End Sub
 
-    Private Sub Execute_SQL(ByVal SQL As String)
+    ''' <summary>Runs SQL, Texts bound in order to its marks @P0, @P1 ..., each as the text a quoted literal would hold.</summary>
+    Private Sub Execute_SQL(ByVal SQL As String, ByVal ParamArray Texts() As Object)
         Close_Net()
+        Dim C As IDbCommand
         If DatabaseType = DBType.SqlServer Then
-            GSQLCmd = New SqlCommand(SQL, GSQLConnection) : GSQLCmd.ExecuteNonQuery()
+            GSQLCmd = New SqlCommand(SQL, GSQLConnection) : C = GSQLCmd
         ElseIf DatabaseType = DBType.Access Then
-            AccessCmd = New OleDbCommand(SQL, AccessConnection) : AccessCmd.ExecuteNonQuery()
+            AccessCmd = New OleDbCommand(SQL, AccessConnection) : C = AccessCmd
         Else
-            MySQLCmd = New MySqlCommand(Replace_MySql(SQL), MySQLConnection) : MySQLCmd.ExecuteNonQuery()
+            MySQLCmd = New MySqlCommand(Replace_MySql(SQL), MySQLConnection) : C = MySQLCmd
         End If
+        For i As Integer = 0 To Texts.Length - 1
+            Dim P As IDbDataParameter = C.CreateParameter
+            P.ParameterName = "@P" & i : P.Value = "" & Texts(i)
+            C.Parameters.Add(P)
+        Next
+        C.ExecuteNonQuery()
     End Sub
 
     ''' <summary>Runs SQL on the open database with Values bound in order to its marks @P0, @P1 ...</summary>
@@ -349,12 +357,12 @@ Public Module MdlConnection
         C.ExecuteNonQuery()
     End Sub
 
-    Public Sub Data_Insert(ByVal TableName As String, ByVal Fields As String, ByVal Values As String)
-        Execute_SQL("INSERT INTO [" & TableName & "] (" & Fields & ") VALUES (" & Values & ")")
+    Public Sub Data_Insert(ByVal TableName As String, ByVal Fields As String, ByVal Values As String, ByVal ParamArray Texts() As Object)
+        Execute_SQL("INSERT INTO [" & TableName & "] (" & Fields & ") VALUES (" & Values & ")", Texts)
     End Sub
 
-    Public Sub Data_UpDate(ByVal TableName As String, ByVal SetList As String, ByVal SWhere As String)
-        Execute_SQL("UPDATE [" & TableName & "] SET " & SetList & SWhere)
+    Public Sub Data_UpDate(ByVal TableName As String, ByVal SetList As String, ByVal SWhere As String, ByVal ParamArray Texts() As Object)
+        Execute_SQL("UPDATE [" & TableName & "] SET " & SetList & SWhere, Texts)
     End Sub
 
     Public Sub Data_Delete(ByVal TableName As String, ByVal SWhere As String)
