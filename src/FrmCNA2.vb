@@ -103,8 +103,8 @@ Public Class FrmCNA2
             Next
             For N = 1 To 100
                 Users_EmpChk(N) = ChkEmpList(N)
-                If (N = 7 Or N = 17 Or N = 36) And Users_CheckL(N) Then : SSP(S) = "" : S += 1
-                ElseIf (N = 7 Or N = 17 Or N = 36) And Not Users_CheckL(N) Then
+                If (N = 7 Or N = 17 Or N = 36) And Users_EmpChk(N) Then : SSP(S) = "" : S += 1
+                ElseIf (N = 7 Or N = 17 Or N = 36) And Not Users_EmpChk(N) Then
                     If DatabaseType = DBType.SqlServer Then : SSP(S) = " And [SP] = 'False'"
                     ElseIf DatabaseType = DBType.Access Then : SSP(S) = " And [SP] = False"
                     ElseIf DatabaseType = DBType.MySQL Then : SSP(S) = " And SP = False"

@@ -94,10 +94,10 @@ Public Class FrmCNE2
                 End If
             Next : For i = 1 To 100
                 Users_EmpChk(i) = ChkEmpList(i)
-                If (i = 7 Or i = 17 Or i = 36) And Users_CheckL(i) = True Then
+                If (i = 7 Or i = 17 Or i = 36) And Users_EmpChk(i) = True Then
                     SSP(C) = ""
                     C += 1
-                ElseIf (i = 7 Or i = 17 Or i = 36) And Users_CheckL(i) = False Then
+                ElseIf (i = 7 Or i = 17 Or i = 36) And Users_EmpChk(i) = False Then
                     If DatabaseType = DBType.SqlServer Then SSP(C) = " And [SP] = 'False'" : GoTo 2228
                     If DatabaseType = DBType.Access Then SSP(C) = " And [SP] = False" : GoTo 2228
                     If DatabaseType = DBType.MySQL Then SSP(C) = " And SP = False"

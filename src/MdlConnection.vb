@@ -566,10 +566,10 @@ Public Module MdlConnection
             If DSU.Tables("Emp_Users").Rows.Count > 0 Then Users_EmpChk(i) = CBool(DSU.Tables("Emp_Users").Rows(0)("U" & i))
         Next
         ' Each of these rights that is off hides the [SP] rows from the list it belongs to, as the
-        ' users form sets SSP when it saves the signed-in user.
+        ' users form sets SSP when it saves the signed-in user: 13 general rights, then 3 employee ones.
         Dim C As Integer = 0
         For Each i As Integer In New Integer() {7, 19, 26, 36, 46, 56, 66, 76, 86, 96, 106, 116, 126, 7, 17, 36}
-            SSP(C) = IIf(Users_CheckL(i), "", " And [SP] = " & Change_To_String(False)) : C += 1
+            SSP(C) = IIf(If(C < 13, Users_CheckL(i), Users_EmpChk(i)), "", " And [SP] = " & Change_To_String(False)) : C += 1
         Next
         Read_Constants()
         Return True

@@ -400,6 +400,10 @@ Public Class CardsAndConstantsTests
     Public Sub Users_AddedWithRights_AndTheSignedInOneStays(ByVal Lang As Byte)
         Dim F = Start("p3_c2_" & Lang, Lang)
         Dim Act = Sub(C As Form)
+                      ' The signed-in user's own employee right 17 (special customers) off hides those rows.
+                      CType(C.GetType().GetField("ChkEmpList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(C), Boolean())(17) = False
+                      Click(C, "CmdSave")
+                      Assert.NotEqual("", SSP(14))
                       Click(C, "CmdDel")
                       Assert.Equal(1L, Count("[Users]"))
                       Click(C, "CmdNew")
@@ -411,6 +415,8 @@ Public Class CardsAndConstantsTests
         Assert.Equal(2L, Count("[Emp_Users]"))
         Assert.Equal(0L, Count("[Emp_Users] WHERE [U99] = " & Change_To_String(False)))  ' a new user gets every right
         Assert.True(Users_Login("Sara", "123"))
+        Assert.True(Users_Login("Admin", ""))
+        Assert.NotEqual("", SSP(14))
         F.Close()
     End Sub
 
