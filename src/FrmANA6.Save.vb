@@ -38,44 +38,44 @@ Partial Public Class FrmANA6
                             Val(FNum1.Text) * Val(PurF12.Text) + _
                             Val(FNum2.Text) * Val(PurF22.Text), Users_Digits)
                 If NumRec = 0 Then NumRec = Add_Rec_Empty(1, "Stock_A")
-                Data_UpDate("Stock_A", "GNum = 0, [Code] = '" & SCode.Text & _
-                            "', [NameA] = '" & NameA.Text & _
-                            "', [NameE] = '" & NameE.Text & _
-                            "', [Quality] = '" & Quality.Text & _
-                            "', [GCode] = '" & Val(GCode.Text) & _
-                            "', [SGroup] = '" & SGroup.Text & _
-                            "', [Mensure] = '" & Mensure.Text & _
-                            "', [Source] = '" & Source.Text & _
-                            "', [Place] = '" & Place.Text & _
-                            "', [Maker] = '" & Maker.Text & _
-                            "', [Color] = '" & SColor.Text & _
-                            "', [Origin] = '" & Origin.Text & _
-                            "', [Style] = '" & Style & _
-                            "', [NoPec] = '" & NoPec.Text & _
-                            "', [NoPecE] = '" & To_English(NoPec.Text) & _
-                            "', [NoTK] = '" & NoTK.Text & _
-                            "', [NoTKE] = '" & To_English(NoTK.Text) & _
-                            "', [Money] = '" & SMoney.Text & _
-                            "', [RMoney] = '" & LRMoney.Text & _
-                            "', [NumLow] = " & Val(NumLow.Text) & _
+                Data_UpDate("Stock_A", "GNum = 0, [Code] = @P0" & _
+                            ", [NameA] = @P1" & _
+                            ", [NameE] = @P2" & _
+                            ", [Quality] = @P3" & _
+                            ", [GCode] = '" & Val(GCode.Text) & _
+                            "', [SGroup] = @P4" & _
+                            ", [Mensure] = @P5" & _
+                            ", [Source] = @P6" & _
+                            ", [Place] = @P7" & _
+                            ", [Maker] = @P8" & _
+                            ", [Color] = @P9" & _
+                            ", [Origin] = @P10" & _
+                            ", [Style] = @P11" & _
+                            ", [NoPec] = @P12" & _
+                            ", [NoPecE] = @P13" & _
+                            ", [NoTK] = @P14" & _
+                            ", [NoTKE] = @P15" & _
+                            ", [Money] = @P16" & _
+                            ", [RMoney] = @P17" & _
+                            ", [NumLow] = " & Val(NumLow.Text) & _
                             ", [NumHigh] = " & Val(NumHigh.Text) & _
                             ", [NH] = " & Val(NH.Text) & _
                             ", [VAT] = " & Val(VAT.Text) & _
-                            ", [Note] = '" & Note.Text & _
-                            "', [FileName] = '" & FileName & _
-                            "', [Type1] = '" & Type1.Text & _
-                            "', [Serial1] = '" & Serial1.Text & _
-                            "', [Type2] = '" & Type2.Text & _
-                            "', [Serial2] = '" & Serial2.Text & _
-                            "', [DefType] = " & Change_To_String(DefType1.Checked) & _
+                            ", [Note] = @P18" & _
+                            ", [FileName] = @P19" & _
+                            ", [Type1] = @P20" & _
+                            ", [Serial1] = @P21" & _
+                            ", [Type2] = @P22" & _
+                            ", [Serial2] = @P23" & _
+                            ", [DefType] = " & Change_To_String(DefType1.Checked) & _
                             ", [NumType] = " & Val(NumType.Text) & _
                             ", [Gift] = " & Val(Gift.Text) & _
                             ", [NumG] = " & NumG & _
-                            ", [CodeG] = '" & CodeG.Text & _
-                            "', [TypeG1] = '" & TypeG1.Text & _
-                            "', [NumT] = " & Val(NumT.Text) & _
-                            ", [TypeG2] = '" & TypeG2.Text & _
-                            "', [Gather] = " & Change_To_String(Gather.Checked) & _
+                            ", [CodeG] = @P24" & _
+                            ", [TypeG1] = @P25" & _
+                            ", [NumT] = " & Val(NumT.Text) & _
+                            ", [TypeG2] = @P26" & _
+                            ", [Gather] = " & Change_To_String(Gather.Checked) & _
                             ", [Sale01] = " & Val(Sale01.Text) & _
                             ", [Sale02] = " & Val(Sale02.Text) & _
                             ", [Sale03] = " & Val(Sale03.Text) & _
@@ -114,26 +114,28 @@ Partial Public Class FrmANA6
                             ", [ASale2] = " & Val(ASale2.Text) & _
                             ", [Rased1] = " & Val(Rased1.Text) & _
                             ", [SP] = " & Change_To_String(SP.Checked) & _
-                            ", [UserName] = '" & Users_UserName & _
-                            "', [LastDate] = '" & Format(Now.Date, S_Date) & _
-                            "'", " Where [Number] = " & NumRec)
+                            ", [UserName] = @P27" & _
+                            ", [LastDate] = '" & Format(Now.Date, S_Date) & _
+                            "'", " Where [Number] = " & NumRec, _
+                            SCode.Text, NameA.Text, NameE.Text, Quality.Text, SGroup.Text, Mensure.Text, Source.Text, Place.Text, Maker.Text, SColor.Text, Origin.Text, Style, NoPec.Text, To_English(NoPec.Text), NoTK.Text, To_English(NoTK.Text), SMoney.Text, LRMoney.Text, Note.Text, FileName, Type1.Text, Serial1.Text, Type2.Text, Serial2.Text, CodeG.Text, TypeG1.Text, TypeG2.Text, Users_UserName)
                 Data_Delete("Stock_C", " Where [Number] = " & NumRec & " And [NumCode] <> 0")
                 With DG2
                     For I = 0 To .RowCount - 1
                         If .Item(0, I).Value <> "" And Val(.Item(5, I).Value) <> 0 Then
-                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(0, I).Value & "'", "Stock_A", DS)
+                            Read_To_DataSet_P("SELECT * FROM [Stock_A] Where [Code] = @P0", "Stock_A", DS, "" & .Item(0, I).Value)
                             If DS.Tables("Stock_A").Rows.Count > 0 Then
                                 Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", _
-                                            NumRec & ", " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & _
-                                            .Item(0, I).Value & "', '" & _
-                                            .Item(1, I).Value & "', '" & _
-                                            .Item(2, I).Value & "', '" & _
-                                            .Item(3, I).Value & "', '" & _
-                                            .Item(6, I).Value & "', " & _
-                                            Val(.Item(5, I).Value) & ", '" & _
-                                            .Item(4, I).Value & "', " & _
+                                            NumRec & ", " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", " & _
+                                            "@P0, " & _
+                                            "@P1, " & _
+                                            "@P2, " & _
+                                            "@P3, " & _
+                                            "@P4, " & _
+                                            Val(.Item(5, I).Value) & ", " & _
+                                            "@P5, " & _
                                             Val(.Item(7, I).Value) & ", " & _
-                                            Val(.Item(8, I).Value))
+                                            Val(.Item(8, I).Value), _
+                                            .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(6, I).Value, .Item(4, I).Value)
                             End If
                             DS.Clear()
                         End If
@@ -151,15 +153,16 @@ Partial Public Class FrmANA6
                                 .Item(5, O).Value = 1
                             End If
                             Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", _
-                                        NumRec & ", 0, '" & _
-                                        SCode.Text & "', '" & _
-                                        .Item(1, O).Value & "'" & ", '" & _
-                                        .Item(0, O).Value & "', '" & _
-                                        .Item(2, O).Value & "', '" & _
+                                        NumRec & ", 0, " & _
+                                        "@P0, " & _
+                                        "@P1, " & _
+                                        "@P2, " & _
+                                        "@P3, '" & _
                                         .Item(5, O).Value & "', " & _
                                         "0" & ", '', " & _
                                         Val(.Item(4, O).Value) & ", " & _
-                                        "0")
+                                        "0", _
+                                        SCode.Text, .Item(1, O).Value, .Item(0, O).Value, .Item(2, O).Value)
                         End If
                     Next
                 End With
@@ -167,44 +170,44 @@ Partial Public Class FrmANA6
                     ' First-type rows are parked under a placeholder so a swap of the two types
                     ' keeps them apart.
                     Dim Temp_Type As String = Chr(1)
-                    Data_UpDate("Stock_A", "[CodeG] = '" & SCode.Text & "'", " Where [CodeG] = '" & LCode & "'")
+                    Data_UpDate("Stock_A", "[CodeG] = @P0", " Where [CodeG] = @P1", SCode.Text, LCode)
 
                     'Type1 Stock_A
-                    Data_UpDate("Stock_A", "[TypeG1] = '" & Temp_Type & "'", " Where [CodeG] = '" & SCode.Text & "' And [TypeG1] = '" & LType1 & "'")
+                    Data_UpDate("Stock_A", "[TypeG1] = '" & Temp_Type & "'", " Where [CodeG] = @P0 And [TypeG1] = @P1", SCode.Text, LType1)
                     'Type2 Stock_A
-                    Data_UpDate("Stock_A", "[TypeG1] = '" & Type2.Text & "'", " Where [CodeG] = '" & SCode.Text & "' And [TypeG1] = '" & LType2 & "'")
-                    Data_UpDate("Stock_A", "[TypeG1] = '" & Type1.Text & "'", " Where [CodeG] = '" & SCode.Text & "' And [TypeG1] = '" & Temp_Type & "'")
+                    Data_UpDate("Stock_A", "[TypeG1] = @P0", " Where [CodeG] = @P1 And [TypeG1] = @P2", Type2.Text, SCode.Text, LType2)
+                    Data_UpDate("Stock_A", "[TypeG1] = @P0", " Where [CodeG] = @P1 And [TypeG1] = '" & Temp_Type & "'", Type1.Text, SCode.Text)
 
-                    Data_UpDate("Stock_B", "[Code] = '" & SCode.Text & "'", " Where [Code] = '" & LCode & "'")
+                    Data_UpDate("Stock_B", "[Code] = @P0", " Where [Code] = @P1", SCode.Text, LCode)
 
-                    Data_UpDate("Stock_C", "[Code] = '" & SCode.Text & _
-                                "', [Name] = '" & NameA.Text & "'", " Where [Code] <> '' And [NumCode] = " & NumRec)
+                    Data_UpDate("Stock_C", "[Code] = @P0" & _
+                                ", [Name] = @P1", " Where [Code] <> '' And [NumCode] = " & NumRec, SCode.Text, NameA.Text)
 
-                    Data_UpDate("Stock_C", "[Code] = '" & SCode.Text & _
-                                "', [Name] = '" & NameA.Text & "'", " Where [NumCode] = 0 And [Number] = " & NumRec)
+                    Data_UpDate("Stock_C", "[Code] = @P0" & _
+                                ", [Name] = @P1", " Where [NumCode] = 0 And [Number] = " & NumRec, SCode.Text, NameA.Text)
                     'Type1 Stock_C
-                    Data_UpDate("Stock_C", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType1 & "'")
+                    Data_UpDate("Stock_C", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = @P0", LType1)
                     'Type2 Stock_C
-                    Data_UpDate("Stock_C", "[Type] = '" & Type2.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType2 & "'")
-                    Data_UpDate("Stock_C", "[Type] = '" & Type1.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'")
+                    Data_UpDate("Stock_C", "[Type] = @P0", " Where [NumCode] = " & NumRec & " And [Type] = @P1", Type2.Text, LType2)
+                    Data_UpDate("Stock_C", "[Type] = @P0", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'", Type1.Text)
 
-                    Data_UpDate("Stock_D", "[CodeB] = '" & SCode.Text & "'", " Where [CodeB] = '" & LCode & "'")
+                    Data_UpDate("Stock_D", "[CodeB] = @P0", " Where [CodeB] = @P1", SCode.Text, LCode)
                     'Type1 Stock_D
-                    Data_UpDate("Stock_D", "[Type] = '" & Temp_Type & "'", " Where [CodeB] = '" & SCode.Text & "' And [Type] = '" & LType1 & "'")
+                    Data_UpDate("Stock_D", "[Type] = '" & Temp_Type & "'", " Where [CodeB] = @P0 And [Type] = @P1", SCode.Text, LType1)
                     'Type2 Stock_D
-                    Data_UpDate("Stock_D", "[Type] = '" & Type2.Text & "'", " Where [CodeB] = '" & SCode.Text & "' And [Type] = '" & LType2 & "'")
-                    Data_UpDate("Stock_D", "[Type] = '" & Type1.Text & "'", " Where [CodeB] = '" & SCode.Text & "' And [Type] = '" & Temp_Type & "'")
+                    Data_UpDate("Stock_D", "[Type] = @P0", " Where [CodeB] = @P1 And [Type] = @P2", Type2.Text, SCode.Text, LType2)
+                    Data_UpDate("Stock_D", "[Type] = @P0", " Where [CodeB] = @P1 And [Type] = '" & Temp_Type & "'", Type1.Text, SCode.Text)
 
                     If SGroup.Text <> "*" Then _
-                    Data_UpDate("Stock_G", "[Code] = '" & SCode.Text & _
-                                "', [Name] = '" & NameA.Text & _
-                                "', [SGroup] = '" & SGroup.Text & "'", _
-                                " Where [Code] <> '' And [NumCode] = " & NumRec)
+                    Data_UpDate("Stock_G", "[Code] = @P0" & _
+                                ", [Name] = @P1" & _
+                                ", [SGroup] = @P2", _
+                                " Where [Code] <> '' And [NumCode] = " & NumRec, SCode.Text, NameA.Text, SGroup.Text)
                     'Type1 Stock_G
-                    Data_UpDate("Stock_G", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType1 & "'")
+                    Data_UpDate("Stock_G", "[Type] = '" & Temp_Type & "'", " Where [NumCode] = " & NumRec & " And [Type] = @P0", LType1)
                     'Type2 Stock_G
-                    Data_UpDate("Stock_G", "[Type] = '" & Type2.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & LType2 & "'")
-                    Data_UpDate("Stock_G", "[Type] = '" & Type1.Text & "'", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'")
+                    Data_UpDate("Stock_G", "[Type] = @P0", " Where [NumCode] = " & NumRec & " And [Type] = @P1", Type2.Text, LType2)
+                    Data_UpDate("Stock_G", "[Type] = @P0", " Where [NumCode] = " & NumRec & " And [Type] = '" & Temp_Type & "'", Type1.Text)
 
                 End If
                 Is_Save(3) = True

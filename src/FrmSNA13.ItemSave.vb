@@ -307,7 +307,7 @@ Partial Public Class FrmSNA13
         Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", " &
         "[Code] = 7, " &
         "[Date] = '" & Format(SDate.Value, S_Date) & "', " &
-        "[NumRec] = '" & NumInv.Text & "', " &
+        "[NumRec] = @P0, " &
         "[NumInv] = " & NumRec & ", " &
         "[NoInv] = '" & NoInv & "', " &
         "[NoInvE] = '" & To_English(NoInv) & "', " &
@@ -317,21 +317,21 @@ Partial Public Class FrmSNA13
         "[Money] = '" & SMoney.Text & "', " &
         "[RMoney] = '" & RMoney.Text & "', " &
         "[SolM] = " & Val(Me.SolM.Text) & ", " &
-        "[Note] = '" & Me.Note.Text & "', " &
+        "[Note] = @P1, " &
         "[Audit] = " & Change_To_String(False) & ", " &
         "[SP] = " & Change_To_String(SP.Checked) & ", " &
         "[Send] = " & Change_To_String(Send) & ", " &
         "[SSend] = '" & t2 & "', " &
         "[SSendE] = '" & To_English(t2) & "', " &
         "[UserName] = '" & Users_UserName & "', " &
-        "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ)
+        "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ, NumInv.Text, Me.Note.Text)
 
 
         Data_UpDate("Stock_F", "[NumB] = " & NumB & ", " &
         "[CodeInv] = 2, " &
         "[Date] = '" & Format(SDate.Value, S_Date) & "', " &
-        "[NumInv] = '" & NumInv.Text & "', " &
-        "[NumOrder] = '" & NumOrder.Text & "', " &
+        "[NumInv] = @P0, " &
+        "[NumOrder] = @P1, " &
         "[NumRec] = " & NumQ & ", " &
         "[CPay] = 0, " &
         "[NoInv] = '" & NoInv & "', " &
@@ -349,7 +349,7 @@ Partial Public Class FrmSNA13
         "[RMoney] = '" & RMoney.Text & "', " &
         "[SolM] = " & Val(SolM.Text) & ", " &
         "[NumCode] = " & NumCode & ", " &
-        "[Code] = '" & SCode.Text & "', " &
+        "[Code] = @P2, " &
         "[Name] = '" & Replace(SName.Text, "'", "''") & "', " &
          "[NCustomer] = " & NCustomer & ", " &
         "[CCode] = '" & Replace(CCode.Text, "'", "''") & "', " &
@@ -369,13 +369,13 @@ Partial Public Class FrmSNA13
         TSend &
         "[SSendE] = '" & To_English(t2) & "', " &
         "[UserName] = '" & Users_UserName & "', " &
-        "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+        "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec, NumInv.Text, NumOrder.Text, SCode.Text)
 
 
         Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", " &
-        "[Code] = '" & SCode.Text & "', " &
+        "[Code] = @P0, " &
         "[Name] = '" & Replace(SName.Text, "'", "''") & "', " &
-        "[SNumDoc] = '" & NumInv.Text & "'", " Where [NumDoc] = " & NumRec)
+        "[SNumDoc] = @P1", " Where [NumDoc] = " & NumRec, SCode.Text, NumInv.Text)
 
         Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)
         For i = 0 To DS.Tables("ACC_E").Rows.Count - 1

@@ -93,7 +93,7 @@ Partial Public Class FrmSNA21
         With DG1
             For i = 0 To .RowCount - 1
                 If .Item(2, i).Value <> "" Then
-                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, i).Value & "'", "Stock_A", DS)
+                    Read_To_DataSet_P("SELECT * FROM [Stock_A] Where [Code] = @P0", "Stock_A", DS, "" & .Item(2, i).Value)
 
                     DateA = Format(SDate.Value, S_Date)
                     DateD = Format(SDate.Value, S_Date)
@@ -124,9 +124,9 @@ Partial Public Class FrmSNA21
                         End If
 
                         If Users_Check(11) Then
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, i).Value & "', '" & .Item(1, i).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, i).Value & "', '" & .Item(3, i).Value & "', '" & .Item(5, i).Value & "', '" & .Item(4, i).Value & "', '" & .Item(15, i).Value & "', '" & .Item(6, i).Value & "'" & ", '" & .Item(7, i).Value & "', '" & DateA & "', '" & DateD & "', '" & .Item(9, i).Value & "', 'X', 0, 0, " & Val(.Item(8, i).Value) & ", " & S_N & ", " & Math.Round(Val(.Item(8, i).Value) * S_N, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, @P4, @P5, @P6, @P7" & ", @P8, '" & DateA & "', '" & DateD & "', @P9, 'X', 0, 0, " & Val(.Item(8, i).Value) & ", " & S_N & ", " & Math.Round(Val(.Item(8, i).Value) * S_N, Users_Digits) & ", 0, 0, " & Change_To_String(True), .Item(0, i).Value, .Item(1, i).Value, .Item(2, i).Value, .Item(3, i).Value, .Item(5, i).Value, .Item(4, i).Value, .Item(15, i).Value, .Item(6, i).Value, .Item(7, i).Value, .Item(9, i).Value)
                         Else
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, i).Value & "', '" & .Item(1, i).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, i).Value & "', '" & .Item(3, i).Value & "', '" & Val(.Item(7, i).Value) & "'," & " '" & .Item(4, i).Value & "', '" & .Item(15, i).Value & "', '" & .Item(5, i).Value & "', '" & .Item(6, i).Value & "', '" & DateA & "', '" & DateD & "', '" & Val(.Item(8, i).Value) & "', 'X', 0, 0, " & Val(.Item(9, i).Value) & ", " & S_N & ", " & Math.Round(Val(.Item(9, i).Value) * S_N, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, '" & Val(.Item(7, i).Value) & "'," & " @P4, @P5, @P6, @P7, '" & DateA & "', '" & DateD & "', '" & Val(.Item(8, i).Value) & "', 'X', 0, 0, " & Val(.Item(9, i).Value) & ", " & S_N & ", " & Math.Round(Val(.Item(9, i).Value) * S_N, Users_Digits) & ", 0, 0, " & Change_To_String(True), .Item(0, i).Value, .Item(1, i).Value, .Item(2, i).Value, .Item(3, i).Value, .Item(4, i).Value, .Item(15, i).Value, .Item(5, i).Value, .Item(6, i).Value)
                         End If
 
                         If Users_Check(11) Then
@@ -143,11 +143,11 @@ Partial Public Class FrmSNA21
                         Price = Math.Round(Price + S_N, Users_Digits)
 
                         ' Add Items To Stock_G
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, i).Value & "', '" & .Item(1, i).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, i).Value & "', '" & .Item(3, i).Value & "', '" & .Item(5, i).Value & "', '" & .Item(4, i).Value & "', '" & .Item(15, i).Value & "', '" & .Item(6, i).Value & "'" & ", '" & .Item(7, i).Value & "', '" & DateA & "', '" & DateD & "', '" & .Item(9, i).Value & "', '', " & Val(.Item(10, i).Value) & ", " & Val(.Item(11, i).Value) & "," & " " & Val(.Item(8, i).Value) & ", " & Val(.Item(12, i).Value) & ", " & Val(.Item(13, i).Value) & ", " & Val(.Item(14, i).Value) & ", " & S_N & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, @P4, @P5, @P6, @P7" & ", @P8, '" & DateA & "', '" & DateD & "', @P9, '', " & Val(.Item(10, i).Value) & ", " & Val(.Item(11, i).Value) & "," & " " & Val(.Item(8, i).Value) & ", " & Val(.Item(12, i).Value) & ", " & Val(.Item(13, i).Value) & ", " & Val(.Item(14, i).Value) & ", " & S_N & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString), .Item(0, i).Value, .Item(1, i).Value, .Item(2, i).Value, .Item(3, i).Value, .Item(5, i).Value, .Item(4, i).Value, .Item(15, i).Value, .Item(6, i).Value, .Item(7, i).Value, .Item(9, i).Value)
 
                         If Val(.Item(12, i).Value) <> 0 Then
                             ' Add To Stock_D
-                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode & "', '" & .Item(2, i).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, i).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, i).Value & "'")
+                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", @P0, @P1, '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, i).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", @P2", SCode, .Item(2, i).Value, .Item(9, i).Value)
                         End If
                     Else
                         Add_Items_Balance11("نقاط البيع", SMoney.Text, SolM.Text, SolR, Send, .Item(2, i).Value, .Item(0, i).Value, .Item(5, i).Value, .Item(6, i).Value, Val(.Item(7, i).Value), Val(.Item(8, i).Value), Val(.Item(9, i).Value), Val(.Item(12, i).Value), Val(.Item(13, i).Value), S_N, NumRec, SDate.Value, Pay)
@@ -155,12 +155,12 @@ Partial Public Class FrmSNA21
                         Price = Math.Round(Price + S_N, Users_Digits)
 
                         ' Add Items To Stock_G
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, i).Value & "', '" & .Item(1, i).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, i).Value & "', '" & .Item(3, i).Value & "', '" & Val(.Item(7, i).Value) & "'," & " '" & .Item(4, i).Value & "', '" & .Item(15, i).Value & "', '" & .Item(5, i).Value & "', '" & .Item(6, i).Value & "', '" & DateA & "', '" & DateD & "', '" & Val(.Item(8, i).Value) & "', '', " & Val(.Item(10, i).Value) & ", " &
-                        Val(.Item(11, i).Value) & ", " & Val(.Item(9, i).Value) & ", " & Val(.Item(12, i).Value) & ", " & Val(.Item(13, i).Value) & ", " & Val(.Item(14, i).Value) & ", " & S_N & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, '" & Val(.Item(7, i).Value) & "'," & " @P4, @P5, @P6, @P7, '" & DateA & "', '" & DateD & "', '" & Val(.Item(8, i).Value) & "', '', " & Val(.Item(10, i).Value) & ", " &
+                        Val(.Item(11, i).Value) & ", " & Val(.Item(9, i).Value) & ", " & Val(.Item(12, i).Value) & ", " & Val(.Item(13, i).Value) & ", " & Val(.Item(14, i).Value) & ", " & S_N & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString), .Item(0, i).Value, .Item(1, i).Value, .Item(2, i).Value, .Item(3, i).Value, .Item(4, i).Value, .Item(15, i).Value, .Item(5, i).Value, .Item(6, i).Value)
 
                         If Val(.Item(12, i).Value) <> 0 Then
                             ' Add To Stock_D
-                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode & "', '" & .Item(2, i).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, i).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0).Item("Type1").ToString & "'")
+                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", @P0, @P1, '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, i).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", @P2", SCode, .Item(2, i).Value, DS.Tables("Stock_A").Rows(0).Item("Type1").ToString)
                         End If
                     End If
 
@@ -177,7 +177,7 @@ Partial Public Class FrmSNA21
         With DG2
             For ii = 0 To .RowCount - 1
                 If .Item(2, ii).Value <> "" Then
-                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, ii).Value & "'", "ACC_A", DS)
+                    Read_To_DataSet_P("SELECT * FROM [ACC_A] Where [Code] = @P0", "ACC_A", DS, "" & .Item(2, ii).Value)
 
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
                         .Item(11, ii).Value = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
@@ -203,8 +203,8 @@ Partial Public Class FrmSNA21
                         ACC_D_Exp = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
-                    Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & AN_Exp & "', '" & ACC_D_Exp & "', " & SolR & ", " & Val(.Item(11, ii).Value) & ", '" & .Item(2, ii).Value & "', '" & .Item(3, ii).Value & "', " & Val(.Item(0, ii).Value) & ", " & Val(.Item(1, ii).Value) & ", '" & .Item(4, ii).Value & "', " &
-                    Change_To_String(False) & ", 'فواتير مواد', " & Val(.Item(10, ii).Value) & ", '" & .Item(5, ii).Value & "', " & Val(.Item(9, ii).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
+                    Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & AN_Exp & "', '" & ACC_D_Exp & "', " & SolR & ", " & Val(.Item(11, ii).Value) & ", @P0, @P1, " & Val(.Item(0, ii).Value) & ", " & Val(.Item(1, ii).Value) & ", @P2, " &
+                    Change_To_String(False) & ", 'فواتير مواد', " & Val(.Item(10, ii).Value) & ", @P3, " & Val(.Item(9, ii).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", .Item(2, ii).Value, .Item(3, ii).Value, .Item(4, ii).Value, .Item(5, ii).Value)
 
                     If Send = True Then
                         ' HR
@@ -237,7 +237,7 @@ Partial Public Class FrmSNA21
             gStr = "[Code] = 8, [NoInv] = 'نقاط البيع', [NoInvE] = 'POS Cash', "
         End If
 
-        Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", [Date] = '" & Format(SDate.Value, S_Date) & "', [NumRec] = '" & NumInv.Text & "', [NumInv] = " & NumRec & ", " & gStr & "[Maden] = " & Maden & ", [Daen] = " & Daen & ", [Betwen] = " & Betwen & ", [Money] = '" & SMoney.Text & "', [RMoney] = '" & RMoney.Text & "', [SolM] = " & Val(SolM.Text) & ", [Note] = '" & Note.Text & "', [Audit] = " & Change_To_String(False) & ", [Send] = " & Change_To_String(Send) & ", [SSend] = '" & PayState & "', [SSendE] = '" & To_English(PayState) & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ)
+        Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", [Date] = '" & Format(SDate.Value, S_Date) & "', [NumRec] = @P0, [NumInv] = " & NumRec & ", " & gStr & "[Maden] = " & Maden & ", [Daen] = " & Daen & ", [Betwen] = " & Betwen & ", [Money] = '" & SMoney.Text & "', [RMoney] = '" & RMoney.Text & "', [SolM] = " & Val(SolM.Text) & ", [Note] = @P1, [Audit] = " & Change_To_String(False) & ", [Send] = " & Change_To_String(Send) & ", [SSend] = '" & PayState & "', [SSendE] = '" & To_English(PayState) & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ, NumInv.Text, Note.Text)
         If TPay.Text = "وردية 4" Then
             gStr = "[CodeInv] = 2, [NoInv] = 'إخراج', [NoInvE] = 'Products Out', "
         Else
@@ -245,9 +245,9 @@ Partial Public Class FrmSNA21
         End If
 
         If CPay = -1 Then CPay = 0
-        Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [Pay] = '" & Pay & "', [Date] = '" & Format(SDate.Value, S_Date) & "', [NumInv] = '" & NumInv.Text & "', [NumOrder] = '" & Now.Hour & ":" & Now.Minute & "', [NumRec] = " & NumQ & ", " & gStr & "[Total] = " & Val(Total.Text) & ", [SolNet] = " & Val(SolNet.Text) & ", [SolH] = " & Val(SolH.Text) & ", [SolD] = " & SolD & ", [SolPay] = " & SolPay & ", [SolRet] = " & Price & ", [Payment] = " & Payment & ", [Discount] = " & Discount & ", [MVAT] = " & Val(MVAT.Text) & ", [SolOther] = " & Val(SolOther.Text) & ", [Money] = '" & SMoney.Text & "', [RMoney] = '" & RMoney.Text & "', [SolM] = " & Val(SolM.Text) & ", [NumCode] = " & NumCode & ", [Code] = '" & SCode & "', [Name] = '" & SName.Text & "', [NCustomer] = " & NCustomer & ", [CCode] = '" & CCode & "', [Customer] = '" & Customer.Text & "', [TSale] = '" & TSale.Text & "', [TSaleE] = '" & To_English(TSale.Text) & "', [PayTime] = " & Val(PayTime.Text) & ", [TPay] = '" & TPay.Text & "', [TPayE] = '" & To_English(TPay.Text) & "', [Note] = '" & Note.Text & "', [CPay] = " & CPay & ", [SalesMan] = '" & SalesMan.Text & "', [Audit] = " & Change_To_String(Audit.Checked) & ", [Send] = " & Change_To_String(Send) & ", [SSend] = '" & PayState & "', [PayE] = '" & PayE & "', [SSendE] = '" & To_English(PayState) & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+        Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [Pay] = '" & Pay & "', [Date] = '" & Format(SDate.Value, S_Date) & "', [NumInv] = @P0, [NumOrder] = '" & Now.Hour & ":" & Now.Minute & "', [NumRec] = " & NumQ & ", " & gStr & "[Total] = " & Val(Total.Text) & ", [SolNet] = " & Val(SolNet.Text) & ", [SolH] = " & Val(SolH.Text) & ", [SolD] = " & SolD & ", [SolPay] = " & SolPay & ", [SolRet] = " & Price & ", [Payment] = " & Payment & ", [Discount] = " & Discount & ", [MVAT] = " & Val(MVAT.Text) & ", [SolOther] = " & Val(SolOther.Text) & ", [Money] = '" & SMoney.Text & "', [RMoney] = '" & RMoney.Text & "', [SolM] = " & Val(SolM.Text) & ", [NumCode] = " & NumCode & ", [Code] = @P1, [Name] = @P2, [NCustomer] = " & NCustomer & ", [CCode] = @P3, [Customer] = @P4, [TSale] = '" & TSale.Text & "', [TSaleE] = '" & To_English(TSale.Text) & "', [PayTime] = " & Val(PayTime.Text) & ", [TPay] = '" & TPay.Text & "', [TPayE] = '" & To_English(TPay.Text) & "', [Note] = @P5, [CPay] = " & CPay & ", [SalesMan] = @P6, [Audit] = " & Change_To_String(Audit.Checked) & ", [Send] = " & Change_To_String(Send) & ", [SSend] = '" & PayState & "', [PayE] = '" & PayE & "', [SSendE] = '" & To_English(PayState) & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec, NumInv.Text, SCode, SName.Text, CCode, Customer.Text, Note.Text, SalesMan.Text)
 
-        Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", [Code] = '" & SCode & "', [Name] = '" & SName.Text & "', [SNumDoc] = '" & NumInv.Text & "'", " Where [NumDoc] = " & NumRec)
+        Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", [Code] = @P0, [Name] = @P1, [SNumDoc] = @P2", " Where [NumDoc] = " & NumRec, SCode, SName.Text, NumInv.Text)
 
         Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)
 

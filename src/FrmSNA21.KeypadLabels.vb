@@ -220,8 +220,9 @@ Partial Public Class FrmSNA21
         W.Text1.MaxLength = 255
         W.Text1.Text = Customer.Text
         If W.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ' Cleared first so that a failed lookup leaves no stale customer, with the typed text
-            ' still shown.
+            ' Cleared first so that a failed lookup leaves no stale customer, discount or sale price,
+            ' with the typed text still shown.
+            If NCustomer <> 0 Then Discount = 0 : TSale.Text = Users_SalePrice
             NCustomer = 0 : CCode = ""
             Customer.Text = W.Text1.Text
             If W.Text1.Text <> "" Then

@@ -55,8 +55,9 @@ Partial Public Class FrmSNA22
         OBJECT1.Text1.MaxLength = 255
         OBJECT1.Text1.Text = Customer.Text
         If OBJECT1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ' Reset before the lookup so that a failed search leaves no earlier customer code or
-            ' number attached. The typed text stays in Customer.
+            ' Reset before the lookup so that a failed search leaves no earlier customer code,
+            ' number, discount or sale price attached. The typed text stays in Customer.
+            If NCustomer <> 0 Then Discount = 0 : TSale.Text = Users_SalePrice
             NCustomer = 0
             CCode = ""
             Customer.Text = OBJECT1.Text1.Text

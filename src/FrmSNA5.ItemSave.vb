@@ -17,21 +17,21 @@ Partial Public Class FrmSNA5
         With DG
             For nRow = 0 To .RowCount - 1
                 If .Item(2, nRow).Value <> "" Then
-                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, nRow).Value & "'", "Stock_A", DS)
+                    Read_To_DataSet_P("SELECT * FROM [Stock_A] Where [Code] = @P0", "Stock_A", DS, "" & .Item(2, nRow).Value)
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, nRow).Value & "'", "Stock_V", DS)
+                        Read_To_DataSet_P("SELECT * FROM [Stock_V] Where [Name] = @P0", "Stock_V", DS, "" & .Item(0, nRow).Value)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             Sn = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                            Data_UpDate("Stock_V", "[Code] = '" & Sn & "', [Name] = '" & .Item(0, nRow).Value & "'", " Where [Number] = " & T_NumRec)
+                            Data_UpDate("Stock_V", "[Code] = '" & Sn & "', [Name] = @P0", " Where [Number] = " & T_NumRec, .Item(0, nRow).Value)
                         End If
                         DS.Tables("Stock_V").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, nRow).Value & "'", "Stock_W", DS)
+                        Read_To_DataSet_P("SELECT * FROM [Stock_W] Where [Name] = @P0", "Stock_W", DS, "" & .Item(1, nRow).Value)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             Sn = Read_SCode_Stock("Stock_W")
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                            Data_UpDate("Stock_W", "[Code] = '" & Sn & "', [Name] = '" & .Item(1, nRow).Value & "'", " Where [Number] = " & T_NumRec)
+                            Data_UpDate("Stock_W", "[Code] = '" & Sn & "', [Name] = @P0", " Where [Number] = " & T_NumRec, .Item(1, nRow).Value)
                         Else
                             Sn = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                             T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
@@ -39,28 +39,28 @@ Partial Public Class FrmSNA5
                         DS.Tables("Stock_W").Clear()
                         tNumInv = Add_Rec_Empty(1, "Stock_A")
                         If Users_Check(11) Then
-                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, nRow).Value & "', " &
-                                                   "[NameA] = '" & .Item(3, nRow).Value & "', " &
-                                                   "[SGroup] = '" & .Item(1, nRow).Value & "', " &
-                                                   "[Mensure] = '" & .Item(6, nRow).Value & "', " &
-                                                   "[Color] = '" & .Item(7, nRow).Value & "', " &
-                                                   "[Money] = '" & SMoney.Text & "', " &
-                                                   "[RMoney] = '" & RMoney.Text & "', " &
-                                                   "[Type1] = '" & .Item(9, nRow).Value & "', " &
-                                                   "[Serial1] = '" & .Item(4, nRow).Value & "'",
-                                                   " Where [Number] = " & tNumInv)
+                            Data_UpDate("Stock_A", "[Code] = @P0, " &
+                                                   "[NameA] = @P1, " &
+                                                   "[SGroup] = @P2, " &
+                                                   "[Mensure] = @P3, " &
+                                                   "[Color] = @P4, " &
+                                                   "[Money] = @P5, " &
+                                                   "[RMoney] = @P6, " &
+                                                   "[Type1] = @P7, " &
+                                                   "[Serial1] = @P8",
+                                                   " Where [Number] = " & tNumInv, .Item(2, nRow).Value, .Item(3, nRow).Value, .Item(1, nRow).Value, .Item(6, nRow).Value, .Item(7, nRow).Value, SMoney.Text, RMoney.Text, .Item(9, nRow).Value, .Item(4, nRow).Value)
                         Else
-                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, nRow).Value & "', " &
-                                                   "[NameA] = '" & .Item(3, nRow).Value & "', " &
-                                                   "[SGroup] = '" & .Item(1, nRow).Value & "', " &
-                                                   "[Mensure] = '" & .Item(5, nRow).Value & "', " &
-                                                   "[Color] = '" & .Item(6, nRow).Value & "', " &
-                                                   "[Money] = '" & SMoney.Text & "', " &
-                                                   "[RMoney] = '" & RMoney.Text & "', " &
-                                                   "[Serial1] = '" & .Item(4, nRow).Value & "'",
-                                                   " Where [Number] = " & tNumInv)
+                            Data_UpDate("Stock_A", "[Code] = @P0, " &
+                                                   "[NameA] = @P1, " &
+                                                   "[SGroup] = @P2, " &
+                                                   "[Mensure] = @P3, " &
+                                                   "[Color] = @P4, " &
+                                                   "[Money] = @P5, " &
+                                                   "[RMoney] = @P6, " &
+                                                   "[Serial1] = @P7",
+                                                   " Where [Number] = " & tNumInv, .Item(2, nRow).Value, .Item(3, nRow).Value, .Item(1, nRow).Value, .Item(5, nRow).Value, .Item(6, nRow).Value, SMoney.Text, RMoney.Text, .Item(4, nRow).Value)
                         End If
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, nRow).Value & "'", "Stock_A", DS)
+                        Read_To_DataSet_P("SELECT * FROM [Stock_A] Where [Code] = @P0", "Stock_A", DS, "" & .Item(2, nRow).Value)
                     End If
                     If .Item(16, nRow).Value = "" Then Sn = Format(SDate.Value, S_Date) Else Sn = Format(CDate(.Item(16, nRow).Value), S_Date)
                     If .Item(17, nRow).Value = "" Then Se = Format(SDate.Value, S_Date) Else Se = Format(CDate(.Item(17, nRow).Value), S_Date)
@@ -69,22 +69,22 @@ Partial Public Class FrmSNA5
                         Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , " &
                                            "[NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], " &
                                            "[Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]",
-                                           NumRec & ", " & NumP & ", '" & .Item(0, nRow).Value & "', '" & .Item(1, nRow).Value & "', " &
-                                           DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, nRow).Value & "', '" & .Item(3, nRow).Value & "', " &
-                                           "'" & .Item(5, nRow).Value & "', '" & .Item(4, nRow).Value & "', '" & .Item(15, nRow).Value & "', '" & .Item(6, nRow).Value & "'," &
-                                           " '" & .Item(7, nRow).Value & "', '" & Sn & "', '" & Se & "', '" & .Item(9, nRow).Value & "', '', " &
+                                           NumRec & ", " & NumP & ", @P0, @P1, " &
+                                           DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, " &
+                                           "@P4, @P5, @P6, @P7," &
+                                           " @P8, '" & Sn & "', '" & Se & "', @P9, '', " &
                                            Val(.Item(10, nRow).Value) & ", " & Val(.Item(11, nRow).Value) & "," & " " & Val(.Item(8, nRow).Value) & ", " &
-                                           Val(.Item(12, nRow).Value) & ", " & Val(.Item(13, nRow).Value) & ", " & Val(.Item(14, nRow).Value) & ", 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                                           Val(.Item(12, nRow).Value) & ", " & Val(.Item(13, nRow).Value) & ", " & Val(.Item(14, nRow).Value) & ", 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString), .Item(0, nRow).Value, .Item(1, nRow).Value, .Item(2, nRow).Value, .Item(3, nRow).Value, .Item(5, nRow).Value, .Item(4, nRow).Value, .Item(15, nRow).Value, .Item(6, nRow).Value, .Item(7, nRow).Value, .Item(9, nRow).Value)
                     Else
                         Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , " &
                                            "[NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], " &
                                            "[Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]",
-                                           NumRec & ", " & NumP & ", '" & .Item(0, nRow).Value & "', '" & .Item(1, nRow).Value & "', " &
-                                           DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & .Item(2, nRow).Value & "', '" & .Item(3, nRow).Value & "', '" &
-                                           Val(.Item(7, nRow).Value) & "'," & " '" & .Item(4, nRow).Value & "', '" & .Item(15, nRow).Value & "', '" & .Item(5, nRow).Value & "', '" & .Item(6, nRow).Value & "'," &
+                                           NumRec & ", " & NumP & ", @P0, @P1, " &
+                                           DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, '" &
+                                           Val(.Item(7, nRow).Value) & "'," & " @P4, @P5, @P6, @P7," &
                                            " '" & Sn & "', '" & Se & "', '" & Val(.Item(8, nRow).Value) & "', '', " &
                                            Val(.Item(10, nRow).Value) & ", " & Val(.Item(11, nRow).Value) & ", " & Val(.Item(9, nRow).Value) & ", " &
-                                           Val(.Item(12, nRow).Value) & ", " & Val(.Item(13, nRow).Value) & ", " & Val(.Item(14, nRow).Value) & ", 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                                           Val(.Item(12, nRow).Value) & ", " & Val(.Item(13, nRow).Value) & ", " & Val(.Item(14, nRow).Value) & ", 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString), .Item(0, nRow).Value, .Item(1, nRow).Value, .Item(2, nRow).Value, .Item(3, nRow).Value, .Item(4, nRow).Value, .Item(15, nRow).Value, .Item(5, nRow).Value, .Item(6, nRow).Value)
                     End If
                     DS.Tables("Stock_A").Clear()
                     NumP += 1
@@ -94,7 +94,7 @@ Partial Public Class FrmSNA5
 
         Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 4, " &
                                "[Date] = '" & Format(SDate.Value, S_Date) & "', " &
-                               "[NumInv] = '" & NumInv.Text & "', " &
+                               "[NumInv] = @P0, " &
                                "[NoInv] = '" & NoInv & "', " &
                                "[NoInvE] = '" & To_English(NoInv) & "', " &
                                "[Total] = " & Val(Total.Text) & ", " &
@@ -102,28 +102,28 @@ Partial Public Class FrmSNA5
                                "[SolH] = " & Val(SolH.Text) & ", " &
                                "[MVAT] = " & MVAT & ", " &
                                "[Discount] = " & Val(Discount.Text) & ", " &
-                               "[Money] = '" & SMoney.Text & "', " &
-                               "[RMoney] = '" & RMoney.Text & "', " &
+                               "[Money] = @P1, " &
+                               "[RMoney] = @P2, " &
                                "[SolM] = " & Val(SolM.Text) & ", " &
                                "[NumCode] = " & NumCode & ", " &
-                               "[Code] = '" & SCode.Text & "', " &
-                               "[Name] = '" & SName.Text & "', " &
+                               "[Code] = @P3, " &
+                               "[Name] = @P4, " &
                                "[NCustomer] = " & NCustomer & ", " &
-                               "[CCode] = '" & CCode.Text & "', " &
-                               "[Customer] = '" & Customer.Text & "', " &
-                               "[TSale] = '" & TSale.Text & "', " &
-                               "[TSaleE] = '" & To_English(TSale.Text) & "', " &
-                               "[Pay] = '" & Pay.Text & "', " &
-                               "[TPay] = '" & TPay.Text & "', " &
-                               "[TPayE] = '" & To_English(TPay.Text) & "', " &
+                               "[CCode] = @P5, " &
+                               "[Customer] = @P6, " &
+                               "[TSale] = @P7, " &
+                               "[TSaleE] = @P8, " &
+                               "[Pay] = @P9, " &
+                               "[TPay] = @P10, " &
+                               "[TPayE] = @P11, " &
                                "[PayTime] = " & Val(PayTime.Text) & ", " &
-                               "[Note] = '" & Note.Text & "', " &
-                               "[SalesMan] = '" & SalesMan.Text & "', " &
+                               "[Note] = @P12, " &
+                               "[SalesMan] = @P13, " &
                                "[Audit] = " & Change_To_String(Audit.Checked) & ", " &
                                "[SP] = " & Change_To_String(SP.Checked) & ", " &
-                               "[UserName] = '" & Users_UserName & "', " &
+                               "[UserName] = @P14, " &
                                "[LastDate] = '" & Format(Now.Date, S_Date) & "'",
-                               " Where [Number] = " & NumRec)
+                               " Where [Number] = " & NumRec, NumInv.Text, SMoney.Text, RMoney.Text, SCode.Text, SName.Text, CCode.Text, Customer.Text, TSale.Text, To_English(TSale.Text), Pay.Text, TPay.Text, To_English(TPay.Text), Note.Text, SalesMan.Text, Users_UserName)
         Garsarex()
         Cursor = Cursors.Default
         Text = NoInv & " / " & Users_UserName & " - " & NumB

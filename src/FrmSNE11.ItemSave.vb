@@ -43,19 +43,19 @@ Partial Public Class FrmSNE11
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "'", "Stock_A", DS)
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                        Read_To_DataSet_P("SELECT * FROM [Stock_V] Where [Name] = @P0", "Stock_V", DS, "" & .Item(0, I).Value)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             T_CodeA = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                            Data_UpDate("Stock_V", "[Code] = '" & T_CodeA & "', [Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                            Data_UpDate("Stock_V", "[Code] = '" & T_CodeA & "', [Name] = @P0", " Where [Number] = " & T_NumRec, .Item(0, I).Value)
                         End If
 
                         DS.Tables("Stock_V").Clear()
-                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                        Read_To_DataSet_P("SELECT * FROM [Stock_W] Where [Name] = @P0", "Stock_W", DS, "" & .Item(1, I).Value)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             T_CodeA = Read_SCode_Stock("Stock_W")
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                            Data_UpDate("Stock_W", "[Code] = '" & T_CodeA & "', [Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                            Data_UpDate("Stock_W", "[Code] = '" & T_CodeA & "', [Name] = @P0", " Where [Number] = " & T_NumRec, .Item(1, I).Value)
                         Else
                             T_CodeA = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                             T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
@@ -65,24 +65,24 @@ Partial Public Class FrmSNE11
 
                         tNumInv = Add_Rec_Empty(1, "Stock_A")
                         If Users_Check(11) Then
-                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & _
-                                    "[NameA] = '" & .Item(3, I).Value & "', " & _
-                                    "[SGroup] = '" & .Item(1, I).Value & "', " & _
-                                    "[Mensure] = '" & .Item(6, I).Value & "', " & _
-                                    "[Color] = '" & .Item(7, I).Value & "', " & _
+                            Data_UpDate("Stock_A", "[Code] = @P0, " & _
+                                    "[NameA] = @P1, " & _
+                                    "[SGroup] = @P2, " & _
+                                    "[Mensure] = @P3, " & _
+                                    "[Color] = @P4, " & _
                                     "[Money] = '" & SMoney.Text & "', " & _
                                     "[RMoney] = '" & RMoney.Text & "', " & _
-                                    "[Type1] = '" & .Item(9, I).Value & "', " & _
-                                    "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                                    "[Type1] = @P5, " & _
+                                    "[Serial1] = @P6", " Where [Number] = " & tNumInv, .Item(2, I).Value, .Item(3, I).Value, .Item(1, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, .Item(4, I).Value)
                         Else
-                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & _
-                                    "[NameA] = '" & .Item(3, I).Value & "', " & _
-                                    "[SGroup] = '" & .Item(1, I).Value & "', " & _
-                                    "[Mensure] = '" & .Item(5, I).Value & "', " & _
-                                    "[Color] = '" & .Item(6, I).Value & "', " & _
+                            Data_UpDate("Stock_A", "[Code] = @P0, " & _
+                                    "[NameA] = @P1, " & _
+                                    "[SGroup] = @P2, " & _
+                                    "[Mensure] = @P3, " & _
+                                    "[Color] = @P4, " & _
                                     "[Money] = '" & SMoney.Text & "', " & _
                                     "[RMoney] = '" & RMoney.Text & "', " & _
-                                    "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                                    "[Serial1] = @P5", " Where [Number] = " & tNumInv, .Item(2, I).Value, .Item(3, I).Value, .Item(1, I).Value, .Item(5, I).Value, .Item(6, I).Value, .Item(4, I).Value)
                         End If
 
 
@@ -117,9 +117,9 @@ Partial Public Class FrmSNE11
                         End If
 
                         If Users_Check(11) Then
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, I).Value), "'", "''") & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & T_DateInv & "', '" & T_DateEndInv & "', '" & .Item(9, I).Value & "', 'X', 0, 0, " & Val(.Item(8, I).Value) & ", " & T_Qty & ", " & Math.Round(Val(.Item(8, I).Value) * T_Qty, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, @P4, @P5, @P6, @P7" & ", @P8, '" & T_DateInv & "', '" & T_DateEndInv & "', @P9, 'X', 0, 0, " & Val(.Item(8, I).Value) & ", " & T_Qty & ", " & Math.Round(Val(.Item(8, I).Value) * T_Qty, Users_Digits) & ", 0, 0, " & Change_To_String(True), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(5, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value)
                         Else
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, I).Value), "'", "''") & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & T_DateInv & "', '" & T_DateEndInv & "', '" & Val(.Item(8, I).Value) & "', 'X', 0, 0, " & Val(.Item(9, I).Value) & ", " & T_Qty & ", " & Math.Round(Val(.Item(9, I).Value) * T_Qty, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, '" & Val(.Item(7, I).Value) & "'," & " @P4, @P5, @P6, @P7, '" & T_DateInv & "', '" & T_DateEndInv & "', '" & Val(.Item(8, I).Value) & "', 'X', 0, 0, " & Val(.Item(9, I).Value) & ", " & T_Qty & ", " & Math.Round(Val(.Item(9, I).Value) * T_Qty, Users_Digits) & ", 0, 0, " & Change_To_String(True), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(5, I).Value, .Item(6, I).Value)
                         End If
 
                         If Users_Check(11) Then
@@ -132,16 +132,16 @@ Partial Public Class FrmSNE11
                     If Users_Check(11) Then
                         Add_Items_Balance(NoInv, SMoney.Text, SolM.Text, T_cGroup, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, Val(.Item(8, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), T_Qty, NumRec, SDate.Value, Pay.Text)
                         T_SolRet = Math.Round(T_SolRet + T_Qty, Users_Digits)
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, I).Value), "'", "''") & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & T_DateInv & "', '" & T_DateEndInv & "', '" & .Item(9, I).Value & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & T_Qty & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, @P4, @P5, @P6, @P7" & ", @P8, '" & T_DateInv & "', '" & T_DateEndInv & "', @P9, '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & T_Qty & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(5, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value)
                         If Val(.Item(12, I).Value) <> 0 Then
-                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
+                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", @P0, '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", @P1", SCode.Text, .Item(9, I).Value)
                         End If
                     Else
                         Add_Items_Balance11(NoInv, SMoney.Text, SolM.Text, T_cGroup, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(5, I).Value, .Item(6, I).Value, Val(.Item(7, I).Value), Val(.Item(8, I).Value), Val(.Item(9, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), T_Qty, NumRec, SDate.Value, Pay.Text)
                         T_SolRet = Math.Round(T_SolRet + T_Qty, Users_Digits)
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Replace(CStr(.Item(3, I).Value), "'", "''") & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & T_DateInv & "', '" & T_DateEndInv & "', '" & Val(.Item(8, I).Value) & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & T_Qty & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", @P2, @P3, '" & Val(.Item(7, I).Value) & "'," & " @P4, @P5, @P6, @P7, '" & T_DateInv & "', '" & T_DateEndInv & "', '" & Val(.Item(8, I).Value) & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & T_Qty & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(5, I).Value, .Item(6, I).Value)
                         If Val(.Item(12, I).Value) <> 0 Then
-                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0).Item("Type1").ToString & "'")
+                            Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", @P0, '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", @P1", SCode.Text, DS.Tables("Stock_A").Rows(0).Item("Type1").ToString)
                         End If
                     End If
 
@@ -161,7 +161,7 @@ Partial Public Class FrmSNE11
 
 
                     'اضافة حسابات
-                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, I1).Value & "'", "ACC_A", DS)
+                    Read_To_DataSet_P("SELECT * FROM [ACC_A] Where [Code] = @P0", "ACC_A", DS, "" & .Item(2, I1).Value)
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
                         .Item(11, I1).Value = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
                     Else
@@ -182,11 +182,11 @@ Partial Public Class FrmSNE11
 
                     End If
                     If T_RMoney = "" Then
-                        Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & T_SMoney & "'", "ACC_Y", DS)
+                        Read_To_DataSet_P("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, T_SMoney)
                         T_RMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
-                    Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & J & ", '" & T_SMoney & "', '" & T_RMoney & "', " & T_Qty & ", " & Val(.Item(11, I1).Value) & ", '" & .Item(2, I1).Value & "', '" & .Item(3, I1).Value & "', " & Val(.Item(0, I1).Value) & ", " & Val(.Item(1, I1).Value) & ", '" & .Item(4, I1).Value & "', " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, I1).Value) & ", '" & .Item(5, I1).Value & "', " & Val(.Item(9, I1).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
+                    Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & J & ", @P0, @P1, " & T_Qty & ", " & Val(.Item(11, I1).Value) & ", @P2, @P3, " & Val(.Item(0, I1).Value) & ", " & Val(.Item(1, I1).Value) & ", @P4, " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, I1).Value) & ", @P5, " & Val(.Item(9, I1).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", T_SMoney, T_RMoney, .Item(2, I1).Value, .Item(3, I1).Value, .Item(4, I1).Value, .Item(5, I1).Value)
                     If Send Then
                         If Val(.Item(0, I1).Value) <> 0 Then
                             If Make_HR(Val(.Item(0, I1).Value), T_Qty, T_SMoney, True, .Item(2, I1).Value, NumQ, SDate.Value) < 0 Then
@@ -215,14 +215,14 @@ Partial Public Class FrmSNE11
         End If
 
 
-        Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", [Code] = " & 5 & ", [Date] = '" & Format(SDate.Value, S_Date) & "', " & "[NumRec] = '" & NumInv.Text & "', " & "[NumInv] = " & NumRec & ", " & "[NoInvE] = '" & NoInv & "', " & "[NoInv] = '" & To_Arabic(NoInv) & "', " & "[Maden] = " & Maden & ", " & "[Daen] = " & Daen & ", " & "[Betwen] = " & Betwen & ", " & "[Money] = '" & SMoney.Text & "', " & "[RMoney] = '" & RMoney.Text & "', " & "[SolM] = " & Val(SolM.Text) & ", " & "[Note] = '" & Note.Text.Replace("'", "''") & "', " & "[Audit] = " & Change_To_String(False) & ", " & "[SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & T_SSend & "', " & "[SSendE] = '" & To_English(T_SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ)
+        Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", [Code] = " & 5 & ", [Date] = '" & Format(SDate.Value, S_Date) & "', " & "[NumRec] = @P0, " & "[NumInv] = " & NumRec & ", " & "[NoInvE] = '" & NoInv & "', " & "[NoInv] = '" & To_Arabic(NoInv) & "', " & "[Maden] = " & Maden & ", " & "[Daen] = " & Daen & ", " & "[Betwen] = " & Betwen & ", " & "[Money] = '" & SMoney.Text & "', " & "[RMoney] = '" & RMoney.Text & "', " & "[SolM] = " & Val(SolM.Text) & ", " & "[Note] = @P1, " & "[Audit] = " & Change_To_String(False) & ", " & "[SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & T_SSend & "', " & "[SSendE] = '" & To_English(T_SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ, NumInv.Text, Note.Text)
         '*********************************************************************************************
 
 
-        Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 0, [Date] = '" & Format(SDate.Value, S_Date) & "', " & "[NumInv] = '" & NumInv.Text & "', " & "[NumOrder] = '" & NumOrder.Text & "', " & "[NumRec] = " & NumQ & ", " & "[CPay] = 0, " & "[NoInvE] = '" & NoInv & "', " & "[NoInv] = '" & To_Arabic(NoInv) & "', " & "[Total] = " & Val(Total.Text) & ", " & "[SolNet] = " & Val(SolNet.Text) & ", " & "[SolH] = " & Val(SolH.Text) & ", " & "[SolOther] = " & Val(SolOther.Text) & ", " & "[SolD] = " & Val(SolD.Text) & ", " & "[SolPay] = " & Val(SolPay.Text) & ", " & "[SolRet] = " & T_SolRet & ", " & "[MVAT] = " & MVAT & ", " & "[Discount] = " & Val(Discount.Text) & ", " & "[Money] = '" & SMoney.Text & "', " & "[RMoney] = '" & RMoney.Text & "', " & "[SolM] = " & Val(SolM.Text) & ", " & "[NumCode] = " & NumCode & ", " & "[Code] = '" & SCode.Text & "', " & "[Name] = '" & SName.Text & "', " & "[NCustomer] = " & NCustomer & ", " & "[CCode] = '" & CCode.Text & "', " & "[Customer] = '" & Customer.Text.Replace("'", "''") & "', " & "[TSaleE] = '" & TSale.Text & "', " & "[TSale] = '" & To_Arabic(TSale.Text) & "', " & "[Pay] = '" & Pay.Text & "', " & "[TPayE] = '" & TPay.Text & "', " & "[TPay] = '" & To_Arabic(TPay.Text) & "', " & "[PayTime] = " & Val(PayTime.Text) & ", " & "[Note] = '" & Note.Text.Replace("'", "''") & "', " & "[SalesMan] = '" & SalesMan.Text & "', " & "[Audit] = " & Change_To_String(Audit.Checked) & ", " & "[SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & T_SSend & "', " & T_SMoney & "[SSendE] = '" & To_English(T_SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+        Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 0, [Date] = '" & Format(SDate.Value, S_Date) & "', " & "[NumInv] = @P0, " & "[NumOrder] = @P1, " & "[NumRec] = " & NumQ & ", " & "[CPay] = 0, " & "[NoInvE] = '" & NoInv & "', " & "[NoInv] = '" & To_Arabic(NoInv) & "', " & "[Total] = " & Val(Total.Text) & ", " & "[SolNet] = " & Val(SolNet.Text) & ", " & "[SolH] = " & Val(SolH.Text) & ", " & "[SolOther] = " & Val(SolOther.Text) & ", " & "[SolD] = " & Val(SolD.Text) & ", " & "[SolPay] = " & Val(SolPay.Text) & ", " & "[SolRet] = " & T_SolRet & ", " & "[MVAT] = " & MVAT & ", " & "[Discount] = " & Val(Discount.Text) & ", " & "[Money] = '" & SMoney.Text & "', " & "[RMoney] = '" & RMoney.Text & "', " & "[SolM] = " & Val(SolM.Text) & ", " & "[NumCode] = " & NumCode & ", " & "[Code] = @P2, " & "[Name] = @P3, " & "[NCustomer] = " & NCustomer & ", " & "[CCode] = @P4, " & "[Customer] = @P5, " & "[TSaleE] = '" & TSale.Text & "', " & "[TSale] = '" & To_Arabic(TSale.Text) & "', " & "[Pay] = '" & Pay.Text & "', " & "[TPayE] = '" & TPay.Text & "', " & "[TPay] = '" & To_Arabic(TPay.Text) & "', " & "[PayTime] = " & Val(PayTime.Text) & ", " & "[Note] = @P6, " & "[SalesMan] = @P7, " & "[Audit] = " & Change_To_String(Audit.Checked) & ", " & "[SP] = " & Change_To_String(SP.Checked) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & T_SSend & "', " & T_SMoney & "[SSendE] = '" & To_English(T_SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec, NumInv.Text, NumOrder.Text, SCode.Text, SName.Text, CCode.Text, Customer.Text, Note.Text, SalesMan.Text)
 
 
-        Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", " & "[Code] = '" & SCode.Text & "', " & "[Name] = '" & SName.Text & "', " & "[SNumDoc] = '" & NumInv.Text & "'", " Where [NumDoc] = " & NumRec)
+        Data_UpDate("ACC_E", "[NumCode] = " & NumCode & ", " & "[Code] = @P0, " & "[Name] = @P1, " & "[SNumDoc] = @P2", " Where [NumDoc] = " & NumRec, SCode.Text, SName.Text, NumInv.Text)
 
         '******************************************************************************************
         Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)

@@ -34,19 +34,19 @@ Partial Public Class FrmSNE12
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
                         ''''' ------ SGoup
-                        Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                        Call Read_To_DataSet_P("SELECT * FROM [Stock_V] Where [Name] = @P0", "Stock_V", DS, "" & .Item(0, I).Value)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             SR = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                            Data_UpDate("Stock_V", "[Code] = '" & SR & "', [Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                            Data_UpDate("Stock_V", "[Code] = '" & SR & "', [Name] = @P0", " Where [Number] = " & T_NumRec, .Item(0, I).Value)
                         End If
                         DS.Tables("Stock_V").Clear()
                         ''''' ------ No Gather
-                        Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                        Call Read_To_DataSet_P("SELECT * FROM [Stock_W] Where [Name] = @P0", "Stock_W", DS, "" & .Item(1, I).Value)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             SR = Read_SCode_Stock("Stock_W")
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                            Data_UpDate("Stock_W", "[Code] = '" & SR & "', [Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                            Data_UpDate("Stock_W", "[Code] = '" & SR & "', [Name] = @P0", " Where [Number] = " & T_NumRec, .Item(1, I).Value)
                         Else
                             SR = DS.Tables("Stock_W").Rows(0)("Code").ToString()
                             T_NumRec = DS.Tables("Stock_W").Rows(0)("Number").ToString()
@@ -55,24 +55,24 @@ Partial Public Class FrmSNE12
                         ''''' ------ Stock_A
                         tNumInv = Add_Rec_Empty(1, "Stock_A")
                         If Users_Check(11) Then
-                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value _
-                                        & "', " & "[NameA] = '" & .Item(3, I).Value _
-                                        & "', " & "[SGroup] = '" & .Item(1, I).Value _
-                                        & "', " & "[Mensure] = '" & .Item(6, I).Value _
-                                        & "', " & "[Color] = '" & .Item(7, I).Value _
-                                        & "', " & "[Money] = '" & SMoney.Text _
+                            Data_UpDate("Stock_A", "[Code] = @P0" _
+                                        & ", " & "[NameA] = @P1" _
+                                        & ", " & "[SGroup] = @P2" _
+                                        & ", " & "[Mensure] = @P3" _
+                                        & ", " & "[Color] = @P4" _
+                                        & ", " & "[Money] = '" & SMoney.Text _
                                         & "', " & "[RMoney] = '" & RMoney.Text _
-                                        & "', " & "[Type1] = '" & .Item(9, I).Value _
-                                        & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                                        & "', " & "[Type1] = @P5" _
+                                        & ", " & "[Serial1] = @P6", " Where [Number] = " & tNumInv, .Item(2, I).Value, .Item(3, I).Value, .Item(1, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, .Item(4, I).Value)
                         Else
-                            Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value _
-                                        & "', " & "[NameA] = '" & .Item(3, I).Value _
-                                        & "', " & "[SGroup] = '" & .Item(1, I).Value _
-                                        & "', " & "[Mensure] = '" & .Item(5, I).Value _
-                                        & "', " & "[Color] = '" & .Item(6, I).Value _
-                                        & "', " & "[Money] = '" & SMoney.Text _
+                            Data_UpDate("Stock_A", "[Code] = @P0" _
+                                        & ", " & "[NameA] = @P1" _
+                                        & ", " & "[SGroup] = @P2" _
+                                        & ", " & "[Mensure] = @P3" _
+                                        & ", " & "[Color] = @P4" _
+                                        & ", " & "[Money] = '" & SMoney.Text _
                                         & "', " & "[RMoney] = '" & RMoney.Text _
-                                        & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                                        & "', " & "[Serial1] = @P5", " Where [Number] = " & tNumInv, .Item(2, I).Value, .Item(3, I).Value, .Item(1, I).Value, .Item(5, I).Value, .Item(6, I).Value, .Item(4, I).Value)
                         End If
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(CStr(.Item(2, I).Value), "'", "''") & "'", "Stock_A", DS)
                     End If
@@ -101,9 +101,9 @@ Partial Public Class FrmSNE12
                         Else : SExDA = 0
                         End If
                         If Users_Check(11) Then
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & SR & "', '" & DateStock & "', '" & .Item(9, I).Value & "', 'X', 0, 0, " & Val(.Item(8, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(8, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", @P2, @P3, @P4, @P5, @P6, @P7" & ", @P8, '" & SR & "', '" & DateStock & "', @P9, 'X', 0, 0, " & Val(.Item(8, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(8, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(5, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value)
                         Else
-                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', 'X', 0, 0, " & Val(.Item(9, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(9, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True))
+                            Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", @P2, @P3, '" & Val(.Item(7, I).Value) & "'," & " @P4, @P5, @P6, @P7, '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', 'X', 0, 0, " & Val(.Item(9, I).Value) & ", " & SExDA & ", " & Math.Round(Val(.Item(9, I).Value) * SExDA, Users_Digits) & ", 0, 0, " & Change_To_String(True), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(5, I).Value, .Item(6, I).Value)
                         End If
                         If Users_Check(11) Then
                             Call Add_Items_Gather(NumRec, NoInv, SMoney.Text, Val(SolM.Text), Send, DS.Tables("Stock_A").Rows(0)("Number").ToString(), .Item(0, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, Val(.Item(8, I).Value), True, SExDA, True, SDate.Value, Pay.Text)
@@ -116,13 +116,13 @@ Partial Public Class FrmSNE12
                     If Users_Check(11) Then
                         Call Add_Items_Balance(NoInv, SMoney.Text, SolM.Text, tCostM, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, Val(.Item(8, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), SExDA, NumRec, SDate.Value, Pay.Text)
                         ASolPay = Math.Round(ASolPay + SExDA, Users_Digits)
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(6, I).Value & "'" & ", '" & .Item(7, I).Value & "', '" & SR & "', '" & DateStock & "', '" & .Item(9, I).Value & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()))
-                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & SqlLiteral(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", @P2, @P3, @P4, @P5, @P6, @P7" & ", @P8, '" & SR & "', '" & DateStock & "', @P9, '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(5, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value)
+                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & ", @P0, @P1, '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", @P2", SCode.Text, .Item(2, I).Value, .Item(9, I).Value)
                     Else
                         Call Add_Items_Balance11(NoInv, SMoney.Text, SolM.Text, tCostM, Send, .Item(2, I).Value, .Item(0, I).Value, .Item(5, I).Value, .Item(6, I).Value, Val(.Item(7, I).Value), Val(.Item(8, I).Value), Val(.Item(9, I).Value), Val(.Item(12, I).Value), Val(.Item(13, I).Value), SExDA, NumRec, SDate.Value, Pay.Text)
                         ASolPay = Math.Round(ASolPay + SExDA, Users_Digits)
-                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", '" & SqlLiteral(.Item(2, I).Value) & "', '" & SqlLiteral(.Item(3, I).Value) & "', '" & Val(.Item(7, I).Value) & "'," & " '" & .Item(4, I).Value & "', '" & .Item(15, I).Value & "', '" & .Item(5, I).Value & "', '" & .Item(6, I).Value & "', '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()))
-                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & "," & " '" & SCode.Text & "', '" & SqlLiteral(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", '" & DS.Tables("Stock_A").Rows(0)("Type1").ToString() & "'")
+                        Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & NumP & ", @P0, @P1, " & DS.Tables("Stock_A").Rows(0)("Number").ToString() & ", @P2, @P3, '" & Val(.Item(7, I).Value) & "'," & " @P4, @P5, @P6, @P7, '" & SR & "', '" & DateStock & "', '" & Val(.Item(8, I).Value) & "', '', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & "," & " " & Val(.Item(9, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & Val(.Item(14, I).Value) & ", " & SExDA & ", " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString()), .Item(0, I).Value, .Item(1, I).Value, .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(15, I).Value, .Item(5, I).Value, .Item(6, I).Value)
+                        If Not Val(.Item(12, I).Value) = 0 Then Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", NumRec & "," & " @P0, @P1, '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & SMoney.Text & "', " & Val(SolM.Text) & ", @P2", SCode.Text, .Item(2, I).Value, DS.Tables("Stock_A").Rows(0)("Type1").ToString())
                     End If
                     DS.Tables("Stock_A").Clear()
                     NumP = NumP + 1
@@ -135,7 +135,7 @@ Partial Public Class FrmSNE12
         With DG2
             For I = 0 To .RowCount - 1
                 If Not .Item(2, I).Value = "" Then
-                    Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, I).Value & "'", "ACC_A", DS)
+                    Call Read_To_DataSet_P("SELECT * FROM [ACC_A] Where [Code] = @P0", "ACC_A", DS, "" & .Item(2, I).Value)
 
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
                         .Item(11, I).Value = DS.Tables("ACC_A").Rows(0)("Number").ToString()
@@ -157,7 +157,7 @@ Partial Public Class FrmSNE12
                         Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & MSale & "'", "ACC_Y", DS)
                         tR = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString()
                     End If
-                    Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & MSale & "', '" & tR & "', " & tCostM & ", " & Val(.Item(11, I).Value) & ", '" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', " & Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", '" & .Item(4, I).Value & "', " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, I).Value) & ", '" & .Item(5, I).Value & "', " & Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
+                    Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & MSale & "', '" & tR & "', " & tCostM & ", " & Val(.Item(11, I).Value) & ", @P0, @P1, " & Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", @P2, " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, I).Value) & ", @P3, " & Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(5, I).Value)
                     If Send Then
                         If Not Val(.Item(0, I).Value) = 0 Then
                             If Make_HR(Val(.Item(0, I).Value), tCostM, MSale, True, .Item(2, I).Value, NumQ, SDate.Value) < 0 Then MsgBox("The account " & .Item(2, I).Value & " - " & .Item(3, I).Value & " exceeded credit limit", MsgBoxStyle.Exclamation, STitle)
@@ -175,7 +175,7 @@ Partial Public Class FrmSNE12
         Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", " _
                     & "[Code] = 5" & ", " _
                     & "[Date] = '" & Format(SDate.Value, S_Date) & "', " _
-                    & "[NumRec] = '" & NumInv.Text & "', " _
+                    & "[NumRec] = @P0, " _
                     & "[NumInv] = " & NumRec & ", " _
                     & "[NoInvE] = '" & NoInv & "', " _
                     & "[NoInv] = '" & To_Arabic(NoInv) & "', " _
@@ -192,12 +192,12 @@ Partial Public Class FrmSNE12
                     & "[SSend] = '" & tR & "', " _
                     & "[SSendE] = '" & To_English(tR) & "', " _
                     & "[UserName] = '" & Users_UserName & "', " _
-                    & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ)
+                    & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ, NumInv.Text)
         Data_UpDate("Stock_F", "[NumB] = " & NumB & ", " _
                     & "[CodeInv] = 0, " _
                     & "[Date] = '" & Format(SDate.Value, S_Date) & "', " _
-                    & "[NumInv] = '" & NumInv.Text & "', " _
-                    & "[NumOrder] = '" & NumOrder.Text & "', " _
+                    & "[NumInv] = @P0, " _
+                    & "[NumOrder] = @P1, " _
                     & "[NumRec] = " & NumQ & ", " _
                     & "[CPay] = 0, " _
                     & "[NoInvE] = '" & NoInv & "', " _
@@ -215,10 +215,10 @@ Partial Public Class FrmSNE12
                     & "[RMoney] = '" & RMoney.Text & "', " _
                     & "[SolM] = " & Val(SolM.Text) & ", " _
                     & "[NumCode] = " & NumCode & ", " _
-                    & "[Code] = '" & SCode.Text & "', " _
-                    & "[Name] = '" & SName.Text & "', " _
+                    & "[Code] = @P2, " _
+                    & "[Name] = @P3, " _
                     & "[NCustomer] = " & NCustomer & ", " _
-                    & "[CCode] = '" & CCode.Text & "', " _
+                    & "[CCode] = @P4, " _
                     & "[Customer] = '" & Customer.Text.Replace("'", "''") & "', " _
                     & "[TSaleE] = '" & TSale.Text & "', " _
                     & "[TSale] = '" & To_Arabic(TSale.Text) & "', " _
@@ -227,19 +227,18 @@ Partial Public Class FrmSNE12
                     & "[TPay] = '" & To_Arabic(TPay.Text) & "', " _
                     & "[PayTime] = " & Val(PayTime.Text) & ", " _
                     & "[Note] = '" & Note.Text.Replace("'", "''") & "', " _
-                    & "[SalesMan] = '" & SalesMan.Text & "', " _
+                    & "[SalesMan] = @P5, " _
                     & "[Audit] = " & Change_To_String(Audit.Checked) & ", " _
                     & "[SP] = " & Change_To_String(SP.Checked) & ", " _
                     & "[Send] = " & Change_To_String(Send) & ", " _
                     & "[SSend] = '" & tR & "', " & MSale & "" _
                     & "[SSendE] = '" & To_English(tR) & "', " _
                     & "[UserName] = '" & Users_UserName & "', " _
-                    & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                    & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec, NumInv.Text, NumOrder.Text, SCode.Text, SName.Text, CCode.Text, SalesMan.Text)
         Data_UpDate("ACC_E", "[NumCode] = " & NumCode _
-                    & ", " & "[Code] = '" & SCode.Text _
-                    & "', " & "[Name] = '" & SName.Text _
-                    & "', " & "[SNumDoc] = '" & NumInv.Text _
-                    & "'", " Where [NumDoc] = " & NumRec)
+                    & ", " & "[Code] = @P0" _
+                    & ", " & "[Name] = @P1" _
+                    & ", " & "[SNumDoc] = @P2", " Where [NumDoc] = " & NumRec, SCode.Text, SName.Text, NumInv.Text)
         Call Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)
         For NowI = 0 To DS.Tables("ACC_E").Rows.Count - 1
             Data_UpDate("ACC_D", "[Audit] = " & Change_To_String(False), " Where [Number] = " & DS.Tables("ACC_E").Rows(NowI)("Number").ToString())

@@ -37,24 +37,24 @@ Partial Public Class FrmSNE14
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
 
                         DS.Tables("Stock_A").Clear()
-                        Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                        Call Read_To_DataSet_P("SELECT * FROM [Stock_V] Where [Name] = @P0", "Stock_V", DS, "" & .Item(0, I).Value)
 
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
 
                             SE1 = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                            Call Data_UpDate("Stock_V", "[Code] = '" & SE1 & "', " & "[Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                            Call Data_UpDate("Stock_V", "[Code] = '" & SE1 & "', " & "[Name] = @P0", " Where [Number] = " & T_NumRec, .Item(0, I).Value)
 
                         End If
 
                         DS.Tables("Stock_V").Clear()
-                        Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                        Call Read_To_DataSet_P("SELECT * FROM [Stock_W] Where [Name] = @P0", "Stock_W", DS, "" & .Item(1, I).Value)
 
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
 
                             SE1 = Read_SCode_Stock("Stock_W")
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                            Call Data_UpDate("Stock_W", "[Code] = '" & SE1 & "', " & "[Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                            Call Data_UpDate("Stock_W", "[Code] = '" & SE1 & "', " & "[Name] = @P0", " Where [Number] = " & T_NumRec, .Item(1, I).Value)
 
                         Else
                             SE1 = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
@@ -67,30 +67,30 @@ Partial Public Class FrmSNE14
                         If Users_Check(11) = True Then
 
                             Call Data_UpDate("Stock_A",
-                                "[Code] = '" & .Item(2, I).Value & "', " &
-                                "[NameA] = '" & .Item(3, I).Value & "', " &
-                                "[SGroup] = '" & .Item(1, I).Value & "', " &
-                                "[Mensure] = '" & .Item(6, I).Value & "', " &
-                                "[Color] = '" & .Item(7, I).Value & "', " &
+                                "[Code] = @P0, " &
+                                "[NameA] = @P1, " &
+                                "[SGroup] = @P2, " &
+                                "[Mensure] = @P3, " &
+                                "[Color] = @P4, " &
                                 "[Money] = '" & SMoney.Text & "', " &
                                 "[RMoney] = '" & RMoney.Text & "', " &
-                                "[Type1] = '" & .Item(9, I).Value & "', " &
-                                "[Serial1] = '" & .Item(4, I).Value & "'",
-                                " Where [Number] = " & tNumInv
+                                "[Type1] = @P5, " &
+                                "[Serial1] = @P6",
+                                " Where [Number] = " & tNumInv, .Item(2, I).Value, .Item(3, I).Value, .Item(1, I).Value, .Item(6, I).Value, .Item(7, I).Value, .Item(9, I).Value, .Item(4, I).Value
                             )
 
                         Else
 
                             Call Data_UpDate("Stock_A",
-                                "[Code] = '" & .Item(2, I).Value & "', " &
-                                "[NameA] = '" & .Item(3, I).Value & "', " &
-                                "[SGroup] = '" & .Item(1, I).Value & "', " &
-                                "[Mensure] = '" & .Item(5, I).Value & "', " &
-                                "[Color] = '" & .Item(6, I).Value & "', " &
+                                "[Code] = @P0, " &
+                                "[NameA] = @P1, " &
+                                "[SGroup] = @P2, " &
+                                "[Mensure] = @P3, " &
+                                "[Color] = @P4, " &
                                 "[Money] = '" & SMoney.Text & "', " &
                                 "[RMoney] = '" & RMoney.Text & "', " &
-                                "[Serial1] = '" & .Item(4, I).Value & "'",
-                                " Where [Number] = " & tNumInv
+                                "[Serial1] = @P5",
+                                " Where [Number] = " & tNumInv, .Item(2, I).Value, .Item(3, I).Value, .Item(1, I).Value, .Item(5, I).Value, .Item(6, I).Value, .Item(4, I).Value
                             )
 
                         End If
@@ -170,7 +170,7 @@ Partial Public Class FrmSNE14
 
                     If .Item(4, I).Value <> "" And .Item(4, I).Value <> DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString And .Item(4, I).Value <> DS.Tables("Stock_A").Rows(0).Item("Serial2").ToString Then
 
-                        Call Read_To_DataSet("SELECT * FROM [Stock_C] Where [Color] = '" & .Item(4, I).Value & "' And [Code] = '" & .Item(2, I).Value & "'", "Stock_C", DS)
+                        Call Read_To_DataSet_P("SELECT * FROM [Stock_C] Where [Color] = @P0 And [Code] = @P1", "Stock_C", DS, "" & .Item(4, I).Value, "" & .Item(2, I).Value)
 
                         If DS.Tables("Stock_C").Rows.Count = 0 Then
 
@@ -178,13 +178,13 @@ Partial Public Class FrmSNE14
 
                                 Call Data_Insert("Stock_C",
                                 "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]",
-                                DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " & "0, " & "'" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', " & "'" & "" & "', '" & .Item(4, I).Value & "', " & "'1', 0, '', 0, 0")
+                                DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " & "0, " & "@P0, @P1, " & "'" & "" & "', @P2, " & "'1', 0, '', 0, 0", .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value)
 
                             Else
 
                                 Call Data_Insert("Stock_C",
                                 "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]",
-                                DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " & "0, " & "'" & .Item(2, I).Value & "', '" & .Item(3, I).Value & "', " & "'" & "" & "', '" & .Item(4, I).Value & "', " & "'0', 0, " & "'', 0, 0")
+                                DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", " & "0, " & "@P0, @P1, " & "'" & "" & "', @P2, " & "'0', 0, " & "'', 0, 0", .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value)
 
                             End If
 
@@ -213,7 +213,7 @@ Partial Public Class FrmSNE14
 
                 If .Item(2, X).Value <> "" Then
 
-                    Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, X).Value & "'", "ACC_A", DS)
+                    Call Read_To_DataSet_P("SELECT * FROM [ACC_A] Where [Code] = @P0", "ACC_A", DS, "" & .Item(2, X).Value)
 
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
 
@@ -250,7 +250,7 @@ Partial Public Class FrmSNE14
                     Call Data_Insert("ACC_E",
                     "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]",
                     CStr(NumQ) & ", " & CStr(J) & ", '" & SS1 & "', '" & SR1 & "', " & CStr(DB) & ", " &
-                    CStr(Val(.Item(11, X).Value)) & ", '" & .Item(2, X).Value & "', '" & .Item(3, X).Value & "', " & Val(.Item(0, X).Value) & ", " & Val(.Item(1, X).Value) & ", '" & .Item(4, X).Value & "', " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, X).Value) & ", '" & .Item(5, X).Value & "', " & Val(.Item(9, X).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
+                    CStr(Val(.Item(11, X).Value)) & ", @P0, @P1, " & Val(.Item(0, X).Value) & ", " & Val(.Item(1, X).Value) & ", @P2, " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, X).Value) & ", @P3, " & Val(.Item(9, X).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", .Item(2, X).Value, .Item(3, X).Value, .Item(4, X).Value, .Item(5, X).Value)
 
                     If Send = True Then
 
@@ -290,7 +290,7 @@ Partial Public Class FrmSNE14
         "[NumB] = " & ACC_D_NumB & ", " &
         "[Code] = 7, " &
         "[Date] = '" & Format(SDate.Value, S_Date) & "', " &
-        "[NumRec] = '" & NumInv.Text & "', " &
+        "[NumRec] = @P0, " &
         "[NumInv] = " & NumRec & ", " &
         "[NoInvE] = '" & NoInv & "', " &
         "[NoInv] = '" & To_Arabic(NoInv) & "', " &
@@ -308,14 +308,14 @@ Partial Public Class FrmSNE14
         "[SSendE] = '" & To_English(SR1) & "', " &
         "[UserName] = '" & Users_UserName & "', " &
         "[LastDate] = '" & Format(Now.Date, S_Date) & "'",
-         " Where [Number] = " & NumQ)
+         " Where [Number] = " & NumQ, NumInv.Text)
 
         Call Data_UpDate("Stock_F",
         "[NumB] = " & NumB & ", " &
         "[CodeInv] = 2, " &
         "[Date] = '" & Format(SDate.Value, S_Date) & "', " &
-        "[NumInv] = '" & NumInv.Text & "', " &
-        "[NumOrder] = '" & NumOrder.Text & "', " &
+        "[NumInv] = @P0, " &
+        "[NumOrder] = @P1, " &
         "[NumRec] = " & NumQ & ", " &
         "[CPay] = 0, " &
         "[NoInvE] = '" & NoInv & "', " &
@@ -333,9 +333,9 @@ Partial Public Class FrmSNE14
         "[RMoney] = '" & RMoney.Text & "', " &
         "[SolM] = " & Val(SolM.Text) & ", " &
         "[NumCode] = " & NumCode & ", " &
-        "[Code] = '" & SCode.Text & "', " &
-        "[Name] = '" & SName.Text & "', " &
-        "[Customer] = '" & Customer.Text & "', " &
+        "[Code] = @P2, " &
+        "[Name] = @P3, " &
+        "[Customer] = @P4, " &
         "[TSaleE] = '" & TSale.Text & "', " &
         "[TSale] = '" & To_Arabic(TSale.Text) & "', " &
         "[Pay] = '" & Pay.Text & "', " &
@@ -343,18 +343,18 @@ Partial Public Class FrmSNE14
         "[TPay] = '" & To_Arabic(TPay.Text) & "', " &
         "[PayTime] = " & Val(PayTime.Text) & ", " &
         "[Note] = '" & Replace(Note.Text, "'", "''") & "', " &
-        "[SalesMan] = '" & SalesMan.Text & "', " &
+        "[SalesMan] = @P5, " &
         "[Audit] = " & Change_To_String(Audit.Checked) & ", " &
         "[SP] = " & Change_To_String(SP.Checked) & ", " &
         "[Send] = " & Change_To_String(Send) & ", " &
         "[SSend] = '" & SR1 & "', " & SS1 & "[SSendE] = '" & To_English(SR1) & "', " &
         "[UserName] = '" & Users_UserName & "', " &
         "[LastDate] = '" & Format(Now.Date, S_Date) & "'",
-         " Where [Number] = " & NumRec)
+         " Where [Number] = " & NumRec, NumInv.Text, NumOrder.Text, SCode.Text, SName.Text, Customer.Text, SalesMan.Text)
 
         Call Data_UpDate("ACC_E",
-        "[NumCode] = " & NumCode & ", " & "[Code] = '" & SCode.Text & "', " & "[Name] = '" & SName.Text & "', " & "[SNumDoc] = '" & NumInv.Text & "'",
-         " Where [NumDoc] = " & NumRec)
+        "[NumCode] = " & NumCode & ", " & "[Code] = @P0, " & "[Name] = @P1, " & "[SNumDoc] = @P2",
+         " Where [NumDoc] = " & NumRec, SCode.Text, SName.Text, NumInv.Text)
 
         Call Read_To_DataSet("SELECT [Number] FROM [ACC_E] Where [NumDoc] = " & NumRec & " Order By [Num]", "ACC_E", DS)
 

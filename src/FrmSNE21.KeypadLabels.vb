@@ -281,7 +281,8 @@ Partial Public Class FrmSNE21
         TF.Text1.Text = Customer.Text
         If TF.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' The customer link is cleared before the lookup. An unmatched entry then stays as
-            ' plain text in Customer with no code or number.
+            ' plain text in Customer with no code, number, discount or sale price.
+            If NCustomer <> 0 Then Discount = 0 : TSale.Text = Users_SalePriceE
             NCustomer = 0
             CCode = ""
             Customer.Text = TF.Text1.Text

@@ -76,7 +76,8 @@ Partial Public Class FrmSNE22
         frm.Text1.Text = Customer.Text
         If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' Cleared before the lookup so an empty entry or an unmatched one leaves no previous
-            ' customer's code or number behind.
+            ' customer's code, number, discount or sale price behind.
+            If NCustomer <> 0 Then Discount = 0 : TSale.Text = Users_SalePriceE
             NCustomer = 0
             CCode = ""
             Customer.Text = frm.Text1.Text

@@ -316,6 +316,36 @@ Public Class CardsAndConstantsTests
         F.Close()
     End Sub
 
+    ''' <summary>
+    ''' A product card whose name, note, component code and supplier name hold an apostrophe is
+    ''' saved with each of them, and a first unit renamed with one reaches the store lines.
+    ''' </summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub Items_Card_Apostrophe_IsSaved(ByVal Lang As Byte)
+        Dim F = Start("p3_a6_quote_" & Lang, Lang)
+        Data_Insert("Stock_W", "[Code], [Name]", "'01', 'Drinks'")
+        Data_Insert("Stock_A", "[Code], [NameA], [SGroup], [Type1]", "@P0, 'Orange', 'Drinks', 'Box'", "O'1")
+        F.MenuA6.PerformClick()
+        Dim L As Form = Last()
+        Click(L, "P05")
+        Dim C As Form = Last()
+        For Each V In {"SCode|1001", "NameA|Bob's Cola", "Note|it's cold", "SGroup|Drinks", "SMoney|Dinar", "Type1|Box", "Type2|Can"}
+            CType(M(C, V.Split("|"c)(0)), Control).Text = V.Split("|"c)(1)
+        Next
+        Dim G2 As DataGridView = M(C, "DG2"), G4 As DataGridView = M(C, "DG4")
+        G2(0, 0).Value = "O'1" : G2(5, 0).Value = "2"                                 ' a component
+        G4(0, 0).Value = "S1" : G4(1, 0).Value = "Ali's"                              ' a supplier
+        Click(C, "CmdSave")
+        Assert.Equal("Bob's Cola|it's cold", Scalar("SELECT CONCAT([NameA], '|', [Note]) FROM [Stock_A] WHERE [Code] = '1001'"))
+        Assert.Equal("O'1", Scalar("SELECT [Code] FROM [Stock_C] WHERE [NumCode] <> 0"))
+        Assert.Equal("Ali's", Scalar("SELECT [Name] FROM [Stock_C] WHERE [Mensure] = 'S1'"))
+        Data_Insert("Stock_D", "[CodeB], [Type]", "'1001', 'Box'")
+        CType(M(C, "Type1"), Control).Text = "Bo'x" : Click(C, "CmdSave") : C.Close()
+        Assert.Equal("Bo'x", Scalar("SELECT [Type] FROM [Stock_D] WHERE [CodeB] = '1001'"))
+        L.Close()
+        F.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub ItemSearch_TakesARowOrTheMarkedOnes(ByVal Lang As Byte)
         Dim F = Start("p3_al6_" & Lang, Lang)

@@ -176,22 +176,25 @@ Public Class StatementTests
     End Sub
 
     ''' <summary>
-    ''' A statement whose note and item name hold an apostrophe is saved with its note and its line:
-    ''' the Arabic delivery note, and the English sales invoice, sales return and goods-in note.
+    ''' A statement whose note, invoice number, item name and line note hold an apostrophe is saved
+    ''' with them: the Arabic delivery note, the sales invoice and sales order in both languages, and
+    ''' the English sales return and goods-in note.
     ''' </summary>
-    <Theory, InlineData(13, 0, "1101"), InlineData(11, 1, "1101"), InlineData(12, 1, "1101"), InlineData(14, 1, "2101")>
+    <Theory, InlineData(13, 0, "1101"), InlineData(11, 1, "1101"), InlineData(12, 1, "1101"), InlineData(14, 1, "2101"), InlineData(5, 0, "1101"), InlineData(5, 1, "1101"), InlineData(11, 0, "1101")>
     Public Sub Statement_Apostrophe_IsSaved(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
         Fixture("apostrophe" & Kind & "_" & Lang) : xLang = Lang
         Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
         Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
         L.Show() : List(L, 0)
         Dim F As Form = Opened()
-        Ctl(F, "SCode").Text = Account : Ctl(F, "Note").Text = "it's"
-        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Ctl(F, "SCode").Text = Account : Ctl(F, "Note").Text = "it's" : Ctl(F, "NumInv").Text = "N'1"
+        Type(F, 2, 0, "I1") : Type(F, 7, 0, "2") : Type(F, 15, 0, "it's")
         Click(F, "CmdSave")
         F.Close() : L.Close()
         Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_F]")))
+        Assert.Equal("N'1", CStr(Scalar("SELECT [NumInv] FROM [Stock_F]")))
         Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
+        Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_G]")))
     End Sub
 
     <Theory, InlineData(0), InlineData(1)>
@@ -317,6 +320,24 @@ Public Class StatementTests
         L.Close()
     End Sub
 
+    ''' <summary>A cash sale of the point of sale whose item name and note hold an apostrophe is saved with its note and its line, in either layout of option 11.</summary>
+    <Theory, InlineData(0, False), InlineData(1, False), InlineData(0, True), InlineData(1, True)>
+    Public Sub PointOfSale_Apostrophe_IsSaved(ByVal Lang As Byte, ByVal Check11 As Boolean)
+        Fixture("p4_i2q_" & Lang & Check11) : xLang = Lang
+        Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
+        Data_UpDate("Constants", "[Check11] = " & Check11, " Where [Number] = " & Users_Number)
+        Data_UpDate("Emp_Users", "[U88] = False, [U100] = False", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As Form = If(Lang = 0, New FrmSAA2, CType(New FrmSAE2, Form))
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "BBarCode").Text = "I1" : Ctl(F, "Note").Text = "it's"
+        Click(F, "CmdCash", "Yes", If(Lang = 0, "طباعة", "Print"))
+        F.Close() : L.Close()
+        Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_F]")))
+        Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
+    End Sub
+
     ''' <summary>Three cash sales of one day collected into one: the voucher takes each sale's amount once.</summary>
     <Theory, InlineData(0), InlineData(1)>
     Public Sub PointOfSale_CollectedIntoOneInvoice(ByVal Lang As Byte)
@@ -423,6 +444,46 @@ Public Class StatementTests
         Ctl(F, "BBarCode").Text = "2112345012505"
         Assert.Equal(12.5, Val(Ctl(F, "SolNet").Text))
         Assert.Equal("", CType(Member(F, "DG1"), DataGridView)(2, 1).Value & "")
+        F.Close()
+    End Sub
+
+    ''' <summary>The English touch point of sale saves an item whose name holds an apostrophe, with a note that holds one.</summary>
+    <Fact>
+    Public Sub PointOfSale_TouchApostrophe_IsSaved()
+        Fixture("p4_touchquote") : xLang = 1
+        Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
+        T_NumRec = 0 : New_Edit(18) = True
+        Dim F As New FrmSNE22
+        F.Show()
+        F.BBarCode.Text = "I1" : F.Note.Text = "it's"
+        Click(F, "CmdCash", "Yes", "Print")
+        F.Close()
+        Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_F]")))
+        Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
+    End Sub
+
+    ''' <summary>
+    ''' On the points of sale, a customer typed on the keyboard (Label8) whose text then matches
+    ''' no account takes neither the earlier customer's discount nor its sale price.
+    ''' </summary>
+    <Theory, InlineData(0, 22), InlineData(1, 22), InlineData(0, 21), InlineData(1, 21)>
+    Public Sub PointOfSale_UnmatchedCustomer_DropsTheEarlierDiscount(ByVal Lang As Byte, ByVal Kind As Integer)
+        Fixture("p4_custdisc" & Lang & "_" & Kind) : xLang = Lang
+        Dim Sale As String = If(Lang = 0, "جملة", "Wholesale Price")
+        Data_Execute("UPDATE [ACC_A] SET [Discount] = 10, [TSale] = @P0 WHERE [Code] = '1101'", Sale)
+        Data_UpDate("Constants", "[SalePrice] = 'مفرق'", " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        T_NumRec = 0 : New_Edit(18) = True
+        Dim F As Form = Activator.CreateInstance(GetType(FrmSNA22).Assembly.GetType("SALES.FrmSN" & If(Lang = 0, "A", "E") & Kind))
+        F.Show()
+        For Each Text As String In {"1101", "nobody"}
+            JetTests.OnForms(Sub(K)
+                                 CType(K, FrmKey).Text1.Text = Text : K.DialogResult = DialogResult.OK
+                             End Sub)
+            Call_(F, "Label8_Click", Ctl(F, "Label8"), EventArgs.Empty)
+            Assert.Equal(If(Text = "1101", 10.0, 0.0), CDbl(F.GetType().GetField("Discount", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
+            Assert.Equal(If(Text = "1101", Sale, If(Lang = 0, Users_SalePrice, Users_SalePriceE)), Ctl(F, "TSale").Text)
+        Next
         F.Close()
     End Sub
 
