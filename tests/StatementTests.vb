@@ -177,10 +177,10 @@ Public Class StatementTests
 
     ''' <summary>
     ''' A statement whose note, invoice number, item name and line note hold an apostrophe is saved
-    ''' with them: the Arabic delivery note, the sales invoice and sales order in both languages, and
-    ''' the English sales return and goods-in note.
+    ''' with them: the Arabic delivery note and return-out note, the sales invoice and sales order in
+    ''' both languages, and the English sales return and goods-in note.
     ''' </summary>
-    <Theory, InlineData(13, 0, "1101"), InlineData(11, 1, "1101"), InlineData(12, 1, "1101"), InlineData(14, 1, "2101"), InlineData(5, 0, "1101"), InlineData(5, 1, "1101"), InlineData(11, 0, "1101")>
+    <Theory, InlineData(13, 0, "1101"), InlineData(11, 1, "1101"), InlineData(12, 1, "1101"), InlineData(14, 1, "2101"), InlineData(5, 0, "1101"), InlineData(5, 1, "1101"), InlineData(11, 0, "1101"), InlineData(15, 0, "1101")>
     Public Sub Statement_Apostrophe_IsSaved(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
         Fixture("apostrophe" & Kind & "_" & Lang) : xLang = Lang
         Data_UpDate("Stock_A", "[NameA] = 'it''s'", " Where [Code] = 'I1'")
