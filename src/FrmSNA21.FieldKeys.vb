@@ -18,11 +18,12 @@ Partial Public Class FrmSNA21
     End Sub
     Private Sub BSerial_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BSerial.TextChanged
         On Error Resume Next
-        ' Unless Users_Check(23) is set, a serial is added as soon as text arrives, with no Enter
-        ' needed. Clearing the box re-fires this event, and the empty-text check stops a second
-        ' lookup.
+        ' Unless Users_Check(23) is set, a serial is added as soon as the text typed so far matches
+        ' one, with no Enter needed. Clearing the box re-fires this event, and the empty-text check
+        ' stops a second lookup.
         If Users_Check(23) = False And BSerial.Text <> "" And Users_Check(11) = True Then
             Read_To_DataSet("SELECT * FROM [Stock_G] Where [Serial] = '" & Replace(BSerial.Text, "'", "''") & "'", "Stock_G", DS)
+            If DS.Tables("Stock_G").Rows.Count = 0 Then Exit Sub
             Is_Scale = False
             Add_To_DG1("Stock_G", -1)
             DS.Clear()

@@ -419,6 +419,7 @@ Partial Public Class FrmSNA21
         ' Single quotes are doubled so a code containing an apostrophe stays inside the SQL
         ' literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Serial2] = '" & Replace(BBarCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
+        If DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
         Add_To_DG1("Stock_A", -1)
         DS.Clear()
         ' Clearing the box raises TextChanged again, which stops at the empty-text check.
@@ -458,6 +459,7 @@ Partial Public Class FrmSNA21
         If Users_Check(23) = True Then Exit Sub
         If BCode.Text = "" Then Exit Sub
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
+        If DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
         ' A typed code is never treated as a scale label, so it can merge with an existing line.
         Is_Scale = False
         Add_To_DG1("Stock_A", -1)

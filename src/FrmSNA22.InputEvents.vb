@@ -27,6 +27,7 @@ Partial Public Class FrmSNA22
             ' The item is matched on any of five columns, so a code, either serial or an exact
             ' Arabic or English name finds it. SSP(1) is appended after the WHERE conditions.
             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & BarCodeText & "' Or [Serial2] = '" & BarCodeText & "' Or [Code] = '" & BarCodeText & "' Or [NameA] = '" & BarCodeText & "' Or [NameE] = '" & BarCodeText & "'" & SSP(1), "Stock_A", DS)
+            If DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
             ' -1 is passed when no Stock_C type applies. The Color path passes the Type read from
             ' Stock_C instead.
             Add_To_DG1("Stock_A", -1)

@@ -20,10 +20,12 @@ Partial Public Class FrmSNE21
 
     Private Sub BSerial_TextChanged(sender As Object, e As System.EventArgs) Handles BSerial.TextChanged
         On Error Resume Next
-        ' With Users_Check(23) False, each text change tries a lookup at once. Setting the text to
-        ' "" below fires this event again, but the empty-text test stops it there.
+        ' With Users_Check(23) False, each text change tries a lookup at once; the text stays until
+        ' it matches. Setting the text to "" below fires this event again, but the empty-text test
+        ' stops it there.
         If Users_Check(23) = False And BSerial.Text <> "" And Users_Check(11) = True Then
             Read_To_DataSet("SELECT * FROM [Stock_G] Where [Serial] = '" & Replace(BSerial.Text, "'", "''") & "'", "Stock_G", DS)
+            If DS.Tables("Stock_G").Rows.Count = 0 Then Exit Sub
             Is_Scale = False
             Add_To_DG1("Stock_G", -1)               'Add Row In DG1
             DS.Clear()

@@ -441,6 +441,7 @@ Partial Public Class FrmSNE21
             Busy = True : BBarCode.Text = Check_Scale_BarCode(BBarCode.Text) : Busy = False
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & _
                                  Replace(BBarCode.Text, "'", "''") & "' Or [Serial2] = '" & Replace(BBarCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
+            If DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
             Call Add_To_DG1("Stock_A", -1)
             DS.Clear()
             BBarCode.Text = ""
@@ -484,6 +485,7 @@ Partial Public Class FrmSNE21
         If Users_Check(23) = False And Not BCode.Text = "" Then
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & _
                                  Replace(BCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
+            If DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
             ' A typed code is never a scale label. Is_Scale is cleared so Add_To_DG1 does not
             ' reuse the flag from the last scan.
             Is_Scale = False

@@ -20,6 +20,7 @@ Partial Public Class FrmSNE22
             ' Single quotes are doubled so the scanned text stays inside each SQL string literal.
             ' One value is matched against five columns.
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Serial1] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Serial2] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [Code] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [NameA] = '" & Replace(BBarCode.Text, "'", "''") & "' Or [NameE] = '" & Replace(BBarCode.Text, "'", "''") & "'" & SSP(1), "Stock_A", DS)
+            If DS.Tables("Stock_A").Rows.Count = 0 Then Exit Sub
             Call Add_To_DG1("Stock_A", -1)
             DS.Clear()
             ' Clearing the box raises TextChanged again, and the empty-text test in the condition

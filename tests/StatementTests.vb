@@ -447,6 +447,20 @@ Public Class StatementTests
         F.Close()
     End Sub
 
+    ''' <summary>A barcode typed key by key on the points of sale (looked up as typed) adds its item once it is whole.</summary>
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub PointOfSale_BarCodeTypedKeyByKey(ByVal Touch As Boolean)
+        ScaleLabels("p4_keys" & Touch, False)
+        Dim F As Form = If(Touch, New FrmSNA22, CType(New FrmSNA21, Form))
+        F.Show()
+        For Each C As Char In "12345"
+            Ctl(F, "BBarCode").Text &= C
+        Next
+        Assert.Equal(10, Val(Ctl(F, "SolNet").Text))
+        Assert.Equal("", Ctl(F, "BBarCode").Text)
+        F.Close()
+    End Sub
+
     ''' <summary>The English touch point of sale saves an item whose name holds an apostrophe, with a note that holds one.</summary>
     <Fact>
     Public Sub PointOfSale_TouchApostrophe_IsSaved()
