@@ -318,23 +318,20 @@ Public Module MdlConnection
         End If
     End Sub
 
-    ''' <summary>Runs SQL, Texts bound in order to its marks @P0, @P1 ..., each as the text a quoted literal would hold.</summary>
+    ''' <summary>
+    ''' Runs SQL. Texts, when given, go through Data_Execute to its marks @P0, @P1 ..., each as the
+    ''' text a quoted literal would hold, so the shared commands keep no parameters.
+    ''' </summary>
     Private Sub Execute_SQL(ByVal SQL As String, ByVal ParamArray Texts() As Object)
+        If Texts.Length > 0 Then Data_Execute(SQL, Array.ConvertAll(Texts, Function(T) CObj("" & T))) : Return
         Close_Net()
-        Dim C As IDbCommand
         If DatabaseType = DBType.SqlServer Then
-            GSQLCmd = New SqlCommand(SQL, GSQLConnection) : C = GSQLCmd
+            GSQLCmd = New SqlCommand(SQL, GSQLConnection) : GSQLCmd.ExecuteNonQuery()
         ElseIf DatabaseType = DBType.Access Then
-            AccessCmd = New OleDbCommand(SQL, AccessConnection) : C = AccessCmd
+            AccessCmd = New OleDbCommand(SQL, AccessConnection) : AccessCmd.ExecuteNonQuery()
         Else
-            MySQLCmd = New MySqlCommand(Replace_MySql(SQL), MySQLConnection) : C = MySQLCmd
+            MySQLCmd = New MySqlCommand(Replace_MySql(SQL), MySQLConnection) : MySQLCmd.ExecuteNonQuery()
         End If
-        For i As Integer = 0 To Texts.Length - 1
-            Dim P As IDbDataParameter = C.CreateParameter
-            P.ParameterName = "@P" & i : P.Value = "" & Texts(i)
-            C.Parameters.Add(P)
-        Next
-        C.ExecuteNonQuery()
     End Sub
 
     ''' <summary>Runs SQL on the open database with Values bound in order to its marks @P0, @P1 ...</summary>
