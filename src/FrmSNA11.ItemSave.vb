@@ -4,7 +4,7 @@ Partial Public Class FrmSNA11
     Inherits Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
 
         Dim MyCode As String, MyCode2 As String, y As Integer, MNum As Integer, i As Integer
@@ -205,6 +205,10 @@ Partial Public Class FrmSNA11
 
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة المبيعات / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
 End Class

@@ -43,7 +43,7 @@ Partial Public Class FrmSNA11
                 If Ok = True Then
                     SS_Save() : Majed()
                     ' The saved rate becomes the base that CmdCMoney converts prices from.
-                    MSolM = Val(SolM.Text) : Is_Save(9) = True : NumInv.Focus()
+                    If Ok Then MSolM = Val(SolM.Text) : Is_Save(9) = True : NumInv.Focus()
                     If IsRef = True Then
                         Ref(1) : Ref(2)
                     End If

@@ -197,6 +197,24 @@ Public Class StatementTests
         Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_G]")))
     End Sub
 
+    ''' <summary>A save whose line insert fails says so, and the statement is not marked saved.</summary>
+    <Theory, InlineData(11, 0, "1101")>
+    Public Sub Statement_FailedSave_IsShown(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
+        Fixture("failedsave" & Kind & "_" & Lang) : xLang = Lang
+        Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "SCode").Text = Account : Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Data_Execute("RENAME TABLE [Stock_G] TO [Stock_G0]")
+        Try
+            Answer() : Click(F, "CmdSave")
+        Finally
+            Data_Execute("RENAME TABLE [Stock_G0] TO [Stock_G]")
+        End Try
+        Assert.NotEqual("", Unexpected)
+        F.Close() : L.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub GoodsInNote(ByVal Lang As Byte)
         Fixture("p4_i14_" & Lang) : xLang = Lang
