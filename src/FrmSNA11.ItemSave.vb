@@ -170,7 +170,7 @@ Partial Public Class FrmSNA11
 
                     If MRecCurrentE = "" Then
                         Read_To_DataSet_P("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, MRecCurrent)
-                        MRecCurrentE = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then MRecCurrentE = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", CStr(NumQ) & ", " & MNum & ", @P0, @P1, " & MDD & ", " & Val(.Item(11, y).Value) & ", @P2, @P3, " & Val(.Item(0, y).Value) & ", " & Val(.Item(1, y).Value) & ", @P4, " & Change_To_String(False) & ", 'فواتير مواد', " & Val(.Item(10, y).Value) & ", @P5, " & Val(.Item(9, y).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", MRecCurrent, MRecCurrentE, .Item(2, y).Value, .Item(3, y).Value, .Item(4, y).Value, .Item(5, y).Value)
