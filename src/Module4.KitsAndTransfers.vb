@@ -164,6 +164,8 @@ Remove_Gather_Failed:
                 On Error GoTo 0
                 Throw FErr
             End If
+            ' Once the source is written, a failure on the target store is raised to the caller.
+            On Error GoTo 0
             ' Same item number, code, BPay, Mensure and colour; only the store differs.
             Open_Stock_B(CInt(DS.Tables("Stock_A").Rows(0)("Number").ToString), BCode, BPay, TStock, Mensure, SColor)
             ' Mirrors the subtraction above with the same price choice, so the target gains what

@@ -67,7 +67,8 @@ Partial Module Module4
             Stock_B_UNumNow2 = Math.Round(Stock_B_UNumIn2 + Stock_B_UFNum2 - Stock_B_UNumOut2, Users_Digits)
 
             ' The source record must be saved here, before Open_Stock_B loads TStock into the same
-            ' Stock_B_ variables.
+            ' Stock_B_ variables. From here on, a failure on either store is raised to the caller.
+            On Error GoTo 0
             UpDate_Stock_A_B(BCode, BPay, FStock, Mensure, SColor)
             Open_Stock_B(DS.Tables("Stock_A").Rows(0).Item("Number").ToString, BCode, BPay, TStock, Mensure, SColor)
             If Send Then

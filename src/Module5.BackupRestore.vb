@@ -73,10 +73,12 @@ Partial Module Module5
         ElseIf DatabaseType = DBType.Access Then
             Try
                 Dim JET As Object = CreateObject("JRO.JetEngine") : AccessConnection.Close()
-                ' CompactDatabase will not write over an existing file, so the live database is
-                ' removed first.
+                ' CompactDatabase will not write over an existing file, so the backup is compacted
+                ' into a new file beside the live database, which is replaced only once that worked.
+                If IO.File.Exists(DataName & ".tmp") Then IO.File.Delete(DataName & ".tmp")
+                JET.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & SS, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName & ".tmp")
                 If IO.File.Exists(DataName) Then IO.File.Delete(DataName)
-                JET.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & SS, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
+                IO.File.Move(DataName & ".tmp", DataName)
                 GeneralConnection(DataName, False)
             Catch ex As Exception
                 MessageBox.Show(LMessage(14) & vbNewLine & "Exception message :" & vbNewLine & vbTab & ex.Message, STitle, _

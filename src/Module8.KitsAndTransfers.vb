@@ -132,6 +132,8 @@ Partial Module Module8
                 On Error GoTo 0
                 Throw FErr
             End If
+            ' Once the source is written, a failure on the target store is raised to the caller.
+            On Error GoTo 0
 
             ' Open_Stock_B reloads the shared Stock_B_ values for the target store, so the source
             ' store's changes must be written by the update above before this call.
@@ -207,6 +209,8 @@ Partial Module Module8
                 On Error GoTo 0
                 Throw FErr
             End If
+            ' Once the source is written, a failure on the target store is raised to the caller.
+            On Error GoTo 0
 
             ' As in Add_Moving_Items11, the source store must be saved before the target store is
             ' opened, since both use the same Stock_B_ values.

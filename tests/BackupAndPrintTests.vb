@@ -131,6 +131,10 @@ Public Class BackupAndPrintTests
             Data_Execute("DELETE FROM [ACC_A]")
             D.Restore_Button.PerformClick()
             Assert.Equal("First", Scalar("SELECT [Name] FROM [ACC_A]"))
+            ' A backup that is no database fails to restore and leaves the live file as it was.
+            IO.File.WriteAllText(Copy, "not a database")
+            D.Restore_Button.PerformClick()
+            Assert.Equal("First", Scalar("SELECT [Name] FROM [ACC_A]"))
             D.Close()
         Finally
             AccessConnection.Close() : DatabaseType = DBType.MySQL : xLang = 0
@@ -164,13 +168,16 @@ Public Class BackupAndPrintTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub CopyToSQLite_ThenReadTheCopy()
+    ' A salesman paid 12.5 is copied too, also where the decimal mark is a comma.
+    <Theory, InlineData("en-GB"), InlineData("de-DE")>
+    Public Sub CopyToSQLite_ThenReadTheCopy(ByVal Culture As String)
         Dim F As FrmMain = Open("p2_lite")
         Customer("C1", "O'Neil")
-        Dim File As String = Temp("p2_lite.db")
+        Data_Execute("UPDATE [Employee] SET [NameA] = 'Ali', [Salary] = 12.5 WHERE [Number] = @P0", Add_Rec_Empty(21, "Employee"))
+        Dim File As String = Temp("p2_lite.db"), Was As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Reply(File)
-        F.MenuF8.PerformClick()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Culture)
+        Try : F.MenuF8.PerformClick() : Finally : Threading.Thread.CurrentThread.CurrentCulture = Was : End Try
         tDatabaseType = 3
         tSQLiteConnection.ConnectionString = "Data Source=" & File & ";Version=3;"
         tSQLiteConnection.Open()
@@ -178,6 +185,8 @@ Public Class BackupAndPrintTests
             Dim T As New DataSet
             tRead_To_DataSet("SELECT * FROM [ACC_A] WHERE [Tools] = " & tChange_To_String(False), "ACC_A", T)
             Assert.Equal("O'Neil", T.Tables("ACC_A").Rows(0)("Name"))
+            tRead_To_DataSet("SELECT * FROM [Employee]", "Employee", T)
+            Assert.Equal("Ali", T.Tables("Employee").Rows(0)("NameA"))
         Finally
             tSQLiteConnection.Close()
         End Try
