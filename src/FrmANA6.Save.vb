@@ -2,7 +2,7 @@ Partial Public Class FrmANA6
     Inherits System.Windows.Forms.Form
 
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo S_Save_Err
         Open_Net()
         Dim O As Integer, I As Integer
         If SCode.Text.Trim = "" Then _
@@ -231,6 +231,9 @@ Partial Public Class FrmANA6
             End If
         End If
         Close_Net()
+        Exit Sub
+S_Save_Err:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
 End Class

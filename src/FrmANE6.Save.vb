@@ -16,8 +16,7 @@ Partial Public Class FrmANE6
     ''' </summary>
     Private Sub S_Save()
 
-        ' A failing statement does not stop the save; execution goes on with the next one.
-        On Error Resume Next
+        On Error GoTo S_Save_Err
 
         Call Open_Net()
 
@@ -266,9 +265,11 @@ Partial Public Class FrmANE6
             Serial2.Focus()
             Ok = False
         End If
-' Every path, including failed checks, ends here so the connection opened at the start is closed.
+' Every path but a failing statement, including failed checks, ends here so the connection opened at the start is closed.
 cok:    Call Close_Net()
-
+        Exit Sub
+S_Save_Err:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
 End Class

@@ -150,7 +150,7 @@ Public Class FrmQNA1
     End Sub
     '================================================= (Save the Edit in The Form)
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
         Dim tSend, tDate As String
         Dim j As Integer
@@ -242,6 +242,10 @@ Public Class FrmQNA1
 
         Me.Cursor = Cursors.Default
         Me.Text = NoInv.Text & " / " & Users_UserName
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
     '================================================= (Save the Edit in The Form)
     Private Sub S_Save()
@@ -281,7 +285,7 @@ Public Class FrmQNA1
                 If Ok Then
                     SS_Save()
                     Majed()
-                    Is_Save(12) = True
+                    If Ok Then Is_Save(12) = True
                     SNumRec.Focus()
                 End If
             Else

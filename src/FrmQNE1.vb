@@ -156,7 +156,7 @@ Public Class FrmQNE1
     ''' and gets a number and an empty ACC_D row first.
     ''' </summary>
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
 
         Me.Cursor = Cursors.AppStarting
 
@@ -266,6 +266,10 @@ Public Class FrmQNE1
         End If
         Me.Cursor = Cursors.Default
         Me.Text = NoInv.Text & " / " & Users_UserName
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     ''' <summary>
@@ -308,7 +312,7 @@ Public Class FrmQNE1
             If Ok Then
                 SS_Save()
                 Majed()
-                Is_Save(12) = True
+                If Ok Then Is_Save(12) = True
                 SNumRec.Focus()
             End If
         Else

@@ -10,9 +10,7 @@ Partial Public Class FrmSNA3
     End Function
 
     Private Sub SS_Save()
-        ' With On Error Resume Next a failing statement is skipped and the next one runs. No step
-        ' below can rely on an exception to stop the save part-way.
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Dim SS, SS1 As String
         Dim Price As Double
         Me.Cursor = Cursors.WaitCursor
@@ -278,5 +276,9 @@ Partial Public Class FrmSNA3
         Me.Cursor = Cursors.Default
         ' The window title shows the saving user and the voucher's NumB.
         Text = "تجميع وتفكيك المواد / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 End Class

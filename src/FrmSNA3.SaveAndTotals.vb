@@ -47,7 +47,7 @@ Partial Public Class FrmSNA3
                 Call SS_Save()
                 ' Runs after the save so the buttons reflect the saved card and its edit deadline.
                 Call Majed()  'تعديل العناصرة المسموح بها
-                Is_Save(15) = True
+                If Ok Then Is_Save(15) = True
                 NumInv.Focus()
                 If IsRef = True Then
                     Call Ref(1)

@@ -9,7 +9,7 @@ Partial Public Class FrmSNE3
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
         Dim SNSN, SNSN1 As String
         Dim NetSold As Double
@@ -483,5 +483,9 @@ Partial Public Class FrmSNE3
         Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "Collection & Dismantling / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 End Class

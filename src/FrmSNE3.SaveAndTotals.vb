@@ -53,7 +53,7 @@ Partial Public Class FrmSNE3
                 Call SS_Save()
                 ' Majed runs after the save so the buttons follow the saved date and record state.
                 Call Majed()
-                Is_Save(15) = True
+                If Ok Then Is_Save(15) = True
                 NumInv.Focus()
                 If IsRef Then
                     Call Ref(1)

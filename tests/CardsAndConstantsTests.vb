@@ -346,6 +346,29 @@ Public Class CardsAndConstantsTests
         F.Close()
     End Sub
 
+    ''' <summary>A product card whose unit lines cannot be written says so and is not marked saved.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub Items_Card_FailedSave_IsShown(ByVal Lang As Byte)
+        Dim F = Start("p3_a6_failed_" & Lang, Lang)
+        Data_Insert("Stock_W", "[Code], [Name]", "'01', 'Drinks'")
+        F.MenuA6.PerformClick()
+        Dim L As Form = Last()
+        Click(L, "P05")
+        Dim C As Form = Last()
+        For Each V In {"SCode|1001", "NameA|Cola", "SGroup|Drinks", "SMoney|Dinar", "Type1|Box", "Type2|Can"}
+            CType(M(C, V.Split("|"c)(0)), Control).Text = V.Split("|"c)(1)
+        Next
+        Data_Execute("RENAME TABLE [Stock_C] TO [Stock_C0]")
+        Try
+            Answer() : Click(C, "CmdSave")
+        Finally
+            Data_Execute("RENAME TABLE [Stock_C0] TO [Stock_C]")
+        End Try
+        Assert.NotEqual("", Unexpected)
+        C.Close() : L.Close()
+        F.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub ItemSearch_TakesARowOrTheMarkedOnes(ByVal Lang As Byte)
         Dim F = Start("p3_al6_" & Lang, Lang)

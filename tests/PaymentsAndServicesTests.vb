@@ -389,6 +389,24 @@ Public Class PaymentsAndServicesTests
         Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM [ACC_D]")))
     End Sub
 
+    ''' <summary>A voucher whose line insert fails says so, and the card is not marked saved.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub Receipts_FailedSave_IsShown(ByVal Lang As Byte)
+        Setup("p5_q1_failed_" & Lang)
+        Dim L As FrmQAA1 = If(Lang = 0, New FrmQAA1, New FrmQAE1)
+        L.Show() : L.P05.PerformClick()
+        Dim C As Form = If(Lang = 0, CType(Card(Of FrmQNA1)(), Form), Card(Of FrmQNE1)())
+        C.Controls.Find("SCode", True)(0).Text = "1101" : C.Controls.Find("Amount", True)(0).Text = "150"
+        Data_Execute("RENAME TABLE [ACC_E] TO [ACC_E0]")
+        Try
+            Answer() : CType(C.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+        Finally
+            Data_Execute("RENAME TABLE [ACC_E0] TO [ACC_E]")
+        End Try
+        Assert.NotEqual("", Unexpected)
+        C.Close() : L.Close()
+    End Sub
+
     <Fact>
     Public Sub Receipts_AnExportedReceiptIsLockedAndKept()
         Setup("p5_q1x")

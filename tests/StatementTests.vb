@@ -197,14 +197,14 @@ Public Class StatementTests
         Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_G]")))
     End Sub
 
-    ''' <summary>A save whose line insert fails says so, and the statement is not marked saved.</summary>
-    <Theory, InlineData(11, 0, "1101")>
+    ''' <summary>A save whose line insert fails says so, and the statement is not marked saved; the assembly card (3) takes an item into its second grid.</summary>
+    <Theory, InlineData(11, 0, "1101"), InlineData(3, 0, ""), InlineData(3, 1, "")>
     Public Sub Statement_FailedSave_IsShown(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
         Fixture("failedsave" & Kind & "_" & Lang) : xLang = Lang
         Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
         L.Show() : List(L, 0)
         Dim F As Form = Opened()
-        Ctl(F, "SCode").Text = Account : Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        If Kind = 3 Then Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2) Else Ctl(F, "SCode").Text = Account : Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
         Data_Execute("RENAME TABLE [Stock_G] TO [Stock_G0]")
         Try
             Answer() : Click(F, "CmdSave")
