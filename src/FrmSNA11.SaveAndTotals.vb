@@ -44,7 +44,7 @@ Partial Public Class FrmSNA11
                     SS_Save() : Majed()
                     ' The saved rate becomes the base that CmdCMoney converts prices from.
                     If Ok Then MSolM = Val(SolM.Text) : Is_Save(9) = True : NumInv.Focus()
-                    If IsRef = True Then
+                    If IsRef = True And Ok Then
                         Ref(1) : Ref(2)
                     End If
                 End If

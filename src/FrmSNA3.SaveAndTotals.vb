@@ -2,7 +2,7 @@ Partial Public Class FrmSNA3
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Saves the card after an optional posting prompt. IsRef also refreshes the three grids
+    ''' Saves the card after an optional posting prompt. After a save that worked, IsRef also refreshes the three grids
     ''' through Ref.
     ''' </summary>
     Private Sub S_Save(ByVal IsRef As Boolean)
@@ -49,7 +49,7 @@ Partial Public Class FrmSNA3
                 Call Majed()  'تعديل العناصرة المسموح بها
                 If Ok Then Is_Save(15) = True
                 NumInv.Focus()
-                If IsRef = True Then
+                If IsRef = True And Ok Then
                     Call Ref(1)
                     Call Ref(2)
                     Call Ref(3)

@@ -55,7 +55,7 @@ Partial Public Class FrmSNE3
                 Call Majed()
                 If Ok Then Is_Save(15) = True
                 NumInv.Focus()
-                If IsRef Then
+                If IsRef And Ok Then
                     Call Ref(1)
                     Call Ref(2)
                     Call Ref(3)
