@@ -65,9 +65,9 @@ Partial Public Class FrmSNA42
                                 ' note, including the edit-window lock.
                                 Call SS_Save()
                                 Call Majed()
-                                Is_Save(20) = True
+                                If Ok Then Is_Save(20) = True
                                 NumInv.Focus()
-                                If IsRef = True Then Call Ref()
+                                If IsRef = True And Ok Then Call Ref()
                             End If
                         Else
                             MsgBox("رقم المذكرة المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", MsgBoxStyle.Exclamation, STitle)

@@ -68,7 +68,7 @@ Partial Public Class FrmSNA42
         Exit Sub
 SS_Save_Err:
         Cursor = Cursors.Default
-        MsgBox(Err.Description)
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     Private Function SqlStr(ByVal V As Object) As String

@@ -4,7 +4,7 @@ Partial Public Class FrmSNA5
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Cursor = Cursors.WaitCursor
         Dim Sn As String = "", Se As String = "", nRow As Integer
         NumP = 1
@@ -127,6 +127,10 @@ Partial Public Class FrmSNA5
         Garsarex()
         Cursor = Cursors.Default
         Text = NoInv & " / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     Private Sub S_Save(IsRef As Boolean)
@@ -144,8 +148,8 @@ Partial Public Class FrmSNA5
         If Ok Then
             SS_Save()
             Garsarex()
-            MSolM = Val(SolM.Text)
-            Is_Save(17) = True
+            If Ok Then MSolM = Val(SolM.Text)
+            If Ok Then Is_Save(17) = True
             NumInv.Focus()
         Else
             MsgBox("رقم الطلب المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", MsgBoxStyle.Exclamation, STitle)

@@ -36,7 +36,7 @@ Partial Public Class FrmSNE42
                 Else
                     Send = True
                 End If
-                If Ok = True Then SS_Save() : Majed() : Is_Save(20) = True : NumInv.Focus() : If IsRef = True Then Ref()
+                If Ok = True Then SS_Save() : Majed() : If Ok Then Is_Save(20) = True : NumInv.Focus() : If IsRef = True Then Ref()
             Else
                 MsgBox("Document number entry already exists, will be changed automatically, save again !", vbExclamation, STitle)
                 Read_NumB_Stock_F("7", NumB, NumInv.Text) : NumInv.Focus() : Ok = False

@@ -161,6 +161,6 @@ Partial Public Class FrmSNE42
         Exit Sub
 SaveFailed:
         Me.Cursor = Cursors.Default
-        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 End Class

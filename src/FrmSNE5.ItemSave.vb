@@ -12,11 +12,10 @@ Partial Public Class FrmSNE5
 
     ''' <summary>
     ''' Replaces all lines of the order: the old rows are deleted and every grid row is written
-    ''' again. On Error Resume Next skips any failing statement and carries on, so later steps still
-    ''' run.
+    ''' again. A failing statement stops the save and is shown to the user.
     ''' </summary>
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Cursor = Cursors.WaitCursor
         Dim Q1 As String = ""
         Dim Q2 As String = ""
@@ -105,6 +104,10 @@ Partial Public Class FrmSNE5
         Majed()
         Cursor = Cursors.Default
         Text = NoInv & " / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     ''' <summary>
@@ -131,8 +134,8 @@ Partial Public Class FrmSNE5
             If Ok Then
                 SS_Save()
                 Majed()
-                MSolM = Val(SolM.Text)
-                Is_Save(17) = True
+                If Ok Then MSolM = Val(SolM.Text)
+                If Ok Then Is_Save(17) = True
                 NumInv.Focus()
             Else
                 MsgBox("Order number entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, MdlConnection.STitle)

@@ -198,13 +198,14 @@ Public Class StatementTests
     End Sub
 
     ''' <summary>A save whose line insert fails says so, and the statement is not marked saved; the assembly card (3) takes an item into its second grid.</summary>
-    <Theory, InlineData(11, 0, "1101"), InlineData(3, 0, ""), InlineData(3, 1, "")>
-    Public Sub Statement_FailedSave_IsShown(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
+    <Theory, InlineData(11, 0, "1101", 9), InlineData(5, 0, "1101", 17), InlineData(5, 1, "1101", 17), InlineData(42, 0, "المستودع", 20), InlineData(42, 1, "المستودع", 20), InlineData(3, 0, "", 15), InlineData(3, 1, "", 15)>
+    Public Sub Statement_FailedSave_IsShown(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String, ByVal Saved As Integer)
         Fixture("failedsave" & Kind & "_" & Lang) : xLang = Lang
         Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
         L.Show() : List(L, 0)
-        Dim F As Form = Opened()
-        If Kind = 3 Then Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2) Else Ctl(F, "SCode").Text = Account : Type(F, 2, 0, "I1") : Type(F, 7, 0, "2")
+        Dim F As Form = Opened(), C As Integer = If(Kind = 42, 1, 2)
+        If C = 1 Then Ctl(F, "Customer").Text = "الفرع"
+        If Kind = 3 Then Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2) Else Ctl(F, If(C = 2, "SCode", "SName")).Text = Account : Type(F, C, 0, "I1") : Type(F, C + 5, 0, "2")
         Data_Execute("RENAME TABLE [Stock_G] TO [Stock_G0]")
         Try
             Answer() : Click(F, "CmdSave")
@@ -212,6 +213,7 @@ Public Class StatementTests
             Data_Execute("RENAME TABLE [Stock_G0] TO [Stock_G]")
         End Try
         Assert.NotEqual("", Unexpected)
+        Assert.False(Is_Save(Saved))
         F.Close() : L.Close()
     End Sub
 
