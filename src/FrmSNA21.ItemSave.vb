@@ -3,7 +3,7 @@ Partial Public Class FrmSNA21
 
 #Region "Save"
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -200,7 +200,7 @@ Partial Public Class FrmSNA21
 
                     If ACC_D_Exp = "" Then
                         Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & AN_Exp & "'", "ACC_Y", DS)
-                        ACC_D_Exp = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then ACC_D_Exp = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & AN_Exp & "', '" & ACC_D_Exp & "', " & SolR & ", " & Val(.Item(11, ii).Value) & ", @P0, @P1, " & Val(.Item(0, ii).Value) & ", " & Val(.Item(1, ii).Value) & ", @P2, " &
@@ -262,6 +262,10 @@ Partial Public Class FrmSNA21
         Me.Cursor = Cursors.Default
 
         Me.Text = "فاتورة نقاط البيع / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 #End Region
 

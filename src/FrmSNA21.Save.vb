@@ -96,14 +96,14 @@ Partial Public Class FrmSNA21
         End If
 
         ' Ok is forced True on every path past validation. In Save, a False Ok after S_Save
-        ' therefore only means the account or total check refused the sale.
+        ' therefore means the account or total check refused the sale, or SS_Save failed.
         Ok = True
 
         Call SS_Save()
 
         Call Majed()
 
-        Is_Save(18) = True
+        If Ok Then Is_Save(18) = True
         BBarCode.Focus()
 
         ' In a single-line If, both calls after Then are conditional, so Ref(2) never runs

@@ -5,7 +5,7 @@ Partial Public Class FrmSNA22
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
         Dim M_Date As String, M_Date1 As String
         Dim RM As String = "", SSend As String = ""
@@ -156,7 +156,7 @@ Partial Public Class FrmSNA22
                     End If
                     If SSend = "" Then
                         Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(RM, "'", "''") & "'", "ACC_Y", DS)
-                        SSend = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then SSend = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                     End If
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", CStr(NumQ) & ", " & CStr(J) & ", '" & Sql_Text(RM) & "', '" & Sql_Text(SSend) & "', " & CStr(M) & ", " & CStr(Val(.Item(11, i).Value)) & ", '" & Sql_Text(.Item(2, i).Value) & "', '" & Sql_Text(.Item(3, i).Value) & "', " & CStr(Val(.Item(0, i).Value)) & ", " & CStr(Val(.Item(1, i).Value)) & ", '" & Sql_Text(.Item(4, i).Value) & "', " & Change_To_String(False) & ", 'فواتير مواد', " & CStr(Val(.Item(10, i).Value)) & ", '" & Sql_Text(.Item(5, i).Value) & "', " & CStr(Val(.Item(9, i).Value)) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
                     If Send = True Then
@@ -202,6 +202,10 @@ Partial Public Class FrmSNA22
         Majed()
         Me.Cursor = Cursors.Default
         Text = "فاتورة نقاط البيع / " & CStr(Users_UserName) & " - " & CStr(NumB)
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     Private Function Sql_Text(ByVal Value As Object) As String

@@ -78,7 +78,7 @@ Partial Public Class FrmSNA22
             Ok = True
             SS_Save()
             Majed()
-            Is_Save(18) = True
+            If Ok Then Is_Save(18) = True
             BBarCode.Focus()
             If IsRef = True Then Ref(1) : Ref(2)
         End If

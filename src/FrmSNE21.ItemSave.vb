@@ -8,7 +8,7 @@ Partial Public Class FrmSNE21
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Dim I As Integer
         Cursor = Cursors.WaitCursor
         Dim DateW As String
@@ -192,7 +192,7 @@ Partial Public Class FrmSNE21
                     End If
                     If MoneyR = "" Then
                         Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & MoneyA & "'", "ACC_Y", DS)
-                        MoneyR = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then MoneyR = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & MoneyA & "', '" & MoneyR & "', " & SumSol & ", " & Val(.Item(11, I).Value) & ", @P0, @P1, " & Val(.Item(0, I).Value) & "," & " " & Val(.Item(1, I).Value) & ", @P2, " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, I).Value) & ", @P3, " & Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(5, I).Value)
@@ -248,6 +248,10 @@ Partial Public Class FrmSNE21
         Majed()
         Cursor = Cursors.Default
         Me.Text = "Point of Sale Cash / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
 

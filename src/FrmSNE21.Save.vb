@@ -74,11 +74,11 @@ Partial Public Class FrmSNE21
                 End If
             End If
             ' From here on, Ok True tells Save that the checks above passed, whatever Is_Older
-            ' left in it.
+            ' left in it, and SS_Save sets it False when the save fails.
             Ok = True
             Call SS_Save()
             Call Majed()
-            Is_Save(18) = True
+            If Ok Then Is_Save(18) = True
             BBarCode.Focus()
             If IsRef Then
                 Call Ref(1)

@@ -10,7 +10,7 @@ Partial Public Class FrmSNE22
     Inherits Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
 
         Me.Cursor = Cursors.WaitCursor
         Dim RAS, RAS_R As String
@@ -190,7 +190,7 @@ Partial Public Class FrmSNE22
                     End If
                     If Not iMoney <> "" Then
                         Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & iSolM & "'", "ACC_Y", DS)
-                        iMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then iMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
                     Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & iSolM & "', '" & iMoney & "', " & Ras22 & ", " & Val(.Item(11, k2).Value) & ", @P0, @P1, " & Val(.Item(0, k2).Value) & ", " & Val(.Item(1, k2).Value) & ", @P2, " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, k2).Value) & ", @P3, " & Val(.Item(9, k2).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", .Item(2, k2).Value, .Item(3, k2).Value, .Item(4, k2).Value, .Item(5, k2).Value)
                     If Send = True Then
@@ -241,7 +241,10 @@ Partial Public Class FrmSNE22
         Garsarex()
         Me.Cursor = Cursors.Default
         Me.Text = "Point of Sale Cash / " & Users_UserName & " - " & NumB
-
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
 End Class

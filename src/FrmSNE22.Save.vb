@@ -78,12 +78,12 @@ Partial Public Class FrmSNE22
                 End If
             End If
 
-            ' Ok is forced True so that Save goes on to its payment dialogs. Only the two
-            ' validation exits above leave Ok False.
+            ' Ok is forced True so that Save goes on to its payment dialogs. The two validation
+            ' exits above and a failed SS_Save leave Ok False.
             Ok = True
             Call SS_Save()
             Call Garsarex()
-            Is_Save(18) = True
+            If Ok Then Is_Save(18) = True
             BBarCode.Focus()
             ' On a single-line If, both calls after the colon belong to the Then, so neither Ref
             ' runs when IsRef is False.
@@ -99,7 +99,7 @@ Partial Public Class FrmSNE22
         Call Ins_To_Flex2()
         Call S_Save(IsRef)
         ' Ok and Send are read after S_Save has set them, so the payment dialogs open only for a
-        ' sent invoice that passed validation.
+        ' sent invoice that passed validation and was saved.
         If Ok And Send And PayE = "Cash" Then 'News 23/11/2013 Open News 12/12/2013
             Dim FrmSEE2 As New FrmSEE2
             tColor = SolNet.Text

@@ -358,6 +358,26 @@ Public Class StatementTests
         Assert.Equal("it's", CStr(Scalar("SELECT [Name] FROM [Stock_G]")))
     End Sub
 
+    ''' <summary>A point of sale save whose line insert fails says so.</summary>
+    <Theory, InlineData(0, False), InlineData(1, False), InlineData(0, True), InlineData(1, True)>
+    Public Sub PointOfSale_FailedSave_IsShown(ByVal Lang As Byte, ByVal Touch As Boolean)
+        Fixture("p4_i2f_" & Lang & Touch) : xLang = Lang
+        Data_UpDate("Emp_Users", "[U88] = False, [U100] = " & Touch, " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As Form = If(Lang = 0, New FrmSAA2, CType(New FrmSAE2, Form))
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Ctl(F, "BBarCode").Text = "I1"
+        Data_Execute("RENAME TABLE [Stock_G] TO [Stock_G0]")
+        Try
+            Answer() : Click(F, "CmdDraftSave")
+        Finally
+            Data_Execute("RENAME TABLE [Stock_G0] TO [Stock_G]")
+        End Try
+        Assert.NotEqual("", Unexpected)
+        F.Close() : L.Close()
+    End Sub
+
     ''' <summary>Three cash sales of one day collected into one: the voucher takes each sale's amount once.</summary>
     <Theory, InlineData(0), InlineData(1)>
     Public Sub PointOfSale_CollectedIntoOneInvoice(ByVal Lang As Byte)
