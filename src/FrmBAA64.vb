@@ -304,6 +304,7 @@ Public Class FrmBAA64
         ' (P04).
         STable = "NumCode , Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & ", [NameE], [G_NumCode]"
 
+        Err.Clear()
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", GSQLConnection)
             If Option1.Checked = True Then
@@ -321,6 +322,7 @@ Public Class FrmBAA64
             End If
 
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", AccessConnection)
@@ -340,6 +342,7 @@ Public Class FrmBAA64
             End If
 
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = DBType.MySQL Then
             ' The STable and SGroupBy converted here are also reused by the totals query and by
@@ -365,6 +368,7 @@ Public Class FrmBAA64
 
 
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 

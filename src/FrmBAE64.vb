@@ -228,6 +228,7 @@ Public Class FrmBAE64
         ' index, and the totals query and P10 reuse this text, so a column added or moved must be
         ' matched in all of them.
         STable = "NumCode , Stock_F_G.Code, Stock_F_G.Name" & S1 & ", Stock_F_G.SGroup, [G_Code], [G_Name]" & S3 & S2 & QtyOut1 & Type1 & QtyOut2 & Type2 & SumOut & SumIn2 & SolRet & ", [NameE], [G_NumCode]"
+        Err.Clear()
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", GSQLConnection)
             If Option1.Checked = True Then
@@ -238,6 +239,7 @@ Public Class FrmBAE64
                 GDR = GSQLCmd.ExecuteReader() : DT3.Load(GDR) : DG.DataSource = DT3
             End If
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_NumCode = Stock_A.Number" & SWhere & SGroupBy & " Order By Stock_F_G.Code, Stock_F_G.SGroup, [G_Code]", AccessConnection)
@@ -249,6 +251,7 @@ Public Class FrmBAE64
                 AccessDR = AccessCmd.ExecuteReader() : DT3.Load(AccessDR) : DG.DataSource = DT3
             End If
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = DBType.MySQL Then
             ' STable is overwritten with the converted text, so the totals query and P10 use that
@@ -264,6 +267,7 @@ Public Class FrmBAE64
                 MyDR = MySQLCmd.ExecuteReader() : DT3.Load(MyDR) : DG.DataSource = DT3
             End If
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
         ' YY starts at 0, so naming begins at column 1; column 0 is NumCode and is hidden below.

@@ -8,9 +8,11 @@ Partial Public Class FrmExpA1
     ''' sides, copies the tables, swaps back and reconnects the working database.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' An error in any step does not stop the run; execution goes on with the next statement,
-        ' so the swap back and the reconnect at the end still run.
-        On Error Resume Next
+        ' A failed step stops the copy: CmdOk_Err keeps its message and resumes at CmdOk_Back, so
+        ' the swap back and the reconnect at the end still run, and the user is told of the failure
+        ' instead of a success.
+        Dim Failed As String = ""
+        On Error GoTo CmdOk_Err
         If MsgBox(LMessage(36), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             ' The buttons stay disabled for the whole run because Application.DoEvents inside the
@@ -397,6 +399,8 @@ Partial Public Class FrmExpA1
                     tDS.Clear()
                 End If
             End If
+CmdOk_Back:
+            On Error Resume Next
             ' The swap back has to happen before the reconnect below, which chooses the working
             ' database's provider from DatabaseType.
             Mos = tDatabaseType
@@ -426,7 +430,7 @@ Partial Public Class FrmExpA1
             End If
             Me.Cursor = Cursors.Default
             Exporter = False
-            MessageBox.Show("تمت عملية التصدير بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If Failed = "" Then MessageBox.Show("تمت عملية التصدير بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information) Else MsgBox(Failed, MsgBoxStyle.Critical, STitle)
             CmdOk.Enabled = True
             CmdCancel.Enabled = True
             CmdSave.Enabled = True
@@ -434,6 +438,10 @@ Partial Public Class FrmExpA1
             ' Closing raises FormClosing, which restores S_Date.
             Me.Close()
         End If
+        Exit Sub
+CmdOk_Err:
+        Failed = Err.Description
+        Resume CmdOk_Back
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
         Me.Close()

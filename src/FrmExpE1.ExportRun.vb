@@ -5,10 +5,12 @@ Partial Public Class FrmExpE1
     Inherits System.Windows.Forms.Form
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' An error does not stop the run. Later tables are still processed, and the success
-        ' message still shows.
-        On Error Resume Next
+        ' A failed step stops the copy: CmdOk_Err keeps its message and resumes at CmdOk_Back, so
+        ' the swap back and the reconnect at the end still run, and the user is told of the failure
+        ' instead of a success.
+        On Error GoTo CmdOk_Err
         Dim i, j, o, t, u, v, w, x, y, z, aa, ab, ac As Integer
+        Dim Failed As String = ""
         If MsgBox(LMessage(36), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             CmdServer.Enabled = False
@@ -372,6 +374,8 @@ Partial Public Class FrmExpE1
                 End If
             End If
             '---------------------------------------------------------------------------------------
+CmdOk_Back:
+            On Error Resume Next
             Mos = tDatabaseType
             tDatabaseType = DatabaseType
             DatabaseType = Mos
@@ -391,7 +395,7 @@ Partial Public Class FrmExpE1
             ' Exporter stays True for the whole copy and is cleared only here, after the home
             ' connection is restored.
             Exporter = False
-            MessageBox.Show("The export process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If Failed = "" Then MessageBox.Show("The export process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information) Else MsgBox(Failed, MsgBoxStyle.Critical, STitle)
             '-----------------------------
             CmdOk.Enabled = True
             CmdCancel.Enabled = True
@@ -401,6 +405,10 @@ Partial Public Class FrmExpE1
             ' changed.
             Me.Close()
         End If
+        Exit Sub
+CmdOk_Err:
+        Failed = Err.Description
+        Resume CmdOk_Back
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click

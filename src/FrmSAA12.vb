@@ -300,7 +300,7 @@ Query_Err:
     End Sub
 
     Private Sub P03_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P03.Click
-        On Error Resume Next
+        On Error GoTo P03_Err
         If Users_Check(1) = True Then
             T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, STitle)
         Else
@@ -373,6 +373,10 @@ Query_Err:
                 SBalance.Text = "إجمالي المتبقي : 0"
             End If
         End If
+        Exit Sub
+P03_Err:
+        Me.Cursor = Cursors.Default : Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick

@@ -197,7 +197,7 @@ Query_Err:
     End Sub
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Sub P03_Click(sender As Object, e As EventArgs) Handles P03.Click
-        On Error Resume Next
+        On Error GoTo P03_Err
         If Users_Check(1) = True Then
             T_NumRec = MsgBox(LMessage(6), vbYesNo + vbCritical, STitle)
         Else
@@ -249,6 +249,10 @@ Query_Err:
                 SPaid.Text = "إجمالي المسدد : 0" : SBalance.Text = "إجمالي المتبقي : 0"
             End If
         End If
+        Exit Sub
+P03_Err:
+        Me.Cursor = Cursors.Default : Call Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '= = = = = = = = = = = = = = = = = = = = = = = = = = = = =
     Private Sub P04_Click(sender As Object, e As EventArgs) Handles P04.Click, DG.MouseDoubleClick

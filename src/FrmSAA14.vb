@@ -293,7 +293,7 @@ Flex_Err:
         End If
     End Sub
     Private Sub P03_Click(sender As Object, e As EventArgs) Handles P03.Click
-        On Error Resume Next
+        On Error GoTo P03_Err
         If Users_Check(1) = True Then
             ' The comparison with 6 is the Yes result of MsgBox. Without Users_Check(1) no
             ' confirmation is asked and the delete goes ahead.
@@ -371,6 +371,10 @@ Flex_Err:
             SPaid.Text = "إجمالي المسدد : 0"
             SBalance.Text = "إجمالي المتبقي : 0"
         End If
+        Exit Sub
+P03_Err:
+        Cursor = Cursors.Default : Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub P04_Click(sender As Object, e As EventArgs) Handles DG.MouseDoubleClick, P04.Click
         On Error Resume Next

@@ -293,7 +293,7 @@ Flex_Err:
     End Sub
 
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
-        On Error Resume Next
+        On Error GoTo P03_Err
         If Users_Check(1) Then
             T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.Critical + MsgBoxStyle.YesNo, STitle)
         Else
@@ -367,6 +367,10 @@ Flex_Err:
                 SBalance.Text = "إجمالي المتبقي : 0"
             End If
         End If
+        Exit Sub
+P03_Err:
+        Me.Cursor = Cursors.Default : Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick

@@ -162,7 +162,7 @@ Query_Err:
     End Sub
     'Delete
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
-        On Error Resume Next
+        On Error GoTo P03_Err
         If Users_Check(1) = True Then T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.Critical + MsgBoxStyle.YesNo, STitle) Else T_NumRec = 6
         If T_NumRec = 6 Then
             Me.Cursor = Cursors.WaitCursor : Open_Net()
@@ -197,6 +197,10 @@ Query_Err:
             Else : TQty.Text = "Invoices Total : 0" : STotal.Text = "Total Amount : 0" : SPaid.Text = "Total Paid : 0" : SBalance.Text = "Total Balance : 0"
             End If
         End If
+        Exit Sub
+P03_Err:
+        Me.Cursor = Cursors.Default : Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     'Edit
     Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick

@@ -239,7 +239,7 @@ Query_Err:
         End If
     End Sub
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
-        On Error Resume Next
+        On Error GoTo P03_Err
         Dim Net_Row As DataGridViewRow
 
         If Users_Check(1) Then
@@ -310,6 +310,10 @@ Query_Err:
             SPaid.Text = "Total Paid : 0"
             SBalance.Text = "Total Balance : 0"
         End If
+        Exit Sub
+P03_Err:
+        Me.Cursor = Cursors.Default : Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next

@@ -267,7 +267,7 @@ Flex_Err:
 
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
 
-        On Error Resume Next
+        On Error GoTo P03_Err
 
         If Users_Check(1) Then
             T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.YesNo + MsgBoxStyle.Critical, STitle)
@@ -336,6 +336,10 @@ Flex_Err:
                 SBalance.Text = "Total Balance : 0"
             End If
         End If
+        Exit Sub
+P03_Err:
+        Cursor = Cursors.Default : Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick

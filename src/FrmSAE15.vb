@@ -335,7 +335,7 @@ Flex_Err:
 
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
 
-        On Error Resume Next
+        On Error GoTo P03_Err
 
         If Users_Check(1) Then
             T_NumRec = MsgBox(LMessage(6), vbYesNo + vbCritical, STitle)
@@ -430,6 +430,10 @@ Flex_Err:
 
         End If
 
+        Exit Sub
+P03_Err:
+        Me.Cursor = Cursors.Default : Call Close_Net()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick

@@ -474,6 +474,23 @@ Public Class BackupAndPrintTests
         Assert.Equal(-1L, CLng(Scalar("SELECT [CPay] FROM [Stock_F]")))
     End Sub
 
+    ''' <summary>An export whose copy fails (the target has no Stock_A) says so, not that it went well, and the program goes on with its own database.</summary>
+    <Theory, InlineData(0), InlineData(1)>
+    Public Sub ExportItems_FailingCopy_ShowsTheError(ByVal Lang As Byte)
+        NewDatabase("i36_dst" & Lang)
+        Data_Execute("RENAME TABLE [Stock_A] TO [Stock_A_x]")
+        Point("ConnectionExport", "i36_dst" & Lang)
+        Dim F As FrmMain = Open("i36_exp" & Lang)
+        Data_Execute("UPDATE [Stock_A] SET [Code] = 'I1', [NameA] = 'Tea' WHERE [Number] = @P0", Add_Rec_Empty(1, "Stock_A"))
+        Dim E As Form = If(Lang = 0, CType(SALES.My.MyProject.Forms.FrmExpA1, Form), SALES.My.MyProject.Forms.FrmExpE1)
+        CType(E.Controls.Find("CheckBox2", True)(0), CheckBox).Checked = True
+        Answer() : Reply(If(Lang = 0, "موافق", "Ok"))
+        E.ShowDialog(F)
+        Assert.Contains("doesn't exist", Unexpected)
+        Assert.DoesNotContain(If(Lang = 0, "بنجاح", "successful"), Unexpected)
+        Assert.Equal(0L, CLng(Scalar("SELECT [GNum] FROM [Stock_A] WHERE [Code] = 'I1'")))
+    End Sub
+
     <Fact>
     Public Sub ReportFromList_SentByOutlook_WritesTheMessage()
         Open("i13_outlook")

@@ -160,6 +160,7 @@ Public Class ReportTests
     <InlineData("MenuB61")>
     <InlineData("MenuB62")>
     <InlineData("MenuB63")>
+    <InlineData("MenuB64")>
     <InlineData("MenuB65")>
     <InlineData("MenuB66")>
     <InlineData("MenuB7")>

@@ -671,9 +671,12 @@ Public Class StatementTests
         F.Close() : L.Close()
     End Sub
 
-    ''' <summary>Deleting the first of two statements from its list drops that one from the grid and keeps the second.</summary>
-    <Theory, InlineData(12, 0, "1101"), InlineData(13, 1, "1101"), InlineData(14, 0, "2101"), InlineData(15, 1, "1101"), InlineData(42, 1, "المستودع"), InlineData(2, 0, "")>
-    Public Sub StatementList_Delete_DropsTheDeletedRow(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String)
+    ''' <summary>
+    ''' Deleting the first of two statements from its list drops that one from the grid and keeps the
+    ''' second; with table Lost renamed for the moment, its delete fails, which is shown and keeps the row.
+    ''' </summary>
+    <Theory, InlineData(12, 0, "1101"), InlineData(13, 1, "1101"), InlineData(14, 0, "2101"), InlineData(15, 1, "1101"), InlineData(42, 1, "المستودع"), InlineData(2, 0, ""), InlineData(13, 0, "1101", "Stock_J")>
+    Public Sub StatementList_Delete_DropsTheDeletedRow(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String, Optional ByVal Lost As String = "")
         Fixture("i15_del" & Kind) : xLang = Lang
         Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
         L.Show()
@@ -695,10 +698,19 @@ Public Class StatementTests
         List(L, 4)
         Dim G As DataGridView = Member(L, "DG"), Second As Integer = G(0, 1).Value
         G.ClearSelection() : G.Rows(0).Selected = True
-        List(L, 2)
-        Assert.Equal(1, G.RowCount)
-        Assert.Equal(Second, CInt(G(0, 0).Value))
-        Assert.Equal(CLng(Second), CLng(Scalar("SELECT MAX([Number]) FROM [Stock_F] HAVING COUNT(*) = 1")))
+        If Lost <> "" Then Answer() : Data_Execute("RENAME TABLE [" & Lost & "] TO [" & Lost & "_x]")
+        Try
+            List(L, 2)
+        Finally
+            If Lost <> "" Then Data_Execute("RENAME TABLE [" & Lost & "_x] TO [" & Lost & "]")
+        End Try
+        If Lost <> "" Then
+            Assert.Contains("doesn't exist", Unexpected) : Assert.Equal(2, G.RowCount)
+        Else
+            Assert.Equal(1, G.RowCount)
+            Assert.Equal(Second, CInt(G(0, 0).Value))
+            Assert.Equal(CLng(Second), CLng(Scalar("SELECT MAX([Number]) FROM [Stock_F] HAVING COUNT(*) = 1")))
+        End If
         L.Close()
     End Sub
 
