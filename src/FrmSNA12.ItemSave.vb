@@ -2,9 +2,9 @@ Partial Public Class FrmSNA12
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        ' Any failing statement is skipped and the next one runs, so an error part-way leaves the
-        ' earlier inserts and updates in place; nothing below rolls them back.
-        On Error Resume Next
+        ' A failing statement stops the save and is shown; the earlier inserts and updates stay in
+        ' place, as nothing below rolls them back.
+        On Error GoTo SS_Save_Err
         Cursor = Cursors.WaitCursor
         Dim T2 As String = "", T3 As String = ""
         Dim T4 As String = "", T5 As String = ""
@@ -185,7 +185,7 @@ Partial Public Class FrmSNA12
                     End If
                     ' When no exchange currency is known yet, it is read from ACC_Y by currency
                     ' code.
-                    If T2 = "" Then Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SqlLiteral(T3) & "'", "ACC_Y", DS) : T2 = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
+                    If T2 = "" Then Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SqlLiteral(T3) & "'", "ACC_Y", DS) : If DS.Tables("ACC_Y").Rows.Count > 0 Then T2 = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], " & "[SolM], [NumCode], [Code], [Name], [Maden], " & "[Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], " & "[NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", "" & NumQ & ", " & j & ", " & "'" & SqlLiteral(T3) & "', " & "'" & SqlLiteral(T2) & "', " & "" & Tmp & ", " & "" & Val(.Item(11, I).Value) & ", " & "'" & SqlLiteral(.Item(2, I).Value) & "', " & "'" & SqlLiteral(.Item(3, I).Value) & "', " & "" & Val(.Item(0, I).Value) & ", " & "" & Val(.Item(1, I).Value) & ", " & "'" & SqlLiteral(.Item(4, I).Value) & "', " & "" & Change_To_String(False) & ", " & "'فواتير مواد', " & "" & Val(.Item(10, I).Value) & ", " & "'" & SqlLiteral(.Item(5, I).Value) & "', " & "" & Val(.Item(9, I).Value) & ", " & "0, 0, " & "'', " & "'', " & "'" & Format(SDate.Value, S_Date) & "'")
                     ' Balances are posted only when Send is true. A non-zero debit (column 0) is
                     ' posted as a debit, otherwise the credit (column 1) is posted.
@@ -227,6 +227,10 @@ Partial Public Class FrmSNA12
         DS.Clear() : Majed()
         Cursor = Cursors.Default
         Me.Text = "فاتورة مرتجع المبيعات / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     ''' <summary>

@@ -62,12 +62,12 @@ Partial Public Class FrmSNA12
                     Err_Pos = "6"
                     ' The saved rate becomes the base that the currency conversion button converts
                     ' from.
-                    MSolM = Val(SolM.Text)
-                    Is_Save(10) = True
+                    If Ok Then MSolM = Val(SolM.Text)
+                    If Ok Then Is_Save(10) = True
                     NumInv.Focus()
                     Err_Pos = "7"
 
-                    If IsRef Then
+                    If IsRef And Ok Then
                         Call Ref(1)
                         Call Ref(2)
                     End If

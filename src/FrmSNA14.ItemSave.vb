@@ -3,9 +3,8 @@ Partial Public Class FrmSNA14
 
     Private Sub SS_Save()
 
-        ' Any failing statement is skipped and the save carries on with the next one, so later
-        ' inserts and header updates still run after an earlier step fails.
-        On Error Resume Next
+        ' A failing statement stops the save and is shown; the steps before it stay written.
+        On Error GoTo SS_Save_Err
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -224,11 +223,11 @@ Partial Public Class FrmSNA14
                         STaxT = .Item(8, I).Value
                     End If
 
-                    ' When no RMoney is known, it is taken from ACC_Y for that currency, which
-                    ' expects at least one matching row.
+                    ' When no RMoney is known, it is taken from ACC_Y for that currency, and stays
+                    ' empty when ACC_Y has no row for it.
                     If STaxT = "" Then
                         Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & Sql_Quote(SA) & "'", "ACC_Y", DS)
-                        STaxT = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then STaxT = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
                     Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]",
@@ -291,6 +290,10 @@ Partial Public Class FrmSNA14
         Me.Cursor = Cursors.Default
 
         Me.Text = "مذكرة إدخال المواد / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     ''' <summary>

@@ -69,11 +69,11 @@ Partial Public Class FrmSNA14
                         Majed()
                         ' MSolM keeps the rate as saved, the base that CmdCMoney rescales prices
                         ' from.
-                        MSolM = Val(SolM.Text)
-                        Is_Save(13) = True
+                        If Ok Then MSolM = Val(SolM.Text)
+                        If Ok Then Is_Save(13) = True
                         NumInv.Focus()
 
-                        If IsRef = True Then
+                        If IsRef = True And Ok Then
                             Ref(1)
                             Ref(2)
                         End If

@@ -108,7 +108,7 @@ Partial Public Class FrmSNA21
 
         ' In a single-line If, both calls after Then are conditional, so Ref(2) never runs
         ' without Ref(1).
-        If IsRef Then Call Ref(1) : Call Ref(2)
+        If IsRef And Ok Then Call Ref(1) : Call Ref(2)
 
         Call Close_Net()
 

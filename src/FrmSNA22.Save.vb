@@ -80,7 +80,7 @@ Partial Public Class FrmSNA22
             Majed()
             If Ok Then Is_Save(18) = True
             BBarCode.Focus()
-            If IsRef = True Then Ref(1) : Ref(2)
+            If IsRef = True And Ok Then Ref(1) : Ref(2)
         End If
         ' The connection is closed on both the rejected and the saved path.
         Close_Net() : BBarCode.Focus()

@@ -8,7 +8,7 @@ Partial Public Class FrmSNE11
 #Region "FrmSNE11 Function"
 #Region "Save"
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Dim T_CodeA As String = ""
         Dim T_RMoney As String = ""
         Dim T_SMoney As String = ""
@@ -183,7 +183,7 @@ Partial Public Class FrmSNE11
                     End If
                     If T_RMoney = "" Then
                         Read_To_DataSet_P("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, T_SMoney)
-                        T_RMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then T_RMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & J & ", @P0, @P1, " & T_Qty & ", " & Val(.Item(11, I1).Value) & ", @P2, @P3, " & Val(.Item(0, I1).Value) & ", " & Val(.Item(1, I1).Value) & ", @P4, " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, I1).Value) & ", @P5, " & Val(.Item(9, I1).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", T_SMoney, T_RMoney, .Item(2, I1).Value, .Item(3, I1).Value, .Item(4, I1).Value, .Item(5, I1).Value)
@@ -236,6 +236,10 @@ Partial Public Class FrmSNE11
 
         Me.Cursor = Cursors.Default
         Me.Text = "Sales Invoice / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
 #End Region

@@ -41,10 +41,10 @@ Partial Public Class FrmSNE11
                     Majed()
                     ' The current rate is remembered so a later currency change rescales prices
                     ' from this rate.
-                    MSolM = Val(SolM.Text)
-                    Is_Save(9) = True
+                    If Ok Then MSolM = Val(SolM.Text)
+                    If Ok Then Is_Save(9) = True
                     NumInv.Focus()
-                    If IsRef Then
+                    If IsRef And Ok Then
                         Ref(1)
                         Ref(2)
                     End If

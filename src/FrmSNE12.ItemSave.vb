@@ -2,7 +2,7 @@ Partial Public Class FrmSNE12
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
         Dim SR As String = ""
         Dim DateStock As String = ""
@@ -155,7 +155,7 @@ Partial Public Class FrmSNE12
                     End If
                     If tR = "" Then
                         Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & MSale & "'", "ACC_Y", DS)
-                        tR = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString()
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then tR = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString()
                     End If
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & j & ", '" & MSale & "', '" & tR & "', " & tCostM & ", " & Val(.Item(11, I).Value) & ", @P0, @P1, " & Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", @P2, " & Change_To_String(False) & ", 'Invoices', " & Val(.Item(10, I).Value) & ", @P3, " & Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(5, I).Value)
                     If Send Then
@@ -247,5 +247,9 @@ Partial Public Class FrmSNE12
         Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "Returned Sales Invoice / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 End Class

@@ -50,10 +50,10 @@ Partial Public Class FrmSNE12
             Call Majed()
             ' MSolM keeps the rate as of the last save, and the currency conversion treats it as
             ' the old rate.
-            MSolM = Val(SolM.Text)
-            Is_Save(10) = True
+            If Ok Then MSolM = Val(SolM.Text)
+            If Ok Then Is_Save(10) = True
             NumInv.Focus()
-            If IsRef Then
+            If IsRef And Ok Then
                 Call Ref(1)
                 Call Ref(2)
             End If

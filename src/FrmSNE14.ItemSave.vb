@@ -8,7 +8,7 @@ Partial Public Class FrmSNE14
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Dim I, X As Integer
         Dim DB1 As Double
         Dim SE1, SD1, SR1, SS1 As String
@@ -243,7 +243,7 @@ Partial Public Class FrmSNE14
                     If SR1 = "" Then
 
                         Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SS1 & "'", "ACC_Y", DS)
-                        SR1 = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then SR1 = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
 
                     End If
 
@@ -369,5 +369,9 @@ Partial Public Class FrmSNE14
 
         Me.Cursor = Cursors.Default : Text = "Entry Note / " & Users_UserName & " - " & CStr(NumB)
 
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 End Class

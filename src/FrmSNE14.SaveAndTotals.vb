@@ -39,8 +39,8 @@ Partial Public Class FrmSNE14
                 If Ok Then
                     Call SS_Save() : Call Majed()
                     ' MSolM keeps the saved rate; CmdCMoney uses it as the old rate.
-                    MSolM = Val(SolM.Text) : Is_Save(13) = True : NumInv.Focus()
-                    If IsRef Then Call Ref(1) : Call Ref(2)
+                    If Ok Then MSolM = Val(SolM.Text) : Is_Save(13) = True : NumInv.Focus()
+                    If IsRef And Ok Then Call Ref(1) : Call Ref(2)
                 End If
             End If
         Else

@@ -80,7 +80,7 @@ Partial Public Class FrmSNE21
             Call Majed()
             If Ok Then Is_Save(18) = True
             BBarCode.Focus()
-            If IsRef Then
+            If IsRef And Ok Then
                 Call Ref(1)
                 Call Ref(2)
             End If

@@ -87,7 +87,7 @@ Partial Public Class FrmSNE22
             BBarCode.Focus()
             ' On a single-line If, both calls after the colon belong to the Then, so neither Ref
             ' runs when IsRef is False.
-            If IsRef Then Call Ref(1) : Call Ref(2)
+            If IsRef And Ok Then Call Ref(1) : Call Ref(2)
         End If
         ' This runs on the validation exits as well as after a save.
         Close_Net()
