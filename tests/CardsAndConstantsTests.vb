@@ -358,13 +358,7 @@ Public Class CardsAndConstantsTests
         For Each V In {"SCode|1001", "NameA|Cola", "SGroup|Drinks", "SMoney|Dinar", "Type1|Box", "Type2|Can"}
             CType(M(C, V.Split("|"c)(0)), Control).Text = V.Split("|"c)(1)
         Next
-        Data_Execute("RENAME TABLE [Stock_C] TO [Stock_C0]")
-        Try
-            Answer() : Click(C, "CmdSave")
-        Finally
-            Data_Execute("RENAME TABLE [Stock_C0] TO [Stock_C]")
-        End Try
-        Assert.NotEqual("", Unexpected)
+        Assert.NotEqual("", WithoutTable("Stock_C", Sub() Click(C, "CmdSave")))
         C.Close() : L.Close()
         F.Close()
     End Sub

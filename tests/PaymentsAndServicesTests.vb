@@ -397,13 +397,7 @@ Public Class PaymentsAndServicesTests
         L.Show() : L.P05.PerformClick()
         Dim C As Form = If(Lang = 0, CType(Card(Of FrmQNA1)(), Form), Card(Of FrmQNE1)())
         C.Controls.Find("SCode", True)(0).Text = "1101" : C.Controls.Find("Amount", True)(0).Text = "150"
-        Data_Execute("RENAME TABLE [ACC_E] TO [ACC_E0]")
-        Try
-            Answer() : CType(C.Controls.Find("CmdSave", True)(0), Button).PerformClick()
-        Finally
-            Data_Execute("RENAME TABLE [ACC_E0] TO [ACC_E]")
-        End Try
-        Assert.NotEqual("", Unexpected)
+        Assert.NotEqual("", WithoutTable("ACC_E", Sub() CType(C.Controls.Find("CmdSave", True)(0), Button).PerformClick()))
         C.Close() : L.Close()
     End Sub
 

@@ -206,13 +206,7 @@ Public Class StatementTests
         Dim F As Form = Opened(), C As Integer = If(Kind = 42, 1, 2)
         If C = 1 Then Ctl(F, "Customer").Text = "الفرع"
         If Kind = 3 Then Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2) Else Ctl(F, If(C = 2, "SCode", "SName")).Text = Account : Type(F, C, 0, "I1") : Type(F, C + 5, 0, "2")
-        Data_Execute("RENAME TABLE [Stock_G] TO [Stock_G0]")
-        Try
-            Answer() : Click(F, "CmdSave")
-        Finally
-            Data_Execute("RENAME TABLE [Stock_G0] TO [Stock_G]")
-        End Try
-        Assert.NotEqual("", Unexpected)
+        Assert.NotEqual("", WithoutTable("Stock_G", Sub() Click(F, "CmdSave")))
         Assert.False(Is_Save(Saved))
         F.Close() : L.Close()
     End Sub
@@ -368,13 +362,7 @@ Public Class StatementTests
         L.Show() : List(L, 0)
         Dim F As Form = Opened()
         Ctl(F, "BBarCode").Text = "I1"
-        Data_Execute("RENAME TABLE [Stock_G] TO [Stock_G0]")
-        Try
-            Answer() : Click(F, "CmdDraftSave")
-        Finally
-            Data_Execute("RENAME TABLE [Stock_G0] TO [Stock_G]")
-        End Try
-        Assert.NotEqual("", Unexpected)
+        Assert.NotEqual("", WithoutTable("Stock_G", Sub() Click(F, "CmdDraftSave")))
         F.Close() : L.Close()
     End Sub
 
@@ -698,15 +686,10 @@ Public Class StatementTests
         List(L, 4)
         Dim G As DataGridView = Member(L, "DG"), Second As Integer = G(0, 1).Value
         G.ClearSelection() : G.Rows(0).Selected = True
-        If Lost <> "" Then Answer() : Data_Execute("RENAME TABLE [" & Lost & "] TO [" & Lost & "_x]")
-        Try
-            List(L, 2)
-        Finally
-            If Lost <> "" Then Data_Execute("RENAME TABLE [" & Lost & "_x] TO [" & Lost & "]")
-        End Try
         If Lost <> "" Then
-            Assert.Contains("doesn't exist", Unexpected) : Assert.Equal(2, G.RowCount)
+            Assert.Contains("doesn't exist", WithoutTable(Lost, Sub() List(L, 2))) : Assert.Equal(2, G.RowCount)
         Else
+            List(L, 2)
             Assert.Equal(1, G.RowCount)
             Assert.Equal(Second, CInt(G(0, 0).Value))
             Assert.Equal(CLng(Second), CLng(Scalar("SELECT MAX([Number]) FROM [Stock_F] HAVING COUNT(*) = 1")))

@@ -43,6 +43,20 @@ Public Module TestDb
     End Sub
 
     Public Unexpected As String = ""
+
+    ''' <summary>
+    ''' Does Act with table Table renamed for the moment, so that what the program reads or writes
+    ''' there fails, and returns the text of the message boxes it showed.
+    ''' </summary>
+    Public Function WithoutTable(ByVal Table As String, ByVal Act As Action) As String
+        Data_Execute("RENAME TABLE [" & Table & "] TO [" & Table & "_x]")
+        Try
+            Answer() : Act()
+        Finally
+            Data_Execute("RENAME TABLE [" & Table & "_x] TO [" & Table & "]")
+        End Try
+        Return Unexpected
+    End Function
     Private Pending As New Queue(Of String)
     Private Watcher As Timer
 
