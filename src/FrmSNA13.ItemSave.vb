@@ -8,7 +8,7 @@ Partial Public Class FrmSNA13
     Inherits Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
         Dim Code1 As String = ""
         Dim Date1 As String = ""
@@ -260,7 +260,7 @@ Partial Public Class FrmSNA13
 
                     If ZRMoney = "" Then
                         Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & ZMoney & "'", "ACC_Y", DS)
-                        ZRMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then ZRMoney = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                     End If
 
                     Data_Insert("ACC_E", "[Number], [Num], " &
@@ -386,5 +386,9 @@ Partial Public Class FrmSNA13
         Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "مذكرة إخراج وتسليم مواد / " & MdlConnection.Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 End Class

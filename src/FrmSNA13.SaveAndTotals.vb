@@ -37,10 +37,10 @@ CPax:
                         Call SS_Save()
                         Call Majed()
                         ' The saved rate becomes the base that CmdCMoney converts prices from.
-                        Me.MSolM = Val(SolM.Text)
-                        Is_Save(11) = True
+                        If Me.Ok Then Me.MSolM = Val(SolM.Text)
+                        If Me.Ok Then Is_Save(11) = True
                         NumInv.Focus()
-                        If IsRef = True Then
+                        If IsRef = True And Ok Then
                             Call Ref(1)
                             Call Ref(2)
                         End If

@@ -273,7 +273,7 @@ Partial Public Class FrmSNA13
                 .Item(1, 6).Value = MVAT
                 .Item(4, 6).Value = "ضريبة القيمة المضافة عن فاتورة مبيعات"
             End With
-            SS_Save()
+            Ok = True : SS_Save() : If Not Ok Then Close_Net() : Exit Sub
             Me.CmdInv.Enabled = False : CmdSave.Enabled = False
             New_Edit(11) = False
             '-------------------------------

@@ -2,7 +2,7 @@ Partial Public Class FrmSNA15
     Inherits Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
         Dim T1, T4 As String
         Dim R As String = ""
@@ -135,7 +135,7 @@ Partial Public Class FrmSNA15
                     End If
                     If SRMoney = "" Then
                         Read_To_DataSet_P("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, R)
-                        SRMoney = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
+                        If DS.Tables("ACC_Y").Rows.Count > 0 Then SRMoney = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                     End If
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & J & ", @P0, @P1, " & SHR & ", " & Val(.Item(11, I).Value) & ", @P2, @P3, " & Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", @P4, " & Change_To_String(False) & ", 'فواتير مواد', " & Val(.Item(10, I).Value) & ", @P5, " & Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'", R, SRMoney, .Item(2, I).Value, .Item(3, I).Value, .Item(4, I).Value, .Item(5, I).Value)
                     If Send Then
@@ -172,5 +172,9 @@ Partial Public Class FrmSNA15
         Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "مذكرة مرتجع إخراج مواد / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 End Class

@@ -30,8 +30,8 @@ Partial Public Class FrmSNA15
                 If Users_Check(15) = True Then Ok = Is_Paid(NoInv, SCode.Text)
                 If Ok = True Then
                     ' MSolM keeps the saved rate as the base for later price conversion.
-                    SS_Save() : Majed() : MSolM = Val(SolM.Text) : Is_Save(19) = True : NumInv.Focus()
-                    If IsRef = True Then Ref(1) : Ref(2)
+                    SS_Save() : Majed() : If Ok Then MSolM = Val(SolM.Text) : Is_Save(19) = True : NumInv.Focus()
+                    If IsRef = True And Ok Then Ref(1) : Ref(2)
                 End If
             End If
         Else

@@ -312,7 +312,7 @@ Partial Public Class FrmSNA15
 
             ' DG2 must be fully filled before this call, because its rows become the account
             ' entries.
-            SS_Save()
+            Ok = True : SS_Save() : If Not Ok Then Close_Net() : Exit Sub
 
             CmdInv.Enabled = False : CmdSave.Enabled = False : New_Edit(19) = False
 

@@ -4,7 +4,7 @@ Partial Public Class FrmSNE13
 
     Private Sub SS_Save()
 
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -391,7 +391,7 @@ Partial Public Class FrmSNE13
 
                 If Type1 = "" Then
                     Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SqlText(Type2) & "'", "ACC_Y", DS)
-                    Type1 = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                    If DS.Tables("ACC_Y").Rows.Count > 0 Then Type1 = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                 End If
 
                 Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode]" _
@@ -531,6 +531,10 @@ Partial Public Class FrmSNE13
         Me.Cursor = Cursors.Default
 
         Me.Text = "Delivery Note / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     Private Function SqlText(ByVal Value As Object) As String

@@ -52,10 +52,10 @@ Partial Public Class FrmSNE13
 
                     ' This is the rate the note was saved with. CmdCMoney converts prices from it
                     ' to the new rate.
-                    MSolM = Val(SolM.Text) 'المبلغ قبل الحفظ
-                    Is_Save(11) = True
+                    If Ok Then MSolM = Val(SolM.Text) 'المبلغ قبل الحفظ
+                    If Ok Then Is_Save(11) = True
                     NumInv.Focus()
-                    If IsRef Then
+                    If IsRef And Ok Then
                         Call Ref(1)
                         Call Ref(2)
                     End If

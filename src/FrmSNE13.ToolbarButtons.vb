@@ -272,7 +272,7 @@ Partial Public Class FrmSNE13
                     End With
                     ' The voucher is saved before the records below are updated with the numbers
                     ' read for it.
-                    SS_Save()
+                    Ok = True : SS_Save() : If Not Ok Then Close_Net() : Exit Sub
                     CmdInv.Enabled = False
                     CmdSave.Enabled = False
                     New_Edit(11) = False

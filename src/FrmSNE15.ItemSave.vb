@@ -6,9 +6,7 @@ Partial Public Class FrmSNE15
     Inherits Form
 
     Private Sub SS_Save()
-        ' Any runtime error resumes at the next statement, so a failed lookup, insert or
-        ' conversion does not stop the rest of the save.
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -255,10 +253,10 @@ Partial Public Class FrmSNE15
                     Ma = DG2.Item(8, k).Value
                 End If
 
-                ' This expects an ACC_Y row for currency MR. Its RMoney fills the gap.
+                ' The ACC_Y row for currency MR, when there is one, fills the gap with its RMoney.
                 If Ma = "" Then
                     Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SqlText(MR) & "'", "ACC_Y", DS)
-                    Ma = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
+                    If DS.Tables("ACC_Y").Rows.Count > 0 Then Ma = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                 End If
 
 
@@ -325,6 +323,10 @@ Partial Public Class FrmSNE15
 
         Me.Text = "Return List / " & Users_UserName & " - " & NumB
 
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     ''' <summary>

@@ -55,11 +55,11 @@ Partial Public Class FrmSNE15
                     Call Majed()
                     ' The saved rate becomes the base for later price conversion in
                     ' CmdCMoney_Click.
-                    MSolM = Val(SolM.Text)
-                    Is_Save(19) = True
+                    If Ok Then MSolM = Val(SolM.Text)
+                    If Ok Then Is_Save(19) = True
                     NumInv.Focus()
 
-                    If IsRef Then
+                    If IsRef And Ok Then
                         Call Ref(1)
                         Call Ref(2)
                     End If

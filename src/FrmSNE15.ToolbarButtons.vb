@@ -272,7 +272,7 @@ Partial Public Class FrmSNE15
                     .Item(1, 6).Value = ""
                     .Item(4, 6).Value = "VAT For Returned Sales Invoice"
                 End With
-                SS_Save()
+                Ok = True : SS_Save() : If Not Ok Then Close_Net() : Exit Sub
 
                 ' Both buttons are disabled so the same return cannot be posted twice.
                 CmdInv.Enabled = False

@@ -198,7 +198,7 @@ Public Class StatementTests
     End Sub
 
     ''' <summary>A save whose line insert fails says so, and the statement is not marked saved; the assembly card (3) takes an item into its second grid.</summary>
-    <Theory, InlineData(11, 0, "1101", 9), InlineData(5, 0, "1101", 17), InlineData(5, 1, "1101", 17), InlineData(42, 0, "المستودع", 20), InlineData(42, 1, "المستودع", 20), InlineData(3, 0, "", 15), InlineData(3, 1, "", 15), InlineData(11, 1, "1101", 9), InlineData(12, 0, "1101", 10), InlineData(12, 1, "1101", 10), InlineData(14, 0, "2101", 13), InlineData(14, 1, "2101", 13)>
+    <Theory, InlineData(11, 0, "1101", 9), InlineData(5, 0, "1101", 17), InlineData(5, 1, "1101", 17), InlineData(42, 0, "المستودع", 20), InlineData(42, 1, "المستودع", 20), InlineData(3, 0, "", 15), InlineData(3, 1, "", 15), InlineData(11, 1, "1101", 9), InlineData(12, 0, "1101", 10), InlineData(12, 1, "1101", 10), InlineData(14, 0, "2101", 13), InlineData(14, 1, "2101", 13), InlineData(13, 0, "1101", 11), InlineData(13, 1, "1101", 11), InlineData(15, 0, "1101", 19), InlineData(15, 1, "1101", 19)>
     Public Sub Statement_FailedSave_IsShown(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String, ByVal Saved As Integer)
         Fixture("failedsave" & Kind & "_" & Lang) : xLang = Lang
         Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
