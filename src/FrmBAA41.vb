@@ -328,7 +328,7 @@ Public Class FrmBAA41
         End If
 
         ' The totals are reset first, so an empty grid shows zeros and the totals query is
-        ' skipped.
+        ' skipped. A grid of corrections alone gives NULL sums, and the zeros stay.
         TQtyIn.Text = "مجموع المشتريات : 0"
         SumIn.Text = "قيمة المشتريات : 0"
 
@@ -354,18 +354,20 @@ Public Class FrmBAA41
 
                 ' The command object created by the list query above is reused with new
                 ' CommandText.
-                TQtyIn.Text = "مجموع المشتريات : " & Math.Round(GDR("SQtyIn"), Users_Digits)
-                SumIn.Text = "قيمة المشتريات : " & Math.Round(GDR("TotalIn"), Users_Digits)
-                TQtyOut.Text = "مجموع المبيعات : " & Math.Round(GDR("SQtyOut"), Users_Digits)
-                SumOut.Text = "قيمة المبيعات : " & Math.Round(GDR("TotalOut"), Users_Digits)
-                SumRet.Text = "قيمة الربح : " & Math.Round(GDR("SumRet"), Users_Digits)
-                ' The ratio is profit over cost, with cost taken as TotalOut minus SumRet.
-                ' Example: TotalOut 150 and SumRet 50 give 150 / 100 - 1 = 0.5, shown as 50 %. A
-                ' zero cost shows 0 instead of dividing.
-                If Not GDR("TotalOut") - GDR("SumRet") = 0 Then
-                    NH.Text = "نسبة الربح : " & Math.Round(((GDR("TotalOut") / (GDR("TotalOut") - GDR("SumRet"))) - 1) * 100, Users_Digits) & " %"
-                Else
-                    NH.Text = "نسبة الربح : 0"
+                If Not IsDBNull(GDR("SQtyIn")) Then
+                    TQtyIn.Text = "مجموع المشتريات : " & Math.Round(GDR("SQtyIn"), Users_Digits)
+                    SumIn.Text = "قيمة المشتريات : " & Math.Round(GDR("TotalIn"), Users_Digits)
+                    TQtyOut.Text = "مجموع المبيعات : " & Math.Round(GDR("SQtyOut"), Users_Digits)
+                    SumOut.Text = "قيمة المبيعات : " & Math.Round(GDR("TotalOut"), Users_Digits)
+                    SumRet.Text = "قيمة الربح : " & Math.Round(GDR("SumRet"), Users_Digits)
+                    ' The ratio is profit over cost, with cost taken as TotalOut minus SumRet.
+                    ' Example: TotalOut 150 and SumRet 50 give 150 / 100 - 1 = 0.5, shown as 50 %. A
+                    ' zero cost shows 0 instead of dividing.
+                    If Not GDR("TotalOut") - GDR("SumRet") = 0 Then
+                        NH.Text = "نسبة الربح : " & Math.Round(((GDR("TotalOut") / (GDR("TotalOut") - GDR("SumRet"))) - 1) * 100, Users_Digits) & " %"
+                    Else
+                        NH.Text = "نسبة الربح : 0"
+                    End If
                 End If
                 GDR.Close()
             ElseIf DatabaseType = DBType.Access Then
@@ -376,15 +378,17 @@ Public Class FrmBAA41
                 End If
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
-                TQtyIn.Text = "مجموع المشتريات : " & Math.Round(AccessDR("SQtyIn"), Users_Digits)
-                SumIn.Text = "قيمة المشتريات : " & Math.Round(AccessDR("TotalIn"), Users_Digits)
-                TQtyOut.Text = "مجموع المبيعات : " & Math.Round(AccessDR("SQtyOut"), Users_Digits)
-                SumOut.Text = "قيمة المبيعات : " & Math.Round(AccessDR("TotalOut"), Users_Digits)
-                SumRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SumRet"), Users_Digits)
-                If Not AccessDR("TotalOut") - AccessDR("SumRet") = 0 Then
-                    NH.Text = "نسبة الربح : " & Math.Round(((AccessDR("TotalOut") / (AccessDR("TotalOut") - AccessDR("SumRet"))) - 1) * 100, Users_Digits) & " %"
-                Else
-                    NH.Text = "نسبة الربح : 0"
+                If Not IsDBNull(AccessDR("SQtyIn")) Then
+                    TQtyIn.Text = "مجموع المشتريات : " & Math.Round(AccessDR("SQtyIn"), Users_Digits)
+                    SumIn.Text = "قيمة المشتريات : " & Math.Round(AccessDR("TotalIn"), Users_Digits)
+                    TQtyOut.Text = "مجموع المبيعات : " & Math.Round(AccessDR("SQtyOut"), Users_Digits)
+                    SumOut.Text = "قيمة المبيعات : " & Math.Round(AccessDR("TotalOut"), Users_Digits)
+                    SumRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SumRet"), Users_Digits)
+                    If Not AccessDR("TotalOut") - AccessDR("SumRet") = 0 Then
+                        NH.Text = "نسبة الربح : " & Math.Round(((AccessDR("TotalOut") / (AccessDR("TotalOut") - AccessDR("SumRet"))) - 1) * 100, Users_Digits) & " %"
+                    Else
+                        NH.Text = "نسبة الربح : 0"
+                    End If
                 End If
                 AccessDR.Close()
             ElseIf DatabaseType = DBType.MySQL Then
@@ -396,15 +400,17 @@ Public Class FrmBAA41
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
 
-                TQtyIn.Text = "مجموع المشتريات : " & Math.Round(MyDR("SQtyIn"), Users_Digits)
-                SumIn.Text = "قيمة المشتريات : " & Math.Round(MyDR("TotalIn"), Users_Digits)
-                TQtyOut.Text = "مجموع المبيعات : " & Math.Round(MyDR("SQtyOut"), Users_Digits)
-                SumOut.Text = "قيمة المبيعات : " & Math.Round(MyDR("TotalOut"), Users_Digits)
-                SumRet.Text = "قيمة الربح : " & Math.Round(MyDR("SumRet"), Users_Digits)
-                If Not MyDR("TotalOut") - MyDR("SumRet") = 0 Then
-                    NH.Text = "نسبة الربح : " & Math.Round(((MyDR("TotalOut") / (MyDR("TotalOut") - MyDR("SumRet"))) - 1) * 100, Users_Digits) & " %"
-                Else
-                    NH.Text = "نسبة الربح : 0"
+                If Not IsDBNull(MyDR("SQtyIn")) Then
+                    TQtyIn.Text = "مجموع المشتريات : " & Math.Round(MyDR("SQtyIn"), Users_Digits)
+                    SumIn.Text = "قيمة المشتريات : " & Math.Round(MyDR("TotalIn"), Users_Digits)
+                    TQtyOut.Text = "مجموع المبيعات : " & Math.Round(MyDR("SQtyOut"), Users_Digits)
+                    SumOut.Text = "قيمة المبيعات : " & Math.Round(MyDR("TotalOut"), Users_Digits)
+                    SumRet.Text = "قيمة الربح : " & Math.Round(MyDR("SumRet"), Users_Digits)
+                    If Not MyDR("TotalOut") - MyDR("SumRet") = 0 Then
+                        NH.Text = "نسبة الربح : " & Math.Round(((MyDR("TotalOut") / (MyDR("TotalOut") - MyDR("SumRet"))) - 1) * 100, Users_Digits) & " %"
+                    Else
+                        NH.Text = "نسبة الربح : 0"
+                    End If
                 End If
                 MyDR.Close()
             End If
@@ -496,8 +502,8 @@ Public Class FrmBAA41
         End If
 
         ' Selecting index 0 raises SelectedValueChanged, but Load calls this while Is_SP is False,
-        ' so no query runs.
-        List1.SelectedIndex = 0
+        ' so no query runs. A user with none of the rights above gets an empty List1.
+        If List1.Items.Count > 0 Then List1.SelectedIndex = 0
         List2.SelectedIndex = 0
     End Sub
 

@@ -326,4 +326,45 @@ Public Class ReportTests
         Next
     End Sub
 
+    ''' <summary>Daily movement of items for a user who may see reports but none of the document types: it opens, empty.</summary>
+    <Fact>
+    Public Sub DailyMovement_NoDocumentTypeRights_OpensEmpty()
+        Seed()
+        Dim KeepL() As Boolean = Users_CheckL.Clone(), KeepEmp As Boolean = Users_EmpChk(31)
+        Try
+            For Each R As Integer In {61, 71, 51, 101, 81, 91, 121} : Users_CheckL(R) = False : Next
+            Users_EmpChk(31) = False
+            For Lang As Byte = 0 To 1
+                Dim F = Open("MenuB41", Lang)
+                Assert.Equal(0, CType(Find(F, "DG"), DataGridView).RowCount)
+                F.Close()
+            Next
+        Finally
+            KeepL.CopyTo(Users_CheckL, 0) : Users_EmpChk(31) = KeepEmp
+        End Try
+    End Sub
+
+    ''' <summary>Daily movement of items showing only a correction, which the totals leave out: the totals stay 0.</summary>
+    <Fact>
+    Public Sub DailyMovement_OnlyACorrectionShown_TotalsZero()
+        Seed()
+        Data_UpDate("Stock_F", "[NoInv] = 'تصحيح', [NoInvE] = 'Correction Items'", " Where [NumInv] = '1' And [CodeInv] = 2")
+        Try
+            For Lang As Byte = 0 To 1
+                Dim F = Open("MenuB41", Lang)
+                Dim L As CheckedListBox = Find(F, "List1")
+                For I As Integer = 0 To L.Items.Count - 1
+                    L.SetItemChecked(I, L.Items(I) = If(Lang = 0, "تصحيح", "Correction Items"))
+                Next
+                Refresh(F)
+                Assert.Equal(2, CType(Find(F, "DG"), DataGridView).RowCount)
+                Dim TQtyIn As ToolStripItem = F.GetType().GetProperty("TQtyIn", Flags).GetValue(F)
+                Assert.EndsWith(": 0", TQtyIn.Text)
+                F.Close()
+            Next
+        Finally
+            Data_UpDate("Stock_F", "[NoInv] = 'إدخال', [NoInvE] = 'Products In'", " Where [NumInv] = '1' And [CodeInv] = 2")
+        End Try
+    End Sub
+
 End Class
