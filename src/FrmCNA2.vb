@@ -953,7 +953,7 @@ Public Class FrmCNA2
     End Sub
 
     Private Sub Read_Card(ByVal Change As Boolean)
-        On Error Resume Next
+        On Error GoTo Read_Card_Err
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
@@ -1038,6 +1038,12 @@ Public Class FrmCNA2
         End If
         List1.SelectedIndex = 0
         Call Checks()
+        Exit Sub
+Read_Card_Err:
+        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub Users_List_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Users_List.SelectedIndexChanged
         List_Id.SelectedIndex = Users_List.SelectedIndex

@@ -861,7 +861,7 @@ Public Class FrmCNE2
         Checks()
     End Sub
     Private Sub Read_Card(ByVal Change As Boolean)
-        On Error Resume Next
+        On Error GoTo Read_Card_Err
         If DatabaseType = DBType.SqlServer Then '0
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
@@ -910,6 +910,12 @@ Public Class FrmCNE2
         End If : If Check0.Checked Then : Check0.Text = "Owner"
         Else : Check0.Text = "User"
         End If : List1.SelectedIndex = 0 : Checks()
+        Exit Sub
+Read_Card_Err:
+        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub Users_List_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Users_List.SelectedIndexChanged
         List_Id.SelectedIndex = Users_List.SelectedIndex

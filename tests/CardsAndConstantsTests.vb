@@ -456,6 +456,8 @@ Public Class CardsAndConstantsTests
                       Click(C, "CmdNew")
                       CType(M(C, "UserName"), Control).Text = "Sara" : CType(M(C, "NewPass"), Control).Text = "123"
                       Click(C, "CmdSave")
+                      ' A user card that fails to load says so.
+                      Assert.NotEqual("", WithoutTable("Emp_Users", Sub() CType(M(C, "Users_List"), ListBox).SelectedIndex = 1))
                   End Sub
         If Lang = 0 Then Modal(Of FrmCNA2)(F.MenuC2, Act) Else Modal(Of FrmCNE2)(F.MenuC2, Act)
         Assert.Equal(1L, Count("[Users] WHERE [UserName] = 'Sara' AND [PassWord] = '123'"))

@@ -264,6 +264,7 @@ Public Class PaymentsAndServicesTests
         Dim F As New FrmZAA9
         F.Show()
         F.F_Code.Text = "I1" : F.T_Code.Text = "I2"
+        Assert.Contains("doesn't exist", WithoutTable("Stock_G", Sub() F.CmdOk.PerformClick()))  ' a failed move says so, not success
         Answer("Yes", "OK")
         F.CmdOk.PerformClick()
         Assert.Equal("I2", Scalar("SELECT [Code] FROM [Stock_G]"))
