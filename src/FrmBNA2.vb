@@ -318,7 +318,7 @@ Public Class FrmBNA2
         Return Replace("" & Value, "'", "''")
     End Function
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo S_Save_Err
         Dim NumB As Integer, CNo As String = ""
         Dim tSource As String = ""
         Dim Sol# = 0.0#
@@ -349,9 +349,9 @@ Public Class FrmBNA2
                         DS.Tables("Stock_A").Clear()
                         NumP = NumP + 1
                     Else
-                        ' The inner mode test stops quantity-mode rows with no adjustment from
-                        ' reaching this branch. Their grid has no columns 18 and 19.
-                        If Val(.Item(18, i).Value) <> 0 Or Val(.Item(19, i).Value) <> 0 Then
+                        ' The mode test comes first, so quantity-mode rows with no adjustment never
+                        ' read columns 18 and 19, which their grid lacks.
+                        If Users_Check(11) = False AndAlso (Val(.Item(18, i).Value) <> 0 Or Val(.Item(19, i).Value) <> 0) Then
                             If Users_Check(11) = False Then
                                 tSource = .Item(5, i).Value
                                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(3, i).Value) & "'", "Stock_A", DS)
@@ -379,6 +379,10 @@ Public Class FrmBNA2
         Else
             Ok = False
         End If
+        Exit Sub
+S_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
     Private Sub CmdXls_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdXLS.Click
         ExpExcelA.DG = DG
@@ -515,6 +519,7 @@ Public Class FrmBNA2
         If bDoNotEdit Then PSetCellValue(LastCol, LastRow)
     End Sub
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting

@@ -283,7 +283,7 @@ Public Class FrmBNE2
     ''' created even when no row differs.
     ''' </summary>
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo S_Save_Err
         Dim NumB As Integer
         If MsgBox(LMessage(25), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
             Dim S_Num As String = "", S_Pay As String, NA As Double = 0
@@ -318,7 +318,7 @@ Public Class FrmBNE2
                         ' not the previous one.
                         DS.Tables("Stock_A").Clear()
                         NumP = NumP + 1
-                    ElseIf (Val(.Item(18, i).Value) <> 0 Or Val(.Item(19, i).Value) <> 0) And Not Users_Check(11) Then
+                    ElseIf Not Users_Check(11) AndAlso (Val(.Item(18, i).Value) <> 0 Or Val(.Item(19, i).Value) <> 0) Then
                         ' In this layout the quantity difference (column 18) goes to [Serial], the
                         ' conversion (column 11) to [Type], and the Equal difference (column 19)
                         ' to [Qty], priced with column 13.
@@ -352,6 +352,10 @@ Public Class FrmBNE2
         Else
             Ok = False
         End If
+        Exit Sub
+S_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
     Private Sub CmdXls_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXLS.Click
         ExpExcelE.DG = DG : ExpExcelE.ShowDialog(Me)
@@ -375,8 +379,8 @@ Public Class FrmBNE2
         ' Yes below.
         If CmdSave.Enabled And Users_Check(3) Then
             Msg = MsgBox(LMessage(17), MsgBoxStyle.Question + vbAbortRetryIgnore + MsgBoxStyle.OkCancel, STitle)
-            ' Ok is set to True before the optional save; S_Save resets it to False only when its
-            ' own confirmation is declined, which keeps the form open.
+            ' Ok is set to True before the optional save; S_Save resets it to False when its own
+            ' confirmation is declined or a step fails, which keeps the form open.
             If Msg = MsgBoxResult.Cancel Then Exit Sub Else Ok = True : Me.Cursor = Cursors.WaitCursor : If Msg = MsgBoxResult.Yes Then S_Save()
             Me.Cursor = Cursors.Default : If Ok Then Me.Close()
         Else
@@ -456,6 +460,7 @@ Public Class FrmBNE2
         If bDoNotEdit Then PSetCellValue(LastCol, LastRow)
     End Sub
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting

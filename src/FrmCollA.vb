@@ -163,7 +163,7 @@ CollectFail:
         If DS.Tables.Contains("ACC_E") Then DS.Tables("ACC_E").Clear()
     End Function
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo CmdOk_Err
         If MsgBox(LMessage(34), vbQuestion + vbYesNo, STitle) = vbYes Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
@@ -257,6 +257,11 @@ CollectFail:
             CmdCancel.Enabled = True
             Me.Close()
         End If
+        Exit Sub
+CmdOk_Err:
+        Me.Cursor = Cursors.Default : Close_Net() : DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        CmdOk.Enabled = True : CmdCancel.Enabled = True
     End Sub
 
     Private Function SqlText(ByVal s As String) As String

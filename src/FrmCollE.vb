@@ -305,7 +305,7 @@ CollectFail:
     ''' F_Date to T_Date, in Date, NumB order.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo CmdOk_Err
 
         Dim t1 As Integer, t2 As Integer
         If MsgBox(LMessage(34), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
@@ -421,6 +421,11 @@ CollectFail:
             PassGo = True : CmdOk.Enabled = True : CmdCancel.Enabled = True
             Me.Close()
         End If
+        Exit Sub
+CmdOk_Err:
+        Me.Cursor = Cursors.Default : Close_Net() : DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        CmdOk.Enabled = True : CmdCancel.Enabled = True
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click

@@ -211,6 +211,37 @@ Public Class StatementTests
         F.Close() : L.Close()
     End Sub
 
+    ''' <summary>
+    ''' The stock list's count adjustment (P12): a key on its empty grid does nothing; with Stock_G renamed
+    ''' for the moment its save says so and is not marked done; a count of 10 for 5 in stock saves a line of 5,
+    ''' in either layout of option 11 (on: a row per unit, the count in column 9; off: the count in column 10).
+    ''' </summary>
+    <Theory, InlineData(0, False), InlineData(1, False), InlineData(0, True), InlineData(1, True)>
+    Public Sub CountAdjustment_FailedSave_IsShown(ByVal Lang As Byte, ByVal Check11 As Boolean)
+        Fixture("p4_bn2_" & Lang & Check11) : xLang = Lang
+        Dim L As Form = If(Lang = 0, New FrmBAA2, CType(New FrmBAE2, Form))
+        L.Show() : TempDG = Member(L, "DG")
+        Dim F As Form = If(Lang = 0, New FrmBNA2, CType(New FrmBNE2, Form))
+        F.Show()                                ' nothing in stock: no rows
+        Call_(F, "DG_KeyPress", Member(F, "DG"), New KeyPressEventArgs("1"c))
+        F.Close()
+        Dim N As Form = If(Lang = 0, New FrmSAA14, CType(New FrmSAE14, Form))
+        N.Show() : List(N, 0)
+        Dim G As Form = Opened()
+        Ctl(G, "SCode").Text = "2101" : Type(G, 2, 0, "I1") : Type(G, 7, 0, "5")
+        Click(G, "CmdSave") : G.Close() : N.Close()
+        Data_UpDate("Constants", "[Check11] = " & Check11, " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "") : Call_(L, "Flex_Ref")
+        F = If(Lang = 0, New FrmBNA2, CType(New FrmBNE2, Form))
+        F.Show() : Type(F, If(Check11, 9, 10), 0, "10")
+        Assert.Contains("doesn't exist", WithoutTable("Stock_G", Sub() Call_(F, "S_Save")))
+        Assert.False(CBool(F.GetType().GetField("Ok", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
+        Answer("Yes") : Call_(F, "S_Save")
+        Assert.Equal("", Unexpected)
+        Assert.Equal(5.0, CDbl(Scalar("SELECT [Qty] FROM [Stock_G] WHERE [Number] = (SELECT MAX([Number]) FROM [Stock_F])")))
+        F.Close() : L.Close()
+    End Sub
+
     <Theory, InlineData(0), InlineData(1)>
     Public Sub GoodsInNote(ByVal Lang As Byte)
         Fixture("p4_i14_" & Lang) : xLang = Lang
@@ -384,6 +415,7 @@ Public Class StatementTests
         F_Date = Now.Date.AddDays(-7) : T_Date = Now.Date.AddDays(7) : FoFo = 8       ' as the list's P10 sets them
         Dim C As Form = If(Lang = 0, New FrmCollA, CType(New FrmCollE, Form))
         C.Show()
+        Assert.Contains("doesn't exist", WithoutTable("ACC_D", Sub() Click(C, "CmdOk", "Yes"))) : Assert.False(PassGo)
         Click(C, "CmdOk", "Yes")
         Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM [Stock_F]")))
         Assert.Equal(45.0, CDbl(Scalar("SELECT [SolNet] FROM [Stock_F]")))
