@@ -7,9 +7,9 @@ Partial Public Class FrmExpA1
     ''' are handled as well.
     ''' </summary>
     Private Sub Export_Stock_F(ByVal IsACC_D As Boolean)
-        ' Under On Error Resume Next, a statement that raises an error is skipped and execution
-        ' goes on with the next one, so one bad row does not end the loop.
-        On Error Resume Next
+        ' A failing statement rises to the export's handler in CmdOk_Click, which stops the copy
+        ' and says so; the invoice it failed on is not marked as transferred.
+        On Error GoTo 0
         ' The bar advances once per source invoice, whether that invoice is copied or skipped.
         Bar1.Maximum = tDS.Tables("Stock_F").Rows.Count : Bar1.Value = 0
         For F As Integer = 0 To tDS.Tables("Stock_F").Rows.Count - 1

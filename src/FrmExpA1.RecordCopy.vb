@@ -9,7 +9,9 @@ Partial Public Class FrmExpA1
     Inherits System.Windows.Forms.Form
 
     Private Sub Add_To_Data(ByVal NumRec As Integer, ByVal S As String, ByVal Y As Integer)
-        On Error Resume Next
+        ' A failing step rises to the export's handler in CmdOk_Click, which stops the copy and
+        ' says so.
+        On Error GoTo 0
         If NumRec = 0 Then Exit Sub
 
         Select Case S

@@ -7,8 +7,9 @@ Partial Public Class FrmExpA1
     ''' existing one. If the existing one is newer, skip the voucher.
     ''' </summary>
     Private Sub Export_ACC_D()
-        ' A failing statement does not stop the run; execution continues at the next statement.
-        On Error Resume Next
+        ' A failing statement rises to the export's handler in CmdOk_Click, which stops the copy
+        ' and says so; the voucher it failed on is not marked audited.
+        On Error GoTo 0
         Dim i As Integer
         Dim j As Integer
         Bar1.Maximum = tDS.Tables("ACC_D").Rows.Count

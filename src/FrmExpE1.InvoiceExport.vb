@@ -2,7 +2,9 @@ Partial Public Class FrmExpE1
     Inherits Form
 
     Private Sub Export_Stock_F(IsACC_D As Boolean)
-        On Error Resume Next
+        ' A failing statement rises to the export's handler in CmdOk_Click, which stops the copy
+        ' and says so; the invoice it failed on is not marked as transferred.
+        On Error GoTo 0
         Bar1.Maximum = tDS.Tables("Stock_F").Rows.Count
         Bar1.Value = 0
         For I As Integer = 0 To tDS.Tables("Stock_F").Rows.Count - 1

@@ -2,11 +2,11 @@ Partial Public Class FrmExpE1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' With On Error Resume Next, any failing statement is skipped and the loop carries on, so one
-    ''' bad voucher row does not stop the rest of the export.
+    ''' A failing statement rises to the export's handler in CmdOk_Click, which stops the copy and
+    ''' says so; the voucher it failed on is not marked audited.
     ''' </summary>
     Private Sub Export_ACC_D()
-        On Error Resume Next
+        On Error GoTo 0
         Dim r As Integer
         Dim i As Integer, J As Integer
         ' The bar moves one step per source voucher, so with 3 vouchers it runs from 0 to 3 and is

@@ -15,9 +15,8 @@ Partial Module Module4
     ''' it as an input.
     ''' </summary>
     Public Sub Add_Gather_Items(ByVal NumRec As Integer, ByVal Send As Boolean, ByVal NumCode As Integer, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Gather As Boolean, ByRef TTotal As Double, ByVal Ok As Boolean, ByVal Money As String, ByVal SolM As Double, ByVal SDate As Date, ByVal BPay As String)
-        ' Any runtime error moves on to the next statement, so a missing row or a failed query
-        ' does not stop the remaining steps.
-        On Error Resume Next
+        ' Any runtime error is passed to the caller, so no later step runs after a failed one.
+        On Error GoTo 0
         Dim T_Name As String
         Dim Total As Double
         Dim QtyA As Double
@@ -111,7 +110,7 @@ Partial Module Module4
                 ' Both tables are cleared on every pass, including when the component was not
                 ' found, so the next read starts empty.
                 DS.Tables("Stock_A").Clear()
-                DS.Tables("Stock_B").Clear()
+                If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
             Next
         ElseIf Not Gather And Not Ok Then
             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumCode, "Stock_A", DS)
@@ -162,7 +161,7 @@ Partial Module Module4
                 UpDate_Stock_A_B(DS.Tables("Stock_A").Rows(0)("Code").ToString, BPay, Stock, Mensure, SColor)
             End If
             DS.Tables("Stock_A").Clear()
-            DS.Tables("Stock_B").Clear()
+            If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
         ElseIf Gather Then
             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumCode, "Stock_A", DS)
             If DS.Tables("Stock_A").Rows.Count > 0 Then

@@ -8,7 +8,8 @@ Partial Module Module4
     ''' </summary>
     Public Sub Add_Items_Gather(ByVal NumRec As Integer, ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal Send As Boolean, ByVal NumCode As Integer, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Gather As Boolean, ByRef TTotal As Double, ByVal Ok As Boolean, ByVal SDate As Date, ByVal BPay As String)
         '   لتخزين الحساب في الفاتورة
-        On Error Resume Next
+        ' Any runtime error is passed to the caller, so no later step runs after a failed one.
+        On Error GoTo 0
         Dim CurrentID As String, PriceN, TQty As Double, I As Integer
         Dim UPrice, Total, TNPrice As Double
         If Gather = False And Ok = True Then
@@ -139,7 +140,7 @@ Partial Module Module4
                     NumP += 1
                 End If
                 DS.Tables("Stock_A").Clear()
-                DS.Tables("Stock_B").Clear()
+                If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
             Next I
         ElseIf Gather = False And Ok = False Then
             ' Single item: Qty and SType are used as given, and TTotal is taken as the line amount
@@ -220,7 +221,7 @@ Partial Module Module4
 
             End If
             DS.Tables("Stock_A").Clear()
-            DS.Tables("Stock_B").Clear()
+            If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
 
         ElseIf Gather = True Then
             ' Assembled product: a sale books the item as an input (NumIn, Rased1) rather than an

@@ -9,10 +9,8 @@ Partial Module Module4
     ''' other kinds. If BCode is not found, nothing is updated and SolRet keeps the caller's value.
     ''' </summary>
     Public Sub Add_Items_Balance(ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal R As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal UPrice As Double, ByVal Total As Double, ByRef SolRet As Double, ByVal NumInv As Integer, ByVal SDate As Date, ByVal BPay As String)
-        ' Any runtime error skips just that statement and execution continues, so later steps run
-        ' with whatever values were already held. For example, MSolM stays at SolM if the Stock_D
-        ' value cannot be converted.
-        On Error Resume Next
+        ' Any runtime error is passed to the caller, so no later step runs after a failed one.
+        On Error GoTo 0
         Dim MPur06 As Double = 0
         ' Single quotes are doubled so the code can sit inside the SQL literal. Only row 0 of the
         ' result is used below.

@@ -987,7 +987,9 @@ Partial Module Module5
                 Next
         End Select
         ' Saves the record started by AddNew with whatever fields were set. Because of On Error
-        ' Resume Next, this runs even when some assignments above were skipped.
+        ' Resume Next, this runs even when some assignments above were skipped. A record that can't
+        ' be saved is not skipped: the error rises to the caller, which stops the copy and says so.
+        On Error GoTo 0
         TDataRc.Update()
     End Sub
 

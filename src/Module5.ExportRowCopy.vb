@@ -63,7 +63,9 @@ Partial Module Module5
                 TDataRc1.Fields("SolRet").Value = DS.Tables(S).Rows(X)("SolRet").ToString
                 TDataRc1.Fields("Gather").Value = DS.Tables(S).Rows(X)("Gather").ToString
         End Select
-        ' Runs even after failed assignments, so a partly filled row can be saved.
+        ' Runs even after failed assignments, so a partly filled row can be saved. A row that can't
+        ' be saved rises to the caller, which stops the copy and says so.
+        On Error GoTo 0
         TDataRc1.Update()
     End Sub
     ''' <summary>
@@ -84,7 +86,9 @@ Partial Module Module5
                 TDataRc2.Fields("SolM").Value = DS.Tables(S).Rows(X)("SolM").ToString
                 TDataRc2.Fields("Type").Value = DS.Tables(S).Rows(X)("Type").ToString
         End Select
-        ' Runs even when some field assignments above were skipped.
+        ' Runs even when some field assignments above were skipped. A row that can't be saved rises
+        ' to the caller, which stops the copy and says so.
+        On Error GoTo 0
         TDataRc2.Update()
     End Sub
 End Module

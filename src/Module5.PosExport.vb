@@ -7,7 +7,8 @@ Partial Module Module5
     ''' in DS.
     ''' </summary>
     Private Sub Export_ACC_D()
-        On Error Resume Next
+        ' A failing step rises to POS_Export_Err, so the header it failed on is not marked audited.
+        On Error GoTo 0
         Dim i, x, y As Integer
         '''''''''''''''''''''''''''''''''' تصدير السندات ''''''''''''''''''''''''''''''''''''''
         FrmMain.Bar1.Maximum = DS.Tables("ACC_D").Rows.Count
@@ -46,7 +47,7 @@ Partial Module Module5
     ''' and sets the header's CPay to -1. It has the same preconditions as Export_ACC_D.
     ''' </summary>
     Private Sub Export_Stock_F()
-        On Error Resume Next
+        On Error GoTo 0
         Dim i, x, y As Integer
         FrmMain.Bar1.Maximum = DS.Tables("Stock_F").Rows.Count
         For i = 0 To DS.Tables("Stock_F").Rows.Count - 1
@@ -80,9 +81,9 @@ Partial Module Module5
                                            ByVal Check7 As Boolean, _
                                            ByVal Check8 As Boolean, _
                                            ByVal Check9 As Boolean)
-        ' Any failing statement is skipped and execution goes on with the next one, so later
-        ' sections and flag updates still run.
-        On Error Resume Next
+        ' A failing statement stops the copy: POS_Export_Err says so, and no later section or flag
+        ' update runs.
+        On Error GoTo POS_Export_Err
         FrmMain.SaveFileDialog1.Filter = "Microsoft Office Access Files (*.MDB) | *.MDB"
         ' FileName is reset before the dialog opens, so a cancelled dialog leaves it empty and the
         ' export stops on the next check.
@@ -393,6 +394,13 @@ Partial Module Module5
             mySearchE.sBody = ""
             mySearchE.ShowDialog()
         End If
+        Exit Sub
+POS_Export_Err:
+        If dbTemp.State = 1 Then dbTemp.Close()
+        FrmMain.Cursor = Cursors.Default
+        FrmMain.Bar1.Visible = False
+        FrmMain.SP7.Text = NameData
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
     ''' <summary>
     ''' For database type 1 this returns the file name without folder or extension, e.g.

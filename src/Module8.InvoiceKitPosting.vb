@@ -24,9 +24,8 @@ Partial Module Module8
     ByVal Send As Boolean, ByVal NumCode As Integer, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, _
     ByVal Serial As Double, ByVal SType As Double, ByVal Qty As Double, ByVal Gather As Boolean, ByRef TTotal As Double, ByVal Ok As Boolean, ByVal SDate As Date, ByVal BPay As String)
 
-        ' A failing statement is skipped and the next one runs, so a missing row or a bad
-        ' conversion does not stop the posting.
-        On Error Resume Next
+        ' Any runtime error is passed to the caller, so no later step runs after a failed one.
+        On Error GoTo 0
 
         Dim SName As String
         Dim SolM1, SolM2 As Double
@@ -148,7 +147,7 @@ Partial Module Module8
                 End If
                 ' Stock_B is cleared as well, so the next component's Open_Stock_B does not see
                 ' this component's row.
-                DS.Tables("Stock_A").Clear() : DS.Tables("Stock_B").Clear()
+                DS.Tables("Stock_A").Clear() : If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
             Next
 
         ElseIf Gather = False And Ok = False Then
@@ -216,7 +215,7 @@ Partial Module Module8
                 Stock_B_UNumNow2 = Math.Round(Stock_B_UNumIn2 + Stock_B_UFNum2 - Stock_B_UNumOut2, Users_Digits)
                 Call UpDate_Stock_A_B(DS.Tables("Stock_A").Rows(0).Item("Code").ToString, BPay, Stock, Mensure, SColor)
             End If
-            DS.Tables("Stock_A").Clear() : DS.Tables("Stock_B").Clear()
+            DS.Tables("Stock_A").Clear() : If DS.Tables.Contains("Stock_B") Then DS.Tables("Stock_B").Clear()
 
         ElseIf Gather = True Then
 

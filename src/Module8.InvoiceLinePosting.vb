@@ -21,9 +21,8 @@ Partial Module Module8
                                 ByVal SDate As Date, ByVal BPay As String)
 
 
-        ' Any failing statement below is skipped and the next one runs, so a failed read or
-        ' conversion leaves the earlier values in place.
-        On Error Resume Next
+        ' Any runtime error is passed to the caller, so no later step runs after a failed one.
+        On Error GoTo 0
         Dim DT3 As Double
         ' Quotes in the code are doubled so that a code containing an apostrophe still matches.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & _

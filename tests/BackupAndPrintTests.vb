@@ -491,6 +491,41 @@ Public Class BackupAndPrintTests
         Assert.Equal(0L, CLng(Scalar("SELECT [GNum] FROM [Stock_A] WHERE [Code] = 'I1'")))
     End Sub
 
+    ''' <summary>An invoice or receipt whose copy fails (the target's table has no Note) is not marked sent, and the export says so.</summary>
+    <Theory, InlineData(0, "CheckBox3", "Stock_F"), InlineData(1, "CheckBox3", "Stock_F"), InlineData(0, "CheckBox8", "ACC_D"), InlineData(1, "CheckBox8", "ACC_D")>
+    Public Sub ExportSales_FailingCopy_ShowsTheError_LeavesThemUnsent(ByVal Lang As Byte, ByVal Box As String, ByVal Table As String)
+        NewDatabase("i38_dst" & Lang)
+        Data_Execute("ALTER TABLE [" & Table & "] DROP COLUMN [Note]")
+        Point("ConnectionExport", "i38_dst" & Lang)
+        Dim F As FrmMain = Open("i38_exp" & Lang)
+        Dim N As Integer = Add_Rec_Empty(5, "Stock_F"), Q As Integer = Add_Rec_Empty(12, "ACC_D"), R As Integer = Add_Rec_Empty(12, "ACC_D")
+        Data_UpDate("Stock_F", "[NumInv] = '1', [CodeInv] = 0, [NoInv] = 'مبيعات', [NumRec] = " & Q, " Where [Number] = " & N)
+        Data_UpDate("ACC_D", "[Code] = 2, [NoInv] = 'قبض'", " Where [Number] = " & R)
+        Dim E As Form = If(Lang = 0, CType(SALES.My.MyProject.Forms.FrmExpA1, Form), SALES.My.MyProject.Forms.FrmExpE1)
+        CType(E.Controls.Find("CheckBox3", True)(0), CheckBox).Checked = (Box = "CheckBox3")
+        CType(E.Controls.Find("CheckBox8", True)(0), CheckBox).Checked = (Box = "CheckBox8")
+        Answer() : Reply(If(Lang = 0, "موافق", "Ok"))
+        E.ShowDialog(F)
+        Assert.Contains("Unknown column", Unexpected)
+        Assert.DoesNotContain(If(Lang = 0, "بنجاح", "successful"), Unexpected)
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM [Stock_F] WHERE [CPay] = -1")) + CLng(Scalar("SELECT COUNT(*) FROM [ACC_D] WHERE [Audit] = True")))
+    End Sub
+
+    ''' <summary>A copy of the sales invoices to a file whose step fails (their entries can't be read) says so, and leaves the entries unsent.</summary>
+    <Fact>
+    Public Sub ExportSalesInvoicesToAFile_FailingStep_ShowsTheError()
+        Dim F As FrmMain = Open("i38_pos")
+        Dim N As Integer = Add_Rec_Empty(5, "Stock_F"), Q As Integer = Add_Rec_Empty(12, "ACC_D")
+        Data_UpDate("Stock_F", "[NumInv] = '1', [CodeInv] = 0, [NoInv] = 'مبيعات', [NumRec] = " & Q, " Where [Number] = " & N)
+        Data_UpDate("ACC_D", "[Code] = 5", " Where [Number] = " & Q)
+        SALES.My.MyProject.Forms.FrmExpA1.CheckBox3.Checked = True
+        Reply("حفظ", Temp("I38_POS.MDB"), "")
+        Dim Shown As String = WithoutTable("ACC_E", Sub() SALES.My.MyProject.Forms.FrmExpA1.ShowDialog(F))
+        Assert.Contains("doesn't exist", Shown)
+        Assert.DoesNotContain("بنجاح", Shown)
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM [ACC_D] WHERE [Audit] = True")))
+    End Sub
+
     <Fact>
     Public Sub ReportFromList_SentByOutlook_WritesTheMessage()
         Open("i13_outlook")

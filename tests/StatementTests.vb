@@ -197,16 +197,35 @@ Public Class StatementTests
         Assert.Equal("it's", CStr(Scalar("SELECT [Note] FROM [Stock_G]")))
     End Sub
 
-    ''' <summary>A save whose line insert fails says so, and the statement is not marked saved; the assembly card (3) takes an item into its second grid.</summary>
-    <Theory, InlineData(11, 0, "1101", 9), InlineData(5, 0, "1101", 17), InlineData(5, 1, "1101", 17), InlineData(42, 0, "المستودع", 20), InlineData(42, 1, "المستودع", 20), InlineData(3, 0, "", 15), InlineData(3, 1, "", 15), InlineData(11, 1, "1101", 9), InlineData(12, 0, "1101", 10), InlineData(12, 1, "1101", 10), InlineData(14, 0, "2101", 13), InlineData(14, 1, "2101", 13), InlineData(13, 0, "1101", 11), InlineData(13, 1, "1101", 11), InlineData(15, 0, "1101", 19), InlineData(15, 1, "1101", 19)>
-    Public Sub Statement_FailedSave_IsShown(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String, ByVal Saved As Integer)
+    ''' <summary>A save whose line insert (or, for Table Stock_B, the item's store line, in either layout of option 11) fails says so, and the statement is not marked saved; the assembly card (3) takes an item into its second grid.</summary>
+    <Theory, InlineData(11, 0, "1101", 9), InlineData(5, 0, "1101", 17), InlineData(5, 1, "1101", 17), InlineData(42, 0, "المستودع", 20), InlineData(42, 1, "المستودع", 20), InlineData(3, 0, "", 15), InlineData(3, 1, "", 15), InlineData(11, 1, "1101", 9), InlineData(12, 0, "1101", 10), InlineData(12, 1, "1101", 10), InlineData(14, 0, "2101", 13), InlineData(14, 1, "2101", 13), InlineData(13, 0, "1101", 11), InlineData(13, 1, "1101", 11), InlineData(15, 0, "1101", 19), InlineData(15, 1, "1101", 19), InlineData(11, 0, "1101", 9, "Stock_B"), InlineData(11, 0, "1101", 9, "Stock_B", True)>
+    Public Sub Statement_FailedSave_IsShown(ByVal Kind As Integer, ByVal Lang As Byte, ByVal Account As String, ByVal Saved As Integer, Optional ByVal Table As String = "Stock_G", Optional ByVal Check11 As Boolean = False)
         Fixture("failedsave" & Kind & "_" & Lang) : xLang = Lang
+        If Check11 Then Data_UpDate("Constants", "[Check11] = True", " Where [Number] = " & Users_Number) : Users_Login("Admin", "")
         Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSA" & If(Lang = 0, "A", "E") & Kind))
         L.Show() : List(L, 0)
         Dim F As Form = Opened(), C As Integer = If(Kind = 42, 1, 2)
         If C = 1 Then Ctl(F, "Customer").Text = "الفرع"
-        If Kind = 3 Then Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2) Else Ctl(F, If(C = 2, "SCode", "SName")).Text = Account : Type(F, C, 0, "I1") : Type(F, C + 5, 0, "2")
-        Assert.NotEqual("", WithoutTable("Stock_G", Sub() Click(F, "CmdSave")))
+        If Kind = 3 Then Type(F, 2, 0, "I1", 2) : Type(F, 7, 0, "2", 2) Else Ctl(F, If(C = 2, "SCode", "SName")).Text = Account : Type(F, C, 0, "I1") : Type(F, C + If(Check11, 6, 5), 0, "2")
+        Assert.NotEqual("", WithoutTable(Table, Sub() Click(F, "CmdSave")))
+        Assert.False(Is_Save(Saved))
+        F.Close() : L.Close()
+    End Sub
+
+    ''' <summary>A sale (either layout of option 11) or an assembly (option 11 on) of a kit whose component list cannot be read says so, and is not marked saved.</summary>
+    <Theory, InlineData(11, False, 9), InlineData(11, True, 9), InlineData(3, True, 15)>
+    Public Sub Kit_FailedSave_IsShown(ByVal Kind As Integer, ByVal Check11 As Boolean, ByVal Saved As Integer)
+        Fixture("kitfailed" & Kind) : xLang = 0
+        Data_Execute("INSERT INTO [Stock_C] ([Number], [NumCode], [Qty]) SELECT A.[Number], B.[Number], 1 FROM [Stock_A] A, [Stock_A] B WHERE A.[Code] = 'I1' AND B.[Code] = 'I2'")
+        Data_UpDate("Stock_A", "[Gather] = True", " Where [Code] = 'I1'")
+        Data_UpDate("Constants", "[Check11] = " & Check11, " Where [Number] = " & Users_Number)
+        Users_Login("Admin", "")
+        Dim L As Form = Activator.CreateInstance(GetType(FrmSAA12).Assembly.GetType("SALES.FrmSAA" & Kind))
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened(), G As Integer = If(Kind = 3, 1, 0)
+        If Kind = 11 Then Ctl(F, "SCode").Text = "1101"
+        Type(F, 2, 0, "I1", G) : Type(F, If(Check11, 8, 7), 0, "1", G)
+        Assert.NotEqual("", WithoutTable("Stock_C", Sub() Click(F, "CmdSave")))
         Assert.False(Is_Save(Saved))
         F.Close() : L.Close()
     End Sub
