@@ -212,6 +212,7 @@ Public Class BackupAndPrintTests
         Point("ConnectionExport", "p2_dst")
         Dim F As FrmMain = Open("p2_exp")
         Customer("C9", "Ann") : Customer("C8", "O'Neil")
+        Data_Execute("UPDATE [ACC_A] SET [Note] = @P0 WHERE [Code] = 'C8'", "Ali's")
         xLang = 1
         Try
             Reply("Ok")
@@ -225,6 +226,7 @@ Public Class BackupAndPrintTests
         GeneralConnection("p2_dst", False)
         Assert.Equal("Ann", Scalar("SELECT [Name] FROM [ACC_A] WHERE [Code] = 'C9'"))
         Assert.Equal("O'Neil", Scalar("SELECT [Name] FROM [ACC_A] WHERE [Code] = 'C8'"))
+        Assert.Equal("Ali's", Scalar("SELECT [Note] FROM [ACC_A] WHERE [Code] = 'C8'"))
     End Sub
 
     <Fact>
@@ -439,7 +441,8 @@ Public Class BackupAndPrintTests
         Customer("", "Head")
         Dim F As FrmMain = Open("i22_exp")
         Customer("C9", "Ann") : Customer("C8", "O'Neil")
-        Data_Execute("UPDATE [Stock_A] SET [Code] = 'I1', [NameA] = 'Tea' WHERE [Number] = @P0", Add_Rec_Empty(1, "Stock_A"))
+        Data_Execute("UPDATE [Stock_A] SET [Code] = 'I1', [NameA] = 'Tea', [Note] = @P1 WHERE [Number] = @P0", Add_Rec_Empty(1, "Stock_A"), "it's")
+        Data_Execute("UPDATE [ACC_A] SET [Note] = @P0 WHERE [Code] = 'C8'", "Ali's")
         SALES.My.MyProject.Forms.FrmExpA1.CheckBox2.Checked = True
         ' OnForms closes what its act leaves open: a name the server can't find fails here, not hangs.
         JetTests.OnForms(Sub(E)
@@ -458,6 +461,8 @@ Public Class BackupAndPrintTests
         Assert.Equal("Ann", Scalar("SELECT [Name] FROM [i22_dst].[ACC_A] WHERE [Code] = 'C9'"))
         Assert.Equal("Tea", Scalar("SELECT [NameA] FROM [i22_dst].[Stock_A] WHERE [Code] = 'I1'"))
         Assert.Equal("O'Neil", Scalar("SELECT [Name] FROM [i22_dst].[ACC_A] WHERE [Code] = 'C8'"))
+        Assert.Equal("Ali's", Scalar("SELECT [Note] FROM [i22_dst].[ACC_A] WHERE [Code] = 'C8'"))
+        Assert.Equal("it's", Scalar("SELECT [Note] FROM [i22_dst].[Stock_A] WHERE [Code] = 'I1'"))
     End Sub
 
     <Fact>
