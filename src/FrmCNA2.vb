@@ -1040,9 +1040,7 @@ Public Class FrmCNA2
         Call Checks()
         Exit Sub
 Read_Card_Err:
-        If DatabaseType = DBType.SqlServer AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = DBType.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = DBType.MySQL AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        Close_Net()
         MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub Users_List_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Users_List.SelectedIndexChanged
