@@ -3,7 +3,7 @@ Partial Public Class FrmSNA16
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Cursor = Cursors.WaitCursor
         Dim Snumd, Snumd1 As String
         Dim N As Integer
@@ -98,7 +98,7 @@ Partial Public Class FrmSNA16
                     If NoInv = "عرض شراء" And .Item(4, N).Value <> "" Then
                         Read_To_DataSet("SELECT * FROM [Stock_C] Where [Color] = '" & Sql_Str(.Item(4, N).Value) & "' And [Code] = '" & Sql_Str(.Item(2, N).Value) & "' And [Mensure] = '" & Sql_Str(SCode.Text) & "'", "Stock_C", DS)
                         If DS.Tables("Stock_C").Rows.Count = 0 Then
-                            If Users_Check(11) = True And .Item(9, N).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
+                            If Users_Check(11) = True AndAlso .Item(9, N).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                                 Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", _
                                             DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", 0, '" & Sql_Str(.Item(2, N).Value) & "', '" & Sql_Str(SName.Text) & "', '" & Sql_Str(SCode.Text) & "', '" & Sql_Str(.Item(4, N).Value) & "', '1', 0, '', " & Val(.Item(12, N).Value) & ", 0")
 
@@ -107,7 +107,7 @@ Partial Public Class FrmSNA16
                                             DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", 0, '" & Sql_Str(.Item(2, N).Value) & "', '" & Sql_Str(SName.Text) & "', '" & Sql_Str(SCode.Text) & "', '" & Sql_Str(.Item(4, N).Value) & "', '0', 0, '', " & Val(.Item(12, N).Value) & ", 0")
                             End If
                         Else
-                            If Users_Check(11) = True And .Item(9, N).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
+                            If Users_Check(11) = True AndAlso .Item(9, N).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                                 Data_UpDate("Stock_C", "[UPrice] = " & Val(.Item(12, N).Value), " Where [Color] = '" & Sql_Str(.Item(4, N).Value) _
                                             & "' And [Code] = '" & Sql_Str(.Item(2, N).Value) & "' And [Mensure] = '" & Sql_Str(SCode.Text) & "' " _
                                             & "And [Type] = '1'")
@@ -145,6 +145,10 @@ Partial Public Class FrmSNA16
         Majed()
         Cursor = Cursors.Default
         Text = NoInv & " / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     Private Function Sql_Str(ByVal Value As Object) As String

@@ -31,8 +31,8 @@ Partial Public Class FrmSNA16
                 Call SS_Save()
                 Call Majed()
                 ' The saved rate becomes the baseline that CmdCMoney reprices from.
-                MSolM = Val(SolM.Text)
-                Is_Save(4) = True
+                If Ok Then MSolM = Val(SolM.Text)
+                If Ok Then Is_Save(4) = True
                 NumInv.Focus()
             Else
                 MsgBox("رقم الطلب المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", vbExclamation, STitle)

@@ -3,7 +3,7 @@ Partial Public Class FrmSNE16
 
 #Region "Save"
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SS_Save_Err
         Me.Cursor = Cursors.WaitCursor
         Dim VDate1 As String = "", VDate2 As String = ""
         NumP = 1
@@ -96,13 +96,13 @@ Partial Public Class FrmSNE16
                     If NoInv = "Purchase Quote" And .Item(4, I).Value <> "" Then
                         Read_To_DataSet("SELECT * FROM [Stock_C] Where [Color] = '" & Sql_Str(.Item(4, I).Value) & "' And [Code] = '" & Sql_Str(.Item(2, I).Value) & "' And [Mensure] = '" & Sql_Str(SCode.Text) & "'", "Stock_C", DS)
                         If DS.Tables("Stock_C").Rows.Count = 0 Then
-                            If Users_Check(11) = True And .Item(9, I).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
+                            If Users_Check(11) = True AndAlso .Item(9, I).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
                                 Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", DS.Tables("Stock_A").Rows(0)("Number").ToString & ", 0, '" & Sql_Str(.Item(2, I).Value) & "', '" & Sql_Str(SName.Text) & "'" & ", '" & Sql_Str(SCode.Text) & "', '" & Sql_Str(.Item(4, I).Value) & "', '1', 0, '', " & Val(.Item(12, I).Value) & ", 0")
                             Else
                                 Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", DS.Tables("Stock_A").Rows(0)("Number").ToString & ", 0, '" & Sql_Str(.Item(2, I).Value) & "', '" & Sql_Str(SName.Text) & "'" & ", '" & Sql_Str(SCode.Text) & "', '" & Sql_Str(.Item(4, I).Value) & "', '0', 0, '', " & Val(.Item(12, I).Value) & ", 0")
                             End If
                         Else
-                            If Users_Check(11) = True And .Item(9, I).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
+                            If Users_Check(11) = True AndAlso .Item(9, I).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
                                 Data_UpDate("Stock_C", "[UPrice] = " & Val(.Item(12, I).Value), " Where [Color] = '" & Sql_Str(.Item(4, I).Value) & "' And [Code] = '" & Sql_Str(.Item(2, I).Value) & "' And [Mensure] = '" & Sql_Str(SCode.Text) & "' " & _
                                             "And [Type] = '1'")
                             Else
@@ -156,6 +156,10 @@ Partial Public Class FrmSNE16
 
         Me.Cursor = Cursors.Default
         Me.Text = NoInv & " / " & Users_UserName & " - " & NumB
+        Exit Sub
+SS_Save_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
     End Sub
 
     Private Function Sql_Str(ByVal Value As Object) As String

@@ -24,9 +24,9 @@ Partial Public Class FrmSNE16
                 Call Majed()
 
                 ' The rate as saved becomes the base for the next currency rescale.
-                MSolM = Val(SolM.Text)
+                If Ok Then MSolM = Val(SolM.Text)
 
-                Is_Save(4) = True
+                If Ok Then Is_Save(4) = True
 
                 NumInv.Focus()
             Else
