@@ -92,8 +92,10 @@ Partial Module Module4
         DS.Clear()
         Exit Sub
 Remove_Gather_Failed:
-        ' Nothing is written once a step fails; only the shared DS is emptied.
+        ' A failing step stops the reversal: the shared DS is emptied and the failure is raised to
+        ' the caller.
         DS.Clear()
+        Throw Err.GetException()
     End Sub
 
 #End Region

@@ -9,9 +9,7 @@ Partial Module Module8
     Public Sub Remove_Gather_Items11(ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String,
     ByVal Mensure As String, ByVal SColor As String, ByVal Serial As Double, ByVal Qty As Double,
     ByVal Total As Double, ByVal Gather As Boolean, ByVal Money As String, ByVal SolM As Double, ByVal NumInv As Integer, ByVal BPay As String)
-        ' With On Error Resume Next, a failing read or update raises nothing and the remaining
-        ' steps still run.
-        On Error Resume Next
+        On Error GoTo Remove_Gather_Failed
         ' Single quotes are doubled so a code containing an apostrophe stays inside the SQL
         ' literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
@@ -82,6 +80,12 @@ Partial Module Module8
         End If
         ' Clears the shared DataSet even when no item matched, so the next call starts empty.
         DS.Clear()
+        Exit Sub
+Remove_Gather_Failed:
+        ' A failing step stops the reversal: the shared DS is emptied and the failure is raised to
+        ' the caller.
+        DS.Clear()
+        Throw Err.GetException()
     End Sub
 
     ''' <summary>

@@ -230,6 +230,24 @@ Public Class StatementTests
         F.Close() : L.Close()
     End Sub
 
+    ''' <summary>Re-saving an assembly of a kit (option 11 off) while its store lines cannot be read says so, is not marked saved, and leaves the kit's stock figures as they were.</summary>
+    <Fact>
+    Public Sub Kit_FailedResave_KeepsTheFigures()
+        Fixture("kitresave") : xLang = 0
+        Data_Execute("INSERT INTO [Stock_C] ([Number], [NumCode], [Qty]) SELECT A.[Number], B.[Number], 1 FROM [Stock_A] A, [Stock_A] B WHERE A.[Code] = 'I1' AND B.[Code] = 'I2'")
+        Data_UpDate("Stock_A", "[Gather] = True", " Where [Code] = 'I1'")
+        Dim L As New FrmSAA3
+        L.Show() : List(L, 0)
+        Dim F As Form = Opened()
+        Type(F, 2, 0, "I1", 1) : Type(F, 7, 0, "2", 1)
+        Click(F, "CmdSave") : F.Close() : List(L, 4) : List(L, 1)
+        F = Opened()
+        Assert.NotEqual("", WithoutTable("Stock_B", Sub() Click(F, "CmdSave")))
+        Assert.False(Is_Save(15))
+        Assert.Equal(2.0, CDbl(Scalar("SELECT [NumIn1] FROM [Stock_A] WHERE [Code] = 'I1'")))
+        F.Close() : L.Close()
+    End Sub
+
     ''' <summary>
     ''' The stock list's count adjustment (P12): a key on its empty grid does nothing; with Stock_G renamed
     ''' for the moment its save says so and is not marked done; a count of 10 for 5 in stock saves a line of 5,
