@@ -115,6 +115,7 @@ Public Class FrmBAA1
         DG.DataSource = Nothing
 
         DT.Clear()
+        Err.Clear()
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
@@ -122,6 +123,7 @@ Public Class FrmBAA1
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
 
         ElseIf DatabaseType = DBType.Access Then
@@ -131,6 +133,7 @@ Public Class FrmBAA1
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
 
         ElseIf DatabaseType = DBType.MySQL Then
@@ -140,6 +143,7 @@ Public Class FrmBAA1
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         End If
 
@@ -464,7 +468,7 @@ Public Class FrmBAA1
         Return S.Replace("'", "''")
     End Function
     Private Sub MoveAC(ByVal Sel As Boolean)
-        On Error Resume Next
+        On Error GoTo MoveAC_Err
         Dim S1, SD As String
         S1 = "" : SD = ""
         If Not Is_SP Then Exit Sub
@@ -603,6 +607,10 @@ Public Class FrmBAA1
         ClassReportA.Print_Crystal(DataReportSet, 76, False)
 
         DataReportSet.Clear() : Is_SP = True
+        Exit Sub
+MoveAC_Err:
+        Cursor = Cursors.Default : Is_SP = True
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
         Close()

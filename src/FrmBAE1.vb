@@ -70,20 +70,24 @@ Public Class FrmBAE1
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        Err.Clear()
         If DatabaseType = DBType.SqlServer Then
             GSQLCmd = New Data.SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = DBType.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = DBType.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             GSearch(2) = "SELECT Number FROM ACC_A" & SWhere & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
@@ -323,7 +327,7 @@ Public Class FrmBAE1
     End Sub
     '--------------------------------------------------------------------------------------------------------------------
     Private Sub MoveAC(ByVal Sel As Boolean)
-        On Error Resume Next
+        On Error GoTo MoveAC_Err
         Dim W As String = "" : Dim SW As String = ""
         If Not Is_SP Then Exit Sub
         Me.Cursor = Cursors.WaitCursor : CN = 0 : Is_SP = False
@@ -441,6 +445,10 @@ Public Class FrmBAE1
         DataReportAdapter.Fill(DataReportSet, "Save")
         ReportCon.Close()
         Print_Crystal(DataReportSet, 176, False) : DataReportSet.Clear() : Is_SP = True
+        Exit Sub
+MoveAC_Err:
+        Me.Cursor = Cursors.Default : Is_SP = True
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '--------------------------------------------------------------------------------------------------------------------
     Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click

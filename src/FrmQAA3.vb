@@ -158,8 +158,8 @@ Public Class FrmQAA3
     End Sub
     '==========================================
     Private Sub Flex_Ref()
-        ' Errors are resumed, so the cursor is always reset at the end. A failed query leaves the
-        ' grid empty and the totals unchanged.
+        ' Errors are resumed, so the cursor is always reset at the end. A failed query is shown in
+        ' a message and leaves the grid empty with zero totals.
         On Error Resume Next
         '-----------------------------------------
         Cursor = Cursors.WaitCursor
@@ -176,6 +176,7 @@ Public Class FrmQAA3
         '---------------------------
         DT.Clear()
         '================================
+        Err.Clear()
         If DatabaseType = DBType.SqlServer Then
             '-------------------------------------
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NoInv]," & " " & STable & " " & "FROM ACC_D_E" & SWhere & " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [Ssend] Order By convert(date, CCode, 103), [Customer]", GSQLConnection)
@@ -187,6 +188,7 @@ Public Class FrmQAA3
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
             '----------------------------
         ElseIf DatabaseType = DBType.Access Then
@@ -198,6 +200,7 @@ Public Class FrmQAA3
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
             '----------------------------
         ElseIf DatabaseType = DBType.MySQL Then
@@ -209,6 +212,7 @@ Public Class FrmQAA3
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
             '----------------------------
         End If

@@ -115,6 +115,7 @@ Public Class FrmQAE3
         Reading_Record(SWhere)
         ' The grid is detached before DT is cleared, so it does not react while the table empties.
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        Err.Clear()
         If DatabaseType = DBType.SqlServer Then
             ' Grouping on every listed column shows each distinct row once. The list is ordered by
             ' parsed due date, then customer.
@@ -122,21 +123,27 @@ Public Class FrmQAE3
              " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [SsendE] Order By convert(date, CCode, 103), [Customer]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR) : DG.DataSource = DT
-            GDR.Close() : S_Enabled()
+            GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            S_Enabled()
         Else
             If DatabaseType = DBType.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT [NoInv], " & STable & " FROM ACC_D_E" & SWhere & _
                 " Group By [NoInv], [Customer], [Ccode], [Ncustomer], [E_Code], [Name], [E_Note], [Money], [Rmoney], [SolM], [Date], [SsendE] Order By CDate([CCode]), [Customer]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT.Load(AccessDR) : DG.DataSource = DT
-                AccessDR.Close() : S_Enabled()
+                AccessDR.Close()
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                S_Enabled()
             Else
                 If DatabaseType = DBType.MySQL Then
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT NoInv, " & STable & " FROM ACC_D_E" & SWhere & _
                     " Group By NoInv, Customer, Ccode, Ncustomer, E_Code, Name, E_Note, Money, Rmoney, SolM, Date, SsendE Order By STR_TO_DATE(CCode, '%d/%m/%Y'), Customer", MySQLConnection)
                     MyDR = MySQLCmd.ExecuteReader()
                     DT.Load(MyDR) : DG.DataSource = DT
-                    MyDR.Close() : S_Enabled()
+                    MyDR.Close()
+                    If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    S_Enabled()
                 End If
             End If
         End If

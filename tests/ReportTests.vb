@@ -157,6 +157,8 @@ Public Class ReportTests
 
     ''' <summary>A refresh on a lost connection says so, not an empty report as if nothing matched.</summary>
     <Theory>
+    <InlineData("MenuB1")>
+    <InlineData("MenuQ3")>
     <InlineData("MenuB61")>
     <InlineData("MenuB62")>
     <InlineData("MenuB63")>
@@ -172,6 +174,30 @@ Public Class ReportTests
             Assert.NotEqual("", Unexpected)
             F.Close()
         Next
+    End Sub
+
+    ''' <summary>The account statement on a lost connection says so, not a report of no entries.</summary>
+    <Fact>
+    Public Sub AccountStatement_LostConnection_ShowsTheErrorAndNoReport()
+        Dim Report As String = ""
+        Dim Shut As EventHandler = Sub()
+                                       Dim D = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) TypeOf X Is FrmRepA OrElse TypeOf X Is FrmRepE)
+                                       If D IsNot Nothing Then Report = D.Text : D.Close()
+                                   End Sub
+        AddHandler Application.Idle, Shut
+        Try
+            For Lang As Byte = 0 To 1
+                Dim F = Open("MenuB1", Lang)
+                MySQLConnection.Close() : Answer()
+                F.GetType().GetMethod("P05_Click", Flags).Invoke(F, New Object() {Nothing, Nothing})
+                Open_Net()
+                Assert.NotEqual("", Unexpected)
+                Assert.Equal("", Report)
+                F.Close()
+            Next
+        Finally
+            RemoveHandler Application.Idle, Shut
+        End Try
     End Sub
 
     <Fact>
