@@ -97,7 +97,7 @@ Public Class FrmImpA2
     End Sub
 
     Private Sub Add_To_Data(ByVal NumRec As Integer, ByVal S As String, ByVal Y As Integer)
-        On Error Resume Next
+        On Error GoTo 0
         Dim i As Integer
         If NumRec = 0 Then Exit Sub
         Select Case S
@@ -149,32 +149,32 @@ Public Class FrmImpA2
             Case "ACC_D"
                 Data_UpDate("ACC_D", "[Date] = '" & Format(CDate(tDS.Tables("ACC_D").Rows(Y).Item("Date").ToString), S_Date) & "', " & _
                                      "[NumB] = " & tDS.Tables("ACC_D").Rows(Y).Item("NumB").ToString & ", " & _
-                                     "[NumRec] = '" & tDS.Tables("ACC_D").Rows(Y).Item("NumRec").ToString & "', " & _
+                                     "[NumRec] = '" & tDS.Tables("ACC_D").Rows(Y).Item("NumRec").ToString.Replace("'", "''") & "', " & _
                                      "[NumInv] = " & t_NumInv & ", " & _
                                      "[Code] = " & tDS.Tables("ACC_D").Rows(Y).Item("Code").ToString & ", " & _
-                                     "[NoInv] = '" & tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString & "', " & _
-                                     "[NoInvE] = '" & To_English(tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString) & "', " & _
+                                     "[NoInv] = '" & tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString.Replace("'", "''") & "', " & _
+                                     "[NoInvE] = '" & To_English(tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString).Replace("'", "''") & "', " & _
                                      "[Maden] = " & tDS.Tables("ACC_D").Rows(Y).Item("Maden").ToString & ", " & _
                                      "[Daen] = " & tDS.Tables("ACC_D").Rows(Y).Item("Daen").ToString & ", " & _
                                      "[Betwen] = " & tDS.Tables("ACC_D").Rows(Y).Item("Betwen").ToString & ", " & _
-                                     "[Money] = '" & tDS.Tables("ACC_D").Rows(Y).Item("Money").ToString & "', " & _
-                                     "[RMoney] = '" & tDS.Tables("ACC_D").Rows(Y).Item("RMoney").ToString & "', " & _
+                                     "[Money] = '" & tDS.Tables("ACC_D").Rows(Y).Item("Money").ToString.Replace("'", "''") & "', " & _
+                                     "[RMoney] = '" & tDS.Tables("ACC_D").Rows(Y).Item("RMoney").ToString.Replace("'", "''") & "', " & _
                                      "[SolM] = " & tDS.Tables("ACC_D").Rows(Y).Item("SolM").ToString & ", " & _
                                      "NumCodeD = 0, " & _
-                                     "[CodeD] = '" & tDS.Tables("ACC_D").Rows(Y).Item("CodeD").ToString & "', " & _
-                                     "[NameD] = '" & tDS.Tables("ACC_D").Rows(Y).Item("NameD").ToString & "', " & _
-                                     "[Note] = '" & tDS.Tables("ACC_D").Rows(Y).Item("Note").ToString & "', " & _
+                                     "[CodeD] = '" & tDS.Tables("ACC_D").Rows(Y).Item("CodeD").ToString.Replace("'", "''") & "', " & _
+                                     "[NameD] = '" & tDS.Tables("ACC_D").Rows(Y).Item("NameD").ToString.Replace("'", "''") & "', " & _
+                                     "[Note] = '" & tDS.Tables("ACC_D").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
                                      "[Abeer] = " & Change_To_String(tDS.Tables("ACC_D").Rows(Y).Item("Abeer").ToString()) & ", " & _
                                      "[SP] = " & Change_To_String(tDS.Tables("ACC_D").Rows(Y).Item("SP").ToString()) & ", " & _
                                      "[Audit] = " & Change_To_String(tDS.Tables("ACC_D").Rows(Y).Item("Audit").ToString()) & ", " & _
                                      "[Send] = " & Change_To_String(tDS.Tables("ACC_D").Rows(Y).Item("Send").ToString()) & ", " & _
-                                     "[SSend] = '" & tDS.Tables("ACC_D").Rows(Y).Item("SSend").ToString & "', " & _
-                                     "[SSendE] = '" & tDS.Tables("ACC_D").Rows(Y).Item("SSendE").ToString & "', " & _
-                                     "[UserName] = '" & tDS.Tables("ACC_D").Rows(Y).Item("UserName").ToString & "', " & _
+                                     "[SSend] = '" & tDS.Tables("ACC_D").Rows(Y).Item("SSend").ToString.Replace("'", "''") & "', " & _
+                                     "[SSendE] = '" & tDS.Tables("ACC_D").Rows(Y).Item("SSendE").ToString.Replace("'", "''") & "', " & _
+                                     "[UserName] = '" & tDS.Tables("ACC_D").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "', " & _
                                      "[LastDate] = '" & Format(CDate(tDS.Tables("ACC_D").Rows(Y).Item("LastDate").ToString), S_Date) & "'", _
                                      " Where [Number] = " & NumRec)
             Case "ACC_E"
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count > 0 Then
                     FoFo = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
                 Else
@@ -183,26 +183,26 @@ Public Class FrmImpA2
                 DS.Tables("ACC_A").Clear()
                 Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
                                                 NumRec & ", " & tDS.Tables("ACC_E").Rows(Y).Item("Num").ToString & ", " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Money").ToString & "', " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("RMoney").ToString & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Money").ToString.Replace("'", "''") & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("RMoney").ToString.Replace("'", "''") & "', " & _
                                                     "" & tDS.Tables("ACC_E").Rows(Y).Item("SolM").ToString & ", " & _
-                                                    "" & FoFo & ", '" & tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString & "', " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Name").ToString & "', " & _
+                                                    "" & FoFo & ", '" & tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString.Replace("'", "''") & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Name").ToString.Replace("'", "''") & "', " & _
                                                     "" & tDS.Tables("ACC_E").Rows(Y).Item("Maden").ToString & ", " & _
                                                     "" & tDS.Tables("ACC_E").Rows(Y).Item("Daen").ToString & ", " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Note").ToString & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
                                                     "" & Change_To_String(False) & ", " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("SNumInv").ToString & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("SNumInv").ToString.Replace("'", "''") & "', " & _
                                                     "" & tDS.Tables("ACC_E").Rows(Y).Item("NumInv").ToString & ", " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("SNumDoc").ToString & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("SNumDoc").ToString.Replace("'", "''") & "', " & _
                                                     "" & t_NumInv & ", " & _
                                                     "" & tDS.Tables("ACC_E").Rows(Y).Item("Type").ToString & ", " & _
                                                     "" & tDS.Tables("ACC_E").Rows(Y).Item("NCustomer").ToString & ", " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("CCode").ToString & "', " & _
-                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Customer").ToString & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("CCode").ToString.Replace("'", "''") & "', " & _
+                                                    "'" & tDS.Tables("ACC_E").Rows(Y).Item("Customer").ToString.Replace("'", "''") & "', " & _
                                                     "'" & Format(CDate(tDS.Tables("ACC_E").Rows(Y).Item("Date").ToString), S_Date) & "'")
             Case "ACC_K"
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count > 0 Then
                     FoFo = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
                 Else
@@ -210,76 +210,76 @@ Public Class FrmImpA2
                 End If
                 DS.Tables("ACC_A").Clear()
                 Data_UpDate("ACC_K", "[NumB] = " & tDS.Tables("ACC_K").Rows(Y).Item("NumB").ToString & ", " & _
-                                              "[NumDoc] = '" & tDS.Tables("ACC_K").Rows(Y).Item("NumDoc").ToString & "', " & _
-                                              "[Type] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Type").ToString & "', " & _
-                                              "[NoInv] = '" & tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString & "', " & _
-                                              "[NoInvE] = '" & To_English(tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString) & "', " & _
+                                              "[NumDoc] = '" & tDS.Tables("ACC_K").Rows(Y).Item("NumDoc").ToString.Replace("'", "''") & "', " & _
+                                              "[Type] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Type").ToString.Replace("'", "''") & "', " & _
+                                              "[NoInv] = '" & tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString.Replace("'", "''") & "', " & _
+                                              "[NoInvE] = '" & To_English(tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString).Replace("'", "''") & "', " & _
                                               "[FDate] = '" & Format(CDate(tDS.Tables("ACC_K").Rows(Y).Item("FDate").ToString), S_Date) & "', " & _
                                               "[TDate] = '" & Format(CDate(tDS.Tables("ACC_K").Rows(Y).Item("TDate").ToString), S_Date) & "', " & _
-                                              "[PDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("PDate").ToString & "', " & _
-                                              "[RDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("RDate").ToString & "', " & _
-                                              "[EnDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("EnDate").ToString & "', " & _
-                                              "[EmDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("EmDate").ToString & "', " & _
+                                              "[PDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("PDate").ToString.Replace("'", "''") & "', " & _
+                                              "[RDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("RDate").ToString.Replace("'", "''") & "', " & _
+                                              "[EnDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("EnDate").ToString.Replace("'", "''") & "', " & _
+                                              "[EmDate] = '" & tDS.Tables("ACC_K").Rows(Y).Item("EmDate").ToString.Replace("'", "''") & "', " & _
                                               "[Part1] = " & Change_To_String(tDS.Tables("ACC_K").Rows(Y).Item("Part1").ToString()) & ", " & _
                                               "[Amount] = " & tDS.Tables("ACC_K").Rows(Y).Item("Amount").ToString & ", " & _
                                               "[SolPay] = " & tDS.Tables("ACC_K").Rows(Y).Item("SolPay").ToString & ", " & _
-                                              "[Money] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Money").ToString & "', " & _
-                                              "[RMoney] = '" & tDS.Tables("ACC_K").Rows(Y).Item("RMoney").ToString & "', " & _
+                                              "[Money] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Money").ToString.Replace("'", "''") & "', " & _
+                                              "[RMoney] = '" & tDS.Tables("ACC_K").Rows(Y).Item("RMoney").ToString.Replace("'", "''") & "', " & _
                                               "[SolM] = " & tDS.Tables("ACC_K").Rows(Y).Item("SolM").ToString & ", " & _
                                               "[NumCode1] = " & FoFo & ", " & _
-                                              "[Code1] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString & "', " & _
-                                              "[Name1] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Name1").ToString & "', " & _
+                                              "[Code1] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString.Replace("'", "''") & "', " & _
+                                              "[Name1] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Name1").ToString.Replace("'", "''") & "', " & _
                                               "[NumCode2] = " & tDS.Tables("ACC_K").Rows(Y).Item("NumCode2").ToString & ", " & _
-                                              "[Code2] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code2").ToString & "', " & _
-                                              "[Name2] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Name2").ToString & "', " & _
+                                              "[Code2] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code2").ToString.Replace("'", "''") & "', " & _
+                                              "[Name2] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Name2").ToString.Replace("'", "''") & "', " & _
                                               "[NumCode3] = " & tDS.Tables("ACC_K").Rows(Y).Item("NumCode3").ToString & ", " & _
-                                              "[Code3] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code3").ToString & "', " & _
-                                              "[Name3] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Name3").ToString & "', " & _
+                                              "[Code3] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Code3").ToString.Replace("'", "''") & "', " & _
+                                              "[Name3] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Name3").ToString.Replace("'", "''") & "', " & _
                                               "[NCustomer] = " & tDS.Tables("ACC_K").Rows(Y).Item("NCustomer").ToString & ", " & _
-                                              "[CCode] = '" & tDS.Tables("ACC_K").Rows(Y).Item("CCode").ToString & "', " & _
-                                              "[Customer] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Customer").ToString & "', " & _
-                                              "[Note] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Note").ToString & "', " & _
+                                              "[CCode] = '" & tDS.Tables("ACC_K").Rows(Y).Item("CCode").ToString.Replace("'", "''") & "', " & _
+                                              "[Customer] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Customer").ToString.Replace("'", "''") & "', " & _
+                                              "[Note] = '" & tDS.Tables("ACC_K").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
                                               "[TypeInv] = " & tDS.Tables("ACC_K").Rows(Y).Item("TypeInv").ToString & ", " & _
                                               "[NumInv] = " & tDS.Tables("ACC_K").Rows(Y).Item("NumInv").ToString & ", " & _
-                                              "[SNumInv] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SNumInv").ToString & "', " & _
+                                              "[SNumInv] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SNumInv").ToString.Replace("'", "''") & "', " & _
                                               "[Audit] = " & Change_To_String(tDS.Tables("ACC_K").Rows(Y).Item("Audit").ToString()) & ", " & _
                                               "[SP] = " & Change_To_String(tDS.Tables("ACC_K").Rows(Y).Item("SP").ToString()) & ", " & _
                                               "[Send] = " & Change_To_String(tDS.Tables("ACC_K").Rows(Y).Item("Send").ToString()) & ", " & _
-                                              "[SSend] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SSend").ToString & "', " & _
-                                              "[SSendE] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SSendE").ToString & "', " & _
-                                              "[SPay] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SPay").ToString & "', " & _
-                                              "[SPayE] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SPayE").ToString & "', " & _
-                                              "[UserName] = '" & tDS.Tables("ACC_K").Rows(Y).Item("UserName").ToString & "', " & _
+                                              "[SSend] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SSend").ToString.Replace("'", "''") & "', " & _
+                                              "[SSendE] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SSendE").ToString.Replace("'", "''") & "', " & _
+                                              "[SPay] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SPay").ToString.Replace("'", "''") & "', " & _
+                                              "[SPayE] = '" & tDS.Tables("ACC_K").Rows(Y).Item("SPayE").ToString.Replace("'", "''") & "', " & _
+                                              "[UserName] = '" & tDS.Tables("ACC_K").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "', " & _
                                               "[LastDate] = '" & Format(CDate(tDS.Tables("ACC_K").Rows(Y).Item("LastDate").ToString), S_Date) & "'", _
                                      " Where [Number] = " & NumRec)
             Case "ACC_Z"
-                Data_UpDate("ACC_Z", "[Ras] = '" & tDS.Tables("ACC_Z").Rows(Y).Item("Ras").ToString & "', " & _
-                                     "[UserName] = '" & tDS.Tables("ACC_Z").Rows(Y)("UserName").ToString & "', " & _
+                Data_UpDate("ACC_Z", "[Ras] = '" & tDS.Tables("ACC_Z").Rows(Y).Item("Ras").ToString.Replace("'", "''") & "', " & _
+                                     "[UserName] = '" & tDS.Tables("ACC_Z").Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                                      "[LastDate] = '" & Format(CDate(tDS.Tables("ACC_Z").Rows(Y)("LastDate").ToString), S_Date) & "'", _
                                      " Where [Number] = " & NumRec)
             Case "Stock_A"
-                Data_UpDate("Stock_A", "[Code] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Code").ToString & "', " & _
-                                   "[NameA] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NameA").ToString & "', " & _
-                                   "[NameE] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NameE").ToString & "', " & _
-                                   "[NoPec] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NoPec").ToString & "', " & _
-                                   "[NoPecE] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NoPecE").ToString & "', " & _
-                                   "[SGroup] = '" & tDS.Tables("Stock_A").Rows(Y).Item("SGroup").ToString & "', " & _
+                Data_UpDate("Stock_A", "[Code] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Code").ToString.Replace("'", "''") & "', " & _
+                                   "[NameA] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NameA").ToString.Replace("'", "''") & "', " & _
+                                   "[NameE] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NameE").ToString.Replace("'", "''") & "', " & _
+                                   "[NoPec] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NoPec").ToString.Replace("'", "''") & "', " & _
+                                   "[NoPecE] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NoPecE").ToString.Replace("'", "''") & "', " & _
+                                   "[SGroup] = '" & tDS.Tables("Stock_A").Rows(Y).Item("SGroup").ToString.Replace("'", "''") & "', " & _
                                    "[Gather] = " & Change_To_String(tDS.Tables("Stock_A").Rows(Y).Item("Gather").ToString()) & ", " & _
-                                   "[FileName] = '" & tDS.Tables("Stock_A").Rows(Y).Item("FileName").ToString & "', " & _
+                                   "[FileName] = '" & tDS.Tables("Stock_A").Rows(Y).Item("FileName").ToString.Replace("'", "''") & "', " & _
                                    "[GNum] = " & tDS.Tables("Stock_A").Rows(Y).Item("GNum").ToString & ", " & _
-                                   "[GCode] = '" & tDS.Tables("Stock_A").Rows(Y).Item("GCode").ToString & "', " & _
-                                   "[Quality] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Quality").ToString & "', " & _
-                                   "[Mensure] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Mensure").ToString & "', " & _
-                                   "[Source] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Source").ToString & "', " & _
-                                   "[Place] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Place").ToString & "', " & _
-                                   "[Maker] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Maker").ToString & "', " & _
-                                   "[Color] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Color").ToString & "', " & _
-                                   "[Origin] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Origin").ToString & "', " & _
-                                   "[Style] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Style").ToString & "', " & _
-                                   "[Type1] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Type1").ToString & "', " & _
-                                   "[Type2] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Type2").ToString & "', " & _
-                                   "[Serial1] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Serial1").ToString & "', " & _
-                                   "[Serial2] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Serial2").ToString & "', " & _
+                                   "[GCode] = '" & tDS.Tables("Stock_A").Rows(Y).Item("GCode").ToString.Replace("'", "''") & "', " & _
+                                   "[Quality] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Quality").ToString.Replace("'", "''") & "', " & _
+                                   "[Mensure] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Mensure").ToString.Replace("'", "''") & "', " & _
+                                   "[Source] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Source").ToString.Replace("'", "''") & "', " & _
+                                   "[Place] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Place").ToString.Replace("'", "''") & "', " & _
+                                   "[Maker] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Maker").ToString.Replace("'", "''") & "', " & _
+                                   "[Color] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Color").ToString.Replace("'", "''") & "', " & _
+                                   "[Origin] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Origin").ToString.Replace("'", "''") & "', " & _
+                                   "[Style] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Style").ToString.Replace("'", "''") & "', " & _
+                                   "[Type1] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Type1").ToString.Replace("'", "''") & "', " & _
+                                   "[Type2] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Type2").ToString.Replace("'", "''") & "', " & _
+                                   "[Serial1] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Serial1").ToString.Replace("'", "''") & "', " & _
+                                   "[Serial2] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Serial2").ToString.Replace("'", "''") & "', " & _
                                    "[NumType] = " & tDS.Tables("Stock_A").Rows(Y).Item("NumType").ToString & ", " & _
                                    "[DefType] = " & Change_To_String(tDS.Tables("Stock_A").Rows(Y).Item("DefType").ToString()) & ", " & _
                                    "[NumLow] = " & tDS.Tables("Stock_A").Rows(Y).Item("NumLow").ToString & ", " & _
@@ -288,14 +288,14 @@ Public Class FrmImpA2
                                    "[VAT] = " & tDS.Tables("Stock_A").Rows(Y).Item("VAT").ToString & ", " & _
                                    "[Gift] = " & tDS.Tables("Stock_A").Rows(Y).Item("Gift").ToString & ", " & _
                                    "[NumG] = " & tDS.Tables("Stock_A").Rows(Y).Item("NumG").ToString & ", " & _
-                                   "[CodeG] = '" & tDS.Tables("Stock_A").Rows(Y).Item("CodeG").ToString & "', " & _
-                                   "[TypeG1] = '" & tDS.Tables("Stock_A").Rows(Y).Item("TypeG1").ToString & "', " & _
+                                   "[CodeG] = '" & tDS.Tables("Stock_A").Rows(Y).Item("CodeG").ToString.Replace("'", "''") & "', " & _
+                                   "[TypeG1] = '" & tDS.Tables("Stock_A").Rows(Y).Item("TypeG1").ToString.Replace("'", "''") & "', " & _
                                    "[NumT] = " & tDS.Tables("Stock_A").Rows(Y).Item("NumT").ToString & ", " & _
-                                   "[TypeG2] = '" & tDS.Tables("Stock_A").Rows(Y).Item("TypeG2").ToString & "', " & _
-                                   "[Money] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Money").ToString & "', " & _
-                                   "[RMoney] = '" & tDS.Tables("Stock_A").Rows(Y).Item("RMoney").ToString & "', " & _
-                                   "[NoTK] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString & "', " & _
-                                   "[NoTKE] = '" & To_English(tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString) & "', " & _
+                                   "[TypeG2] = '" & tDS.Tables("Stock_A").Rows(Y).Item("TypeG2").ToString.Replace("'", "''") & "', " & _
+                                   "[Money] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Money").ToString.Replace("'", "''") & "', " & _
+                                   "[RMoney] = '" & tDS.Tables("Stock_A").Rows(Y).Item("RMoney").ToString.Replace("'", "''") & "', " & _
+                                   "[NoTK] = '" & tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString.Replace("'", "''") & "', " & _
+                                   "[NoTKE] = '" & To_English(tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString).Replace("'", "''") & "', " & _
                                    "[Pur06] = " & tDS.Tables("Stock_A").Rows(Y).Item("Pur06").ToString & ", " & _
                                    "[Pur16] = " & tDS.Tables("Stock_A").Rows(Y).Item("Pur16").ToString & ", " & _
                                    "[Sale01] = " & tDS.Tables("Stock_A").Rows(Y).Item("Sale01").ToString & ", " & _
@@ -319,35 +319,35 @@ Public Class FrmImpA2
                                    "[WSale2] = " & tDS.Tables("Stock_A").Rows(Y).Item("WSale2").ToString & ", " & _
                                    "[ASale2] = " & tDS.Tables("Stock_A").Rows(Y).Item("ASale2").ToString & ", " & _
                                    "[SolRet] = " & tDS.Tables("Stock_A").Rows(Y).Item("SolRet").ToString & ", " & _
-                                   "[Note] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Note").ToString & "', " & _
+                                   "[Note] = '" & tDS.Tables("Stock_A").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
                                    "[SP] = " & Change_To_String(tDS.Tables("Stock_A").Rows(Y).Item("SP").ToString()) & ", " & _
-                                   "[UserName] = '" & tDS.Tables("Stock_A").Rows(Y).Item("UserName").ToString & "', " & _
+                                   "[UserName] = '" & tDS.Tables("Stock_A").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "', " & _
                                    "[LastDate] = '" & Format(CDate(tDS.Tables("Stock_A").Rows(Y).Item("LastDate").ToString), S_Date) & "'", _
                              " Where [Number] = " & NumRec)
             Case "Stock_C"
                 Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", _
                                        NumRec & ", " & tDS.Tables("Stock_C").Rows(Y).Item("NumCode").ToString & ", " & _
-                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Code").ToString & "', " & _
-                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Name").ToString & "', " & _
-                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Mensure").ToString & "', " & _
-                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Color").ToString & "', " & _
-                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Type").ToString & "', " & _
+                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Code").ToString.Replace("'", "''") & "', " & _
+                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Name").ToString.Replace("'", "''") & "', " & _
+                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Mensure").ToString.Replace("'", "''") & "', " & _
+                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Color").ToString.Replace("'", "''") & "', " & _
+                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("Type").ToString.Replace("'", "''") & "', " & _
                                            "" & tDS.Tables("Stock_C").Rows(Y).Item("Qty").ToString & ", " & _
-                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("TPrice").ToString & "', " & _
+                                           "'" & tDS.Tables("Stock_C").Rows(Y).Item("TPrice").ToString.Replace("'", "''") & "', " & _
                                            "" & tDS.Tables("Stock_C").Rows(Y).Item("UPrice").ToString & ", " & _
                                            "" & tDS.Tables("Stock_C").Rows(Y).Item("Total").ToString)
             Case "Stock_D"
                 Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", _
                                         NumRec & ", " & _
-                                            "'" & tDS.Tables("Stock_F").Rows(FoFo)("Code").ToString & "', " & _
-                                            "'" & DS.Tables("Stock_G").Rows(Y)("Code").ToString & "', " & _
+                                            "'" & tDS.Tables("Stock_F").Rows(FoFo)("Code").ToString.Replace("'", "''") & "', " & _
+                                            "'" & DS.Tables("Stock_G").Rows(Y)("Code").ToString.Replace("'", "''") & "', " & _
                                             "'" & Format(CDate(tDS.Tables("Stock_F").Rows(FoFo)("Date").ToString), S_Date) & "', " & _
                                                   DS.Tables("Stock_G").Rows(Y)("UPrice").ToString & ", " & _
-                                            "'" & tDS.Tables("Stock_F").Rows(FoFo)("Money").ToString & "', " & _
+                                            "'" & tDS.Tables("Stock_F").Rows(FoFo)("Money").ToString.Replace("'", "''") & "', " & _
                                                   tDS.Tables("Stock_F").Rows(FoFo)("SolM").ToString & ", " & _
-                                            "'" & DS.Tables("Stock_G").Rows(Y)("Type").ToString & "'")
+                                            "'" & DS.Tables("Stock_G").Rows(Y)("Type").ToString.Replace("'", "''") & "'")
             Case "Stock_F"
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count > 0 Then
                     FoFo = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
                 Else
@@ -356,12 +356,12 @@ Public Class FrmImpA2
                 DS.Tables("ACC_A").Clear()
                 Data_UpDate("Stock_F", "[Date] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("Date").ToString), S_Date) & "', " & _
                                        "[NumB] = " & tDS.Tables("Stock_F").Rows(Y).Item("NumB").ToString & ", " & _
-                                       "[NumInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumInv").ToString & "', " & _
-                                       "[NumOrder] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumOrder").ToString & "', " & _
+                                       "[NumInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumInv").ToString.Replace("'", "''") & "', " & _
+                                       "[NumOrder] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumOrder").ToString.Replace("'", "''") & "', " & _
                                        "[NumRec] = " & NumQ & ", " & _
                                        "[CodeInv] = " & tDS.Tables("Stock_F").Rows(Y).Item("CodeInv").ToString & ", " & _
-                                       "[NoInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString & "', " & _
-                                       "[NoInvE] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NoInvE").ToString & "', " & _
+                                       "[NoInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString.Replace("'", "''") & "', " & _
+                                       "[NoInvE] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NoInvE").ToString.Replace("'", "''") & "', " & _
                                        "[Total] = " & tDS.Tables("Stock_F").Rows(Y).Item("Total").ToString & ", " & _
                                        "[SolNet] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolNet").ToString & ", " & _
                                        "[SolH] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolH").ToString & ", " & _
@@ -371,57 +371,57 @@ Public Class FrmImpA2
                                        "[SolRet] = " & tDS.Tables("Stock_F").Rows(Y)("SolRet").ToString & ", " & _
                                        "[MVAT] = " & tDS.Tables("Stock_F").Rows(Y)("MVAT").ToString & ", " & _
                                        "[Discount] = " & tDS.Tables("Stock_F").Rows(Y)("Discount").ToString & ", " & _
-                                       "[Money] = '" & tDS.Tables("Stock_F").Rows(Y)("Money").ToString & "', " & _
-                                       "[RMoney] = '" & tDS.Tables("Stock_F").Rows(Y)("RMoney").ToString & "', " & _
+                                       "[Money] = '" & tDS.Tables("Stock_F").Rows(Y)("Money").ToString.Replace("'", "''") & "', " & _
+                                       "[RMoney] = '" & tDS.Tables("Stock_F").Rows(Y)("RMoney").ToString.Replace("'", "''") & "', " & _
                                        "[SolM] = " & tDS.Tables("Stock_F").Rows(Y)("SolM").ToString & ", " & _
                                        "[NumCode] = " & FoFo & ", " & _
-                                       "[Code] = '" & tDS.Tables("Stock_F").Rows(Y)("Code").ToString & "', " & _
-                                       "[Name] = '" & tDS.Tables("Stock_F").Rows(Y)("Name").ToString & "', " & _
-                                       "[Customer] = '" & tDS.Tables("Stock_F").Rows(Y)("Customer").ToString & "', " & _
-                                       "[TSale] = '" & tDS.Tables("Stock_F").Rows(Y)("TSale").ToString & "', " & _
-                                       "[CCode] = '" & tDS.Tables("Stock_F").Rows(Y)("CCode").ToString & "', " & _
-                                       "[TSaleE] = '" & tDS.Tables("Stock_F").Rows(Y)("TSaleE").ToString & "', " & _
-                                       "[TPay] = '" & tDS.Tables("Stock_F").Rows(Y)("TPay").ToString & "', " & _
-                                       "[TPayE] = '" & tDS.Tables("Stock_F").Rows(Y)("TPayE").ToString & "', " & _
+                                       "[Code] = '" & tDS.Tables("Stock_F").Rows(Y)("Code").ToString.Replace("'", "''") & "', " & _
+                                       "[Name] = '" & tDS.Tables("Stock_F").Rows(Y)("Name").ToString.Replace("'", "''") & "', " & _
+                                       "[Customer] = '" & tDS.Tables("Stock_F").Rows(Y)("Customer").ToString.Replace("'", "''") & "', " & _
+                                       "[TSale] = '" & tDS.Tables("Stock_F").Rows(Y)("TSale").ToString.Replace("'", "''") & "', " & _
+                                       "[CCode] = '" & tDS.Tables("Stock_F").Rows(Y)("CCode").ToString.Replace("'", "''") & "', " & _
+                                       "[TSaleE] = '" & tDS.Tables("Stock_F").Rows(Y)("TSaleE").ToString.Replace("'", "''") & "', " & _
+                                       "[TPay] = '" & tDS.Tables("Stock_F").Rows(Y)("TPay").ToString.Replace("'", "''") & "', " & _
+                                       "[TPayE] = '" & tDS.Tables("Stock_F").Rows(Y)("TPayE").ToString.Replace("'", "''") & "', " & _
                                        "[PayTime] = " & tDS.Tables("Stock_F").Rows(Y)("PayTime").ToString & ", " & _
-                                       "[Note] = '" & tDS.Tables("Stock_F").Rows(Y)("Note").ToString & "', " & _
-                                       "[SalesMan] = '" & tDS.Tables("Stock_F").Rows(Y)("SalesMan").ToString & "', " & _
+                                       "[Note] = '" & tDS.Tables("Stock_F").Rows(Y)("Note").ToString.Replace("'", "''") & "', " & _
+                                       "[SalesMan] = '" & tDS.Tables("Stock_F").Rows(Y)("SalesMan").ToString.Replace("'", "''") & "', " & _
                                        "[Audit] = " & Change_To_String(tDS.Tables("Stock_F").Rows(Y).Item("Audit").ToString()) & ", " & _
                                        "[SP] = " & Change_To_String(tDS.Tables("Stock_F").Rows(Y).Item("SP").ToString()) & ", " & _
                                        "[Send] = " & Change_To_String(tDS.Tables("Stock_F").Rows(Y).Item("Send").ToString()) & ", " & _
-                                       "[SSend] = '" & tDS.Tables("Stock_F").Rows(Y)("SSend").ToString & "', " & _
-                                       "[SSendE] = '" & tDS.Tables("Stock_F").Rows(Y)("SSendE").ToString & "', " & _
-                                       "[Pay] = '" & tDS.Tables("Stock_F").Rows(Y)("Pay").ToString & "', " & _
-                                       "[PayE] = '" & tDS.Tables("Stock_F").Rows(Y)("PayE").ToString & "', " & _
+                                       "[SSend] = '" & tDS.Tables("Stock_F").Rows(Y)("SSend").ToString.Replace("'", "''") & "', " & _
+                                       "[SSendE] = '" & tDS.Tables("Stock_F").Rows(Y)("SSendE").ToString.Replace("'", "''") & "', " & _
+                                       "[Pay] = '" & tDS.Tables("Stock_F").Rows(Y)("Pay").ToString.Replace("'", "''") & "', " & _
+                                       "[PayE] = '" & tDS.Tables("Stock_F").Rows(Y)("PayE").ToString.Replace("'", "''") & "', " & _
                                        "[Payment] = " & tDS.Tables("Stock_F").Rows(Y)("Payment").ToString & ", " & _
                                        "[CPay] = " & tDS.Tables("Stock_F").Rows(Y)("CPay").ToString & ", " & _
                                        "[FPay] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("FPay").ToString), S_Date) & "', " & _
-                                       "[UserName] = '" & tDS.Tables("Stock_F").Rows(Y)("UserName").ToString & "', " & _
+                                       "[UserName] = '" & tDS.Tables("Stock_F").Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                                        "[LastDate] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y)("LastDate").ToString), S_Date) & "'", _
                                  " Where [Number] = " & NumRec)
             Case "Stock_G"
                 i = 0
-                Read_To_DataSet("SELECT [Number] FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_G").Rows(Y)("Code").ToString & "'", "Stock_A", DS)
+                Read_To_DataSet("SELECT [Number] FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_G").Rows(Y)("Code").ToString.Replace("'", "''") & "'", "Stock_A", DS)
                 If DS.Tables("Stock_A").Rows.Count > 0 Then
                     i = DS.Tables("Stock_A").Rows(0)("Number").ToString
                 End If
                 DS.Tables("Stock_A").Clear()
                 Data_Insert("Stock_G", "[Number], [Num], [Stock], [SGroup], [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", _
                                        NumRec & ", " & tDS.Tables("Stock_G").Rows(Y).Item("Num").ToString & ", " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Stock").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("SGroup").ToString & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Stock").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("SGroup").ToString.Replace("'", "''") & "', " & _
                                                    i & ", " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Name").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Serial").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("BarCode").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Note").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Mensure").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Color").ToString & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Name").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Serial").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("BarCode").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Mensure").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y).Item("Color").ToString.Replace("'", "''") & "', " & _
                                             "'" & Format(CDate(tDS.Tables("Stock_G").Rows(Y)("Date1").ToString), S_Date) & "', " & _
                                             "'" & Format(CDate(tDS.Tables("Stock_G").Rows(Y)("Date2").ToString), S_Date) & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y)("Type").ToString & "', " & _
-                                            "'" & tDS.Tables("Stock_G").Rows(Y)("TypeE").ToString & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y)("Type").ToString.Replace("'", "''") & "', " & _
+                                            "'" & tDS.Tables("Stock_G").Rows(Y)("TypeE").ToString.Replace("'", "''") & "', " & _
                                                   tDS.Tables("Stock_G").Rows(Y)("Discount").ToString & ", " & _
                                                   tDS.Tables("Stock_G").Rows(Y)("VAT").ToString & ", " & _
                                                   tDS.Tables("Stock_G").Rows(Y)("Qty").ToString & ", " & _
@@ -431,17 +431,17 @@ Public Class FrmImpA2
                                                   tDS.Tables("Stock_G").Rows(Y)("SolRet").ToString & ", " & _
                                                   Change_To_String(tDS.Tables("Stock_G").Rows(Y)("Gather").ToString()))
             Case "Stock_W"
-                Data_UpDate("Stock_W", "[Code] = '" & tDS.Tables("Stock_W").Rows(Y).Item("Code").ToString & "', " & _
-                                       "[Name] = '" & tDS.Tables("Stock_W").Rows(Y).Item("Name").ToString & "', " & _
-                                       "[Note] = '" & tDS.Tables("Stock_W").Rows(Y).Item("Note").ToString & "', " & _
-                                       "[UserName] = '" & tDS.Tables("Stock_W").Rows(Y)("UserName").ToString & "', " & _
+                Data_UpDate("Stock_W", "[Code] = '" & tDS.Tables("Stock_W").Rows(Y).Item("Code").ToString.Replace("'", "''") & "', " & _
+                                       "[Name] = '" & tDS.Tables("Stock_W").Rows(Y).Item("Name").ToString.Replace("'", "''") & "', " & _
+                                       "[Note] = '" & tDS.Tables("Stock_W").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
+                                       "[UserName] = '" & tDS.Tables("Stock_W").Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                                        "[LastDate] = '" & Format(CDate(tDS.Tables("Stock_W").Rows(Y)("LastDate").ToString), S_Date) & "'", _
                                      " Where [Number] = " & NumRec)
             Case "Stock_V"
-                Data_UpDate("Stock_V", "[Code] = '" & tDS.Tables("Stock_V").Rows(Y).Item("Code").ToString & "', " & _
-                                       "[Name] = '" & tDS.Tables("Stock_V").Rows(Y).Item("Name").ToString & "', " & _
-                                       "[Note] = '" & tDS.Tables("Stock_V").Rows(Y).Item("Note").ToString & "', " & _
-                                       "[UserName] = '" & tDS.Tables("Stock_V").Rows(Y)("UserName").ToString & "', " & _
+                Data_UpDate("Stock_V", "[Code] = '" & tDS.Tables("Stock_V").Rows(Y).Item("Code").ToString.Replace("'", "''") & "', " & _
+                                       "[Name] = '" & tDS.Tables("Stock_V").Rows(Y).Item("Name").ToString.Replace("'", "''") & "', " & _
+                                       "[Note] = '" & tDS.Tables("Stock_V").Rows(Y).Item("Note").ToString.Replace("'", "''") & "', " & _
+                                       "[UserName] = '" & tDS.Tables("Stock_V").Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                                        "[LastDate] = '" & Format(CDate(tDS.Tables("Stock_V").Rows(Y)("LastDate").ToString), S_Date) & "'", _
                                      " Where [Number] = " & NumRec)
         End Select
@@ -459,7 +459,7 @@ Public Class FrmImpA2
     End Function
 
     Private Sub Import_From_SalesMan()
-        On Error Resume Next
+        On Error GoTo 0
         Dim K As Integer
         Dim A As Integer
         Dim B, C, D, E, F As Integer
@@ -491,7 +491,7 @@ Public Class FrmImpA2
             If CheckBox10.Checked Then
                 tData_Delete("ACC_A", " Where [Number] = " & tDS.Tables("ACC_A").Rows(A)("Number").ToString)
             Else
-                tData_UpDate("ACC_A", "[Tools] = " & Change_To_String(True), " Where [Number] = " & tDS.Tables("ACC_A").Rows(A)("Number").ToString)
+                tData_UpDate("ACC_A", "[Tools] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("ACC_A").Rows(A)("Number").ToString)
             End If
             Application.DoEvents()
         Next A
@@ -503,7 +503,7 @@ Public Class FrmImpA2
         Bar1.Maximum = tDS.Tables("ACC_Z").Rows.Count
         Bar1.Value = 0
         For J = 0 To tDS.Tables("ACC_Z").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(J).Item("Ras").ToString & "'", "ACC_Z", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(J).Item("Ras").ToString.Replace("'", "''") & "'", "ACC_Z", DS)
             If DS.Tables("ACC_Z").Rows.Count = 0 Then
                 T_NumRec = CInt(Add_Rec_Empty(9, "ACC_Z"))
             Else
@@ -525,7 +525,7 @@ Public Class FrmImpA2
         Bar1.Maximum = tDS.Tables("Stock_V").Rows.Count
         Bar1.Value = 0
         For B = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(B).Item("Name").ToString & "'", "Stock_V", DS)
+            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(B).Item("Name").ToString.Replace("'", "''") & "'", "Stock_V", DS)
             If DS.Tables("Stock_V").Rows.Count = 0 Then
                 T_NumRec = CInt(Add_Rec_Empty(17, "Stock_V"))
             Else
@@ -547,8 +547,8 @@ Public Class FrmImpA2
         Bar1.Maximum = tDS.Tables("Stock_F").Rows.Count
         Bar1.Value = 0
         For C = 0 To tDS.Tables("Stock_F").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" & tDS.Tables("Stock_F").Rows(C).Item("NumInv").ToString & "' And " & _
-                            "[NoInv] = '" & tDS.Tables("Stock_F").Rows(C).Item("NoInv").ToString & "'", "Stock_F", DS)
+            Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" & tDS.Tables("Stock_F").Rows(C).Item("NumInv").ToString.Replace("'", "''") & "' And " & _
+                            "[NoInv] = '" & tDS.Tables("Stock_F").Rows(C).Item("NoInv").ToString.Replace("'", "''") & "'", "Stock_F", DS)
             If DS.Tables("Stock_F").Rows.Count = 0 Then
                 T_NumRec = CInt(Add_Rec_Empty(13, "Stock_F"))
                 NumQ = 0
@@ -936,7 +936,7 @@ Public Class FrmImpA2
                     tData_Delete("ACC_E", " Where [Number] = " & tDS.Tables("Stock_F").Rows(C)("NumRec").ToString)
                     tData_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tDS.Tables("Stock_F").Rows(C).Item("NumRec").ToString)
                 Else
-                    tData_UpDate("ACC_D", "[Audit] = " & Change_To_String(True), " Where [Number] = " & tDS.Tables("Stock_F").Rows(C).Item("NumRec").ToString)
+                    tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("Stock_F").Rows(C).Item("NumRec").ToString)
                 End If
             End If
             Application.DoEvents()
@@ -953,8 +953,8 @@ Public Class FrmImpA2
         Bar1.Maximum = tDS.Tables("ACC_D").Rows.Count
         Bar1.Value = 0
         For E = 0 To tDS.Tables("ACC_D").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [ACC_D] Where [NumRec] = '" & tDS.Tables("ACC_D").Rows(E).Item("NumRec").ToString & "' And " & _
-                            "[NoInv] = '" & tDS.Tables("ACC_D").Rows(E).Item("NoInv").ToString & "'", "ACC_D", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_D] Where [NumRec] = '" & tDS.Tables("ACC_D").Rows(E).Item("NumRec").ToString.Replace("'", "''") & "' And " & _
+                            "[NoInv] = '" & tDS.Tables("ACC_D").Rows(E).Item("NoInv").ToString.Replace("'", "''") & "'", "ACC_D", DS)
             If DS.Tables("ACC_D").Rows.Count = 0 Then
                 T_NumRec = CInt(Add_Rec_Empty(12, "ACC_D"))
             Else
@@ -1026,7 +1026,7 @@ Public Class FrmImpA2
                 For F = 0 To tDS.Tables("ACC_E").Rows.Count - 1
                     t_NumInv = tDS.Tables("ACC_E").Rows(F).Item("NumDoc").ToString
                     If t_NumInv <> 0 Then
-                        Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" & tDS.Tables("ACC_E").Rows(F)("SNumDoc").ToString & "'", "Stock_F", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" & tDS.Tables("ACC_E").Rows(F)("SNumDoc").ToString.Replace("'", "''") & "'", "Stock_F", DS)
                         If DS.Tables("Stock_F").Rows.Count > 0 Then
                             t_NumInv = DS.Tables("Stock_F").Rows(0)("Number").ToString
                         Else
@@ -1088,7 +1088,7 @@ Public Class FrmImpA2
                 tData_Delete("ACC_E", " Where [Number] = " & tDS.Tables("ACC_D").Rows(E)("Number").ToString)
                 tData_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tDS.Tables("ACC_D").Rows(E).Item("Number").ToString)
             Else
-                tData_UpDate("ACC_D", "[Audit] = " & Change_To_String(True), " Where [Number] = " & tDS.Tables("ACC_D").Rows(E).Item("Number").ToString)
+                tData_UpDate("ACC_D", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("ACC_D").Rows(E).Item("Number").ToString)
             End If
             Application.DoEvents()
         Next E
@@ -1110,7 +1110,7 @@ Public Class FrmImpA2
             If CheckBox10.Checked Then
                 tData_Delete("ACC_K", " Where [Number] = " & tDS.Tables("ACC_K").Rows(D)("Number").ToString)
             Else
-                tData_UpDate("ACC_K", "[Audit] = " & Change_To_String(True), " Where [Number] = " & tDS.Tables("ACC_K").Rows(D).Item("Number").ToString)
+                tData_UpDate("ACC_K", "[Audit] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("ACC_K").Rows(D).Item("Number").ToString)
             End If
             Application.DoEvents()
         Next D
@@ -1146,7 +1146,7 @@ Public Class FrmImpA2
                     Bar1.Maximum = tDS.Tables("Stock_V").Rows.Count
                     Bar1.Value = 0
                     For A = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(A).Item("Name").ToString & "'", "Stock_V", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(A).Item("Name").ToString.Replace("'", "''") & "'", "Stock_V", DS)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             T_NumRec = CInt(Add_Rec_Empty(17, "Stock_V"))
                         Else
@@ -1165,7 +1165,7 @@ Public Class FrmImpA2
                     Bar1.Maximum = tDS.Tables("Stock_W").Rows.Count
                     Bar1.Value = 0
                     For B = 0 To tDS.Tables("Stock_W").Rows.Count - 1
-                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(B).Item("Name").ToString & "'", "Stock_W", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(B).Item("Name").ToString.Replace("'", "''") & "'", "Stock_W", DS)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             T_NumRec = CInt(Add_Rec_Empty(17, "Stock_W"))
                         Else
@@ -1188,7 +1188,7 @@ Public Class FrmImpA2
                     Bar1.Maximum = tDS.Tables("Stock_A").Rows.Count
                     Bar1.Value = 0
                     For D = 0 To tDS.Tables("Stock_A").Rows.Count - 1
-                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(D)("Code").ToString & "'", "Stock_A", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(D)("Code").ToString.Replace("'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             T_NumRec = CInt(Add_Rec_Empty(1, "Stock_A"))
                         Else
@@ -1220,14 +1220,14 @@ Public Class FrmImpA2
                         For F = 0 To DS.Tables("Stock_A").Rows.Count - 1
                             tCode = DS.Tables("Stock_A").Rows(F)("Code").ToString
                             T_NumRec = CInt(DS.Tables("Stock_A").Rows(F)("Number").ToString)
-                            Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
+                            Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode.Replace("'", "''") & "'")
                             Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", " & _
-                                                   "[Name] = '" & DS.Tables("Stock_A").Rows(F)("NameA").ToString & "'", _
-                                         " Where [Code] = '" & tCode & "' And [NumCode] <> 0")
+                                                   "[Name] = '" & DS.Tables("Stock_A").Rows(F)("NameA").ToString.Replace("'", "''") & "'", _
+                                         " Where [Code] = '" & tCode.Replace("'", "''") & "' And [NumCode] <> 0")
                             Data_UpDate("Stock_G", "[NumCode] = " & T_NumRec & ", " & _
-                                                   "[SGroup] = '" & DS.Tables("Stock_A").Rows(F)("SGroup").ToString & "', " & _
-                                                   "[Name] = '" & DS.Tables("Stock_A").Rows(F)("NameA").ToString & "'", _
-                             " Where [Code] = '" & tCode & "' And [SGroup] <> '*'")
+                                                   "[SGroup] = '" & DS.Tables("Stock_A").Rows(F)("SGroup").ToString.Replace("'", "''") & "', " & _
+                                                   "[Name] = '" & DS.Tables("Stock_A").Rows(F)("NameA").ToString.Replace("'", "''") & "'", _
+                             " Where [Code] = '" & tCode.Replace("'", "''") & "' And [SGroup] <> '*'")
                             Bar1.Value = F + 1
                             Application.DoEvents()
                         Next F

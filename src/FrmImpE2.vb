@@ -104,7 +104,7 @@ Public Class FrmImpE2
     End Sub
 
     Private Sub Add_To_Data(ByVal NumRec As Integer, ByVal S As String, ByVal Y As Integer)
-        On Error Resume Next
+        On Error GoTo 0
         If NumRec = 0 Then
             Exit Sub
         End If
@@ -158,32 +158,32 @@ Public Class FrmImpE2
             Case "ACC_D"
                 Data_UpDate("ACC_D", "[Date] = '" + Format(CDate(tDS.Tables("ACC_D").Rows(Y).Item("Date").ToString), S_Date) +
                                      "', [NumB] = " + tDS.Tables("ACC_D").Rows(Y).Item("NumB").ToString +
-                                     ", [NumRec] = '" + tDS.Tables("ACC_D").Rows(Y).Item("NumRec").ToString +
+                                     ", [NumRec] = '" + tDS.Tables("ACC_D").Rows(Y).Item("NumRec").ToString.Replace("'", "''") +
                                      "', [NumInv] = " + CStr(t_NumInv) +
                                      ", [Code] = " + tDS.Tables("ACC_D").Rows(Y).Item("Code").ToString +
-                                     ", [NoInv] = '" + tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString +
-                                     "', [NoInvE] = '" + To_English(tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString) +
+                                     ", [NoInv] = '" + tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString.Replace("'", "''") +
+                                     "', [NoInvE] = '" + To_English(tDS.Tables("ACC_D").Rows(Y).Item("NoInv").ToString).Replace("'", "''") +
                                      "', [Maden] = " + tDS.Tables("ACC_D").Rows(Y).Item("Maden").ToString +
                                      ", [Daen] = " + tDS.Tables("ACC_D").Rows(Y).Item("Daen").ToString +
                                      ", [Betwen] = " + tDS.Tables("ACC_D").Rows(Y).Item("Betwen").ToString +
-                                     ", [Money] = '" + tDS.Tables("ACC_D").Rows(Y).Item("Money").ToString +
-                                     "', [RMoney] = '" + tDS.Tables("ACC_D").Rows(Y).Item("RMoney").ToString +
+                                     ", [Money] = '" + tDS.Tables("ACC_D").Rows(Y).Item("Money").ToString.Replace("'", "''") +
+                                     "', [RMoney] = '" + tDS.Tables("ACC_D").Rows(Y).Item("RMoney").ToString.Replace("'", "''") +
                                      "', [SolM] = " + tDS.Tables("ACC_D").Rows(Y).Item("SolM").ToString +
-                                     ", NumCodeD = 0, [CodeD] = '" + tDS.Tables("ACC_D").Rows(Y).Item("CodeD").ToString +
-                                     "', [NameD] = '" + tDS.Tables("ACC_D").Rows(Y).Item("NameD").ToString +
-                                     "', [Note] = '" + tDS.Tables("ACC_D").Rows(Y).Item("Note").ToString +
+                                     ", NumCodeD = 0, [CodeD] = '" + tDS.Tables("ACC_D").Rows(Y).Item("CodeD").ToString.Replace("'", "''") +
+                                     "', [NameD] = '" + tDS.Tables("ACC_D").Rows(Y).Item("NameD").ToString.Replace("'", "''") +
+                                     "', [Note] = '" + tDS.Tables("ACC_D").Rows(Y).Item("Note").ToString.Replace("'", "''") +
                                      "', [Abeer] = " + Change_To_String(CBool(tDS.Tables("ACC_D").Rows(Y).Item("Abeer").ToString)) +
                                      ", [SP] = " + Change_To_String(CBool(tDS.Tables("ACC_D").Rows(Y).Item("SP").ToString)) +
                                      ", [Audit] = " + Change_To_String(CBool(tDS.Tables("ACC_D").Rows(Y).Item("Audit").ToString)) +
                                      ", [Send] = " + Change_To_String(CBool(tDS.Tables("ACC_D").Rows(Y).Item("Send").ToString)) +
-                                     ", [SSend] = '" + tDS.Tables("ACC_D").Rows(Y).Item("SSend").ToString +
-                                     "', [SSendE] = '" + tDS.Tables("ACC_D").Rows(Y).Item("SSendE").ToString +
-                                     "', [UserName] = '" + tDS.Tables("ACC_D").Rows(Y).Item("UserName").ToString +
+                                     ", [SSend] = '" + tDS.Tables("ACC_D").Rows(Y).Item("SSend").ToString.Replace("'", "''") +
+                                     "', [SSendE] = '" + tDS.Tables("ACC_D").Rows(Y).Item("SSendE").ToString.Replace("'", "''") +
+                                     "', [UserName] = '" + tDS.Tables("ACC_D").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                      "', [LastDate] = '" + Format(CDate(tDS.Tables("ACC_D").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                      " Where [Number] = " + CStr(NumRec))
 
             Case "ACC_E"
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString + "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString.Replace("'", "''") + "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count > 0 Then
                     FoFo = CInt(DS.Tables("ACC_A").Rows(0).Item("Number").ToString)
                 Else
@@ -195,28 +195,28 @@ Public Class FrmImpE2
                             "[Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], " & _
                             "[Type], [NCustomer], [CCode], [Customer], [Date]",
                             CStr(NumRec) + ", " + tDS.Tables("ACC_E").Rows(Y).Item("Num").ToString +
-                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("Money").ToString +
-                            "', '" + tDS.Tables("ACC_E").Rows(Y).Item("RMoney").ToString +
+                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("Money").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("ACC_E").Rows(Y).Item("RMoney").ToString.Replace("'", "''") +
                             "', " + tDS.Tables("ACC_E").Rows(Y).Item("SolM").ToString +
                             ", " + CStr(FoFo) +
-                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString +
-                            "', '" + tDS.Tables("ACC_E").Rows(Y).Item("Name").ToString +
+                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("ACC_E").Rows(Y).Item("Name").ToString.Replace("'", "''") +
                             "', " + tDS.Tables("ACC_E").Rows(Y).Item("Maden").ToString +
                             ", " + tDS.Tables("ACC_E").Rows(Y).Item("Daen").ToString +
-                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("Note").ToString +
+                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("Note").ToString.Replace("'", "''") +
                             "', " + Change_To_String(False) +
-                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("SNumInv").ToString +
+                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("SNumInv").ToString.Replace("'", "''") +
                             "', " + tDS.Tables("ACC_E").Rows(Y).Item("NumInv").ToString +
-                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("SNumDoc").ToString +
+                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("SNumDoc").ToString.Replace("'", "''") +
                             "', " + CStr(t_NumInv) +
                             ", " + tDS.Tables("ACC_E").Rows(Y).Item("Type").ToString +
                             ", " + tDS.Tables("ACC_E").Rows(Y).Item("NCustomer").ToString +
-                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("CCode").ToString +
-                            "', '" + tDS.Tables("ACC_E").Rows(Y).Item("Customer").ToString +
+                            ", '" + tDS.Tables("ACC_E").Rows(Y).Item("CCode").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("ACC_E").Rows(Y).Item("Customer").ToString.Replace("'", "''") +
                             "', '" + Format(CDate(tDS.Tables("ACC_E").Rows(Y).Item("Date").ToString), S_Date) + "'")
 
             Case "ACC_K"
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString + "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString.Replace("'", "''") + "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count > 0 Then
                     FoFo = CInt(DS.Tables("ACC_A").Rows(0).Item("Number").ToString)
                 Else
@@ -224,78 +224,78 @@ Public Class FrmImpE2
                 End If
                 DS.Tables("ACC_A").Clear()
                 Data_UpDate("ACC_K", "[NumB] = " + tDS.Tables("ACC_K").Rows(Y).Item("NumB").ToString +
-                                     ", [NumDoc] = '" + tDS.Tables("ACC_K").Rows(Y).Item("NumDoc").ToString +
-                                     "', [Type] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Type").ToString +
-                                     "', [NoInv] = '" + tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString +
-                                     "', [NoInvE] = '" + To_English(tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString) +
+                                     ", [NumDoc] = '" + tDS.Tables("ACC_K").Rows(Y).Item("NumDoc").ToString.Replace("'", "''") +
+                                     "', [Type] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Type").ToString.Replace("'", "''") +
+                                     "', [NoInv] = '" + tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString.Replace("'", "''") +
+                                     "', [NoInvE] = '" + To_English(tDS.Tables("ACC_K").Rows(Y).Item("NoInv").ToString).Replace("'", "''") +
                                      "', [FDate] = '" + Format(CDate(tDS.Tables("ACC_K").Rows(Y).Item("FDate").ToString), S_Date) +
                                      "', [TDate] = '" + Format(CDate(tDS.Tables("ACC_K").Rows(Y).Item("TDate").ToString), S_Date) +
-                                     "', [PDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("PDate").ToString +
-                                     "', [RDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("RDate").ToString +
-                                     "', [EnDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("EnDate").ToString +
-                                     "', [EmDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("EmDate").ToString +
+                                     "', [PDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("PDate").ToString.Replace("'", "''") +
+                                     "', [RDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("RDate").ToString.Replace("'", "''") +
+                                     "', [EnDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("EnDate").ToString.Replace("'", "''") +
+                                     "', [EmDate] = '" + tDS.Tables("ACC_K").Rows(Y).Item("EmDate").ToString.Replace("'", "''") +
                                      "', [Part1] = " + Change_To_String(CBool(tDS.Tables("ACC_K").Rows(Y).Item("Part1").ToString)) +
                                      ", [Amount] = " + tDS.Tables("ACC_K").Rows(Y).Item("Amount").ToString +
                                      ", [SolPay] = " + tDS.Tables("ACC_K").Rows(Y).Item("SolPay").ToString +
-                                     ", [Money] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Money").ToString +
-                                     "', [RMoney] = '" + tDS.Tables("ACC_K").Rows(Y).Item("RMoney").ToString +
+                                     ", [Money] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Money").ToString.Replace("'", "''") +
+                                     "', [RMoney] = '" + tDS.Tables("ACC_K").Rows(Y).Item("RMoney").ToString.Replace("'", "''") +
                                      "', [SolM] = " + tDS.Tables("ACC_K").Rows(Y).Item("SolM").ToString +
                                      ", [NumCode1] = " + CStr(FoFo) +
-                                     ", [Code1] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString +
-                                     "', [Name1] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Name1").ToString +
+                                     ", [Code1] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code1").ToString.Replace("'", "''") +
+                                     "', [Name1] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Name1").ToString.Replace("'", "''") +
                                      "', [NumCode2] = " + tDS.Tables("ACC_K").Rows(Y).Item("NumCode2").ToString +
-                                     ", [Code2] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code2").ToString +
-                                     "', [Name2] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Name2").ToString +
+                                     ", [Code2] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code2").ToString.Replace("'", "''") +
+                                     "', [Name2] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Name2").ToString.Replace("'", "''") +
                                      "', [NumCode3] = " + tDS.Tables("ACC_K").Rows(Y).Item("NumCode3").ToString +
-                                     ", [Code3] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code3").ToString +
-                                     "', [Name3] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Name3").ToString +
+                                     ", [Code3] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Code3").ToString.Replace("'", "''") +
+                                     "', [Name3] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Name3").ToString.Replace("'", "''") +
                                      "', [NCustomer] = " + tDS.Tables("ACC_K").Rows(Y).Item("NCustomer").ToString +
-                                     ", [CCode] = '" + tDS.Tables("ACC_K").Rows(Y).Item("CCode").ToString +
-                                     "', [Customer] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Customer").ToString +
-                                     "', [Note] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Note").ToString +
+                                     ", [CCode] = '" + tDS.Tables("ACC_K").Rows(Y).Item("CCode").ToString.Replace("'", "''") +
+                                     "', [Customer] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Customer").ToString.Replace("'", "''") +
+                                     "', [Note] = '" + tDS.Tables("ACC_K").Rows(Y).Item("Note").ToString.Replace("'", "''") +
                                      "', [TypeInv] = " + tDS.Tables("ACC_K").Rows(Y).Item("TypeInv").ToString +
                                      ", [NumInv] = " + tDS.Tables("ACC_K").Rows(Y).Item("NumInv").ToString +
-                                     ", [SNumInv] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SNumInv").ToString +
+                                     ", [SNumInv] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SNumInv").ToString.Replace("'", "''") +
                                      "', [Audit] = " + Change_To_String(CBool(tDS.Tables("ACC_K").Rows(Y).Item("Audit").ToString)) +
                                      ", [SP] = " + Change_To_String(CBool(tDS.Tables("ACC_K").Rows(Y).Item("SP").ToString)) +
                                      ", [Send] = " + Change_To_String(CBool(tDS.Tables("ACC_K").Rows(Y).Item("Send").ToString)) +
-                                     ", [SSend] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SSend").ToString +
-                                     "', [SSendE] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SSendE").ToString +
-                                     "', [SPay] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SPay").ToString +
-                                     "', [SPayE] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SPayE").ToString +
-                                     "', [UserName] = '" + tDS.Tables("ACC_K").Rows(Y).Item("UserName").ToString +
+                                     ", [SSend] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SSend").ToString.Replace("'", "''") +
+                                     "', [SSendE] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SSendE").ToString.Replace("'", "''") +
+                                     "', [SPay] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SPay").ToString.Replace("'", "''") +
+                                     "', [SPayE] = '" + tDS.Tables("ACC_K").Rows(Y).Item("SPayE").ToString.Replace("'", "''") +
+                                     "', [UserName] = '" + tDS.Tables("ACC_K").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                      "', [LastDate] = '" + Format(CDate(tDS.Tables("ACC_K").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                      " Where [Number] = " + CStr(NumRec))
 
             Case "ACC_Z"
-                Data_UpDate("ACC_Z", "[Ras] = '" + tDS.Tables("ACC_Z").Rows(Y).Item("Ras").ToString +
-                                     "', [UserName] = '" + tDS.Tables("ACC_Z").Rows(Y).Item("UserName").ToString +
+                Data_UpDate("ACC_Z", "[Ras] = '" + tDS.Tables("ACC_Z").Rows(Y).Item("Ras").ToString.Replace("'", "''") +
+                                     "', [UserName] = '" + tDS.Tables("ACC_Z").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                      "', [LastDate] = '" + Format(CDate(tDS.Tables("ACC_Z").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                      " Where [Number] = " + CStr(NumRec))
 
             Case "Stock_A"
-                Data_UpDate("Stock_A", "[Code] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Code").ToString +
-                                       "', [NameA] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NameA").ToString +
-                                       "', [NameE] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NameE").ToString +
-                                       "', [NoPec] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NoPec").ToString +
-                                       "', [NoPecE] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NoPecE").ToString +
-                                       "', [SGroup] = '" + tDS.Tables("Stock_A").Rows(Y).Item("SGroup").ToString +
+                Data_UpDate("Stock_A", "[Code] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                                       "', [NameA] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NameA").ToString.Replace("'", "''") +
+                                       "', [NameE] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NameE").ToString.Replace("'", "''") +
+                                       "', [NoPec] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NoPec").ToString.Replace("'", "''") +
+                                       "', [NoPecE] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NoPecE").ToString.Replace("'", "''") +
+                                       "', [SGroup] = '" + tDS.Tables("Stock_A").Rows(Y).Item("SGroup").ToString.Replace("'", "''") +
                                        "', [Gather] = " + Change_To_String(CBool(tDS.Tables("Stock_A").Rows(Y).Item("Gather").ToString)) +
-                                       ", [FileName] = '" + tDS.Tables("Stock_A").Rows(Y).Item("FileName").ToString +
+                                       ", [FileName] = '" + tDS.Tables("Stock_A").Rows(Y).Item("FileName").ToString.Replace("'", "''") +
                                        "', [GNum] = " + tDS.Tables("Stock_A").Rows(Y).Item("GNum").ToString +
-                                       ", [GCode] = '" + tDS.Tables("Stock_A").Rows(Y).Item("GCode").ToString +
-                                       "', [Quality] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Quality").ToString +
-                                       "', [Mensure] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Mensure").ToString +
-                                       "', [Source] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Source").ToString +
-                                       "', [Place] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Place").ToString +
-                                       "', [Maker] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Maker").ToString +
-                                       "', [Color] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Color").ToString +
-                                       "', [Origin] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Origin").ToString +
-                                       "', [Style] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Style").ToString +
-                                       "', [Type1] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Type1").ToString +
-                                       "', [Type2] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Type2").ToString +
-                                       "', [Serial1] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Serial1").ToString +
-                                       "', [Serial2] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Serial2").ToString +
+                                       ", [GCode] = '" + tDS.Tables("Stock_A").Rows(Y).Item("GCode").ToString.Replace("'", "''") +
+                                       "', [Quality] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Quality").ToString.Replace("'", "''") +
+                                       "', [Mensure] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Mensure").ToString.Replace("'", "''") +
+                                       "', [Source] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Source").ToString.Replace("'", "''") +
+                                       "', [Place] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Place").ToString.Replace("'", "''") +
+                                       "', [Maker] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Maker").ToString.Replace("'", "''") +
+                                       "', [Color] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Color").ToString.Replace("'", "''") +
+                                       "', [Origin] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Origin").ToString.Replace("'", "''") +
+                                       "', [Style] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Style").ToString.Replace("'", "''") +
+                                       "', [Type1] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Type1").ToString.Replace("'", "''") +
+                                       "', [Type2] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Type2").ToString.Replace("'", "''") +
+                                       "', [Serial1] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Serial1").ToString.Replace("'", "''") +
+                                       "', [Serial2] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Serial2").ToString.Replace("'", "''") +
                                        "', [NumType] = " + tDS.Tables("Stock_A").Rows(Y).Item("NumType").ToString +
                                        ", [DefType] = " + Change_To_String(CBool(tDS.Tables("Stock_A").Rows(Y).Item("DefType").ToString)) +
                                        ", [NumLow] = " + tDS.Tables("Stock_A").Rows(Y).Item("NumLow").ToString +
@@ -304,14 +304,14 @@ Public Class FrmImpE2
                                        ", [VAT] = " + tDS.Tables("Stock_A").Rows(Y).Item("VAT").ToString +
                                        ", [Gift] = " + tDS.Tables("Stock_A").Rows(Y).Item("Gift").ToString +
                                        ", [NumG] = " + tDS.Tables("Stock_A").Rows(Y).Item("NumG").ToString +
-                                       ", [CodeG] = '" + tDS.Tables("Stock_A").Rows(Y).Item("CodeG").ToString +
-                                       "', [TypeG1] = '" + tDS.Tables("Stock_A").Rows(Y).Item("TypeG1").ToString +
+                                       ", [CodeG] = '" + tDS.Tables("Stock_A").Rows(Y).Item("CodeG").ToString.Replace("'", "''") +
+                                       "', [TypeG1] = '" + tDS.Tables("Stock_A").Rows(Y).Item("TypeG1").ToString.Replace("'", "''") +
                                        "', [NumT] = " + tDS.Tables("Stock_A").Rows(Y).Item("NumT").ToString +
-                                       ", [TypeG2] = '" + tDS.Tables("Stock_A").Rows(Y).Item("TypeG2").ToString +
-                                       "', [Money] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Money").ToString +
-                                       "', [RMoney] = '" + tDS.Tables("Stock_A").Rows(Y).Item("RMoney").ToString +
-                                       "', [NoTK] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString +
-                                       "', [NoTKE] = '" + To_English(tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString) +
+                                       ", [TypeG2] = '" + tDS.Tables("Stock_A").Rows(Y).Item("TypeG2").ToString.Replace("'", "''") +
+                                       "', [Money] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Money").ToString.Replace("'", "''") +
+                                       "', [RMoney] = '" + tDS.Tables("Stock_A").Rows(Y).Item("RMoney").ToString.Replace("'", "''") +
+                                       "', [NoTK] = '" + tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString.Replace("'", "''") +
+                                       "', [NoTKE] = '" + To_English(tDS.Tables("Stock_A").Rows(Y).Item("NoTK").ToString).Replace("'", "''") +
                                        "', [Pur06] = " + tDS.Tables("Stock_A").Rows(Y).Item("Pur06").ToString +
                                        ", [Pur16] = " + tDS.Tables("Stock_A").Rows(Y).Item("Pur16").ToString +
                                        ", [Sale01] = " + tDS.Tables("Stock_A").Rows(Y).Item("Sale01").ToString +
@@ -335,9 +335,9 @@ Public Class FrmImpE2
                                        ", [WSale2] = " + tDS.Tables("Stock_A").Rows(Y).Item("WSale2").ToString +
                                        ", [ASale2] = " + tDS.Tables("Stock_A").Rows(Y).Item("ASale2").ToString +
                                        ", [SolRet] = " + tDS.Tables("Stock_A").Rows(Y).Item("SolRet").ToString +
-                                       ", [Note] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Note").ToString +
+                                       ", [Note] = '" + tDS.Tables("Stock_A").Rows(Y).Item("Note").ToString.Replace("'", "''") +
                                        "', [SP] = " + Change_To_String(CBool(tDS.Tables("Stock_A").Rows(Y).Item("SP").ToString)) +
-                                       ", [UserName] = '" + tDS.Tables("Stock_A").Rows(Y).Item("UserName").ToString +
+                                       ", [UserName] = '" + tDS.Tables("Stock_A").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                        "', [LastDate] = '" + Format(CDate(tDS.Tables("Stock_A").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                        " Where [Number] = " + CStr(NumRec))
 
@@ -345,29 +345,29 @@ Public Class FrmImpE2
                 Data_Insert("Stock_C",
                             "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]",
                             CStr(NumRec) + ", " + tDS.Tables("Stock_C").Rows(Y).Item("NumCode").ToString +
-                            ", '" + tDS.Tables("Stock_C").Rows(Y).Item("Code").ToString +
-                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Name").ToString +
-                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Mensure").ToString +
-                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Color").ToString +
-                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Type").ToString +
+                            ", '" + tDS.Tables("Stock_C").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Name").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Mensure").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Color").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_C").Rows(Y).Item("Type").ToString.Replace("'", "''") +
                             "', " + tDS.Tables("Stock_C").Rows(Y).Item("Qty").ToString +
-                            ", '" + tDS.Tables("Stock_C").Rows(Y).Item("TPrice").ToString +
+                            ", '" + tDS.Tables("Stock_C").Rows(Y).Item("TPrice").ToString.Replace("'", "''") +
                             "', " + tDS.Tables("Stock_C").Rows(Y).Item("UPrice").ToString +
                             ", " + tDS.Tables("Stock_C").Rows(Y).Item("Total").ToString + "")
 
             Case "Stock_D"
                 Data_Insert("Stock_D",
                             "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]",
-                             CStr(NumRec) + ", '" + tDS.Tables("Stock_F").Rows(FoFo).Item("Code").ToString +
-                             "', '" + DS.Tables("Stock_G").Rows(Y).Item("Code").ToString +
+                             CStr(NumRec) + ", '" + tDS.Tables("Stock_F").Rows(FoFo).Item("Code").ToString.Replace("'", "''") +
+                             "', '" + DS.Tables("Stock_G").Rows(Y).Item("Code").ToString.Replace("'", "''") +
                              "', '" + Format(CDate(tDS.Tables("Stock_F").Rows(FoFo).Item("Date").ToString), S_Date) +
                              "', " + DS.Tables("Stock_G").Rows(Y).Item("UPrice").ToString +
-                             ", '" + tDS.Tables("Stock_F").Rows(FoFo).Item("Money").ToString +
+                             ", '" + tDS.Tables("Stock_F").Rows(FoFo).Item("Money").ToString.Replace("'", "''") +
                              "', " + tDS.Tables("Stock_F").Rows(FoFo).Item("SolM").ToString +
-                             ", '" + DS.Tables("Stock_G").Rows(Y).Item("Type").ToString + "'")
+                             ", '" + DS.Tables("Stock_G").Rows(Y).Item("Type").ToString.Replace("'", "''") + "'")
 
             Case "Stock_F"
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString + "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString.Replace("'", "''") + "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count > 0 Then
                     FoFo = CInt(DS.Tables("ACC_A").Rows(0).Item("Number").ToString)
                 Else
@@ -376,12 +376,12 @@ Public Class FrmImpE2
                 DS.Tables("ACC_A").Clear()
                 Data_UpDate("Stock_F", "[Date] = '" + Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("Date").ToString), S_Date) +
                                        "', [NumB] = " + tDS.Tables("Stock_F").Rows(Y).Item("NumB").ToString +
-                                       ", [NumInv] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NumInv").ToString +
-                                       "', [NumOrder] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NumOrder").ToString +
+                                       ", [NumInv] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NumInv").ToString.Replace("'", "''") +
+                                       "', [NumOrder] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NumOrder").ToString.Replace("'", "''") +
                                        "', [NumRec] = " + CStr(NumQ) +
                                        ", [CodeInv] = " + tDS.Tables("Stock_F").Rows(Y).Item("CodeInv").ToString +
-                                       ", [NoInv] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString +
-                                       "', [NoInvE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NoInvE").ToString +
+                                       ", [NoInv] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString.Replace("'", "''") +
+                                       "', [NoInvE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("NoInvE").ToString.Replace("'", "''") +
                                        "', [Total] = " + tDS.Tables("Stock_F").Rows(Y).Item("Total").ToString +
                                        ", [SolNet] = " + tDS.Tables("Stock_F").Rows(Y).Item("SolNet").ToString +
                                        ", [SolH] = " + tDS.Tables("Stock_F").Rows(Y).Item("SolH").ToString +
@@ -391,38 +391,38 @@ Public Class FrmImpE2
                                        ", [SolRet] = " + tDS.Tables("Stock_F").Rows(Y).Item("SolRet").ToString +
                                        ", [MVAT] = " + tDS.Tables("Stock_F").Rows(Y).Item("MVAT").ToString +
                                        ", [Discount] = " + tDS.Tables("Stock_F").Rows(Y).Item("Discount").ToString +
-                                       ", [Money] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Money").ToString +
-                                       "', [RMoney] = '" + tDS.Tables("Stock_F").Rows(Y).Item("RMoney").ToString +
+                                       ", [Money] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Money").ToString.Replace("'", "''") +
+                                       "', [RMoney] = '" + tDS.Tables("Stock_F").Rows(Y).Item("RMoney").ToString.Replace("'", "''") +
                                        "', [SolM] = " + tDS.Tables("Stock_F").Rows(Y).Item("SolM").ToString +
                                        ", [NumCode] = " + CStr(FoFo) +
-                                       ", [Code] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString +
-                                       "', [Name] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Name").ToString +
-                                       "', [Customer] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Customer").ToString +
-                                       "', [TSale] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TSale").ToString +
-                                       "', [CCode] = '" + tDS.Tables("Stock_F").Rows(Y).Item("CCode").ToString +
-                                       "', [TSaleE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TSaleE").ToString +
-                                       "', [TPay] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TPay").ToString +
-                                       "', [TPayE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TPayE").ToString +
+                                       ", [Code] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                                       "', [Name] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Name").ToString.Replace("'", "''") +
+                                       "', [Customer] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Customer").ToString.Replace("'", "''") +
+                                       "', [TSale] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TSale").ToString.Replace("'", "''") +
+                                       "', [CCode] = '" + tDS.Tables("Stock_F").Rows(Y).Item("CCode").ToString.Replace("'", "''") +
+                                       "', [TSaleE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TSaleE").ToString.Replace("'", "''") +
+                                       "', [TPay] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TPay").ToString.Replace("'", "''") +
+                                       "', [TPayE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("TPayE").ToString.Replace("'", "''") +
                                        "', [PayTime] = " + tDS.Tables("Stock_F").Rows(Y).Item("PayTime").ToString +
-                                       ", [Note] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Note").ToString +
-                                       "', [SalesMan] = '" + tDS.Tables("Stock_F").Rows(Y).Item("SalesMan").ToString +
+                                       ", [Note] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Note").ToString.Replace("'", "''") +
+                                       "', [SalesMan] = '" + tDS.Tables("Stock_F").Rows(Y).Item("SalesMan").ToString.Replace("'", "''") +
                                        "', [Audit] = " + Change_To_String(CBool(tDS.Tables("Stock_F").Rows(Y).Item("Audit").ToString)) +
                                        ", [SP] = " + Change_To_String(CBool(tDS.Tables("Stock_F").Rows(Y).Item("SP").ToString)) +
                                        ", [Send] = " + Change_To_String(CBool(tDS.Tables("Stock_F").Rows(Y).Item("Send").ToString)) +
-                                       ", [SSend] = '" + tDS.Tables("Stock_F").Rows(Y).Item("SSend").ToString +
-                                       "', [SSendE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("SSendE").ToString +
-                                       "', [Pay] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Pay").ToString +
-                                       "', [PayE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("PayE").ToString +
+                                       ", [SSend] = '" + tDS.Tables("Stock_F").Rows(Y).Item("SSend").ToString.Replace("'", "''") +
+                                       "', [SSendE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("SSendE").ToString.Replace("'", "''") +
+                                       "', [Pay] = '" + tDS.Tables("Stock_F").Rows(Y).Item("Pay").ToString.Replace("'", "''") +
+                                       "', [PayE] = '" + tDS.Tables("Stock_F").Rows(Y).Item("PayE").ToString.Replace("'", "''") +
                                        "', [Payment] = " + tDS.Tables("Stock_F").Rows(Y).Item("Payment").ToString +
                                        ", [CPay] = " + tDS.Tables("Stock_F").Rows(Y).Item("CPay").ToString +
                                        ", [FPay] = '" + Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("FPay").ToString), S_Date) +
-                                       "', [UserName] = '" + tDS.Tables("Stock_F").Rows(Y).Item("UserName").ToString +
+                                       "', [UserName] = '" + tDS.Tables("Stock_F").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                        "', [LastDate] = '" + Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                        " Where [Number] = " + CStr(NumRec))
 
             Case "Stock_G"
                 Dim ItemNumber As Integer = 0
-                Read_To_DataSet("SELECT [Number] FROM [Stock_A] Where [Code] = '" + tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString + "'", "Stock_A", DS)
+                Read_To_DataSet("SELECT [Number] FROM [Stock_A] Where [Code] = '" + tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString.Replace("'", "''") + "'", "Stock_A", DS)
                 If DS.Tables("Stock_A").Rows.Count > 0 Then
                     ItemNumber = CInt(DS.Tables("Stock_A").Rows(0).Item("Number").ToString)
                 End If
@@ -433,20 +433,20 @@ Public Class FrmImpE2
                             "[Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], " & _
                             "[UPrice], [Total], [TVAT], [SolRet], [Gather]",
                             CStr(NumRec) + ", " + tDS.Tables("Stock_G").Rows(Y).Item("Num").ToString +
-                            ", '" + tDS.Tables("Stock_G").Rows(Y).Item("Stock").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("SGroup").ToString +
+                            ", '" + tDS.Tables("Stock_G").Rows(Y).Item("Stock").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("SGroup").ToString.Replace("'", "''") +
                             "', " + CStr(ItemNumber) +
-                            ", '" + tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Name").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Serial").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("BarCode").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Note").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Mensure").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Color").ToString +
+                            ", '" + tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Name").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Serial").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("BarCode").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Note").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Mensure").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Color").ToString.Replace("'", "''") +
                             "', '" + Format(CDate(tDS.Tables("Stock_G").Rows(Y).Item("Date1").ToString), S_Date) +
                             "', '" + Format(CDate(tDS.Tables("Stock_G").Rows(Y).Item("Date2").ToString), S_Date) +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Type").ToString +
-                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("TypeE").ToString +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("Type").ToString.Replace("'", "''") +
+                            "', '" + tDS.Tables("Stock_G").Rows(Y).Item("TypeE").ToString.Replace("'", "''") +
                             "', " + tDS.Tables("Stock_G").Rows(Y).Item("Discount").ToString +
                             ", " + tDS.Tables("Stock_G").Rows(Y).Item("VAT").ToString +
                             ", " + tDS.Tables("Stock_G").Rows(Y).Item("Qty").ToString +
@@ -457,18 +457,18 @@ Public Class FrmImpE2
                             ", " + Change_To_String(CBool(tDS.Tables("Stock_G").Rows(Y).Item("Gather").ToString)))
 
             Case "Stock_W"
-                Data_UpDate("Stock_W", "[Code] = '" + tDS.Tables("Stock_W").Rows(Y).Item("Code").ToString +
-                                       "', [Name] = '" + tDS.Tables("Stock_W").Rows(Y).Item("Name").ToString +
-                                       "', [Note] = '" + tDS.Tables("Stock_W").Rows(Y).Item("Note").ToString +
-                                       "', [UserName] = '" + tDS.Tables("Stock_W").Rows(Y).Item("UserName").ToString +
+                Data_UpDate("Stock_W", "[Code] = '" + tDS.Tables("Stock_W").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                                       "', [Name] = '" + tDS.Tables("Stock_W").Rows(Y).Item("Name").ToString.Replace("'", "''") +
+                                       "', [Note] = '" + tDS.Tables("Stock_W").Rows(Y).Item("Note").ToString.Replace("'", "''") +
+                                       "', [UserName] = '" + tDS.Tables("Stock_W").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                        "', [LastDate] = '" + Format(CDate(tDS.Tables("Stock_W").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                        " Where [Number] = " + CStr(NumRec))
 
             Case "Stock_V"
-                Data_UpDate("Stock_V", "[Code] = '" + tDS.Tables("Stock_V").Rows(Y).Item("Code").ToString +
-                                       "', [Name] = '" + tDS.Tables("Stock_V").Rows(Y).Item("Name").ToString +
-                                       "', [Note] = '" + tDS.Tables("Stock_V").Rows(Y).Item("Note").ToString +
-                                       "', [UserName] = '" + tDS.Tables("Stock_V").Rows(Y).Item("UserName").ToString +
+                Data_UpDate("Stock_V", "[Code] = '" + tDS.Tables("Stock_V").Rows(Y).Item("Code").ToString.Replace("'", "''") +
+                                       "', [Name] = '" + tDS.Tables("Stock_V").Rows(Y).Item("Name").ToString.Replace("'", "''") +
+                                       "', [Note] = '" + tDS.Tables("Stock_V").Rows(Y).Item("Note").ToString.Replace("'", "''") +
+                                       "', [UserName] = '" + tDS.Tables("Stock_V").Rows(Y).Item("UserName").ToString.Replace("'", "''") +
                                        "', [LastDate] = '" + Format(CDate(tDS.Tables("Stock_V").Rows(Y).Item("LastDate").ToString), S_Date) + "'",
                                        " Where [Number] = " + CStr(NumRec))
 
@@ -491,7 +491,7 @@ Public Class FrmImpE2
 
     Private Sub Import_From_SalesMan()
 
-        On Error Resume Next
+        On Error GoTo 0
 
         Label1.Text = "Import Customers Table ..."
         If tDatabaseType = 0 Or tDatabaseType = 3 Then
@@ -518,7 +518,7 @@ Public Class FrmImpE2
             If CheckBox10.Checked Then
                 tData_Delete("ACC_A", " Where [Number] = " + tDS.Tables("ACC_A").Rows(I).Item("Number").ToString)
             Else
-                tData_UpDate("ACC_A", "[Tools] = " + Change_To_String(True), " Where [Number] = " + tDS.Tables("ACC_A").Rows(I).Item("Number").ToString)
+                tData_UpDate("ACC_A", "[Tools] = " + tChange_To_String(True), " Where [Number] = " + tDS.Tables("ACC_A").Rows(I).Item("Number").ToString)
             End If
             Application.DoEvents()
         Next
@@ -529,7 +529,7 @@ Public Class FrmImpE2
         Me.Bar1.Maximum = tDS.Tables("ACC_Z").Rows.Count
         Me.Bar1.Value = 0
         For I As Integer = 0 To tDS.Tables("ACC_Z").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" + tDS.Tables("ACC_Z").Rows(I).Item("Ras").ToString + "'", "ACC_Z", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" + tDS.Tables("ACC_Z").Rows(I).Item("Ras").ToString.Replace("'", "''") + "'", "ACC_Z", DS)
             If DS.Tables("ACC_Z").Rows.Count = 0 Then
                 T_NumRec = Add_Rec_Empty(9, "ACC_Z")
             Else
@@ -550,7 +550,7 @@ Public Class FrmImpE2
         Me.Bar1.Maximum = tDS.Tables("Stock_V").Rows.Count
         Me.Bar1.Value = 0
         For I As Integer = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" + tDS.Tables("Stock_V").Rows(I).Item("Name").ToString + "'", "Stock_V", DS)
+            Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" + tDS.Tables("Stock_V").Rows(I).Item("Name").ToString.Replace("'", "''") + "'", "Stock_V", DS)
             If DS.Tables("Stock_V").Rows.Count = 0 Then
                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
             Else
@@ -571,8 +571,8 @@ Public Class FrmImpE2
         Me.Bar1.Maximum = tDS.Tables("Stock_F").Rows.Count
         Me.Bar1.Value = 0
         For I As Integer = 0 To tDS.Tables("Stock_F").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" + tDS.Tables("Stock_F").Rows(I).Item("NumInv").ToString +
-                            "' And [NoInv] = '" + tDS.Tables("Stock_F").Rows(I).Item("NoInv").ToString + "'", "Stock_F", DS)
+            Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" + tDS.Tables("Stock_F").Rows(I).Item("NumInv").ToString.Replace("'", "''") +
+                            "' And [NoInv] = '" + tDS.Tables("Stock_F").Rows(I).Item("NoInv").ToString.Replace("'", "''") + "'", "Stock_F", DS)
             If DS.Tables("Stock_F").Rows.Count = 0 Then
                 T_NumRec = Add_Rec_Empty(13, "Stock_F")
                 NumQ = 0
@@ -870,7 +870,7 @@ Public Class FrmImpE2
                     tData_Delete("ACC_E", " Where [Number] = " + tDS.Tables("Stock_F").Rows(I).Item("NumRec").ToString)
                     tData_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = ''" + " And [UPrice] = " + tDS.Tables("Stock_F").Rows(I).Item("NumRec").ToString)
                 Else
-                    tData_UpDate("ACC_D", "[Audit] = " + Change_To_String(True), " Where [Number] = " + tDS.Tables("Stock_F").Rows(I).Item("NumRec").ToString)
+                    tData_UpDate("ACC_D", "[Audit] = " + tChange_To_String(True), " Where [Number] = " + tDS.Tables("Stock_F").Rows(I).Item("NumRec").ToString)
                 End If
             End If
             Application.DoEvents()
@@ -886,8 +886,8 @@ Public Class FrmImpE2
         Me.Bar1.Maximum = tDS.Tables("ACC_D").Rows.Count
         Me.Bar1.Value = 0
         For I As Integer = 0 To tDS.Tables("ACC_D").Rows.Count - 1
-            Read_To_DataSet("SELECT * FROM [ACC_D] Where [NumRec] = '" + tDS.Tables("ACC_D").Rows(I).Item("NumRec").ToString +
-                            "' And [NoInv] = '" + tDS.Tables("ACC_D").Rows(I).Item("NoInv").ToString + "'", "ACC_D", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_D] Where [NumRec] = '" + tDS.Tables("ACC_D").Rows(I).Item("NumRec").ToString.Replace("'", "''") +
+                            "' And [NoInv] = '" + tDS.Tables("ACC_D").Rows(I).Item("NoInv").ToString.Replace("'", "''") + "'", "ACC_D", DS)
             If DS.Tables("ACC_D").Rows.Count = 0 Then
                 T_NumRec = Add_Rec_Empty(12, "ACC_D")
             Else
@@ -936,7 +936,7 @@ Public Class FrmImpE2
                 For I2 As Integer = 0 To tDS.Tables("ACC_E").Rows.Count - 1
                     t_NumInv = tDS.Tables("ACC_E").Rows(I2).Item("NumDoc").ToString
                     If t_NumInv <> 0 Then
-                        Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" + tDS.Tables("ACC_E").Rows(I2).Item("SNumDoc").ToString + "'", "Stock_F", DS)
+                        Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] = '" + tDS.Tables("ACC_E").Rows(I2).Item("SNumDoc").ToString.Replace("'", "''") + "'", "Stock_F", DS)
                         If DS.Tables("Stock_F").Rows.Count > 0 Then
                             t_NumInv = CInt(DS.Tables("Stock_F").Rows(0).Item("Number").ToString)
                         Else
@@ -978,7 +978,7 @@ Public Class FrmImpE2
                 tData_Delete("ACC_E", " Where [Number] = " + tDS.Tables("ACC_D").Rows(I).Item("Number").ToString)
                 tData_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " + tDS.Tables("ACC_D").Rows(I).Item("Number").ToString)
             Else
-                tData_UpDate("ACC_D", "[Audit] = " + Change_To_String(True), " Where [Number] = " + tDS.Tables("ACC_D").Rows(I).Item("Number").ToString)
+                tData_UpDate("ACC_D", "[Audit] = " + tChange_To_String(True), " Where [Number] = " + tDS.Tables("ACC_D").Rows(I).Item("Number").ToString)
             End If
             Application.DoEvents()
         Next
@@ -999,7 +999,7 @@ Public Class FrmImpE2
             If CheckBox10.Checked Then
                 tData_Delete("ACC_K", " Where [Number] = " + tDS.Tables("ACC_K").Rows(I).Item("Number").ToString)
             Else
-                tData_UpDate("ACC_K", "[Audit] = " + Change_To_String(True), " Where [Number] = " + tDS.Tables("ACC_K").Rows(I).Item("Number").ToString)
+                tData_UpDate("ACC_K", "[Audit] = " + tChange_To_String(True), " Where [Number] = " + tDS.Tables("ACC_K").Rows(I).Item("Number").ToString)
             End If
             Application.DoEvents()
         Next
@@ -1041,7 +1041,7 @@ Public Class FrmImpE2
                 Me.Bar1.Maximum = tDS.Tables("Stock_V").Rows.Count
                 Me.Bar1.Value = 0
                 For I As Integer = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" + tDS.Tables("Stock_V").Rows(I).Item("Name").ToString + "'", "Stock_V", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" + tDS.Tables("Stock_V").Rows(I).Item("Name").ToString.Replace("'", "''") + "'", "Stock_V", DS)
                     If DS.Tables("Stock_V").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(17, "Stock_V")
                     Else
@@ -1059,7 +1059,7 @@ Public Class FrmImpE2
                 Me.Bar1.Maximum = tDS.Tables("Stock_W").Rows.Count
                 Me.Bar1.Value = 0
                 For I As Integer = 0 To tDS.Tables("Stock_W").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" + tDS.Tables("Stock_W").Rows(I).Item("Name").ToString + "'", "Stock_W", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" + tDS.Tables("Stock_W").Rows(I).Item("Name").ToString.Replace("'", "''") + "'", "Stock_W", DS)
                     If DS.Tables("Stock_W").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(17, "Stock_W")
                     Else
@@ -1081,7 +1081,7 @@ Public Class FrmImpE2
                 Me.Bar1.Maximum = tDS.Tables("Stock_A").Rows.Count
                 Me.Bar1.Value = 0
                 For I As Integer = 0 To tDS.Tables("Stock_A").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" + tDS.Tables("Stock_A").Rows(I).Item("Code").ToString + "'", "Stock_A", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" + tDS.Tables("Stock_A").Rows(I).Item("Code").ToString.Replace("'", "''") + "'", "Stock_A", DS)
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(1, "Stock_A")
                     Else
@@ -1111,13 +1111,13 @@ Public Class FrmImpE2
                     For I As Integer = 0 To DS.Tables("Stock_A").Rows.Count - 1
                         tCode = DS.Tables("Stock_A").Rows(I).Item("Code").ToString
                         T_NumRec = CInt(DS.Tables("Stock_A").Rows(I).Item("Number").ToString)
-                        Data_UpDate("Stock_A", "[NumG] = " + CStr(T_NumRec), " Where [CodeG] = '" + tCode + "'")
-                        Data_UpDate("Stock_C", "[NumCode] = " + CStr(T_NumRec) + ", [Name] = '" + DS.Tables("Stock_A").Rows(I).Item("NameA").ToString +
+                        Data_UpDate("Stock_A", "[NumG] = " + CStr(T_NumRec), " Where [CodeG] = '" + tCode.Replace("'", "''") + "'")
+                        Data_UpDate("Stock_C", "[NumCode] = " + CStr(T_NumRec) + ", [Name] = '" + DS.Tables("Stock_A").Rows(I).Item("NameA").ToString.Replace("'", "''") +
                                                "'",
-                                    " Where [Code] = '" + tCode + "' And [NumCode] <> 0")
-                        Data_UpDate("Stock_G", "[NumCode] = " + CStr(T_NumRec) + ", [SGroup] = '" + DS.Tables("Stock_A").Rows(I).Item("SGroup").ToString + "', [Name] = '" +
-                                               DS.Tables("Stock_A").Rows(I).Item("NameA").ToString + "'",
-                                    " Where [Code] = '" + tCode + "' And [SGroup] <> '*'")
+                                    " Where [Code] = '" + tCode.Replace("'", "''") + "' And [NumCode] <> 0")
+                        Data_UpDate("Stock_G", "[NumCode] = " + CStr(T_NumRec) + ", [SGroup] = '" + DS.Tables("Stock_A").Rows(I).Item("SGroup").ToString.Replace("'", "''") + "', [Name] = '" +
+                                               DS.Tables("Stock_A").Rows(I).Item("NameA").ToString.Replace("'", "''") + "'",
+                                    " Where [Code] = '" + tCode.Replace("'", "''") + "' And [SGroup] <> '*'")
                         Me.Bar1.Value = I + 1
                         Application.DoEvents()
                     Next

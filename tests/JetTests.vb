@@ -116,6 +116,7 @@ Public Class JetTests
     Public Sub ImportCustomers_FromTheProgramsAccessCopy()
         NewDatabase("i12_src")
         Data_Execute("UPDATE [ACC_A] SET [Code] = 'C1', [Name] = 'Ann', [Mos] = 1 WHERE [Number] = @P0", Add_Rec_Empty(10, "ACC_A"))
+        Data_Execute("UPDATE [Stock_V] SET [Code] = '1', [Name] = 'Main', [Note] = @P1 WHERE [Number] = @P0", Add_Rec_Empty(17, "Stock_V"), "Ali's")
         Point(1, Copy("i12_src.mdb"))
         NewDatabase("i12_dst")
         OnForms(Sub(F)
@@ -124,6 +125,30 @@ Public Class JetTests
                 End Sub)
         Menu("MenuF7")
         Assert.Equal("Ann", Scalar("SELECT [Name] FROM [ACC_A] WHERE [Code] = 'C1'"))
+        Assert.Equal("Ali's", Scalar("SELECT [Note] FROM [Stock_V] WHERE [Name] = 'Main'"))
+    End Sub
+
+    ''' <summary>A receipt whose line can't be written here stops the import with the error, and stays unmarked in the copy to come again.</summary>
+    <Fact>
+    Public Sub ImportReceipt_ThatFailsHere_StaysUnmarkedInTheCopy()
+        NewDatabase("i12_rsrc")
+        Dim D As Integer = Add_Rec_Empty(12, "ACC_D")
+        Data_Execute("UPDATE [ACC_D] SET [Code] = 2, [NumRec] = '1', [NoInv] = 'سند قبض' WHERE [Number] = @P0", D)
+        Data_Execute("INSERT INTO [ACC_E] ([Number], [Num], [Code], [Date], [Maden], [Daen], [Money], [NumDoc]) VALUES (@P0, 1, 'C1', @P1, 0, 20, '', 0)", D, Now.Date)
+        Dim File As String = Copy("i12_rsrc.mdb")
+        Point(1, File)
+        NewDatabase("i12_rdst")
+        OnForms(Sub(F)
+                    CType(F, FrmImpA2).RadioButton4.Checked = True
+                    CType(F, FrmImpA2).CmdOk.PerformClick()
+                End Sub)
+        Dim Boxes As String = WithoutTable("ACC_E", Sub() Menu("MenuF7"))
+        Assert.Contains("acc_e", Boxes.ToLower)
+        Assert.DoesNotContain("تمت عملية الإستيراد بنجاح", Boxes)
+        Using Con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & File), C As New OleDbCommand("SELECT [Audit] FROM [ACC_D]", Con)
+            Con.Open()
+            Assert.False(CBool(C.ExecuteScalar()))
+        End Using
     End Sub
 
     ''' <summary>Items come, in English, from an Access file chosen in FrmCServer, which upper-cases its path.</summary>
